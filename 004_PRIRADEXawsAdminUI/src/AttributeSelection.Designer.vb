@@ -1,0 +1,191 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AttributeSelection
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AttributeSelection))
+        Me.FramePanel5 = New PRIRADEX.Utils.UI.Forms.FramePanel()
+        Me.dgvAttributes = New PRIRADEX.aws.Admin.UI.GuidKeyDataGridView()
+        Me.clmID = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmType = New System.Windows.Forms.DataGridViewImageColumn()
+        Me.clmName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmContent = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmDirectoryService = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.clmTypeValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.tspActions = New PRIRADEX.aws.Admin.UI.EnhancedToolStrip()
+        Me.tmiAddItem = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
+        Me.tmiRemoveItem = New System.Windows.Forms.ToolStripButton()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.FramePanel5.SuspendLayout()
+        CType(Me.dgvAttributes, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tspActions.SuspendLayout()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'FramePanel5
+        '
+        Me.FramePanel5.Border = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.FramePanel5.BorderColor = System.Drawing.SystemColors.ControlLight
+        Me.FramePanel5.BorderWidth = 1
+        Me.FramePanel5.Controls.Add(Me.TableLayoutPanel1)
+        resources.ApplyResources(Me.FramePanel5, "FramePanel5")
+        Me.FramePanel5.Name = "FramePanel5"
+        '
+        'dgvAttributes
+        '
+        Me.dgvAttributes.AllowUserToAddRows = False
+        Me.dgvAttributes.AllowUserToDeleteRows = False
+        Me.dgvAttributes.AllowUserToResizeRows = False
+        Me.dgvAttributes.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvAttributes.BackgroundColor = System.Drawing.Color.White
+        Me.dgvAttributes.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.dgvAttributes.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.None
+        DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle3.Font = New System.Drawing.Font("Segoe UI", 8.25!)
+        DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle3.Padding = New System.Windows.Forms.Padding(0, 3, 0, 3)
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgvAttributes.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle3
+        Me.dgvAttributes.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvAttributes.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.clmID, Me.clmType, Me.clmName, Me.clmContent, Me.clmDirectoryService, Me.clmTypeValue})
+        resources.ApplyResources(Me.dgvAttributes, "dgvAttributes")
+        Me.dgvAttributes.GridColor = System.Drawing.Color.WhiteSmoke
+        Me.dgvAttributes.GroupByColumn = Nothing
+        Me.dgvAttributes.Name = "dgvAttributes"
+        Me.dgvAttributes.ReadOnly = True
+        Me.dgvAttributes.RowHeadersVisible = False
+        Me.dgvAttributes.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvAttributes.StandardTab = True
+        '
+        'clmID
+        '
+        Me.clmID.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
+        resources.ApplyResources(Me.clmID, "clmID")
+        Me.clmID.Name = "clmID"
+        Me.clmID.ReadOnly = True
+        '
+        'clmType
+        '
+        Me.clmType.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
+        resources.ApplyResources(Me.clmType, "clmType")
+        Me.clmType.Name = "clmType"
+        Me.clmType.ReadOnly = True
+        Me.clmType.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.clmType.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Programmatic
+        '
+        'clmName
+        '
+        Me.clmName.FillWeight = 54.52067!
+        resources.ApplyResources(Me.clmName, "clmName")
+        Me.clmName.Name = "clmName"
+        Me.clmName.ReadOnly = True
+        '
+        'clmContent
+        '
+        Me.clmContent.FillWeight = 127.2149!
+        resources.ApplyResources(Me.clmContent, "clmContent")
+        Me.clmContent.Name = "clmContent"
+        Me.clmContent.ReadOnly = True
+        '
+        'clmDirectoryService
+        '
+        resources.ApplyResources(Me.clmDirectoryService, "clmDirectoryService")
+        Me.clmDirectoryService.Name = "clmDirectoryService"
+        Me.clmDirectoryService.ReadOnly = True
+        '
+        'clmTypeValue
+        '
+        Me.clmTypeValue.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
+        resources.ApplyResources(Me.clmTypeValue, "clmTypeValue")
+        Me.clmTypeValue.Name = "clmTypeValue"
+        Me.clmTypeValue.ReadOnly = True
+        '
+        'tspActions
+        '
+        resources.ApplyResources(Me.tspActions, "tspActions")
+        Me.tspActions.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.tspActions.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tmiAddItem, Me.ToolStripSeparator5, Me.tmiRemoveItem})
+        Me.tspActions.Name = "tspActions"
+        Me.tspActions.Stretch = True
+        Me.tspActions.TabStop = True
+        '
+        'tmiAddItem
+        '
+        Me.tmiAddItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        resources.ApplyResources(Me.tmiAddItem, "tmiAddItem")
+        Me.tmiAddItem.Name = "tmiAddItem"
+        '
+        'ToolStripSeparator5
+        '
+        Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
+        resources.ApplyResources(Me.ToolStripSeparator5, "ToolStripSeparator5")
+        '
+        'tmiRemoveItem
+        '
+        Me.tmiRemoveItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        resources.ApplyResources(Me.tmiRemoveItem, "tmiRemoveItem")
+        Me.tmiRemoveItem.Name = "tmiRemoveItem"
+        '
+        'TableLayoutPanel1
+        '
+        resources.ApplyResources(Me.TableLayoutPanel1, "TableLayoutPanel1")
+        Me.TableLayoutPanel1.Controls.Add(Me.dgvAttributes, 0, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.tspActions, 0, 0)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        '
+        'AttributeSelection
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
+        Me.Controls.Add(Me.FramePanel5)
+        resources.ApplyResources(Me, "$this")
+        Me.Name = "AttributeSelection"
+        Me.FramePanel5.ResumeLayout(False)
+        CType(Me.dgvAttributes, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tspActions.ResumeLayout(False)
+        Me.tspActions.PerformLayout()
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.TableLayoutPanel1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents FramePanel5 As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents dgvAttributes As GuidKeyDataGridView
+    Friend WithEvents tspActions As EnhancedToolStrip
+    Friend WithEvents tmiAddItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents clmID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmType As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmContent As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryService As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmTypeValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+End Class

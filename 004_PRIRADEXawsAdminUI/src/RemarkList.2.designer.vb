@@ -1,0 +1,62 @@
+Partial Class RemarkList
+    Inherits PRIRADEX.aws.Admin.UI.ContentBase
+
+    Friend WithEvents tsmRemarksEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRemarksRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRemarksEnabled As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRemarksAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmChangeDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmPreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsColumns As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tsmColumnType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnStartTime As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnEndTime As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnPresentationType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnCreationDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnModificationDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnTimeSpecification As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnCreatedBy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnModifiedBy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnNotice As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnApplications As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmNotifyExternalRecipients As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmRemarksAddFromTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmCreateTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmResolve As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnImpact As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRefreshImpact As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlpContent As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tlpListHeader As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents sbxFilter As SearchBox
+    Friend WithEvents tsmColumnMessage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmCreateAndExportXmlTemplate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnExternalId As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnOrigin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRemarksRestore As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRemarksArchive As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnTags As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmColumnContentType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents clmTypeImage As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmPresentationType As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmReason As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmStatus As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmStartTime As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmEndTime As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmTimeSpecification As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmStatusValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmTypeImageValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmPresentationTypeValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmTimeSpecificationValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmImpact As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmCreationDate As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmModificationDate As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmCreatedBy As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmModifiedBy As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmNotice As System.Windows.Forms.DataGridViewTextBoxColumn
+
+End Class

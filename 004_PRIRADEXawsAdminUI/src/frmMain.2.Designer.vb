@@ -1,0 +1,57 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BackToolStripButton As ToolStripButton
+    Friend WithEvents ForwardToolStripButton As ToolStripButton
+    Friend WithEvents fplContentContainer As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents fplNavigationContainer As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents tvwNavigation As EnhancedTreeView
+    Friend WithEvents fplActionsContainer As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents TreeNodeImageList As ImageList
+    Friend WithEvents lblNavigation As Label
+    Friend WithEvents lblActions As Label
+    Friend WithEvents pbxContentImage As PictureBox
+    Friend WithEvents lblContentTitle As Label
+    Friend WithEvents fplContent As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents FileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents tsiExit As ToolStripMenuItem
+    Friend WithEvents lblStatus As ToolStripStatusLabel
+    Friend WithEvents cmsDragAndDrop As ContextMenuStrip
+    Friend WithEvents tsiCopy As ToolStripMenuItem
+    Friend WithEvents tsiMove As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents tsiCancel As ToolStripMenuItem
+    Friend WithEvents spcActions As EnhancedSplitContainer
+    Friend WithEvents fplWarning As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents lblWarning As Label
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents tsiWebsite As ToolStripMenuItem
+    Friend WithEvents cmsTreeContextMenu As ContextMenuStrip
+    Friend WithEvents tsiOptions As ToolStripMenuItem
+    Friend WithEvents acContainer As ActionContainer
+    Friend WithEvents tsiBackup As ToolStripMenuItem
+    Friend WithEvents tlpContent As TableLayoutPanel
+    Friend WithEvents ElementHost1 As Integration.ElementHost
+    Friend WithEvents tsiCheckForUpdate As ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel2 As TableLayoutPanel
+    Friend WithEvents tsiDocumentation As ToolStripMenuItem
+    Friend WithEvents lpLoading As LoadingPanel
+    Friend WithEvents tlpPanelExpanderLeft As TableLayoutPanel
+    Friend WithEvents btnExpandLeftPanel As Button
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+    Friend WithEvents tlpPanelExpanderRight As TableLayoutPanel
+    Friend WithEvents btnExpandRightPanel As Button
+    Friend WithEvents lblDataSourceLocation As ToolStripStatusLabel
+    Friend WithEvents tlpMain As TableLayoutPanel
+    Friend WithEvents lblAdminMode As Label
+    Friend WithEvents ucReadOnlyBanner As DefaultModeReadOnlyBanner
+    Friend WithEvents tsiApplicationSpecificSettings As ToolStripMenuItem
+    Friend WithEvents tsiUserSpecificSettings As ToolStripMenuItem
+    Friend WithEvents tmrRefreshTrigger As Timer
+    Friend WithEvents tsiTenant As ToolStripMenuItem
+    Friend WithEvents tlpAdminMode As TableLayoutPanel
+    Friend WithEvents lnkExitAdminMode As LinkLabel
+    Private WithEvents _contentManager As ContentManager
+    Private WithEvents lstInformations As WPF.InformationListBox
+End Class

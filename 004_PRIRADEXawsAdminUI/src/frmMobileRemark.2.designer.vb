@@ -1,0 +1,56 @@
+Partial Class frmMobileRemark
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dtpEndTime As DateTimePicker
+    Friend WithEvents dtpStartTime As DateTimePicker
+    Friend WithEvents lblMessage As Label
+    Friend WithEvents lblReason As Label
+    Friend WithEvents txtReason As TextBoxWithActions
+    Friend WithEvents btnCancel As Button
+    Friend WithEvents btnSaveRemark As Button
+    Friend WithEvents tbcSettingsTabs As CustomTabControl
+    Friend WithEvents tabCommon As TabPage
+    Friend WithEvents lblDescCommon As Label
+    Friend WithEvents tooltipAppIcons As ToolTip
+    Friend WithEvents errProvider As ErrorProvider
+    Friend WithEvents tabAppereance As TabPage
+    Friend WithEvents lnkHelp As HelpLink
+    Friend WithEvents cmsLanguage As ContextMenuStrip
+    Friend WithEvents tsmAddLanguage As ToolStripMenuItem
+    Friend WithEvents tsmRemoveLanguage As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents tsmDefaultLanguage As ToolStripMenuItem
+    Friend WithEvents lnkLanguage As LinkLabel
+    Friend WithEvents lnkReason As LinkLabel
+    Friend WithEvents lnkMessage As LinkLabel
+    Friend WithEvents FlowLayoutPanel7 As FlowLayoutPanel
+    Friend WithEvents FlowLayoutPanel6 As FlowLayoutPanel
+    Friend WithEvents rtbMessage As WpfRichTextBoxWithActions
+    Friend WithEvents lnkTimeSpecification As LinkLabel
+    Friend WithEvents cmsTimeSpecification As ContextMenuStrip
+    Friend WithEvents tsmTimeSpecificationLocal As ToolStripMenuItem
+    Friend WithEvents tsmTimeSpecificationUTC As ToolStripMenuItem
+    Friend WithEvents lblStartTime As Label
+    Friend WithEvents lblEndTime As Label
+    Friend WithEvents tabExtended As TabPage
+    Friend WithEvents cbxHideEndTime As CheckBox
+    Friend WithEvents cbxHideStartTime As CheckBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents cbxRemarkEnabled As CheckBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents lblRemarkModifier As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents lblRemarkCreator As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents lblRemarkModifiedDate As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents lblRemarkCreatedDate As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents txtNotice As EnhancedTextBox
+    Friend WithEvents lblNotice As Label
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents Label8 As Label
+    Friend WithEvents cmsTabs As ContextMenuStrip
+    Friend WithEvents tabStatusUpdates As TabPage
+    Friend WithEvents lblDescStatusUpdate As Label
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmMobileRemark
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tspStatusUpdates As EnhancedToolStrip
+    Friend WithEvents tmiStatusUpdateAddItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiStatusUpdateEditItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tmiStatusUpdateRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FramePanel3 As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents dgvStatusUpdates As GuidKeyDataGridView
+    Friend WithEvents tabResolveMessage As System.Windows.Forms.TabPage
+    Friend WithEvents lblDescResolveMessage As System.Windows.Forms.Label
+    Friend WithEvents chkWithResolveMessage As System.Windows.Forms.CheckBox
+    Friend WithEvents FlowLayoutPanel8 As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lblResolveMessageMessage As System.Windows.Forms.Label
+    Friend WithEvents lnkResolveMessage As System.Windows.Forms.LinkLabel
+    Friend WithEvents tsmStatusUpdates As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmResolveMessage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlResolveMessage As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents rtbResolveMessage As WpfRichTextBoxWithActions
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tabCategories As System.Windows.Forms.TabPage
+    Friend WithEvents frpCategories As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents tlpCategories As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents dgvCategories As GuidKeyDataGridView
+    Friend WithEvents tspCategories As EnhancedToolStrip
+    Friend WithEvents tmiCategoryAddItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiCategoryRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents lblDescCategories As System.Windows.Forms.Label
+    Friend WithEvents tsmCategories As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents clmStatusUpdateStatusUpdateType As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents clmStatusUpdateCreationDateValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmStatusUpdateCreationDate As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents clmStatusUpdateMessage As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cbxIncludeInWebOutput As System.Windows.Forms.CheckBox
+    Friend WithEvents lblIncludeInWebOutput As System.Windows.Forms.Label
+    Friend WithEvents tabRegistrationOptions As System.Windows.Forms.TabPage
+    Friend WithEvents tsmRegistrationOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblRegistrationOptionsDescription As System.Windows.Forms.Label
+    Friend WithEvents frpDomains As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents tlpDomains As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents dgvRegistrationOptions As GuidKeyDataGridView
+    Friend WithEvents tspDomains As EnhancedToolStrip
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiRegistrationOptionRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tmiStatusUpdateCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tmiStatusUpdateInsert As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tspAddRegistrationOption As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiDomainAddItem As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmRemark
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dtpEndTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpStartTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+    Friend WithEvents lblReason As System.Windows.Forms.Label
+    Friend WithEvents txtReason As TextBoxWithActions
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnSaveRemark As System.Windows.Forms.Button
+    Friend WithEvents tbcSettingsTabs As CustomTabControl
+    Friend WithEvents tabCommon As System.Windows.Forms.TabPage
+    Friend WithEvents tabWarning As System.Windows.Forms.TabPage
+    Friend WithEvents tabApplications As System.Windows.Forms.TabPage
+    Friend WithEvents lblDescWarning As System.Windows.Forms.Label
+    Friend WithEvents lblDescCommon As System.Windows.Forms.Label
+    Friend WithEvents lblDescApplications As System.Windows.Forms.Label
+    Friend WithEvents tabNetwork As System.Windows.Forms.TabPage
+    Friend WithEvents lblDescNetworkRestrictions As System.Windows.Forms.Label
+    Friend WithEvents tooltipAppIcons As System.Windows.Forms.ToolTip
+    Friend WithEvents errProvider As System.Windows.Forms.ErrorProvider
+    Friend WithEvents tabDirectoryServiceObjects As System.Windows.Forms.TabPage
+    Friend WithEvents lblDirectoryServiceObjectRestrictionsDescription As System.Windows.Forms.Label
+    Friend WithEvents frpADRestrictions As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents FramePanel1 As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents dgvWarnings As GuidKeyDataGridView
+    Friend WithEvents btnPreview As System.Windows.Forms.Button
+    Friend WithEvents tkbKillType As KillTypeSelection
+    Friend WithEvents FramePanel4 As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents dgvNetwork As GuidKeyDataGridView
+    Friend WithEvents dgvDirectoryServiceObjects As GuidKeyDataGridView
+    Friend WithEvents tspNetwork As EnhancedToolStrip
+    Friend WithEvents tmiNetworkGlobalRestrictions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiNetworkLocalAndGlobal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmiNetworkAddItem As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiNetworkAddIncludeItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmiNetworkAddExcludeItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmiNetworkRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblNetworkIgnoreGlobalRestrictions As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tspActiveDirectory As EnhancedToolStrip
+    Friend WithEvents tmiDirectoryServiceObjectAddItem As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiDirectoryServiceObjectRemoveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiDirectoryServiceObjectGlobalRestrictions As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiDirectoryServiceObjectLocalAndGlobal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblDirectoryServiceObjectIgnoreGlobalRestrictions As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmiNetworkConvertScope As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tmiNetworkConvertScopeToInclude As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmiNetworkConvertScopeToExclude As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmRemark
+  Inherits System.Windows.Forms.Form
+
+  Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents tmiDirectoryServiceObjectConvertScope As System.Windows.Forms.ToolStripDropDownButton
+  Friend WithEvents tmiDirectoryServiceObjectConvertScopeToInclude As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tmiDirectoryServiceObjectConvertScopeToExclude As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tspWarning As PRIRADEX.aws.Admin.UI.EnhancedToolStrip
+  Friend WithEvents tmiWarningAddItem As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents tmiWarningRemoveItem As System.Windows.Forms.ToolStripButton
+  Friend WithEvents tmiWarningEditItem As System.Windows.Forms.ToolStripButton
+  Friend WithEvents tmiWarningPreview As System.Windows.Forms.ToolStripButton
+  Friend WithEvents dgvApplications As PRIRADEX.aws.Admin.UI.ApplicationSelection
+  Friend WithEvents SuchenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tmiDirectoryServiceObjectAddIncludeItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tmiDirectoryServiceObjectAddExcludeItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ImportierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tmiDirectoryServiceObjectImportIncludeItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tmiDirectoryServiceObjectImportExcludeItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tabAppereance As System.Windows.Forms.TabPage
+  Friend WithEvents Label1 As System.Windows.Forms.Label
+  Friend WithEvents lblFullscreenDescription As System.Windows.Forms.Label
+  Friend WithEvents lblSilentDescription As System.Windows.Forms.Label
+  Friend WithEvents lblInsertionDescription As System.Windows.Forms.Label
+  Friend WithEvents irbSilent As PRIRADEX.Utils.UI.Forms.ImageRadioButton
+  Friend WithEvents irbInsertion As PRIRADEX.Utils.UI.Forms.ImageRadioButton
+  Friend WithEvents irbFullscreen As PRIRADEX.Utils.UI.Forms.ImageRadioButton
+  Friend WithEvents rdbSilent As System.Windows.Forms.RadioButton
+  Friend WithEvents rdbInsertion As System.Windows.Forms.RadioButton
+  Friend WithEvents rdbFullscreen As System.Windows.Forms.RadioButton
+  Friend WithEvents lnkHelp As PRIRADEX.aws.Admin.UI.HelpLink
+  Friend WithEvents cmsLanguage As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents tsmAddLanguage As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tsmRemoveLanguage As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents tsmDefaultLanguage As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents lnkLanguage As System.Windows.Forms.LinkLabel
+  Friend WithEvents lnkReason As System.Windows.Forms.LinkLabel
+  Friend WithEvents lnkMessage As System.Windows.Forms.LinkLabel
+  Friend WithEvents FlowLayoutPanel7 As System.Windows.Forms.FlowLayoutPanel
+  Friend WithEvents FlowLayoutPanel6 As System.Windows.Forms.FlowLayoutPanel
+  Friend WithEvents cbxWarnOnceOnly As System.Windows.Forms.CheckBox
+  Friend WithEvents lnkTimeSpecification As System.Windows.Forms.LinkLabel
+  Friend WithEvents cbxShowOnlyOncePerApplication As System.Windows.Forms.CheckBox
+  Friend WithEvents cmsTimeSpecification As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents tsmTimeSpecificationLocal As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents tsmTimeSpecificationUTC As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents lblStartTime As System.Windows.Forms.Label
+  Friend WithEvents lblEndTime As System.Windows.Forms.Label
+  Friend WithEvents tabExtended As System.Windows.Forms.TabPage
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmRemark
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents clmNetworkName As DataGridViewTextBoxColumn
+    Friend WithEvents clmNetworkContent As DataGridViewTextBoxColumn
+    Friend WithEvents clmNetworkDescription As DataGridViewTextBoxColumn
+    Friend WithEvents clmNetworkTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmNetworkRestrictionTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmNetworkIsGlobalRestriction As DataGridViewCheckBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectRestrictionType As DataGridViewImageColumn
+    Friend WithEvents clmDirectoryServiceObjectID As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectType As DataGridViewImageColumn
+    Friend WithEvents clmDirectoryServiceObjectName As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectPath As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectDomain As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectIsGlobalRestriction As DataGridViewCheckBoxColumn
+    Friend WithEvents clmDirectoryServiceObjectRestrictionTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeRestrictionType As DataGridViewImageColumn
+    Friend WithEvents clmDirectoryServiceAttributeID As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeType As DataGridViewImageColumn
+    Friend WithEvents clmDirectoryServiceAttributeName As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeContent As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeSource As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeRestrictionTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmDirectoryServiceAttributeIsGlobalRestriction As DataGridViewCheckBoxColumn
+    Friend WithEvents tabStatusUpdates As TabPage
+    Friend WithEvents lblDescStatusUpdate As Label
+    Friend WithEvents tspStatusUpdates As EnhancedToolStrip
+    Friend WithEvents tmiStatusUpdateAddItem As ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents tmiStatusUpdateEditItem As ToolStripButton
+    Friend WithEvents tmiStatusUpdateRemoveItem As ToolStripButton
+    Friend WithEvents tmiStatusUpdatePreview As ToolStripButton
+    Friend WithEvents FramePanel3 As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents dgvStatusUpdates As GuidKeyDataGridView
+    Friend WithEvents tabResolveMessage As TabPage
+    Friend WithEvents lblDescResolveMessage As Label
+    Friend WithEvents chkWithResolveMessage As CheckBox
+    Friend WithEvents FlowLayoutPanel8 As FlowLayoutPanel
+    Friend WithEvents lblResolveMessageMessage As Label
+    Friend WithEvents lnkResolveMessage As LinkLabel
+    Friend WithEvents tsmStatusUpdates As ToolStripMenuItem
+    Friend WithEvents tsmResolveMessage As ToolStripMenuItem
+    Friend WithEvents pnlResolveMessage As TableLayoutPanel
+    Friend WithEvents rtbResolveMessage As WpfRichTextBoxWithActions
+    Friend WithEvents rdbResolveMessageSilent As RadioButton
+    Friend WithEvents rdbResolveMessageInsertion As RadioButton
+    Friend WithEvents rdbResolveMessageFullscreen As RadioButton
+    Friend WithEvents tsmWarnings As ToolStripMenuItem
+    Friend WithEvents clmStatusUpdateStatusUpdateType As DataGridViewImageColumn
+    Friend WithEvents clmStatusUpdatePresentationType As DataGridViewImageColumn
+    Friend WithEvents clmStatusUpdatePresentationTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmStatusUpdate As DataGridViewTextBoxColumn
+End Class

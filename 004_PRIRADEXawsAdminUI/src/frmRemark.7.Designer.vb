@@ -1,0 +1,53 @@
+Partial Class frmRemark
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tlpStatusUpdateImpact As TableLayoutPanel
+    Friend WithEvents arbStatusUpdateImpactRefresh As AsyncRefreshButton
+    Friend WithEvents tlpResolveMessageImpact As TableLayoutPanel
+    Friend WithEvents arbResolveMessageImpactRefresh As AsyncRefreshButton
+    Friend WithEvents tlpResolveMessageStartTime As TableLayoutPanel
+    Friend WithEvents rdbResolveMessageStartTimeRemarkEndTime As RadioButton
+    Friend WithEvents dtpResolveMessageStartTime As DateTimePicker
+    Friend WithEvents rdbResolveMessageStartTimeSpecific As RadioButton
+    Friend WithEvents FavoritenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents tmiDirectoryServiceObjectFavoritesAddIncludeItem As ToolStripMenuItem
+    Friend WithEvents tmiDirectoryServiceObjectFavoritesAddExcludeItem As ToolStripMenuItem
+    Friend WithEvents tlpLimitUsage As TableLayoutPanel
+    Friend WithEvents lblLimitUsage As Label
+    Friend WithEvents pbxLimitUsage As PictureBox
+    Friend WithEvents tabRegistry As TabPage
+    Friend WithEvents tlpTabRegistryContent As TableLayoutPanel
+    Friend WithEvents frpRegistry As PRIRADEX.Utils.UI.Forms.FramePanel
+    Friend WithEvents tlpRegistry As TableLayoutPanel
+    Friend WithEvents dgvRegistry As GuidKeyDataGridView
+    Friend WithEvents tspRegistry As EnhancedToolStrip
+    Friend WithEvents tmiRegistryAddItem As ToolStripDropDownButton
+    Friend WithEvents tmiRegistryAddIncludeItem As ToolStripMenuItem
+    Friend WithEvents tmiRegistryAddExcludeItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents tmiRegistryRemoveItem As ToolStripButton
+    Friend WithEvents tmiRegistryConvertScope As ToolStripDropDownButton
+    Friend WithEvents tmiRegistryConvertScopeToInclude As ToolStripMenuItem
+    Friend WithEvents tmiRegistryConvertScopeToExclude As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents tmiRegistryGlobalRestrictions As ToolStripDropDownButton
+    Friend WithEvents tmiRegistryLocalAndGlobal As ToolStripMenuItem
+    Friend WithEvents lblRegistryIgnoreGlobalRestrictions As ToolStripLabel
+    Friend WithEvents lblRegistryRestrictionsDescription As Label
+    Friend WithEvents tsmRegistry As ToolStripMenuItem
+    Friend WithEvents clmRegistryRestrictionType As DataGridViewImageColumn
+    Friend WithEvents clmRegistryID As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryType As DataGridViewImageColumn
+    Friend WithEvents clmRegistryName As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryContent As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryDescription As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryRestrictionTypeValue As DataGridViewTextBoxColumn
+    Friend WithEvents clmRegistryIsGlobalRestriction As DataGridViewCheckBoxColumn
+    Friend WithEvents lblTags As Label
+    Friend WithEvents flpTags As FlowLayoutPanel
+    Friend WithEvents btnAddTag As ImageButton
+    Friend WithEvents rtbMessage As WpfRichTextBoxWithActions
+    Friend WithEvents tmiExternalRecipientsAddItem As ToolStripDropDownButton
+    Friend WithEvents tmiAddEmailRecipient As ToolStripMenuItem
+End Class

@@ -1,0 +1,2 @@
+Namespace Security
+End Namespace

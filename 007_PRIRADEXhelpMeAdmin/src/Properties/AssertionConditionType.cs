@@ -1,0 +1,11 @@
+// ReSharper disable InconsistentNaming
+namespace PRIRADEX.helpMe.Admin.Properties
+{
+    public enum AssertionConditionType
+    {
+        IS_TRUE = 0,
+        IS_FALSE = 1,
+        IS_NULL = 2,
+        IS_NOT_NULL = 3
+    }
+}

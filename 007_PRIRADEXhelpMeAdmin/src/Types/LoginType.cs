@@ -1,0 +1,10 @@
+namespace PRIRADEX.helpMe.Admin.Types
+{
+    /// <summary>
+    /// Login schemes. Basic is currently the only one.
+    /// </summary>
+    public enum LoginType
+    {
+        Basic
+    }
+}
