@@ -60,6 +60,15 @@ namespace PRIRADEX.Utils.WPF
         }
 
         /// <summary>
+        /// Erzeugt und zeigt eine Fehler-Dialog für einen fachlichen Fehler (isUnexpected = false).
+        /// </summary>
+        /// <param name="ex">Exception</param>
+        /// <param name="errorId">Dem Entwickler bekannte Fehler-ID</param>
+        public static void ShowError (Exception ex, string errorId) {
+            ShowError(ex, errorId, false);
+        }
+
+        /// <summary>
         /// Erzeugt und zeigt eine Fehler-Dialog mit den angegebenen Daten.
         /// </summary>
         /// <param name="ex">Exception</param>
@@ -69,7 +78,7 @@ namespace PRIRADEX.Utils.WPF
         /// false für fachliche Fehler
         /// </param>
         public static void ShowError (Exception ex, string errorId, bool isUnexpected) {
-            CreateErrorDialog(ex, errorId, isUnexpected, Resources.ErrorDialogUnexpectedErrorCaption);
+            CreateErrorDialog(ex, errorId, isUnexpected, Properties.Resources.ErrorDialogUnexpectedErrorCaption);
         }
 
         /// <summary>
@@ -117,40 +126,40 @@ namespace PRIRADEX.Utils.WPF
             var executable = Assembly.GetEntryAssembly();
 
             if (executable != null && !String.IsNullOrWhiteSpace(executable.FullName)) {
-                details.AppendLine(Resources.ErrorDialogDefaultApplication);
+                details.AppendLine(Properties.Resources.ErrorDialogDefaultApplication);
                 details.AppendLine(executable.FullName);
                 details.AppendLine();
             }
 
-            details.AppendLine(Resources.ErrorDialogDefaultId);
+            details.AppendLine(Properties.Resources.ErrorDialogDefaultId);
             details.AppendLine(errorId);
             details.AppendLine();
 
-            details.AppendLine(Resources.ErrorDialogDefaultMessage);
+            details.AppendLine(Properties.Resources.ErrorDialogDefaultMessage);
             details.AppendLine(ex.Message);
             details.AppendLine();
 
-            details.AppendLine(Resources.ErrorDialogDefaultType);
+            details.AppendLine(Properties.Resources.ErrorDialogDefaultType);
             details.AppendLine(ex.GetType().ToString());
             details.AppendLine();
 
-            details.AppendLine(Resources.ErrorDialogDefaultStacktrace);
+            details.AppendLine(Properties.Resources.ErrorDialogDefaultStacktrace);
             string stackTrace = ex.StackTrace;
             // A thrown exception may have no stack trace yet, so "--" keeps the section from being
             // empty.
             details.AppendLine(!String.IsNullOrWhiteSpace(stackTrace) ? stackTrace : "--");
             details.AppendLine();
 
-            details.AppendLine(Resources.ErrorDialogDefaultExceptiontrace);
+            details.AppendLine(Properties.Resources.ErrorDialogDefaultExceptiontrace);
             string innerException = GetInnerExceptionTrace(ex);
             details.AppendLine(!String.IsNullOrWhiteSpace(innerException) ? innerException : "--");
             details.AppendLine();
 
-            details.AppendLine(Resources.ErrorDialogTimeUtc);
+            details.AppendLine(Properties.Resources.ErrorDialogTimeUtc);
             details.AppendLine(DateTime.UtcNow.ToString());
             details.AppendLine();
             
-            details.AppendLine(Resources.ErrorDialogTimeLokal);
+            details.AppendLine(Properties.Resources.ErrorDialogTimeLokal);
             details.AppendLine(DateTime.Now.ToString());
             details.AppendLine();
 
@@ -168,7 +177,7 @@ namespace PRIRADEX.Utils.WPF
         /// </summary>
         private static string GetInnerExceptionTrace (StringBuilder stack, Exception ex) {
             if (ex.InnerException != null) {
-                stack.Append(Resources.ErrorDialogDefaultInnerException);
+                stack.Append(Properties.Resources.ErrorDialogDefaultInnerException);
                 stack.Append(ex.InnerException.Message);
                 stack.Append(" (");
                 stack.Append(ex.InnerException.GetType());
@@ -221,8 +230,8 @@ namespace PRIRADEX.Utils.WPF
                 Clipboard.SetText(txtDetails.Text);
             }
             catch (Exception ex) {
-                MessageBox.Show(Resources.ErrorDialogFailedCopyDetailsDescription + ex.Message,
-                                Resources.ErrorDialogFailedCopyDetailsCaption, MessageBoxButton.OK,
+                MessageBox.Show(Properties.Resources.ErrorDialogFailedCopyDetailsDescription + ex.Message,
+                                Properties.Resources.ErrorDialogFailedCopyDetailsCaption, MessageBoxButton.OK,
                                 MessageBoxImage.Error);
             }
         }
