@@ -57,7 +57,7 @@ Namespace Collections
       ''' <param name="key">The key identifying the collection item.</param>
       ''' <value>TValue The value of the item.</value>
       ''' <returns>TValue</returns>
-      Public Overloads Property Item(ByVal key As TKey) As TValue
+      Default Public Overloads Property Item(ByVal key As TKey) As TValue
          Get
             Dim tempValue As TValue
             ' TryGetValue lets a missing key raise KeyException carrying the key and the

@@ -40,7 +40,7 @@ Namespace Collections
       ''' pages of 3, 3 and 1. Pages are copies, so later changes to the collection do not appear in
       ''' them.
       ''' </summary>
-      Default Public ReadOnly Property Values(ByVal quantity As Integer) As Dictionary(Of TKey, TValue).ValueCollection()
+      Public Overloads ReadOnly Property Values(ByVal quantity As Integer) As Dictionary(Of TKey, TValue).ValueCollection()
          Get
             Dim z As Integer = Me.Count
             If z > 0 Then
@@ -85,7 +85,7 @@ Namespace Collections
 
 #Region " Persistency "
 
-      Public ReadOnly Property PersistenceStatus() As Persistency.PersistenceStatus
+      Public ReadOnly Property PersistenceStatus() As Persistency.PersistenceStatus Implements IPersistenceStatus.PersistenceStatus
          Get
             Return _persAct
          End Get
@@ -224,7 +224,7 @@ Namespace Collections
       ''' A plain Add counts as manual input, so the item is reported as Added.
       ''' </summary>
       Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue)
-         Add(key, value, ObjectSource.Manual_input)
+         Add(key, value, ObjectSource.[New])
       End Sub
 
       Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue, ByVal objectSource As ObjectSource)
@@ -243,7 +243,7 @@ Namespace Collections
          ElseIf objectSource = ObjectSource.Loaded Then
             ' Loaded items do not mark the collection as modified.
             _statusDict.Add(key, CollectionItemStatus.Loaded)
-         elseif objectSource = ObjectSource.Manual_input Then
+         elseif objectSource = ObjectSource.[New] Then
             _statusDict.Add(key, CollectionItemStatus.Added)
             MarkAsModified()
          End If

@@ -12,6 +12,7 @@ Namespace Persistency
 
 
     Public Interface IPersistenceStatus
+        ReadOnly Property PersistenceStatus As PersistenceStatus
         Event Modified(ByVal sender As IPersistenceStatus)
         Event Deleted(ByVal sender As IPersistenceStatus)
     End Interface

@@ -19,7 +19,7 @@ Namespace Persistency
         ''' <summary>
         ''' Returns the <see cref="IPersistenceStatus">PersistenceStatus</see> of the object.
         ''' </summary>
-        Friend ReadOnly Property PersistenceStatus() As PersistenceStatus
+        Public ReadOnly Property PersistenceStatus() As PersistenceStatus Implements IPersistenceStatus.PersistenceStatus
             Get
                 Return _persistenceStatus
             End Get

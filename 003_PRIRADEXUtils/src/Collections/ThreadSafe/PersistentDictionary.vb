@@ -150,7 +150,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
 #End Region
 
 #Region " Implement all methods from IPersistenceStatus "
-    Public ReadOnly Property PersistenceStatus() As PersistenceStatus
+    Public ReadOnly Property PersistenceStatus() As PersistenceStatus Implements IPersistenceStatus.PersistenceStatus
         Get
             Return _persAct
         End Get
@@ -205,7 +205,8 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
                     ' Only items loaded from storage count. Added items are reported by
                     ' AddedItems, even if they change afterwards.
                     If item.Value = CollectionItemStatus.Loaded Then 'The Value(item) has been Loaded as NOT-Modified. We check for it's next modification
-                        If MyBase.Item(item.Key).PersistenceStatus <> PersistenceStatus.Loaded Then result.Add(MyBase.Item(item.Key))
+                        ' The same instance can sit under several keys; it is listed once.
+                        If MyBase.Item(item.Key).PersistenceStatus <> PersistenceStatus.Loaded AndAlso Not result.Contains(MyBase.Item(item.Key)) Then result.Add(MyBase.Item(item.Key))
                     End If
                 Next
                 Return result
@@ -223,7 +224,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
                 Dim result As New List(Of TValue)
                 For Each item As KeyValuePair(Of TKey, CollectionItemStatus) In _statusDict
                     If item.Value = CollectionItemStatus.Added OrElse (item.Value = CollectionItemStatus.Loaded AndAlso MyBase.Item(item.Key).PersistenceStatus <> PersistenceStatus.Loaded) Then
-                        result.Add(MyBase.Item(item.Key))
+                        If Not result.Contains(MyBase.Item(item.Key)) Then result.Add(MyBase.Item(item.Key))
                     End If
                 Next
                 Return result
@@ -344,7 +345,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
 
 #Region " New overload in order to manage the _statDict dictionary "
     Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue)
-        Me.Add(key, value, ObjectSource.Undefined) 'Default is that the Objectsource is Undefined
+        Me.Add(key, value, ObjectSource.[New]) 'Default is that the Objectsource is New
     End Sub
 
     Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue, ByVal objectSource As ObjectSource)
@@ -363,11 +364,11 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
                 Me.MarkAsModified()
             Else
                 ' A Loaded source does not mark the collection modified. Any other source than
-                ' Loaded or Undefined adds no status entry.
+                ' Loaded or New adds no status entry.
                 Select Case objectSource
                     Case ObjectSource.Loaded
                         _statusDict.Add(key, CollectionItemStatus.Loaded)
-                    Case ObjectSource.Undefined
+                    Case ObjectSource.[New]
                         _statusDict.Add(key, CollectionItemStatus.Added)
                         Me.MarkAsModified()
                 End Select
