@@ -120,7 +120,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property ProductTitle() As String
             Get
-                Return ResourceManager.GetString("Resources", resourceCulture)
+                Return ResourceManager.GetString("ProductTitle", resourceCulture)
             End Get
         End Property
 
