@@ -12,7 +12,8 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
         {
             Skin,
             Image,
-            Icon
+            Icon,
+            TrayIcon
         }
 
         //*******************************************************************************************************
@@ -28,6 +29,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
         private const string IMAGE_DEFAULT_EXTENSION = ".png";
         private const string ICON_FILTER = "Icons(*.ico) | *.ico";
         private const string ICON_DEFAULT_EXTENSION = ".ico";
+        private const string TRAY_ICON_FILTER = "Tray icons(*.ico) | *.ico";
 
         #endregion
         //*******************************************************************************************************
@@ -46,6 +48,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                 FileDialogFilter.Skin => SKIN_FILTER,
                 FileDialogFilter.Image => IMAGE_FILTER,
                 FileDialogFilter.Icon => ICON_FILTER,
+                FileDialogFilter.TrayIcon => TRAY_ICON_FILTER,
                 _ => string.Empty
             };
         }
@@ -56,6 +59,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                 FileDialogFilter.Skin => SKIN_DEFAULT_EXTENSION,
                 FileDialogFilter.Image => IMAGE_DEFAULT_EXTENSION,
                 FileDialogFilter.Icon => ICON_DEFAULT_EXTENSION,
+                FileDialogFilter.TrayIcon => ICON_DEFAULT_EXTENSION,
                 _ => string.Empty
             };
         }

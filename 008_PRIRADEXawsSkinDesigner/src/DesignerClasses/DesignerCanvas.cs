@@ -133,9 +133,9 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
                 return;
 
             // Add background image
-            var remarkType = SkinStyle is SkinWindowStyle ? RemarkTemplateType.Header : RemarkTemplateType.Footer;
+            var remarkType = SkinStyle is SkinWindowStyle ? RemarkTemplateType.Fullscreen : RemarkTemplateType.Insertion;
             // The height excludes the header or footer remark area, which is why width and height
-            // come from different sources. Window skins use Header, all other styles use Footer.
+            // come from different sources. Window skins use Fullscreen, all other styles use Insertion.
             var height = GlobalHelper.GetEditableHeight(SkinStyle.WindowSize.Height, remarkType);
             var width = SkinStyle.WindowSize.Width;
 

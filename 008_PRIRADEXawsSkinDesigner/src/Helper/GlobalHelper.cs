@@ -14,10 +14,10 @@ public static class GlobalHelper
 	public const string DEFAULT_CLIENT_RESOURCE_PREFIX                                          = "UI-";
 
 	/// <summary>
-	/// The footer is subtracted only for RemarkTemplateType.X, so 600 becomes 551. There is no
+	/// The footer is subtracted only for RemarkTemplateType.Fullscreen, so 600 becomes 551. There is no
 	/// lower bound, so heights below 49 go negative.
 	/// </summary>
 	public static int GetEditableHeight(int height, RemarkTemplateType remarkTemplateType) =>
-		remarkTemplateType == RemarkTemplateType.X ? height - FOOTER_HEIGHT
+		remarkTemplateType == RemarkTemplateType.Fullscreen ? height - FOOTER_HEIGHT
 		                                          : height;
 }

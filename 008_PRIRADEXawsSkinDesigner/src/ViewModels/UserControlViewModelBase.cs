@@ -46,49 +46,49 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels
 			switch (skinTemplate.DesignType)
 		    {
 				case RemarkDesignType.General:
-					Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+					Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 						? @"TabHeaderGeneralMessageFullscreen"
 						: @"TabHeaderGeneralMessageInsertion";
 					break;
 			    case RemarkDesignType.GeneralWarning:
 
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderGeneralWarningFullscreen"
 						: @"TabHeaderGeneralWarningInsertion";
 				    break;
 			    case RemarkDesignType.GeneralUpdate:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderGeneralUpdateFullscreen"
 					    : @"TabHeaderGeneralUpdateInsertion";
 
 				    break;
 			    case RemarkDesignType.GeneralResolve:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderGeneralResolveFullscreen"
 					    : @"TabHeaderGeneralResolveInsertion";
 				    break;
 			    case RemarkDesignType.ApplicationSpecific:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderApplicationspecificMessageFullscreen"
 					    : @"TabHeaderApplicationspecificMessageInsertion";
 				    break;
 			    case RemarkDesignType.ApplicationSpecificWarning:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderApplicationspecificWarningFullscreen"
 					    : @"TabHeaderApplicationspecificWarningInsertion";
 				    break;
 			    case RemarkDesignType.ApplicationSpecificUpdate:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderApplicationspecificUpdateFullscreen"
 					    : @"TabHeaderApplicationspecificUpdateInsertion";
 				    break;
 			    case RemarkDesignType.ApplicationSpecificResolve:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderApplicationspecificResolveFullscreen"
 						: @"TabHeaderApplicationspecificResolveInsertion";
 				    break;
 			    case RemarkDesignType.ApplicationSpecificDateless:
-				    Header = skinTemplate.TemplateType == TemplateType.Fullscreen
+				    Header = skinTemplate.TemplateType == RemarkTemplateType.Fullscreen
 					    ? @"TabHeaderStaticMessageFullscreen"
 					    : @"TabHeaderStaticMessageInsertion";
 				    break;

@@ -11,6 +11,7 @@ using PRIRADEX.aws.SkinDesigner.DragSupport;
 using PRIRADEX.aws.SkinDesigner.Helper;
 using PRIRADEX.aws.SkinDesigner.Skin;
 using PRIRADEX.aws.SkinDesigner.Skin.Content;
+using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralSettings;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticStyles;

@@ -136,7 +136,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
                                                                 // Every other active skin goes to the
                                                                 // application-specific group.
                                                                 return designType == RemarkDesignType.General ||
-                                                                       designType == RemarkDesignType.DemoGeneral ||
+                                                                       designType == RemarkDesignType.GeneralWarning ||
                                                                        designType == RemarkDesignType.GeneralUpdate ||
                                                                        designType == RemarkDesignType.GeneralResolve; }
                                                                                ).ToList();

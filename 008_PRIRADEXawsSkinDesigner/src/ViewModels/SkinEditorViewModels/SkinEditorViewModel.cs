@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
 using System.Windows.Input;
-using PRIRADEX.aws.SkinDesigner.Commands;
 using PRIRADEX.aws.SkinDesigner.CustomClasses;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
 using PRIRADEX.aws.SkinDesigner.UndoRedo;

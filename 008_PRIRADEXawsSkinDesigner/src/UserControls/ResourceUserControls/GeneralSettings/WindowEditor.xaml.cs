@@ -67,7 +67,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.GeneralSet
 
         private void NumberValidationTextBox(object sender, TextCompositionEventArgs e)
         {
-            e.Handled = e.Text.IsNumber();
+            e.Handled = !e.Text.IsNumber();
         }
 
         /// <summary>

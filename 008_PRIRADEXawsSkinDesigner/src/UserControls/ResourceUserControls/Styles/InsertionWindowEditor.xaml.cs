@@ -37,7 +37,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // a null string rather than returning false.
             if (!newId.Any())
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.InfoBoxAddInvalidId);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxAddInvalidId);
                 return;
             }
 
@@ -45,7 +45,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // as different ids.
             if (insertionWindowEditorViewModel.SkinInsertionStyles.FirstOrDefault(i => i.Id.Equals(newId)) != null)
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.ErrorBoxIdDuplicateError);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxIdDuplicateError);
                 return;
             }
 
@@ -148,7 +148,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // Check id
                 if (ViewModel.DataViewModels.Any(i => i.Id.Equals(insertionStyleCopy.Id)))
                 {
-                    LocalizedMessageBox.ShowInfoBox(string.Format(Resources.ErrorBoxIdDuplicateErrorFormatted,
+                    LocalizedMessageBox.ShowInfoBox(string.Format(Properties.Resources.ErrorBoxIdDuplicateErrorFormatted,
                                                                   insertionStyleCopy.Id));
                     // A colliding copy is skipped after the message; the remaining selected items
                     // are still copied.

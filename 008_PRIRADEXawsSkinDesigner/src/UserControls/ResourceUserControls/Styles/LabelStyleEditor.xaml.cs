@@ -34,14 +34,14 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // a null string.
             if (!newId.Any())
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.InfoBoxAddInvalidId);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxAddInvalidId);
                 return;
             }
 
             // The comparison is case-sensitive, so ids that differ only in case are both accepted.
             if (labelStyleEditorViewModel.LabelStyles.FirstOrDefault(i => i.Id.Equals(newId)) != null)
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.ErrorBoxIdDuplicateError);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxIdDuplicateError);
                 return;
             }
 
@@ -132,7 +132,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // Check id
                 if (ViewModel.DataViewModels.Any(i => i.Id.Equals(labelStyleCopy.Id)))
                 {
-                    LocalizedMessageBox.ShowInfoBox(string.Format(Resources.ErrorBoxIdDuplicateErrorFormatted,
+                    LocalizedMessageBox.ShowInfoBox(string.Format(Properties.Resources.ErrorBoxIdDuplicateErrorFormatted,
                                                                   labelStyleCopy.Id));
                     // Only the colliding copy is skipped; the other selected items are still
                     // copied.

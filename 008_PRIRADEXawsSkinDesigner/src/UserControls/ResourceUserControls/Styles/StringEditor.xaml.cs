@@ -35,7 +35,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // Check if there's a valid id typed.
             if (!selectedId.Any())
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.InfoBoxAddInvalidId);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxAddInvalidId);
                 return;
             }
 
@@ -43,7 +43,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             if (stringEditorViewModel.StaticStrings.FirstOrDefault(i =>
                 i.Id.Equals(selectedId)) != null)
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.ErrorBoxIdDuplicateError);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxIdDuplicateError);
                 return;
             }
 
@@ -126,7 +126,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // A language may appear only once per entry. On a repeat, the existing translation
                 // is selected instead of adding a second one.
                 if (!item.LanguageId.Equals(newLanItem.LanguageId)) continue;
-                LocalizedMessageBox.ShowInfoBox(Resources.ErrorBoxKeyDuplicateError);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxKeyDuplicateError);
                 localizedStringViewModel.SelectedLanguage = item;
                 return;
             }
@@ -152,7 +152,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // Disable remove for default entries
                 if (localizedStringItem.LanguageId.Equals("default"))
                 {
-                    LocalizedMessageBox.ShowInfoBox(Resources.InfoBoxDefaultStringDelete);
+                    LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxDefaultStringDelete);
                     return;
                 }
 
@@ -246,7 +246,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // If a the new id is already available needs to be enumerated.
                 if (ViewModel.DataViewModels.Cast<StringEditorDataViewModel>().Any(i => i.LocalizedStringId.Equals(localizedStringCopy.Id)))
                 {
-                    LocalizedMessageBox.ShowInfoBox(string.Format(Resources.ErrorBoxIdDuplicateErrorFormatted,
+                    LocalizedMessageBox.ShowInfoBox(string.Format(Properties.Resources.ErrorBoxIdDuplicateErrorFormatted,
                         localizedStringCopy.Id));
                     continue;
                 }

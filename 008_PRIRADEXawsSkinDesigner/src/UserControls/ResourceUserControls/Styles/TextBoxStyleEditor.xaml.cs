@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
 using PRIRADEX.aws.SkinDesigner.Properties;
-using PRIRADEX.aws.SkinDesigner.UserControls.CustomControls;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles;
 using PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.SkinElementViewModels;
@@ -35,7 +34,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // Check if there's a valid id typed.
             if (!newId.Any())
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.InfoBoxAddInvalidId);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxAddInvalidId);
                 return;
             }
 
@@ -43,7 +42,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             if (textBoxStyleEditorViewModel.TextBoxStyles.FirstOrDefault(i =>
                 i.Id.Equals(newId)) != null)
             {
-                LocalizedMessageBox.ShowInfoBox(Resources.ErrorBoxIdDuplicateError);
+                LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxIdDuplicateError);
                 return;
             }
 
@@ -106,7 +105,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 // If a the new id is already available needs to be enumerated.
                 if (ViewModel.DataViewModels.Any(i => i.Id.Equals(textBoxStyleCopy.Id)))
                 {
-                    LocalizedMessageBox.ShowInfoBox(string.Format(Resources.ErrorBoxIdDuplicateErrorFormatted,
+                    LocalizedMessageBox.ShowInfoBox(string.Format(Properties.Resources.ErrorBoxIdDuplicateErrorFormatted,
                         textBoxStyleCopy.Id));
                     continue;
                 }

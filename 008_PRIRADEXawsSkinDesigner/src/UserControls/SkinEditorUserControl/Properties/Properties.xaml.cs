@@ -72,7 +72,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.SkinEditorUserControl.Propertie
         }
 
         protected void NumberValidationTextBox(object sender, TextCompositionEventArgs e) =>
-            e.Handled = e.Text.IsNumber();
+            e.Handled = !e.Text.IsNumber();
 
         public void txtBox_PreviewKeyDown(object sender, KeyEventArgs e)
         {

@@ -349,7 +349,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
 
                     // The main insertion must be at least 100 high; other templates need at least
                     // 16.
-                    if (_remarkTemplateType == RemarkTemplateType.MainInsertion)
+                    if (_remarkTemplateType == RemarkTemplateType.Insertion)
                     {
                         if (height < 100)
                         {
@@ -380,7 +380,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
 
                     // The main insertion must be at least 450 wide; other templates need at least
                     // 16.
-                    if (_remarkTemplateType == RemarkTemplateType.MainInsertion)
+                    if (_remarkTemplateType == RemarkTemplateType.Insertion)
                     {
                         if (width < 450)
                         {

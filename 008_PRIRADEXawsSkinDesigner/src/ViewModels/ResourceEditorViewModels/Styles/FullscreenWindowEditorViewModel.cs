@@ -6,7 +6,6 @@ using PRIRADEX.aws.SkinDesigner.CustomClasses;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
 using PRIRADEX.aws.SkinDesigner.Properties;
 using PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels;
-using PRIRADEX.aws.SkinDesigner.ViewModels.ParserViewModels;
 
 namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 {

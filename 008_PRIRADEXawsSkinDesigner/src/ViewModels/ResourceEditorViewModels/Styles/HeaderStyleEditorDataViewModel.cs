@@ -4,7 +4,6 @@ using System.Linq;
 using PRIRADEX.aws.SkinDesigner.CustomClasses;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
 using PRIRADEX.aws.SkinDesigner.Properties;
-using PRIRADEX.aws.SkinDesigner.ViewModels.ParserViewModels;
 
 namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 {

@@ -4,7 +4,7 @@ using System.Linq;
 using System.Windows.Input;
 using PRIRADEX.aws.SkinDesigner.CustomClasses;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
-using PRIRADEX.aws.SkinDesigner.CustomTypes.TextValue;
+using static PRIRADEX.aws.SkinDesigner.CustomTypes.TextValue;
 using PRIRADEX.aws.SkinDesigner.Properties;
 using PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels;
 using PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles;

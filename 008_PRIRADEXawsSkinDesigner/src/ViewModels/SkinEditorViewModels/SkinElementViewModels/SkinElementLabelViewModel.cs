@@ -1,7 +1,7 @@
 using System.Collections.ObjectModel;
 using System.Linq;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
-using PRIRADEX.aws.SkinDesigner.CustomTypes.TextValue;
+using static PRIRADEX.aws.SkinDesigner.CustomTypes.TextValue;
 using PRIRADEX.aws.SkinDesigner.Skin.Content;
 
 namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.SkinElementViewModels

@@ -104,7 +104,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.TransferSett
                 switch (skinTemplate.DesignType)
                 {
                     case RemarkDesignType.General:
-                    case RemarkDesignType.Warning:
+                    case RemarkDesignType.GeneralWarning:
                     case RemarkDesignType.ApplicationSpecific:
                     case RemarkDesignType.ApplicationSpecificWarning:
                         transferContentTypeViewModels.Add(CreateTransferContentTypeViewModel(skinTemplate.DesignType, RemarkContentType.Information));
