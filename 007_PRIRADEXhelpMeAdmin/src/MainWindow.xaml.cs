@@ -119,7 +119,7 @@ namespace PRIRADEX.helpMe.Admin
             {
                 var fileName = Path != null
                     ? System.IO.Path.GetFileName(Path)
-                    : Resources.MainWindowUnsavedFileCaption;
+                    : Properties.Resources.MainWindowUnsavedFileCaption;
 
                 if (ViewModel != null && ViewModel.HasChanges)
                 {
@@ -128,12 +128,12 @@ namespace PRIRADEX.helpMe.Admin
 
                 titleString.Append(fileName + " - ");
             }
-            titleString.Append(Resources.MainWindowTitle + @" " + version.ToString(3));
+            titleString.Append(Properties.Resources.MainWindowTitle + @" " + version.ToString(3));
 
             string licence = Licence.CommonLicencee;
             titleString.Append(" - ");
             // The licence name "Demo" shows the unregistered text instead of the licensee.
-            titleString.Append(licence.Equals("Demo") ? Resources.UnregisteredVersion : Resources.RegisteredFor + " " + licence);
+            titleString.Append(licence.Equals("Demo") ? Properties.Resources.UnregisteredVersion : Properties.Resources.RegisteredFor + " " + licence);
 
             Title = titleString.ToString();
         }
@@ -303,7 +303,7 @@ namespace PRIRADEX.helpMe.Admin
                 // saved back in an older form.
                 if (configReader.Version.CompareWith(Data.Configuration.ConfigurationXmlFileVersionHistory.Instance.LatestVersion, true) == VersionComparison.GreaterThan)
                 {
-                    throw new Exception(Resources.ErrorMessageConfigurationFileVersionOutOfRange);
+                    throw new Exception(Properties.Resources.ErrorMessageConfigurationFileVersionOutOfRange);
                 }
 
                 // A data source is only required when the file's version is at or above the first
@@ -314,11 +314,11 @@ namespace PRIRADEX.helpMe.Admin
 
                 if (configReader.RequiresUpdate)
                 {
-                    var result = MessageBox.Show(Resources.WarningMessageLoadingOldConfigDescription, Resources.WarningMessageLoadingOldConfigCaption, MessageBoxButton.YesNo, MessageBoxImage.Asterisk);
+                    var result = MessageBox.Show(Properties.Resources.WarningMessageLoadingOldConfigDescription, Properties.Resources.WarningMessageLoadingOldConfigCaption, MessageBoxButton.YesNo, MessageBoxImage.Asterisk);
 
                     if (result == MessageBoxResult.No)
                     {
-                        throw new Exception(Resources.ErrorMessageOldFile);
+                        throw new Exception(Properties.Resources.ErrorMessageOldFile);
                     }
                 }
 
@@ -340,7 +340,7 @@ namespace PRIRADEX.helpMe.Admin
                         // The question is centred on the main window found through the
                         // application, because this can run while the window is still loading;
                         // answering No rethrows and ends in the error list of the loading view.
-                        if (MessageBoxHelper.ShowCentered(ex.Message + Environment.NewLine + Resources.IgnoreWrongCheckSumDescription, Resources.IgnoreWrongCheckSumCaption, MessageBoxButton.YesNo, MessageBoxImage.Warning, Application.Current.Windows.OfType<MainWindow>().FirstOrDefault()) == MessageBoxResult.No)
+                        if (MessageBoxHelper.ShowCentered(ex.Message + Environment.NewLine + Properties.Resources.IgnoreWrongCheckSumDescription, Properties.Resources.IgnoreWrongCheckSumCaption, MessageBoxButton.YesNo, MessageBoxImage.Warning, Application.Current.Windows.OfType<MainWindow>().FirstOrDefault()) == MessageBoxResult.No)
                         {
                             throw;
                         }
@@ -391,7 +391,7 @@ namespace PRIRADEX.helpMe.Admin
                     // that page and the file is marked dirty so the new IDs get saved.
                     if (ViewModel.HtmlSupportCaseViewModel.IsSomethingRenamed)
                     {
-                        MessageBoxHelper.ShowCentered(Resources.WarningMessageRenamedIdDescription, Resources.WarningMessageRenamedIdCaption, MessageBoxButton.OK, MessageBoxImage.Warning, this);
+                        MessageBoxHelper.ShowCentered(Properties.Resources.WarningMessageRenamedIdDescription, Properties.Resources.WarningMessageRenamedIdCaption, MessageBoxButton.OK, MessageBoxImage.Warning, this);
                         ViewModel.HtmlSupportCaseViewModel.IsSelectedInNavigation = true;
                         ViewModel.HasChanges = true;
                     }
@@ -429,14 +429,14 @@ namespace PRIRADEX.helpMe.Admin
         {
             try
             {
-                if (MessageBoxHelper.ShowCentered(string.Format(Resources.WindowAskForSavingAsStandardPathDescription, newPath), Resources.WindowAskForSavingAsStandardPathTitle, MessageBoxButton.YesNo, MessageBoxImage.Question, this) == MessageBoxResult.Yes)
+                if (MessageBoxHelper.ShowCentered(string.Format(Properties.Resources.WindowAskForSavingAsStandardPathDescription, newPath), Properties.Resources.WindowAskForSavingAsStandardPathTitle, MessageBoxButton.YesNo, MessageBoxImage.Question, this) == MessageBoxResult.Yes)
                 {
                     UpdateAppSetting("ConfigurationPath", newPath);
                 }
             }
             catch (Exception ex)
             {
-                ErrorDialog.ShowError(ex, "6900", false, Resources.ExceptionSavingOfStandardPathFailed);
+                ErrorDialog.ShowError(ex, "6900", false, Properties.Resources.ExceptionSavingOfStandardPathFailed);
             }
         }
 
@@ -518,7 +518,7 @@ namespace PRIRADEX.helpMe.Admin
             }
 
             ViewModel.SelectFirstViewWithError();
-            MessageBoxHelper.ShowCentered(Resources.ErrorMessageInvalidFieldsInUiDescription, Resources.ErrorMessageInvalidFieldsinUiCaption, MessageBoxButton.OK, MessageBoxImage.Warning, this);
+            MessageBoxHelper.ShowCentered(Properties.Resources.ErrorMessageInvalidFieldsInUiDescription, Properties.Resources.ErrorMessageInvalidFieldsinUiCaption, MessageBoxButton.OK, MessageBoxImage.Warning, this);
 
             return false;
         }
@@ -577,7 +577,7 @@ namespace PRIRADEX.helpMe.Admin
                 // with no copy kept.
                 if (System.IO.File.Exists(Path) && !createBackup.CreateBackUp(Path))
                 {
-                    var result = MessageBoxHelper.ShowCentered(Resources.BackupErrorMessage, Resources.BackupErrorMessageCaption, MessageBoxButton.OKCancel, MessageBoxImage.Warning, this);
+                    var result = MessageBoxHelper.ShowCentered(Properties.Resources.BackupErrorMessage, Properties.Resources.BackupErrorMessageCaption, MessageBoxButton.OKCancel, MessageBoxImage.Warning, this);
                     if (result == MessageBoxResult.Cancel)
                     {
                         return false;
@@ -620,7 +620,7 @@ namespace PRIRADEX.helpMe.Admin
             }
             catch (Exception ex)
             {
-                ErrorDialog.ShowError(ex, "04D1", false, Resources.ErrorDialogFailedToSave);
+                ErrorDialog.ShowError(ex, "04D1", false, Properties.Resources.ErrorDialogFailedToSave);
                 return false;
             }
         }
@@ -964,7 +964,7 @@ namespace PRIRADEX.helpMe.Admin
             }
             else
             {
-                ErrorDialog.ShowError(e.Exception, "4DB8", false, Resources.DataSourceLocked_UnkownProcess);
+                ErrorDialog.ShowError(e.Exception, "4DB8", false, Properties.Resources.DataSourceLocked_UnkownProcess);
             }
         }
 

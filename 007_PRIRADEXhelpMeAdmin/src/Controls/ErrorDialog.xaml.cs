@@ -82,9 +82,9 @@ namespace PRIRADEX.helpMe.Admin.Controls
         /// <summary>
         /// Uses the default caption for unexpected errors as the window title.
         /// </summary>
-        public static void ShowError(Exception ex, string errorId, bool isUnexpected)
+        public static void ShowError(Exception exception, string code, bool showRestartRecommendation = false)
         {
-            CreateErrorDialog(ex, errorId, isUnexpected, Properties.Resources.ErrorDialogUnexpectedErrorCaption);
+            CreateErrorDialog(exception, code, showRestartRecommendation, Properties.Resources.ErrorDialogUnexpectedErrorCaption);
         }
 
         public static void ShowError(Exception ex, string errorId, bool isUnexpected, string title)

@@ -9,6 +9,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using PRIRADEX.helpMe.Admin.Properties;
+using InputType = PRIRADEX.helpMe.Admin.Types.InputType;
 
 namespace PRIRADEX.helpMe.Admin.Controls
 {
@@ -161,7 +162,7 @@ namespace PRIRADEX.helpMe.Admin.Controls
             try
             {
                 // Open dialog to choose a variable
-                wndCollectedValueTypeLocal dlg = new wndCollectedValueTypeLocal(false) { Owner = GetWindow(this) };
+                wndCollectedValueTypeLocal dlg = new wndCollectedValueTypeLocal(false) { Owner = Window.GetWindow(this) };
                 dlg.ShowDialog();
 
                 // Insert variable at the correct cursor position
@@ -187,7 +188,7 @@ namespace PRIRADEX.helpMe.Admin.Controls
             try
             {
                 // Open dialog to choose a variable
-                wndCollectedValueTypeActiveDirectory dlg = new wndCollectedValueTypeActiveDirectory(false) { Owner = GetWindow(this) };
+                wndCollectedValueTypeActiveDirectory dlg = new wndCollectedValueTypeActiveDirectory(false) { Owner = Window.GetWindow(this) };
                 dlg.ShowDialog();
 
                 // Insert variable at the correct cursor position
@@ -214,7 +215,7 @@ namespace PRIRADEX.helpMe.Admin.Controls
             try
             {
                 // Open dialog to choose a variable
-                wndCollectedValueTypeAzureActiveDirectory dlg = new wndCollectedValueTypeAzureActiveDirectory(false) { Owner = GetWindow(this) };
+                wndCollectedValueTypeAzureActiveDirectory dlg = new wndCollectedValueTypeAzureActiveDirectory(false) { Owner = Window.GetWindow(this) };
                 dlg.ShowDialog();
 
                 // Insert variable at the correct cursor position
@@ -238,7 +239,7 @@ namespace PRIRADEX.helpMe.Admin.Controls
             try
             {
                 // Open dialog to choose a variable
-                wndCollectedValueTypeStatic dlg = new wndCollectedValueTypeStatic(false) { Owner = GetWindow(this), WindowType = InputType.Resource };
+                wndCollectedValueTypeStatic dlg = new wndCollectedValueTypeStatic(false) { Owner = Window.GetWindow(this), WindowType = InputType.Resource };
                 dlg.ShowDialog();
              
                 if (dlg.DialogResult == true)
@@ -268,12 +269,12 @@ namespace PRIRADEX.helpMe.Admin.Controls
                 // if no fields are avaible give a message to the user
                 if (inputIds?.Any() != true)
                 {
-                    MessageBoxHelper.ShowCentered(global::PRIRADEX.helpMe.Admin.Properties.Resources.WarningNoInputFieldsYetDescription, global::PRIRADEX.helpMe.Admin.Properties.Resources.WarningNoInputFieldsYetCaption, MessageBoxButton.OK, MessageBoxImage.Information, GetWindow(this));
+                    MessageBoxHelper.ShowCentered(global::PRIRADEX.helpMe.Admin.Properties.Resources.WarningNoInputFieldsYetDescription, global::PRIRADEX.helpMe.Admin.Properties.Resources.WarningNoInputFieldsYetCaption, MessageBoxButton.OK, MessageBoxImage.Information, Window.GetWindow(this));
                     return;
                 }
 
                 // Open dialog to choose a variable
-                var dlg = new wndCollectedValueInput(inputIds) { Owner = GetWindow(this) };
+                var dlg = new wndCollectedValueInput(inputIds) { Owner = Window.GetWindow(this) };
                 dlg.ShowDialog();
 
                 // Insert variable at the correct cursor position
@@ -299,7 +300,7 @@ namespace PRIRADEX.helpMe.Admin.Controls
             try
             {
                 // Open dialog to choose a variable
-                wndCollectedValueTypeStatic dlg = new wndCollectedValueTypeStatic(false) { Owner = GetWindow(this), WindowType = InputType.PostData };
+                wndCollectedValueTypeStatic dlg = new wndCollectedValueTypeStatic(false) { Owner = Window.GetWindow(this), WindowType = InputType.PostData };
                 dlg.ShowDialog();
                 if (dlg.DialogResult == true)
                 {

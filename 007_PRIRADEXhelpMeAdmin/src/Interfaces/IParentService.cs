@@ -21,7 +21,7 @@ namespace PRIRADEX.helpMe.Admin.Interfaces
         /// Children report their own error state here, and the parent aggregates it into
         /// HasChildError.
         /// </summary>
-        void SetErrorState(HtmlCreateSupportCaseModel.HtmlDropdownViewModel sender, bool hasError);
+        void SetErrorState(ViewModels.HtmlCreateSupportCaseModel.HtmlDropdownViewModel sender, bool hasError);
         void ResetErrorStateOfAllChilds();
         /// <summary>
         /// Clears the ids used by all descendants, for example before they are reassigned.

@@ -23,7 +23,7 @@ namespace PRIRADEX.helpMe.Admin.Models
             get => _connection;
             set => NotifyIf(_connection != value, () => { _connection = value; });
         }
-        public Delivery(DeliveryTypes type, string connection)
+        public Delivery(DeliveryTypes type, string connection = null)
         {
             // The constructor writes the fields directly, so building an instance raises no change
             // notifications.

@@ -176,7 +176,7 @@ namespace Security
 				string customerIDSanitized = customerId.Substring(0, spacePos);
 				string licenceType = customerId.Substring(spacePos + 1);
 
-				if ( PRIRADEX.helpMe.Admin.Security.Licence.LicenceBlocklist.Contains( customerIDSanitized ) ) {
+				if ( PRIRADEX.helpMe.Admin.Security.Licence.LicenceBlackList.Contains( customerIDSanitized ) ) {
 					return false;
 				}
 

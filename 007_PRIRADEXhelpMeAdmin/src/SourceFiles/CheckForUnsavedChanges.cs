@@ -11,9 +11,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
         /// Opens the prompt only when there are unsaved changes; a null object or one with no
         /// changes returns DontSave straight away.
         /// </summary>
-        public SaveBeforExitResults AskForSaveOrCancel(IChangeDetectable check, bool isSave = false)
+        public SaveBeforExitResults AskForSaveOrCancel(IChangeDetectable viewModel, bool isSave = false)
         {
-            if (check == null || !check.HasChanges)
+            if (viewModel == null || !viewModel.HasChanges)
             {
                 return SaveBeforExitResults.DontSave;
             }

@@ -2160,8 +2160,8 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 										.Select(a => new { a, subDeliveryType = a.att["deliveryType"]?.Value.ToLower() })
 										.Select(a => new { a, subCategoryEmailRecipientsNode = a.a.subcategoryNode.SelectSingleNode("emailRecipients") })
 										.Select(a => new { a, subCategoryEmailRecipients = ParseEmailRecipients(a.subCategoryEmailRecipientsNode) })
-										.Select(a => new CategoryBase(a.a.a.att["displayName"]?.Value,
-											a.a.a.att["value"]?.Value, ParseToDeliveryType(a.a.subDeliveryType),
+										.Select(a => new CategoryBase(a.a.a.a.att["displayName"]?.Value,
+											a.a.a.a.att["value"]?.Value, ParseToDeliveryType(a.a.a.subDeliveryType),
 											a.subCategoryEmailRecipients))
 										.ToList());
 				}

@@ -221,8 +221,8 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             {
                 var distributionProfileNode = XmlHelper.CheckAndCreateNode(xmlDoc, distributionProfilesNode, "distributionProfile", "id", distributionProfile.Id);
 
-                // A profile with Default delivery gets no delivery element.
-                if (distributionProfile.Delivery.Type != DeliveryTypes.Default)
+                // A profile without a delivery type (None) gets no delivery element.
+                if (distributionProfile.Delivery.Type != DeliveryTypes.None)
                 {
                     var deliveryNode = XmlHelper.CheckAndCreateNode(xmlDoc, distributionProfileNode, "delivery", "type", distributionProfile.Delivery.Type.ToString());
 
@@ -503,7 +503,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             }
         }
 
-        private void WriteHtmlSupportCaseToXml(XmlDocument xmlDoc, HtmlCreateSupportCaseModel.HtmlSupportCase configurationsHtmlSupportCase)
+        private void WriteHtmlSupportCaseToXml(XmlDocument xmlDoc, Models.HtmlCreateSupportCaseModel.HtmlSupportCase configurationsHtmlSupportCase)
         {
             // The serialised form of HtmlItems is stored as text. When the serialiser returns
             // blank, no formularFields element is written.
@@ -617,9 +617,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             // The mode is written in lower case, for example "custom".
             XmlHelper.CheckAndSetAttribute(xmlDoc, (XmlElement)proxy, "mode", proxySettings.Mode.ToString().ToLower());
 
-            // The address and credentials are written only in Custom mode. Every other mode stores
+            // The address and credentials are written only in Provided mode. Every other mode stores
             // just the mode attribute.
-            if (proxySettings.Mode != ProxyMode.Custom)
+            if (proxySettings.Mode != ProxyMode.Provided)
             {
                 return;
             }

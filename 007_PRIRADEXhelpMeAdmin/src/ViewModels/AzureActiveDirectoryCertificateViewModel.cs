@@ -31,7 +31,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         public String NotAfterDateString => Certificate.NotAfter.GetDateAndTimeString();
 
 
-        public AzureActiveDirectoryCertificateViewModel(X509Certificate2 certificate, Boolean isActive)
+        public AzureActiveDirectoryCertificateViewModel(X509Certificate2 certificate, Boolean isActive = false)
         {
             Certificate = certificate;
             IsActive = isActive;

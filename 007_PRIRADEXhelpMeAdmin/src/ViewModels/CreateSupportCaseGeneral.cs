@@ -7,7 +7,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// Holds the screenshot behaviour for direct support cases and the choice of warning when
     /// Outlook is not running. No rules apply here.
     /// </summary>
-    public class CreateSupportCaseGeneral : BaseSelectableAndValidatableViewModel
+    public class CreateSupportCaseGeneralViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -52,7 +52,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// <summary>
         /// The values are stored as given, and no check runs at start.
         /// </summary>
-        public CreateSupportCaseGeneral(AutomaticScreenshotCreationBehaviour supportCaseCreateScreenshotDirectGeneralSetting, bool supportCaseMapiShowOutlookNotRunningWarning)
+        public CreateSupportCaseGeneralViewModel(AutomaticScreenshotCreationBehaviour supportCaseCreateScreenshotDirectGeneralSetting, bool supportCaseMapiShowOutlookNotRunningWarning)
         {
             _supportCaseCreateScreenshotDirectGeneralSetting = supportCaseCreateScreenshotDirectGeneralSetting;
             _supportCaseMapiShowOutlookNotRunningWarning = supportCaseMapiShowOutlookNotRunningWarning;

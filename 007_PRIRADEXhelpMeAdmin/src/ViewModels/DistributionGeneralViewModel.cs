@@ -213,15 +213,15 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             switch (propName)
             {
                 case "DeliveryType":
-                    if (DeliveryType == DeliveryTypes.NotEnabled)
+                    if (DeliveryType == DeliveryTypes.None)
                     {
                         errorInfo = new ErrorInfo { ErrorMessage = "ErrorMessageMandatoryField" };
                     }
                     break;
                 case "DeliveryConnection":
-                    // MAPI delivery needs no connection, and NotEnabled is already reported by the
+                    // MAPI delivery needs no connection, and None is already reported by the
                     // delivery type check.
-                    if (DeliveryType != DeliveryTypes.MAPI && DeliveryType != DeliveryTypes.NotEnabled && DeliveryConnection == null)
+                    if (DeliveryType != DeliveryTypes.MAPI && DeliveryType != DeliveryTypes.None && DeliveryConnection == null)
                     {
                         errorInfo = new ErrorInfo { ErrorMessage = "ErrorMessageMandatoryField" };
                     }

@@ -6,7 +6,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// <summary>
     /// The general page. It is marked selected from the start, so it opens first in the navigation.
     /// </summary>
-    public class General : BaseSelectableAndValidatableViewModel
+    public class GeneralViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -33,7 +33,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         #region Constructors
 
-        public General(string syncInterval)
+        public GeneralViewModel(string syncInterval)
         {
             IsSelectedInNavigation = true;
 

@@ -12,7 +12,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// Holds the support message hotkey and passes on changes made inside the Hotkey object as
     /// changes to this property.
     /// </summary>
-    public class Hotkeys : BaseSelectableAndValidatableViewModel
+    public class HotkeysViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -48,7 +48,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         #region Constructors
 
-        public Hotkeys(string generateSupportMessageHotKey)
+        public HotkeysViewModel(string generateSupportMessageHotKey)
         {
             // A blank text leaves the hotkey null, and no handler is attached.
             if (string.IsNullOrWhiteSpace(generateSupportMessageHotKey))

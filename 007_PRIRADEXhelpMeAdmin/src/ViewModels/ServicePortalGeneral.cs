@@ -7,7 +7,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// Holds the screenshot behaviour and the browser type for new windows. Nothing on this page is
     /// validated.
     /// </summary>
-    public class ServicePortalGeneral : BaseSelectableAndValidatableViewModel
+    public class ServicePortalGeneralViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -52,7 +52,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// <summary>
         /// The values are stored as given; no enum value is rejected.
         /// </summary>
-        public ServicePortalGeneral(AutomaticScreenshotCreationBehaviour supportCaseCreateScreenshotServicePortalGeneralSetting, BrowserType newWindowBrowserType)
+        public ServicePortalGeneralViewModel(AutomaticScreenshotCreationBehaviour supportCaseCreateScreenshotServicePortalGeneralSetting, BrowserType newWindowBrowserType)
         {
             _supportCaseCreateScreenshotServicePortalGeneralSetting = supportCaseCreateScreenshotServicePortalGeneralSetting;
             _newWindowBrowserType = newWindowBrowserType;

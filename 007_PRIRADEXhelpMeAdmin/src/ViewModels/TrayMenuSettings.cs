@@ -6,7 +6,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// <summary>
     /// At least one tray menu entry has to stay enabled.
     /// </summary>
-    public class TrayMenuSettings : BaseSelectableAndValidatableViewModel
+    public class TrayMenuSettingsViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -51,7 +51,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         #region Constructors
 
-        public TrayMenuSettings(bool createSupportCaseTrayMenuItemSetting, bool showServicePortalTrayMenuItemSetting)
+        public TrayMenuSettingsViewModel(bool createSupportCaseTrayMenuItemSetting, bool showServicePortalTrayMenuItemSetting)
         {
             _createSupportCaseTrayMenuItemSetting = createSupportCaseTrayMenuItemSetting;
             _showServicePortalTrayMenuItemSetting = showServicePortalTrayMenuItemSetting;

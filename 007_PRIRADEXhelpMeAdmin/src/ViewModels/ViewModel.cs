@@ -709,18 +709,18 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             switch (propertyChangedEventArgs.PropertyName)
             {
                 case nameof(BaseSelectableAndValidatableViewModel.IsSelectedInNavigation):
-                case nameof(BaseSelectableAndValidatableViewModel.IsBottomAdornerVisible):
-                case nameof(BaseSelectableAndValidatableViewModel.IsTopAdornerVisible):
+                case nameof(HtmlSupportCaseViewModel.IsBottomAdornerVisible):
+                case nameof(HtmlSupportCaseViewModel.IsTopAdornerVisible):
                 case nameof(HtmlSupportCaseViewModel.IsDistributionProfileConflictOccurred):
-                case nameof(BaseBaseTreeViewMenuItemViewModel.IsSelectedInTreeView):
-                case nameof(BaseBaseTreeViewMenuItemViewModel.IsExpandedInTreeView):
-                case nameof(BaseBaseTreeViewMenuItemViewModel.HasChildError):
-                case nameof(BaseSupportsConnectionSettingViewModel.IsConnectionTested):
-                case nameof(BaseSupportsConnectionSettingViewModel.IsConnectionSuccessful):
-                case nameof(CertificatePairViewModel.EnableCertificateActivation):
-                case nameof(CertificatePairViewModel.EnableCertificateDeactivation):
-                case nameof(CertificatePairViewModel.EnableCertificateExport):
-                case nameof(CertificatePairViewModel.EnableCertificateRemoval):
+                case nameof(HtmlSupportCaseViewModel.IsSelectedInTreeView):
+                case nameof(HtmlSupportCaseViewModel.IsExpandedInTreeView):
+                case nameof(HtmlSupportCaseViewModel.HasChildError):
+                case nameof(AzureActiveDirectorySettingsViewModel.IsConnectionTested):
+                case nameof(AzureActiveDirectorySettingsViewModel.IsConnectionSuccessful):
+                case nameof(wndSaveOptionsViewModel.EnableCertificateActivation):
+                case nameof(wndSaveOptionsViewModel.EnableCertificateDeactivation):
+                case nameof(wndSaveOptionsViewModel.EnableCertificateExport):
+                case nameof(wndSaveOptionsViewModel.EnableCertificateRemoval):
                 case nameof(AzureActiveDirectorySettingsViewModel.AllowTestConnection):
                     break;
                 // Any other property name counts as an edit. It is validated under the child's

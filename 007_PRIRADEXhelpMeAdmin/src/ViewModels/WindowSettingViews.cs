@@ -7,7 +7,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// Window sizing for one window setting, found by its Id. Width and height are kept as text so
     /// that input which is not a number can be shown as an error.
     /// </summary>
-    public class WindowSettingViews : BaseSelectableAndValidatableViewModel
+    public class WindowSettingViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -110,7 +110,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// The constructor runs no checks, so values that were loaded show no errors until they are
         /// edited.
         /// </summary>
-        public WindowSettingViews(WindowSetting integratedBrowserWindowSetting)
+        public WindowSettingViewModel(WindowSetting integratedBrowserWindowSetting)
         {
             _canMaximize = integratedBrowserWindowSetting.CanMaximize;
             _canResize = integratedBrowserWindowSetting.CanResize;

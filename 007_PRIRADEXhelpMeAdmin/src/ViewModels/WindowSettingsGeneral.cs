@@ -6,7 +6,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     /// <summary>
     /// Holds the browser engine setting. Nothing on this page is validated.
     /// </summary>
-    public class WindowSettingsGeneral : BaseSelectableAndValidatableViewModel
+    public class WindowSettingsGeneralViewModel : BaseSelectableAndValidatableViewModel
     {
         #region Fields
 
@@ -35,7 +35,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         #region Constructors
 
-        public WindowSettingsGeneral(BrowserEngine applicationIntegratedBrowserEngineGeneralSetting)
+        public WindowSettingsGeneralViewModel(BrowserEngine applicationIntegratedBrowserEngineGeneralSetting)
         {
             _applicationIntegratedBrowserEngineGeneralSetting = applicationIntegratedBrowserEngineGeneralSetting;
         }

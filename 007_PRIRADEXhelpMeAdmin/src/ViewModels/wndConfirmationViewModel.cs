@@ -1,5 +1,5 @@
 using PRIRADEX.helpMe.Admin.Models;
-using PRIRADEX.helpMe.Admin.Models.Help;
+using static PRIRADEX.helpMe.Admin.Models.Help;
 using PRIRADEX.helpMe.Admin.Types;
 
 namespace PRIRADEX.helpMe.Admin.ViewModels

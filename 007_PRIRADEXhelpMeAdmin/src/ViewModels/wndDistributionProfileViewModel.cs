@@ -180,10 +180,10 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
                 case nameof(EmailContentTemplatePath):
                 case nameof(EmailSubjectTemplate):
                 case nameof(EmailRecipients):
-                    // A Default profile must set at least one of content template, subject
+                    // A profile without a delivery type (None) must set at least one of content template, subject
                     // template or recipients. The same error is reported on all four fields so
                     // each input shows it.
-                    if (DeliveryType == DeliveryTypes.Default &&
+                    if (DeliveryType == DeliveryTypes.None &&
                         string.IsNullOrWhiteSpace(EmailContentTemplatePath) &&
                         string.IsNullOrWhiteSpace(EmailSubjectTemplate) &&
                         !EmailRecipients.Any())
@@ -191,10 +191,10 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
                     break;
 
                 case nameof(DeliveryConnection):
-                    // MAPI and Default deliveries need no connection; every other type requires a
+                    // MAPI and None deliveries need no connection; every other type requires a
                     // connection name.
                     if (DeliveryType != DeliveryTypes.MAPI &&
-                        DeliveryType != DeliveryTypes.Default &&
+                        DeliveryType != DeliveryTypes.None &&
                         string.IsNullOrWhiteSpace(DeliveryConnection))
                         errorInfo = new ErrorInfo { ErrorMessage = "ErrorMessageMandatoryField" };
                     break;

@@ -1,6 +1,7 @@
 using PRIRADEX.helpMe.Admin.Controls;
 using PRIRADEX.helpMe.Admin.Extensions;
 using PRIRADEX.helpMe.Admin.Models.ConnectionSettings;
+using PRIRADEX.helpMe.Admin.Models.ConnectionSettings.Cherwell;
 using PRIRADEX.helpMe.Admin.Models.ConnectionSettings.Jira;
 using PRIRADEX.helpMe.Admin.Models.ConnectionSettings.ServiceNow;
 using PRIRADEX.helpMe.Admin.Models.ConnectionSettings.SMTP;

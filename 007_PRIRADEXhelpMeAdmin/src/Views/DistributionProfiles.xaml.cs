@@ -161,8 +161,8 @@ namespace PRIRADEX.helpMe.Admin.Views
                     return;
 
                 // Ask the user if it is corrct to delete this distribution profile.
-                if (MessageBoxHelper.ShowCentered(Resources.MessageBoxDeleteQuestionDescription,
-                        Resources.MessageBoxDeleteQuestionCaption, MessageBoxButton.OKCancel,
+                if (MessageBoxHelper.ShowCentered(Properties.Resources.MessageBoxDeleteQuestionDescription,
+                        Properties.Resources.MessageBoxDeleteQuestionCaption, MessageBoxButton.OKCancel,
                         MessageBoxImage.Question, Window.GetWindow(this)) == MessageBoxResult.Cancel)
                 {
                     // The result is compared only with Cancel, so any other result from the

@@ -15,7 +15,7 @@ namespace PRIRADEX.helpMe.Admin.Views
         #region DependencyProperty Registration
 
         public static readonly DependencyProperty ViewModelProperty = DependencyProperty.Register(
-            dependencyPropertyName: nameof(ViewModel),
+            name: nameof(ViewModel),
             propertyType: typeof(ServicePortalCustomReplacementsViewModel),
             ownerType: typeof(ServicePortalCustomReplacements),
             typeMetadata: new PropertyMetadata(defaultValue: default(ServicePortalCustomReplacementsViewModel)));

@@ -13,7 +13,7 @@ namespace PRIRADEX.helpMe.Admin.Views
         /// stays null until a view model is assigned.
         /// </summary>
         public static readonly DependencyProperty ViewModelProperty = DependencyProperty.Register(
-            dependencyPropertyName: nameof(ViewModel),
+            name: nameof(ViewModel),
             propertyType: typeof(TrayMenuSettingsViewModel),
             ownerType: typeof(TrayMenuSettings),
             typeMetadata: new PropertyMetadata(defaultValue: default(TrayMenuSettings)));

@@ -9,6 +9,7 @@ using PRIRADEX.helpMe.Admin.Properties;
 using PRIRADEX.helpMe.Admin.SourceFiles;
 using PRIRADEX.helpMe.Admin.Types;
 using PRIRADEX.helpMe.Admin.ViewModels;
+using InputType = PRIRADEX.helpMe.Admin.Types.InputType;
 
 namespace PRIRADEX.helpMe.Admin.Windows
 {

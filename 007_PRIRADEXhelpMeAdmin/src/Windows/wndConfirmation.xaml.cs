@@ -1,7 +1,7 @@
 using System.Windows;
 using PRIRADEX.helpMe.Admin.ViewModels;
 using PRIRADEX.helpMe.Admin.Types;
-using PRIRADEX.helpMe.Admin.Models.Help;
+using static PRIRADEX.helpMe.Admin.Models.Help;
 using PRIRADEX.helpMe.Admin.Properties;
 
 namespace PRIRADEX.helpMe.Admin.Windows;
@@ -39,10 +39,10 @@ public partial class wndConfirmation {
     public static string GetRemoveText(int entryCount, string? entryName = null) =>
         (entryCount == 1) switch {
             true => string.IsNullOrWhiteSpace(entryName) switch {
-                true => Resources.DeleteTextSingularAnonym,
-                false => string.Format(Resources.DeleteTextSingular, entryName)
+                true => Properties.Resources.DeleteTextSingularAnonym,
+                false => string.Format(Properties.Resources.DeleteTextSingular, entryName)
             },
-            _ => string.Format(Resources.DeleteTextPlural, entryCount)
+            _ => string.Format(Properties.Resources.DeleteTextPlural, entryCount)
         };
 
 

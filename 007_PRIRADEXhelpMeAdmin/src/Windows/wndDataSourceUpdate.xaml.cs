@@ -52,7 +52,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 throw new DataSourceException(DataSourceException.ExMsg.Unavailable, "ECA6", ErrorSeverity.Higher, null);
             }
 
-            this.ViewModel = new wndDataSourceUpdateViewModel();
+            this.ViewModel = new wndDataSourceUpdateViewModel(false);
             // Not awaited: the Loaded handler returns immediately, and StartUpdate handles its own
             // errors.
             StartUpdate();

@@ -101,7 +101,7 @@ namespace PRIRADEX.helpMe.Admin.Windows {
         private bool AskForSaveOrCancel() {
             if(DialogResult == true) return true;
             CheckForUnsavedChanges ask = new();
-            SaveBeforExitResults result = ask.AskForSaveOrCancel(viewModel: ViewModel, allwaysAsk: false);
+            SaveBeforExitResults result = ask.AskForSaveOrCancel(viewModel: ViewModel, isSave: false);
 
             switch(result) {
                 case SaveBeforExitResults.Save:
@@ -127,7 +127,7 @@ namespace PRIRADEX.helpMe.Admin.Windows {
             deliveryTypeViewSource.Source = EnumExtensions.GetItemList<DeliveryTypes>();
 
             ViewModel = new(
-                distributionProfile: DistributionProfile.Id,
+                id: DistributionProfile.Id,
                 deliveryType: DistributionProfile.DeliveryType,
                 deliveryConnection: DistributionProfile.DeliveryConnection?.Name,
                 emailSubjectTemplate: DistributionProfile.EmailSubjectTemplate,

@@ -91,7 +91,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
         private void SetUp()
         {
             //ViewModel
-            this.ViewModel = new wndEmailRecipientViewModel(EmailRecipient.SendType, EmailRecipient.Email);
+            this.ViewModel = new wndEmailRecipientViewModel(EmailRecipient.SendType, EmailRecipient.Email, false);
             
             ((System.Windows.Data.CollectionViewSource) this.FindResource("SendingTypesViewSource")).Source = Enum.GetValues(typeof(SendingType));
         }

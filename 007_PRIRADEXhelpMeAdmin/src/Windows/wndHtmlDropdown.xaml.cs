@@ -93,7 +93,7 @@ namespace PRIRADEX.helpMe.Admin.Windows {
         private bool AskForSaveOrCancel() {
             if(DialogResult == true) return true;
             CheckForUnsavedChanges ask = new();
-            SaveBeforExitResults result = ask.AskForSaveOrCancel(viewModel: ViewModel, allwaysAsk: false);
+            SaveBeforExitResults result = ask.AskForSaveOrCancel(viewModel: ViewModel, isSave: false);
 
             switch(result) {
                 case SaveBeforExitResults.Save:

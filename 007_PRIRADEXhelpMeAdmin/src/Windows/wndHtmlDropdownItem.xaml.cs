@@ -124,7 +124,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 // profile. It is added first so it heads the list.
                 var items = new Dictionary<string, string>
                 {
-                    { Resources.WindowGeneralUseNoDistributionProfile, null }
+                    { Properties.Resources.WindowGeneralUseNoDistributionProfile, null }
                 };
                 // Dictionary.Add throws on a duplicate key, so UsedIds must not repeat an id or
                 // match the "no profile" caption; the catch below would then leave ViewModel

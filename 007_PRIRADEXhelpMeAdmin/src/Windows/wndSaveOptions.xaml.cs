@@ -12,7 +12,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
     using System.Windows.Input;
     using Admin.Extensions;
     using Admin.Models;
-    using Admin.Models.Help;
+    using static Admin.Models.Help;
     using Admin.Properties;
     using Admin.Security;
     using Admin.Types;

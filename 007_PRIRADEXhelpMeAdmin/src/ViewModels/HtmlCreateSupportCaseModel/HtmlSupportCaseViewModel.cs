@@ -8,7 +8,7 @@ using PRIRADEX.helpMe.Admin.Extensions;
 using PRIRADEX.helpMe.Admin.Interfaces;
 using PRIRADEX.helpMe.Admin.Models;
 using PRIRADEX.helpMe.Admin.Models.HtmlCreateSupportCaseModel;
-using PRIRADEX.helpMe.Admin.Resources;
+using P = PRIRADEX.helpMe.Admin.Properties.Resources;
 using PRIRADEX.helpMe.Admin.SourceFiles;
 using PRIRADEX.helpMe.Admin.Types;
 using PRIRADEX.helpMe.Admin.Controls;

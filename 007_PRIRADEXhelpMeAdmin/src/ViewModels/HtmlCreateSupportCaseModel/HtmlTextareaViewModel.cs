@@ -1,5 +1,5 @@
 using PRIRADEX.helpMe.Admin.Interfaces;
-using PRIRADEX.helpMe.Admin.Resources;
+using P = PRIRADEX.helpMe.Admin.Properties.Resources;
 using PRIRADEX.helpMe.Admin.Types;
 
 namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using PRIRADEX.helpMe.Admin.Models;
-using PRIRADEX.helpMe.Admin.Resources;
+using P = PRIRADEX.helpMe.Admin.Properties.Resources;
 using PRIRADEX.helpMe.Admin.SourceFiles;
 using PRIRADEX.helpMe.Admin.Types;
 
