@@ -432,9 +432,9 @@ Public Class ActiveDirectorySource
                 End If
             Next
         Catch ex As System.ArgumentException
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Highest, ex)
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Highest, ex)
         End Try
         Return foundEntries
     End Function
@@ -480,7 +480,7 @@ Public Class ActiveDirectorySource
                     Throw New NotImplementedException(attributeObjectType.ToString)
             End Select
 
-            If comparisonType <> AttributeComparisonType.Exists Then
+            If comparisonType <> AttributeComparisonType.Any Then
                 'To correctly convert the particular types of values 
                 'you need to analyze the values before processing the search...
                 If TypeOf attributeValue Is AttributeComparisonValueString Then
@@ -622,9 +622,9 @@ Public Class ActiveDirectorySource
                 End If
             Next
         Catch ex As System.ArgumentException
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "4C6A", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "4C6A", ErrorSeverity.Highest, ex)
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "8310", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "8310", ErrorSeverity.Highest, ex)
         End Try
         Return foundEntries
     End Function
@@ -766,9 +766,9 @@ Public Class ActiveDirectorySource
                 End If
             Next
         Catch ex As System.ArgumentException
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "48C7", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "48C7", ErrorSeverity.Highest, ex)
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "624A", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "624A", ErrorSeverity.Highest, ex)
         End Try
 
         Return tempResult
@@ -1071,7 +1071,7 @@ Public Class ActiveDirectorySource
 
         Dim request As New SearchRequest
         request.Attributes.AddRange(attributeDefinitions.Keys.ToArray())
-        If entity.ObjectIdentifier.Type = ObjectIdentifierTypes.DistinguishedName Then
+        If entity.ObjectIdentifier.Type = ObjectIdentifierType.DistinguishedName Then
             request.DistinguishedName = entity.ObjectIdentifier.Value
             request.Filter = String.Format("{0}={1}",
                                            Statics.DistinguishedName.Name,
@@ -1351,7 +1351,7 @@ Public Class ActiveDirectorySource
             If [String].IsNullOrWhiteSpace(envValue) Then envValue = Environment.UserDomainName
             Return envValue
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.ForestSearchFailed, "B027", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.ForestSearchFailed, "B027", ErrorSeverity.Highest, ex)
         End Try
     End Function
 
@@ -1367,7 +1367,7 @@ Public Class ActiveDirectorySource
             Next
             Return result
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.ForestSearchFailed, "4F76", ErrorSeverity.Critical, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.ForestSearchFailed, "4F76", ErrorSeverity.Highest, ex)
         End Try
     End Function
 

@@ -101,12 +101,12 @@ Public Class AddressGroup
         _description = description
         _addresses = New AddressCollection
         For Each address In addresses
-            _addresses.Add(address, ObjectSource.Storage)
+            _addresses.Add(address, ObjectSource.Loaded)
         Next
         AddHandler _addresses.Modified, AddressOf AddressesChanged
         _groups = New AddressGroupCollection
         For Each group In groups
-            _groups.Add(group, ObjectSource.Storage)
+            _groups.Add(group, ObjectSource.Loaded)
         Next
         AddHandler _groups.Modified, AddressOf GroupsChanged
 

@@ -54,7 +54,7 @@ Public Class AddressGroups
     Private Sub LoadAddressGroups()
         Clear()
         For Each grp In _provider.GetAddressGroups()
-            Add(grp, ObjectSource.Database)
+            Add(grp, ObjectSource.Loaded)
         Next
         MarkAsNotModified()
     End Sub

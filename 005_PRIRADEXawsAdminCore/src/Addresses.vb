@@ -33,9 +33,9 @@ Public Class Addresses : Inherits AddressCollection : Implements IStorable
 
    Private Sub LoadAddresses()
       For Each a In _provider.GetAddresses()
-         ' Loaded with ObjectSource.Load, so these items do not count as added and Store does not
+         ' Loaded with ObjectSource.Loaded, so these items do not count as added and Store does not
          ' write them back.
-         Add(a, ObjectSource.Load)
+         Add(a, ObjectSource.Loaded)
       Next
       '  mark as not modified
       MarkAsNotModified()

@@ -145,7 +145,7 @@ Public Class Application
     ' Loaded items are added from the cache and the collection is then marked stored, so they
     ' are not reported as additions.
     For Each executableItem In executables
-      _executables.Add(executableItem, ObjectSource.Cache)
+      _executables.Add(executableItem, ObjectSource.Loaded)
     Next
     _executables.MarkAsStored()
 
@@ -153,7 +153,7 @@ Public Class Application
     AddHandler _windowTitles.Modified, AddressOf WindowTitlesChanged
 
     For Each titleItem In titles
-      _windowTitles.Add(titleItem, ObjectSource.Cache)
+      _windowTitles.Add(titleItem, ObjectSource.Loaded)
     Next
     _windowTitles.MarkAsStored()
 

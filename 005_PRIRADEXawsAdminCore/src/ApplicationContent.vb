@@ -305,7 +305,7 @@ Public Class ExportedRemarkFragment
       ' Recipients are loaded before the Modified handler is attached, so the initial fill never
       ' reaches RecipientsChanged. Only later changes to the collection mark the fragment
       ' modified.
-      Me._recipients.Add(r, ObjectSource.Database)
+      Me._recipients.Add(r, ObjectSource.Loaded)
     Next
 
     ' mark as modified to allow save

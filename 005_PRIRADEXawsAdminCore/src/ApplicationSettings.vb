@@ -95,6 +95,22 @@ Public Class ApplicationSettings
     End Function
 
     ''' <summary>
+    ''' Address of the update service (appSetting UpdateServiceUrl).
+    ''' </summary>
+    Public Shared ReadOnly Property UpdateServiceUrl As Uri
+        Get
+            If _updateServiceUrl Is Nothing Then _updateServiceUrl = InitializeDefaultUpdateServiceUrl()
+            Return _updateServiceUrl
+        End Get
+    End Property
+    Private Shared _updateServiceUrl As Uri = Nothing
+    Private Shared Function InitializeDefaultUpdateServiceUrl() As Uri
+        Dim url As String = ConfigurationManager.AppSettings("UpdateServiceUrl")
+        If String.IsNullOrEmpty(url) Then url = "https://update.example/UpdateService.svc"
+        Return New Uri(url)
+    End Function
+
+    ''' <summary>
     ''' A fixed value that is not read from the configuration.
     ''' </summary>
     Public Shared ReadOnly Property ReadingConfirmationOffsetInDays As Integer = 1

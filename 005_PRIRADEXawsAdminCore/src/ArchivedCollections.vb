@@ -29,7 +29,7 @@ Public Class ArchivedMobileRemarks
         For Each remark As MobileRemark In remarkSource
             ' Items are tagged as coming from the data source, and MarkAsNotModified below keeps
             ' them from being counted as added. Otherwise Store would write them back again.
-            MyBase.Add(remark.Id, remark, PRIRADEX.Utils.Collections.ObjectSource.DataSource)
+            MyBase.Add(remark.Id, remark, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
         Next
         MyBase.MarkAsNotModified()
     End Sub
@@ -105,7 +105,7 @@ Public Class ArchivedRemarks
         MyBase.Clear()
         Dim remarkSource As List(Of Remark) = MyBase.Provider.GetArchivedRemarks(remarkGroup)
         For Each remark As Remark In remarkSource
-            MyBase.Add(remark.Id, remark, PRIRADEX.Utils.Collections.ObjectSource.DataSource)
+            MyBase.Add(remark.Id, remark, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
         Next
         MyBase.MarkAsNotModified()
     End Sub

@@ -93,7 +93,7 @@ Public Class AttributeGroup
 
     _attributes = New AttributeCollection
     For Each att In attributes
-      _attributes.Add(att, PRIRADEX.Utils.Collections.ObjectSource.FromStorage)
+      _attributes.Add(att, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
     Next
     AddHandler _attributes.Modified, AddressOf AttributesChanged
     MarkAsLoaded()
@@ -359,7 +359,7 @@ Public Class AttributeGroups
 
     ' Add all items to the collection
     For Each Group As AttributeGroup In groupList
-      Me.Add(Group, PRIRADEX.Utils.Collections.ObjectSource.FromStorage)
+      Me.Add(Group, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
     Next
     ' Freshly loaded groups count as unmodified.
     MarkAsNotModified()

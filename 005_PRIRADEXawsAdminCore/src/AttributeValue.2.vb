@@ -227,7 +227,7 @@ Public Class AttributeValueOctetString
 
     Protected ReadOnly _rawValue() As Byte
     Private _guidValue As Guid?
-    Private ReadOnly _sidValue As Security.Principal.SecurityIdentifier
+    Private ReadOnly _sidValue As System.Security.Principal.SecurityIdentifier
 
     Public ReadOnly Property Value As Byte()
         Get
@@ -241,7 +241,7 @@ Public Class AttributeValueOctetString
         End Get
     End Property
 
-    Public ReadOnly Property SidValue As Security.Principal.SecurityIdentifier
+    Public ReadOnly Property SidValue As System.Security.Principal.SecurityIdentifier
         Get
             Return _sidValue
         End Get
@@ -279,12 +279,12 @@ Public Class AttributeValueOctetString
         Return False
     End Function
 
-    Private Function TryGetSid(ByRef sid As Security.Principal.SecurityIdentifier) As Boolean
+    Private Function TryGetSid(ByRef sid As System.Security.Principal.SecurityIdentifier) As Boolean
         Try
             ' Only 28-byte values are tried as SIDs. SIDs of other lengths, and bytes the
             ' SecurityIdentifier constructor rejects, are shown as hex.
             If _rawValue.Length = 28 Then
-                sid = New Security.Principal.SecurityIdentifier(_rawValue, 0)
+                sid = New System.Security.Principal.SecurityIdentifier(_rawValue, 0)
                 Return True
             End If
         Catch ex As Exception

@@ -114,7 +114,7 @@ Public Class AttributeComparisonValueBinary
         End Try
       ElseIf Value.StartsWith("S", StringComparison.InvariantCultureIgnoreCase) Then
         Try
-          Dim sid As New Security.Principal.SecurityIdentifier(Value)
+          Dim sid As New System.Security.Principal.SecurityIdentifier(Value)
           ' Sized to BinaryLength so GetBinaryForm fills it exactly. E.g. S-1-5-32-544 gives 16
           ' bytes: "01 02 00 00 00 00 00 05 20 00 00 00 20 02 00 00".
           Dim b(sid.BinaryLength - 1) As Byte

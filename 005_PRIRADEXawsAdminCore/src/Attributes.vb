@@ -47,7 +47,7 @@ Public Class Attributes
 
     ' Add all items to the collection
     For Each att As Attribute In attributeList
-      Me.Add(att, PRIRADEX.Utils.Collections.ObjectSource.FromStorage)
+      Me.Add(att, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
     Next
     ' Freshly loaded attributes count as unmodified.
     MarkAsNotModified()

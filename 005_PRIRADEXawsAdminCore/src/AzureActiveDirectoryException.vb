@@ -16,12 +16,12 @@ Public Class AzureActiveDirectoryException
     ''' response body, with Nothing turned into an empty string so both slots are always filled.
     ''' </summary>
     Public Sub New(ByVal sourceId As String, ByVal statusCode As HttpStatusCode, ByVal responseContent As String)
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Error,
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Higher,
               New String() {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     Public Sub New(ByVal sourceId As String, ByVal statusCode As HttpStatusCode, ByVal responseContent As String, ByVal messageId As ExMsg)
-        MyBase.New(messageId, sourceId, ErrorSeverity.Error, New String() {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(messageId, sourceId, ErrorSeverity.Higher, New String() {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -29,7 +29,7 @@ Public Class AzureActiveDirectoryException
     ''' exception.
     ''' </summary>
     Public Sub New(ByVal sourceId As String, ByVal ex As Exception, ByVal responseContent As String)
-        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Error, New String() {If(responseContent, String.Empty)}, Nothing, ex)
+        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Higher, New String() {If(responseContent, String.Empty)}, Nothing, ex)
     End Sub
 
     Protected Overrides Function GetMessageID() As Integer

@@ -235,7 +235,7 @@ Public Class AzureActiveDirectorySource
     Private Function Find(path As String, term As String, objectTypes As ObjectType, idsOnly As Boolean) As List(Of Entity)
         ' The whole input is escaped first and then split on ';'. For example, "anna;bob"
         ' becomes two terms that are OR-ed into one filter per list.
-        Dim searchTerms = Helper.EscapeSearchTerm(term).Split(";"c)
+        Dim searchTerms = DirectoryService.Helper.EscapeSearchTerm(term).Split(";"c)
         Return Find(path, searchTerms, objectTypes, idsOnly)
     End Function
 
@@ -334,9 +334,9 @@ Public Class AzureActiveDirectorySource
                 Next
             Next
         Catch argEx As ArgumentException
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Deviating, argEx)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Normal, argEx)
         Catch ex As Exception
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Deviating, ex)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Normal, ex)
         End Try
         Return result
     End Function
@@ -353,7 +353,7 @@ Public Class AzureActiveDirectorySource
         Try
             Dim attributeFilter As String = Nothing
             Dim attributeFilterValue As String
-            If comparisonType <> AttributeComparisonType.None Then
+            If comparisonType <> AttributeComparisonType.Any Then
                 If TypeOf attributeValue Is AttributeComparisonValueString Then
                     Dim value = CType(attributeValue, AttributeComparisonValueString)
                     ' OData string literals double their single quotes, so O'Neil becomes
@@ -469,13 +469,13 @@ Public Class AzureActiveDirectorySource
                     ' A server-side filter already selected the entries, so all of them are
                     ' taken. Without a filter, every user or device is listed, and only
                     ' entries with at least one value for the attribute are kept.
-                    If comparisonType <> AttributeComparisonType.None OrElse (attributeValues.ContainsKey(attribute.Name) AndAlso attributeValues(attribute.Name).Any()) Then
+                    If comparisonType <> AttributeComparisonType.Any OrElse (attributeValues.ContainsKey(attribute.Name) AndAlso attributeValues(attribute.Name).Any()) Then
                         pageResult.Add(CreateEntity(attributeObjectType, Me, attributeValues))
                     End If
                 Next
                 ' With a comparison filter, only the first page is returned. That is at most
                 ' 101 entities, because $top is 101.
-                If comparisonType <> AttributeComparisonType.None Then
+                If comparisonType <> AttributeComparisonType.Any Then
                     Return pageResult
                 End If
                 result.AddRange(pageResult)
@@ -503,9 +503,9 @@ Public Class AzureActiveDirectorySource
             End While
 
         Catch argEx As ArgumentException
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "4E25", ErrorSeverity.Deviating, argEx)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "4E25", ErrorSeverity.Normal, argEx)
         Catch ex As Exception
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "9CBF", ErrorSeverity.Deviating, ex)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "9CBF", ErrorSeverity.Normal, ex)
         End Try
         Return result
     End Function
@@ -621,9 +621,9 @@ Public Class AzureActiveDirectorySource
                 End If
             End While
         Catch argEx As ArgumentException
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "56C9", ErrorSeverity.Deviating, argEx)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.InvalidSearchPattern, "56C9", ErrorSeverity.Normal, argEx)
         Catch ex As Exception
-            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "1982", ErrorSeverity.Deviating, ex)
+            Throw New Exceptions.AzureActiveDirectoryException(Exceptions.AzureActiveDirectoryException.ExMsg.SearchFailed, "1982", ErrorSeverity.Normal, ex)
         End Try
         Return result
     End Function
@@ -1151,7 +1151,7 @@ Public Class AzureActiveDirectorySource
     Private Shared Sub CheckResponse(response As IRestResponse, errorId As String, Optional optionalSuccessfulStatusCodes As HashSet(Of HttpStatusCode) = Nothing)
         If (optionalSuccessfulStatusCodes Is Nothing OrElse Not optionalSuccessfulStatusCodes.Contains(response.StatusCode)) Then
             If response.ErrorException IsNot Nothing Then
-                Throw New AzureActiveDirectoryException(errorId, response.ErrorException, response.Content)
+                Throw New Exceptions.AzureActiveDirectoryException(errorId, response.ErrorException, response.Content)
             End If
             If Not response.StatusCode.IsSuccessStatusCode() Then
                 If response.StatusCode = HttpStatusCode.BadRequest Then
@@ -1159,7 +1159,7 @@ Public Class AzureActiveDirectorySource
                     Throw New AzureActiveDirectoryArgumentException(errorId, response.StatusCode, response.Content,
                                                                     AzureActiveDirectoryArgumentException.ExMsg.UnsupportedSearchRequest)
                 Else
-                    Throw New AzureActiveDirectoryException(errorId, response.StatusCode, response.Content)
+                    Throw New Exceptions.AzureActiveDirectoryException(errorId, response.StatusCode, response.Content)
                 End If
             End If
         End If

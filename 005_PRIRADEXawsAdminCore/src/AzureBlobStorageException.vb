@@ -17,7 +17,7 @@ Public Class AzureBlobStorageException
     Public Sub New(sourceId As String, statusCode As HttpStatusCode, responseContent As String)
         MyBase.New(ExMsg.UnexpectedStatusCode,
                    sourceId,
-                   ErrorSeverity.Major,
+                   ErrorSeverity.Higher,
                    New String() {statusCode.ToString(), If(responseContent, String.Empty)})
         _statusCode = statusCode
         _responseContent = responseContent

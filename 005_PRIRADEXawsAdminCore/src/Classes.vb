@@ -209,7 +209,7 @@ Public MustInherit Class CategorizationEntity
 
     ' Root, then A, then B, with this entity in B, gives "/A/B". An entity directly under the
     ' root gets an empty path.
-    For Each caption In parentGroupCaptions
+    For Each caption As String In parentGroupCaptions
       pathBuilder.Append("/")
       pathBuilder.Append(caption)
     Next

@@ -22,17 +22,17 @@ Public Class CountServiceException
     Public Sub New(sourceId As String, statusCode As HttpStatusCode, responseContent As String)
         ' The message parameters are the status code name, then the response body. A null body
         ' becomes "".
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Eventlog, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Normal, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     Public Sub New(sourceId As String, ex As Exception, responseContent As String)
         ' The transport failure is kept as the inner exception; the only parameter is the
         ' body.
-        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Eventlog, {If(responseContent, String.Empty)}, Nothing, ex)
+        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Normal, {If(responseContent, String.Empty)}, Nothing, ex)
     End Sub
 
     Public Sub New(messageType As ExMsg, sourceId As String, statusCode As HttpStatusCode, responseContent As String)
-        MyBase.New(ExMsg.ServiceUnavailable, sourceId, ErrorSeverity.Eventlog, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.ServiceUnavailable, sourceId, ErrorSeverity.Normal, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -1,7 +1,13 @@
 ''' <summary>
-''' What the calculation is based on
+''' What the calculation is based on.
+''' None is 0, so an unset source reads as unspecified rather than as the remark's start time.
 ''' </summary>
 Public Enum DateTimeVariableSource
+	''' <summary>
+	''' Not specified.
+	''' </summary>
+	None
+
 	''' <summary>
 	''' The ( localized ) start time of the message
 	''' </summary>

@@ -113,7 +113,7 @@ Public Class DirectoryServiceObjectFavorites
     For Each directoryServiceObjectFavorite As DirectoryService.Entity In directoryServiceObjectFavorites
       ' Entries are marked as coming from the database, and change tracking is reset once they
       ' are all in.
-      MyBase.Add(directoryServiceObjectFavorite, ObjectSource.DataBase)
+      MyBase.Add(directoryServiceObjectFavorite, ObjectSource.Loaded)
     Next
 
     MarkAsNotModified()

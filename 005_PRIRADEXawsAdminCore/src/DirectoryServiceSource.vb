@@ -16,6 +16,7 @@ Public Class DirectoryServiceSource
     Private Const LDAP_DEFAULT_SSL_PORT As Integer = 636
 
     Private _attributeNames As List(Of AttributeDefinition)
+    Private Shared ReadOnly _domainSourcesCache As New Dictionary(Of String, DirectoryServiceSource)
     Private _needsPublication As Boolean = False
 
     Private _id As Guid
@@ -213,21 +214,21 @@ Public Class DirectoryServiceSource
 #End Region
 
     Public Shared Function GetByDistinguishedName(ByVal distinguishedName As String) As DirectoryServiceSource
-        Return GetByDomainName(Helper.ExtractDomainName(distinguishedName))
+        Return GetByDomainName(DirectoryService.Helper.ExtractDomainName(distinguishedName))
     End Function
 
     Public Shared Function GetByDomainName(ByVal domainName As String) As DirectoryServiceSource
         Dim source As DirectoryServiceSource
 
-        If TemporarySettings.Instance.ActiveDirectorySourcesCache.ContainsKey(domainName) Then
-            source = TemporarySettings.Instance.ActiveDirectorySourcesCache(domainName)
+        If _domainSourcesCache.ContainsKey(domainName) Then
+            source = _domainSourcesCache(domainName)
         Else
             source = New DirectoryServiceSource()
             source.Server = domainName
 
             source._isSettingsSource = False
 
-            TemporarySettings.Instance.ActiveDirectorySourcesCache.Add(source.Server, source)
+            _domainSourcesCache.Add(source.Server, source)
         End If
 
         Return source
@@ -281,10 +282,9 @@ Public Class DirectoryServiceSource
 
     Public Function GetEntryPoint() As EntryPoint
         If Server = Nothing Then
-            Dim defaultDomain As EntryPoint = DirectorySearch.GetDefaultDomain()
-            _server = defaultDomain.Name
+            _server = ActiveDirectorySource.GetDefaultDomain()
 
-            Return defaultDomain
+            Return New EntryPoint(Me)
         Else
             Return New EntryPoint(Me)
         End If
@@ -321,7 +321,10 @@ Public Class DirectoryServiceSource
 
     Public Function GetAttributeNames() As List(Of AttributeDefinition)
         If _attributeNames Is Nothing Then
-            _attributeNames = DirectorySearch.GetAttributeNames(Me)
+            ' The attribute definitions are read through an Active Directory source on the same
+            ' server; each name is taken once, whatever object types it belongs to.
+            Dim source As New ActiveDirectorySource(_id.ToString, _server, _port, _useSSL, _ignoreCertificateErrors, _credentials, _notice, _isDefault, _submitDirectoryServiceInformationToClients)
+            _attributeNames = source.GetAttributeNames().Values.SelectMany(Function(definitions) definitions).GroupBy(Function(definition) definition.Name).Select(Function(group) group.First()).ToList()
         End If
 
         Return _attributeNames
@@ -375,7 +378,7 @@ Public Class DirectoryServiceSource
         For Each remarkGroupAndRemarkList In RemarkGroups.List.GetRemarkGroupsAndRemarksReferencingTo(Me)
             If remarkGroupAndRemarkList.Value.Count > 0 Then
                 For Each remark In remarkGroupAndRemarkList.Value
-                    remark.MarkAsReferenceModified()
+                    remark.MarkAsReferenceModified(New RemarkPropertyCollection() From {RemarkProperty.DirectoryServiceObjectRestrictions, RemarkProperty.DirectoryServiceAttributeRestrictions})
                 Next
 
                 remarkGroupAndRemarkList.Key.Remarks.Store()

@@ -305,7 +305,7 @@ Public Class EDirectorySource
                rq.Scope = System.DirectoryServices.Protocols.SearchScope.Subtree
                rq.DistinguishedName = path
 
-               Dim searchTerms As String() = Helper.EscapeSearchTerm(term).Split(New Char() {";"c})
+               Dim searchTerms As String() = DirectoryService.Helper.EscapeSearchTerm(term).Split(New Char() {";"c})
                Dim connection As LdapConnection = GetConnection()
                For Each searchTerm As String In searchTerms.Distinct()
                    If String.IsNullOrEmpty(searchTerm) Then Continue For
@@ -361,10 +361,10 @@ Public Class EDirectorySource
                    Case Else
                        Throw New NotImplementedException(attributeObjectType.ToString())
                End Select
-               If attribute.Name <> "entryDN" OrElse comparisonType <> AttributeComparisonType.Exists Then
-                   If comparisonType <> AttributeComparisonType.Exists Then
+               If attribute.Name <> "entryDN" OrElse comparisonType <> AttributeComparisonType.Any Then
+                   If comparisonType <> AttributeComparisonType.Any Then
                        If TypeOf (attributeValue) Is AttributeComparisonValueString Then
-                           searchTerm = Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
+                           searchTerm = DirectoryService.Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBinary Then
                            Dim bavv As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
                            Dim sb As New System.Text.StringBuilder()
@@ -483,7 +483,7 @@ Public Class EDirectorySource
                    searchAttributes.Add(Statics.UserAccountControl)
                End If
                If TypeOf (attributeValue) Is AttributeComparisonValueString Then
-                   searchTerm = Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
+                   searchTerm = DirectoryService.Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBinary Then
                    Dim bavv As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
                    Dim sb As New System.Text.StringBuilder()
@@ -579,7 +579,7 @@ Public Class EDirectorySource
                If isCancelRequested() Then Return Nothing
 
                searchFilter.Length = 0
-               Dim escapedValue As String = Helper.EscapeSearchTerm(kvp.Value)
+               Dim escapedValue As String = DirectoryService.Helper.EscapeSearchTerm(kvp.Value)
                If (objectTypes And ObjectType.User) = ObjectType.User Then searchFilter.AppendFormat("(&(objectClass=person)(|(cn={0})(fullname={0})))", escapedValue)
                If (objectTypes And ObjectType.Group) = ObjectType.Group Then searchFilter.AppendFormat("(&(objectClass=group)(cn={0}))", escapedValue)
                If (objectTypes And ObjectType.Computer) = ObjectType.Computer Then searchFilter.AppendFormat("(&(objectClass=computer)(cn={0}))", escapedValue)
@@ -681,13 +681,13 @@ Public Class EDirectorySource
                    For Each attributeValue As Object In entity.Attributes(searchRequest.Attributes(0))
                        Dim definitionText As String = System.Text.Encoding.UTF8.GetString(CType(attributeValue, Byte()))
 
-                       Dim nameMatch As System.Text.RegularExpressions.Match = Helper.RegexAttributeDefinitionName.Match(definitionText)
+                       Dim nameMatch As System.Text.RegularExpressions.Match = DirectoryService.Helper.RegexAttributeDefinitionName.Match(definitionText)
                        If nameMatch.Success Then
                            Dim attributeName As String = nameMatch.Groups(nameAttributeTypeName).Value.Trim()
 
                            ' Syntax identifier match
                            Dim attributeSyntaxIdentifier As String = Nothing
-                           Dim syntaxMatch As System.Text.RegularExpressions.Match = Helper.RegexAttributeDefinitionSyntax.Match(definitionText)
+                           Dim syntaxMatch As System.Text.RegularExpressions.Match = DirectoryService.Helper.RegexAttributeDefinitionSyntax.Match(definitionText)
                            If syntaxMatch.Success Then
                                attributeSyntaxIdentifier = syntaxMatch.Groups(syntaxAttributeTypeName).Value.Trim(New Char() {"'"c, " "c})
                            End If

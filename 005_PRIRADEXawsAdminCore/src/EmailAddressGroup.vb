@@ -50,7 +50,7 @@ Public Class EmailAddressGroup
            _addresses = New EmailAddressCollection
 
            For Each address As EmailAddress In addresses
-               _addresses.Add(address, ObjectSource.FromDb)
+               _addresses.Add(address, ObjectSource.Loaded)
            Next
 
            ' The handler is attached only after the loaded addresses are added, so filling the

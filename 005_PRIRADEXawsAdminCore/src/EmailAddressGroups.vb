@@ -63,7 +63,7 @@ Public Class EmailAddressGroups
 
            Dim eAddressGroups As List(Of EmailAddressGroup) = _provider.GetEmailAddressGroups()
            For Each eAddressGroup As EmailAddressGroup In eAddressGroups
-               Add(eAddressGroup, PRIRADEX.Utils.Collections.ObjectSource.FromDb)
+               Add(eAddressGroup, PRIRADEX.Utils.Collections.ObjectSource.Loaded)
            Next
 
            ' Loaded items are added as coming from the database, and the flag is then cleared, so

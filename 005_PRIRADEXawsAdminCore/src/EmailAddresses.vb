@@ -33,7 +33,7 @@ Public Class EmailAddresses
   Private Sub LoadEmailAddresses()
     Dim emailAddresses As List(Of EmailAddress) = _provider.GetEmailAddresses()
     For Each emailAddress In emailAddresses
-      Me.Add(emailAddress, Utils.Collections.ObjectSource.Load)
+      Me.Add(emailAddress, Utils.Collections.ObjectSource.Loaded)
     Next
     ' Entries were added as loaded, so after this nothing counts as added or modified.
     MarkAsNotModified()

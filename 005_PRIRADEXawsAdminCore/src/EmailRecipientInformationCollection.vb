@@ -36,7 +36,7 @@ Public Class EmailRecipientInformationCollection
     Public Sub AddOrUpdate(values As IEnumerable(Of EmailRecipientInformation))
         ' convert keys to list, to be able to remove elements afterwards:
         Dim keysToRemove As New List(Of Guid)(Keys)
-        For Each item In values
+        For Each item As EmailRecipientInformation In values
             If ContainsKey(item.ID) Then
                 ' normal update => just keep the item:
                 keysToRemove.Remove(item.ID)

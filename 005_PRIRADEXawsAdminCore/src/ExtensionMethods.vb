@@ -2,18 +2,36 @@ Imports System.Reflection
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' Each method here is called as an extension except GetDateAndTimeString, which takes its
-''' DateTime as an ordinary argument.
+''' Each method here is called as an extension.
 ''' </summary>
 Public Module ExtensionMethods
     ''' <summary>
     ''' Gets a string representation of a dateTime.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetDateAndTimeString(dateTime As DateTime) As String
         ' Both parts follow the current culture's short patterns, so the text differs between
         ' machines and should not be parsed back.
         Return String.Format("{0} {1}", dateTime.ToShortDateString, dateTime.ToShortTimeString)
     End Function
+
+    ''' <summary>
+    ''' Adds every item to the set; items already in it are skipped.
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
+    Public Sub AddRange(Of T)(target As HashSet(Of T), items As IEnumerable(Of T))
+        target.UnionWith(items)
+    End Sub
+
+    ''' <summary>
+    ''' Adds every key and value pair to the dictionary; a key already present throws.
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
+    Public Sub AddRange(Of TKey, TValue)(target As IDictionary(Of TKey, TValue), items As IEnumerable(Of KeyValuePair(Of TKey, TValue)))
+        For Each item In items
+            target.Add(item.Key, item.Value)
+        Next
+    End Sub
 
     ''' <summary>
     ''' Gets the description corresponding to the given enum constant.

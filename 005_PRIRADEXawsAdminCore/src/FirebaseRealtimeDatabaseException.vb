@@ -23,7 +23,7 @@ Public Class FirebaseRealtimeDatabaseException
     ''' </summary>
     Public Sub New(sourceId As String, ByVal statusCode As HttpStatusCode, ByVal responseContent As String)
 
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Standard, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Normal, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
 
     End Sub
 
@@ -33,7 +33,7 @@ Public Class FirebaseRealtimeDatabaseException
     ''' </summary>
     Public Sub New(sourceId As String, ByVal ex As Exception, ByVal responseContent As String)
 
-        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, Utils.ExceptionHandling.ErrorSeverity.Standard, {If(responseContent, String.Empty)}, Nothing, ex)
+        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, Utils.ExceptionHandling.ErrorSeverity.Normal, {If(responseContent, String.Empty)}, Nothing, ex)
 
     End Sub
 

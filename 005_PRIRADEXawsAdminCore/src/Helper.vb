@@ -206,6 +206,8 @@ Public Class Helper
             ' Following Win32 SetFileTime, -1 in the access and write slots stops later
             ' operations through this handle from updating those times.
             NativeMethods.SetFileTime(fileHandle.DangerousGetHandle, 0, -1, -1)
+        Catch ex As EntryPointNotFoundException
+            ' Outside Windows (Mono) kernel32 has no SetFileTime: the file system keeps its own dates.
         Finally
             If fileHandleReferenceAcquired Then
                 fileHandle.DangerousRelease()
@@ -222,6 +224,8 @@ Public Class Helper
             Dim pcFileTime As Long = currentTimeUtc.ToFileTime
             ' Last access and last write get the same time.
             NativeMethods.SetFileTime(fileHandle.DangerousGetHandle, 0, pcFileTime, pcFileTime)
+        Catch ex As EntryPointNotFoundException
+            ' Outside Windows (Mono) kernel32 has no SetFileTime: the file system keeps its own dates.
         Finally
             If fileHandleReferenceAcquired Then
                 fileHandle.DangerousRelease()

@@ -17,4 +17,9 @@ Public Interface IReadingConfirmationRemark
 
   Function UpdateImpact(ByVal remarkImpact As RemarkImpact) As Boolean
 
+  ''' <summary>
+  ''' The reading confirmation service of the remark's group.
+  ''' </summary>
+  Function GetReadingConfirmationUrl() As Uri
+
 End Interface

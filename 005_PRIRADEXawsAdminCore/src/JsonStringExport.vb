@@ -330,7 +330,7 @@ Public Class JsonStringExport
 
 		' Check template file exists
 		If Not System.IO.File.Exists(fileName) Then
-			Throw New ExportException(ExportException.ExMsg.TeamsTemplateNotFound, "1660", ErrorSeverity.Standard, Nothing, fileName)
+			Throw New ExportException(ExportException.ExMsg.TeamsTemplateNotFound, "1660", ErrorSeverity.Normal, Nothing, {fileName})
 		End If
 
 		' Load template

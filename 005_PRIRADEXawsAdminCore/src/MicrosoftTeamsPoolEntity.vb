@@ -246,15 +246,15 @@ Public Class MicrosoftTeamsChannel
 
 	Public Function GetReferencingRemarkTemplates(referencingGroups As List(Of MicrosoftTeamsGroup)) As List(Of RemarkTemplate)
 		' Keys by template ID for the same de-duplication as the remark lookups.
-		Dim remarkTemplates = RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(Me) _
+		Dim templates = RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(Me) _
 			.ToDictionary(Function(referencingRemarkTemplate) referencingRemarkTemplate.ID)
 		For Each referencingGroup In referencingGroups
 			For Each referencingRemarkTemplate In RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(referencingGroup)
-				If remarkTemplates.ContainsKey(referencingRemarkTemplate.ID) Then Continue For
-				remarkTemplates.Add(referencingRemarkTemplate.ID, referencingRemarkTemplate)
+				If templates.ContainsKey(referencingRemarkTemplate.ID) Then Continue For
+				templates.Add(referencingRemarkTemplate.ID, referencingRemarkTemplate)
 			Next
 		Next
-		Return remarkTemplates.Values.ToList()
+		Return templates.Values.ToList()
 	End Function
 
 	Public Function IsPreviewChannel() As Boolean

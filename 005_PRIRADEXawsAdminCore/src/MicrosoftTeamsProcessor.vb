@@ -85,8 +85,8 @@ Public Class MicrosoftTeamsProcessor
 	#Region "Private Methods"
 	Private Sub OnHTMLStringGenerationCompleted(htmlContent As String)
 		Try
-            ' The client gets only the scheme and host. The path and query go on the request.
-            Dim client As New RestClient(_currentProcessingTeamsChannel.WebhookUri.Scheme & "://" & _currentProcessingTeamsChannel.WebhookUri.Host)
+            ' The client gets only the scheme, host and port. The path and query go on the request.
+            Dim client As New RestClient(_currentProcessingTeamsChannel.WebhookUri.GetLeftPart(UriPartial.Authority))
 			client.UserAgent = ApplicationSettings.UserAgent
             client.Proxy = ProxySettings.GetCurrentProxy
 

@@ -499,26 +499,26 @@ Public Class MobileRemark
         _origin = origin
         _contentType = contentType
         _statusUpdates = New MobileStatusUpdateCollection
-        ' Loaded items are added with ObjectSource.Database before the Modified handlers are
+        ' Loaded items are added with ObjectSource.Loaded before the Modified handlers are
         ' attached. Loading therefore never records a property change or a publication need.
         ' Attaching a handler earlier would mark every loaded remark as modified.
         For Each statusUpdate In statusUpdates
-            _statusUpdates.Add(statusUpdate, ObjectSource.Database)
+            _statusUpdates.Add(statusUpdate, ObjectSource.Loaded)
         Next
         AddHandler _statusUpdates.Modified, AddressOf StatusUpdateChanged
         _categories = New CategoryReferenceCollection
         For Each category In categories
-            _categories.Add(category, ObjectSource.Database)
+            _categories.Add(category, ObjectSource.Loaded)
         Next
         AddHandler _categories.Modified, AddressOf CategoriesChanged
         _registrationOptions = New RegistrationOptionReferenceCollection
         For Each registrationOption In registrationOptions
-            _registrationOptions.Add(registrationOption, ObjectSource.Database)
+            _registrationOptions.Add(registrationOption, ObjectSource.Loaded)
         Next
         AddHandler _registrationOptions.Modified, AddressOf RegistrationOptionsChanged
         _tags = New TagsCollection
         For Each tag In tags
-            _tags.Add(tag, ObjectSource.Database)
+            _tags.Add(tag, ObjectSource.Loaded)
         Next
         AddHandler _tags.Modified, AddressOf TagsChanged
         MarkAsLoaded()
@@ -630,20 +630,20 @@ Public Class MobileRemark
             End If
             For Each statusUpdate In StatusUpdates.Values
                 If isClone Then
-                    .StatusUpdates.Add(DirectCast(statusUpdate.Clone, MobileStatusUpdate), ObjectSource.Database)
+                    .StatusUpdates.Add(DirectCast(statusUpdate.Clone, MobileStatusUpdate), ObjectSource.Loaded)
                 Else
-                    .StatusUpdates.Add(statusUpdate.Copy(), ObjectSource.Database)
+                    .StatusUpdates.Add(statusUpdate.Copy(), ObjectSource.Loaded)
                 End If
             Next
             For Each reference In Categories.Values
-                .Categories.Add(reference.Copy(), ObjectSource.Database)
+                .Categories.Add(reference.Copy(), ObjectSource.Loaded)
             Next
             For Each reference In RegistrationOptions.Values
-                .RegistrationOptions.Add(reference, ObjectSource.Database)
+                .RegistrationOptions.Add(reference, ObjectSource.Loaded)
             Next
             ' OfType keeps only Tag values, and each is added as a copy.
             For Each tag In Tags.Values.OfType(Of Tag)
-                .Tags.Add(tag.Copy, ObjectSource.Database)
+                .Tags.Add(tag.Copy, ObjectSource.Loaded)
             Next
         End With
         Return copyObject
@@ -1058,6 +1058,10 @@ Public Class MobileRemark
         ' Impacts.UpdateImpact leaves in impactDetailsUpdated, which starts as False.
         _impact = Impacts.UpdateImpact(Id, newRemarkImpact, RemarkGroupType.Mobile, _remarkGroup.ID, impactDetailsUpdated)
         Return impactDetailsUpdated
+    End Function
+
+    Public Function GetReadingConfirmationUrl() As Uri Implements IReadingConfirmationRemark.GetReadingConfirmationUrl
+        Return Impacts.GetReadingConfirmationUrl(RemarkGroup)
     End Function
     Friend Function IsReadingConfirmationCountRefreshRequired(currentTime As Date) As Boolean
         Return Impacts.IsReadingConfirmationCountRefreshRequired(currentTime,

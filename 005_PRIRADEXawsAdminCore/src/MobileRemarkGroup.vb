@@ -275,7 +275,7 @@ Public Class MobileRemarkGroup
 			' Only published remarks count. If none are published, HasAnyPublishedRemark stays
 			' False and the sets stay empty, not Nothing, unless the group has no domain or
 			' code registrations.
-			If Remark.Status = Enums.RemarkStatus.Published Then
+			If Remark.Status = RemarkStatus.Published Then
 				HasAnyPublishedRemark = True
 				' A published remark with neither categories nor registration options reaches
 				' everyone. All sets become Nothing and the remaining remarks are skipped,
@@ -347,7 +347,7 @@ Public Class MobileRemarkGroup
 			' Marking as loaded makes a repeated Store a no-op until the group is modified
 			' again.
 			MarkAsLoaded()
-		ElseIf _persistenceStatus = PersistenceStatus.Edited Then
+		ElseIf _persistenceStatus = PersistenceStatus.Modified Then
 			provider.EditMobileRemarkGroup(Me)
 			MarkAsLoaded()
 		End If

@@ -39,7 +39,7 @@ Public Class MobileRemarkGroups
             AddHandler remarkGroup.PublicationRequired, AddressOf RemarkGroupRequiresPublication
             AddHandler remarkGroup.PublicationPerformed, AddressOf RemarkGroupPerformedPublication
             AddHandler remarkGroup.PushPerformed, AddressOf RemarkGroupPerformedPush
-            MyBase.Add(remarkGroup.ID, remarkGroup, ObjectSource.Database)
+            MyBase.Add(remarkGroup.ID, remarkGroup, ObjectSource.Loaded)
         Next
         ' Without this, every group just loaded would count as added and be written back on
         ' the next Store.

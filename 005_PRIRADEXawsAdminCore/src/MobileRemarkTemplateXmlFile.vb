@@ -21,10 +21,10 @@ Public Class MobileRemarkTemplateXmlFile
         ' layout. Newer nodes are refused instead of being read partially.
         Select Case ExtensionMethods.CompareTo(remarkVersion, MobileRemarkTemplateVersionHistory.Instance.LatestVersion, False)
             Case VersionComparison.LessThan
-                remarkNode = XmlRemarkDataProcessor.UpdateRemarkNode(RemarkNode:=remarkNode,
-                                                                     currentNodeVersion:=remarkVersion,
-                                                                     versionHistory:=MobileRemarkTemplateVersionHistory.Instance,
-                                                                     nodeNameValue:="MobileRemark")
+                remarkNode = XmlRemarkDataProcessor.UpdateRemarkNode(remarkNode,
+                                                                     remarkVersion,
+                                                                     MobileRemarkTemplateVersionHistory.Instance,
+                                                                     "MobileRemark")
             Case VersionComparison.GreaterThan
                 Throw New ArgumentException("The specified remark template was created with a newer PRIRADEX-aws version and therefore cannot be loaded with this version. (9830)")
 
@@ -32,7 +32,7 @@ Public Class MobileRemarkTemplateXmlFile
 
         ' Each load gets a fresh Guid, so loading the same template twice yields two distinct
         ' remarks.
-        Dim [rem] As MobileRemark = MobileRemark.CreateRemark(id:=Guid.NewGuid, parentGroup:=mobileRemarkGroup)
+        Dim [rem] As MobileRemark = MobileRemark.CreateRemark(Guid.NewGuid, mobileRemarkGroup)
 
         Dim _timeSpecification As TimeSpecification = TimeSpecification.Local
 
@@ -54,21 +54,21 @@ Public Class MobileRemarkTemplateXmlFile
         [rem].EndTime = XmlRemarkDataProcessor.GetDateTime(timeSpecification:=_timeSpecification, dateTimeString:=remarkNode.Elements("endTime").Value)
 
         ' First throws if there is no reason element, so a template must always contain one.
-        Dim _reason As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(RemarkElement:=remarkNode.Elements("reason").First)
+        Dim _reason As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remarkNode.Elements("reason").First)
 
         [rem].Reason.Default = _reason.Default
 
         'add all extra reason localizations
-        For Each loc In _reason.Localizations.Values
+        For Each loc As LocalizedString In _reason.Localizations.Values
             [rem].Reason.Localizations.Add(loc)
         Next
 
-        Dim _message As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(RemarkElement:=remarkNode.Elements("message").First, IsPublished:=True)
+        Dim _message As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remarkNode.Elements("message").First, True)
 
         [rem].Message.Default = _message.Default
 
         'add all extra message localizations
-        For Each loc In _message.Localizations.Values
+        For Each loc As LocalizedString In _message.Localizations.Values
             [rem].Message.Localizations.Add(loc)
         Next
 
@@ -87,10 +87,10 @@ Public Class MobileRemarkTemplateXmlFile
         Dim _statusUpdates = (From statusUpdate In remarkNode.Elements("statusUpdates").Elements("statusUpdate")
                Select New MobileStatusUpdate(New Guid(statusUpdate.@id),
                                                        DateTime.Parse(statusUpdate.Elements(("creationDate")).Value),
-                                                       XmlRemarkDataProcessor.GetLocalizedText(statusUpdate.Elements(("message")).First, IsPublished:=True))).ToList
+                                                       XmlRemarkDataProcessor.GetLocalizedText(statusUpdate.Elements(("message")).First, True))).ToList
 
         If _statusUpdates.Any Then
-            [rem].StatusUpdates.AddOrUpdate(Elements:=_statusUpdates)
+            [rem].StatusUpdates.AddOrUpdate(_statusUpdates)
         End If
 
         Dim _showStart As String = remarkNode.Elements("startTime").@visible
@@ -113,7 +113,7 @@ Public Class MobileRemarkTemplateXmlFile
 
         ' FirstOrDefault allows the resolveMessage element to be absent, and the remark's
         ' existing value is only replaced when one is found.
-        Dim _resolveMessage As MobileResolveMessage = XmlRemarkDataProcessor.GetMobileResolveMessage(RemarkElement:=remarkNode.Elements(("resolveMessage")).FirstOrDefault, IsPublished:=True)
+        Dim _resolveMessage As MobileResolveMessage = XmlRemarkDataProcessor.GetMobileResolveMessage(remarkNode.Elements(("resolveMessage")).FirstOrDefault, True)
 
         If _resolveMessage IsNot Nothing Then
             [rem].ResolveMessage = _resolveMessage
@@ -130,13 +130,13 @@ Public Class MobileRemarkTemplateXmlFile
                                                   remarkGroupId:=If(String.IsNullOrWhiteSpace(value:=category.@remarkGroupId), mobileRemarkGroup.ID, Guid.Parse(category.@remarkGroupId)))).ToList
 
         If _categories.Any Then
-            [rem].Categories.AddOrUpdate(Elements:=_categories)
+            [rem].Categories.AddOrUpdate(_categories)
         End If
 
-        Dim registrationOptions As List(Of RegistrationOptionReference) = XmlRemarkDataProcessor.GetRegistrationOptionReferences(remarkElement:=remarkNode.Elements(("registrationOptions")).FirstOrDefault, parentGroup:=mobileRemarkGroup).ToList
+        Dim registrationOptions As List(Of RegistrationOptionReference) = XmlRemarkDataProcessor.GetRegistrationOptionReferences(remarkNode.Elements(("registrationOptions")).FirstOrDefault, mobileRemarkGroup).ToList
 
         If registrationOptions.Any Then
-            [rem].RegistrationOptions.AddOrUpdate(Elements:=registrationOptions)
+            [rem].RegistrationOptions.AddOrUpdate(registrationOptions)
         End If
 
         Dim enabled As String = remarkNode.Elements(("enabled")).Value
@@ -168,23 +168,21 @@ Public Class MobileRemarkTemplateXmlFile
         Dim RemarkNode As XElement = <mobileRemark version=<%= MobileRemarkTemplateVersionHistory.Instance.LatestVersion.ToString(2) %>/>
 
         With RemarkNode
-            .Add(XmlRemarkDataProcessor.CreateEnabledNode(Enabled:=remark.Enabled))
-            .Add(XmlRemarkDataProcessor.CreateStartTimeNode(showStartTime:=remark.ShowStartTime, time:=remark.StartTime, timeSpecification:=remark.TimeSpecification))
-            .Add(XmlRemarkDataProcessor.CreateEndTimeNode(showEndTime:=remark.ShowEndTime, time:=remark.EndTime, timeSpecification:=remark.TimeSpecification))
+            .Add(XmlRemarkDataProcessor.CreateEnabledNode(remark.Enabled))
+            .Add(XmlRemarkDataProcessor.CreateStartTimeNode(remark.ShowStartTime, remark.StartTime, remark.TimeSpecification))
+            .Add(XmlRemarkDataProcessor.CreateEndTimeNode(remark.ShowEndTime, remark.EndTime, remark.TimeSpecification))
             .Add(XmlRemarkDataProcessor.CreateTimeSpecificationNode(timeSpecification:=remark.TimeSpecification))
-            ' Reason localizations are not written, so a save followed by a load keeps only
-            ' the default reason text.
-            .Add(XmlRemarkDataProcessor.CreateReasonNode(RemarkBase:=remark, IncludeLocalizations:=False))
-            .Add(XmlRemarkDataProcessor.CreateMessageNode(RemarkBase:=remark, IncludeLocalizations:=True))
+            .Add(XmlRemarkDataProcessor.CreateReasonNode(remark, False))
+            .Add(XmlRemarkDataProcessor.CreateMessageNode(remark, True))
             .Add(XmlRemarkDataProcessor.CreateNoticeNode(remark))
             .Add(XmlRemarkDataProcessor.CreateIncludeInWebOutputNode(includeInWebOutput:=remark.IncludeInWebOutput))
             .Add(XmlRemarkDataProcessor.CreateExternalIdNode(externalId:=remark.ExternalId))
             .Add(XmlRemarkDataProcessor.CreateContentTypeNode(contentType:=remark.ContentType))
-            .Add(XmlRemarkDataProcessor.CreateMobileStatusUpdatesNode(RemarkBase:=remark, IncludeLocalizations:=True))
+            .Add(XmlRemarkDataProcessor.CreateMobileStatusUpdatesNode(remark, True))
 
             ' The node is omitted when there is no resolve message, which the loader accepts.
             If remark.ResolveMessage IsNot Nothing Then
-                .Add(XmlRemarkDataProcessor.CreateMobileResolveMessageNode(RemarkBase:=remark, IncludeLocalizations:=True))
+                .Add(XmlRemarkDataProcessor.CreateMobileResolveMessageNode(remark, True))
             End If
 
             .Add(XmlRemarkDataProcessor.CreateCategoriesNode(remark:=remark))
@@ -192,7 +190,7 @@ Public Class MobileRemarkTemplateXmlFile
             .Add(XmlRemarkDataProcessor.CreateTagsNode(remark.Tags))
 
             ' Saving happens only after every child node has been added.
-            XmlRemarkDataProcessor.SaveXmlTemplate(document:=RemarkNode, savePath:=templatePath)
+            XmlRemarkDataProcessor.SaveXmlTemplate(RemarkNode, templatePath)
         End With
     End Sub
 

@@ -32,7 +32,7 @@ Public Class MobileRemarks
     Friend Overrides Sub LoadRemarks(ByVal remarkGroup As MobileRemarkGroup)
         Dim remarks As List(Of MobileRemark) = Provider.GetMobileRemarks(remarkGroup)
         For Each remark As MobileRemark In remarks
-            Add(remark.Id, remark, Utils.Collections.ObjectSource.RawData)
+            Add(remark.Id, remark, Utils.Collections.ObjectSource.Loaded)
         Next
 
         MyBase.MarkAsNotModified()

@@ -27,17 +27,17 @@ Public Class MobileServiceException
     Public Sub New(sourceId As String, statusCode As HttpStatusCode, responseContent As String)
         ' The message parameters are the status code name, then the response body. A null body
         ' becomes "", so the body is always the last element.
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Eventlog, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Normal, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     Public Sub New(sourceId As String, statusCode As HttpStatusCode, responseContent As String, messageId As ExMsg)
-        MyBase.New(messageId, sourceId, ErrorSeverity.Eventlog, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(messageId, sourceId, ErrorSeverity.Normal, {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     Public Sub New(sourceId As String, ex As Exception, responseContent As String)
         ' Only the body is a parameter here; the transport error is kept as the inner
         ' exception.
-        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Eventlog, {If(responseContent, String.Empty)}, Nothing, ex)
+        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Normal, {If(responseContent, String.Empty)}, Nothing, ex)
     End Sub
 
     Protected Overrides Function GetMessageID() As Integer

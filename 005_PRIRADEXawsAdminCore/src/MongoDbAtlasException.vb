@@ -49,7 +49,7 @@ Public Class MongoDbAtlasException
     ''' empty string.
     ''' </summary>
     Public Sub New(sourceId As String, statusCode As HttpStatusCode, responseContent As String)
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Standard, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Normal, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
         _statusCode = statusCode
         _responseContent = responseContent
     End Sub

@@ -42,7 +42,7 @@ Public Class ProxySettings
                 ' current Windows user's default credentials are used.
                 If (customProxyUsername IsNot Nothing) AndAlso (customProxyPassword IsNot Nothing) Then
                     If customProxyUsername.Contains("\") Then
-                        proxy.Credentials = New NetworkCredential(customProxyUsername, customProxyPassword, customProxyUsername.Left(customProxyUsername.IndexOf("\"c)))
+                        proxy.Credentials = New NetworkCredential(customProxyUsername, customProxyPassword, Strings.Left(customProxyUsername, customProxyUsername.IndexOf("\"c)))
                     Else
                         proxy.Credentials = New NetworkCredential(customProxyUsername, customProxyPassword)
                     End If
@@ -76,7 +76,7 @@ Public Class ProxySettings
                         ' ProxyCredentialsSpecific.
                         Dim spec As ProxyCredentialsSpecific = DirectCast(specific.Credentials, ProxyCredentialsSpecific)
                         If spec.Username.Contains("\") Then
-                            proxy.Credentials = New NetworkCredential(spec.Username, spec.Password, spec.Username.Left(spec.Username.IndexOf("\"c)))
+                            proxy.Credentials = New NetworkCredential(spec.Username, spec.Password, Strings.Left(spec.Username, spec.Username.IndexOf("\"c)))
                         Else
                             proxy.Credentials = New NetworkCredential(spec.Username, spec.Password)
                         End If
@@ -112,7 +112,7 @@ Public Class ProxySettings
                 Case ProxyCredentialsSource.Specific
                     Dim spec As ProxyCredentialsSpecific = DirectCast(specific.Credentials, ProxyCredentialsSpecific)
                     If spec.Username.Contains("\") Then
-                        Return New NetworkCredential(spec.Username, spec.Password, spec.Username.Left(spec.Username.IndexOf("\"c)))
+                        Return New NetworkCredential(spec.Username, spec.Password, Strings.Left(spec.Username, spec.Username.IndexOf("\"c)))
                     Else
                         Return New NetworkCredential(spec.Username, spec.Password)
                     End If

@@ -44,9 +44,9 @@ Public Class RegistryComparisonValueBinary
     ''' </returns>
     Public Overrides Function IsMatch(obj As Object) As Boolean
 
-        ' Ingnore accepts anything before any type check, including Nothing and unsupported
+        ' Any accepts anything before any type check, including Nothing and unsupported
         ' types.
-        If Me.ComparisonType = RegistryValueComparisonType.Ingnore Then
+        If Me.ComparisonType = RegistryValueComparisonType.Any Then
             Return True
         End If
 
@@ -139,7 +139,7 @@ Public Class RegistryComparisonValueInteger
     ''' </returns>
     Public Overrides Function IsMatch(obj As Object) As Boolean
 
-        If Me.ComparisonType = RegistryValueComparisonType.Ingnore Then
+        If Me.ComparisonType = RegistryValueComparisonType.Any Then
             Return True
         End If
 
@@ -246,7 +246,7 @@ Public Class RegistryComparisonValueLong
     ''' </returns>
     Public Overrides Function IsMatch(obj As Object) As Boolean
 
-        If Me.ComparisonType = RegistryValueComparisonType.Ingnore Then
+        If Me.ComparisonType = RegistryValueComparisonType.Any Then
             Return True
         End If
 
@@ -355,7 +355,7 @@ Public Class RegistryComparisonValueMultiLineString
     ''' </returns>
     Public Overrides Function IsMatch(obj As Object) As Boolean
 
-        If Me.ComparisonType = RegistryValueComparisonType.Ingnore Then
+        If Me.ComparisonType = RegistryValueComparisonType.Any Then
             Return True
         End If
 
@@ -465,7 +465,7 @@ Public Class RegistryComparisonValueString
     ''' </returns>
     Public Overrides Function IsMatch(obj As Object) As Boolean
 
-        If Me.ComparisonType = RegistryValueComparisonType.Ingnore Then
+        If Me.ComparisonType = RegistryValueComparisonType.Any Then
             Return True
         End If
 

@@ -51,7 +51,7 @@ Public Class RegistryEntries
     Private Sub LoadRegistryEntries()
         Dim registryEntries As List(Of RegistryEntry) = _provider.GetRegistryEntries()
         For Each registryEntry In registryEntries
-            Me.Add(registryEntry, ObjectSource.Storage)
+            Me.Add(registryEntry, ObjectSource.Loaded)
         Next
         Me.MarkAsNotModified()
     End Sub

@@ -311,7 +311,7 @@ Public Class RegistryEntry
         Else
             ' Example: full path "A\B", value name "V" and includePath True give "A\B\[V]".
             Dim value = If(includePath, String.Format("{0}\[{1}]", Me.FullPath, Me.ComparisonValue.Name), Me.ComparisonValue.Name)
-            If Me.ComparisonValue.ComparisonType = RegistryValueComparisonType.Exists Then
+            If Me.ComparisonValue.ComparisonType = RegistryValueComparisonType.Any Then
                 Return String.Format("{0} = *", value)
             Else
                 Dim comparisonExpression As String = String.Empty

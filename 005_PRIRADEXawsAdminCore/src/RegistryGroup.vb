@@ -138,7 +138,7 @@ Public Class RegistryGroup
     _description = description
     _registryEntries = New RegistryEntryCollection
     For Each registryEntry In registryEntries
-      _registryEntries.Add(registryEntry, ObjectSource.DataProvider)
+      _registryEntries.Add(registryEntry, ObjectSource.Loaded)
     Next
     AddHandler _registryEntries.Modified, AddressOf RegistryEntriesChanged
     MarkAsLoaded()

@@ -79,7 +79,7 @@ Public Class RegistryGroups
     ' keeps them from counting as pending additions.
     Clear()
     For Each registryGroup In _provider.GetRegistryGroups()
-      Add(registryGroup, ObjectSource.DataProvider)
+      Add(registryGroup, ObjectSource.Loaded)
     Next
     MarkAsNotModified()
   End Sub

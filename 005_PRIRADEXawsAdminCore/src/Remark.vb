@@ -712,7 +712,7 @@ Public Class Remark
     End Sub
 
     ''' <summary>
-    ''' Rebuilds a stored remark. Items are added with ObjectSource.Database before each handler
+    ''' Rebuilds a stored remark. Items are added with ObjectSource.Loaded before each handler
     ''' is attached, so loading is not counted as a change. At the end tracking is reset and the
     ''' remark is marked loaded.
     ''' </summary>
@@ -801,67 +801,67 @@ Public Class Remark
 
         _warnings = New WarningCollection
         For Each warningItem As Warning In warnings
-            _warnings.Add(warningItem, ObjectSource.Database)
+            _warnings.Add(warningItem, ObjectSource.Loaded)
         Next
         AddHandler _warnings.Modified, AddressOf WarningChanged
 
         _statusUpdates = New StatusUpdateCollection
         For Each statusUpdateItem As StatusUpdate In statusUpdates
-            _statusUpdates.Add(statusUpdateItem, ObjectSource.Database)
+            _statusUpdates.Add(statusUpdateItem, ObjectSource.Loaded)
         Next
         AddHandler _statusUpdates.Modified, AddressOf StatusUpdateChanged
 
         _applicationGroups = New ApplicationGroupCollection
         For Each applicationGroupItem As ApplicationGroup In applicationGroups
-            _applicationGroups.Add(applicationGroupItem, ObjectSource.Database)
+            _applicationGroups.Add(applicationGroupItem, ObjectSource.Loaded)
         Next
         AddHandler _applicationGroups.Modified, AddressOf ApplicationGroupsChanged
 
         _applications = New ApplicationCollection
         For Each applicationItem As Application In applications
-            _applications.Add(applicationItem, ObjectSource.Database)
+            _applications.Add(applicationItem, ObjectSource.Loaded)
         Next
         AddHandler _applications.Modified, AddressOf ApplicationsChanged
 
         _networkRestrictions = New RestrictionCollection(Of NetworkPoolEntity)
         For Each networkRestriction As Restriction(Of NetworkPoolEntity) In networkRestictions
-            _networkRestrictions.Add(networkRestriction, ObjectSource.Database)
+            _networkRestrictions.Add(networkRestriction, ObjectSource.Loaded)
         Next
         AddHandler _networkRestrictions.Modified, AddressOf NetworkChanged
 
         _directoryServiceObjectRestrictions = New RestrictionCollection(Of DirectoryService.Entity)
         For Each directoryServiceObjectRestriction As Restriction(Of DirectoryService.Entity) In directoryServiceObjectRestictions
-            _directoryServiceObjectRestrictions.Add(directoryServiceObjectRestriction, ObjectSource.Database)
+            _directoryServiceObjectRestrictions.Add(directoryServiceObjectRestriction, ObjectSource.Loaded)
         Next
         AddHandler _directoryServiceObjectRestrictions.Modified, AddressOf DirectoryServiceObjectChanged
 
         _directoryServiceAttributeRestrictions = New RestrictionCollection(Of AttributePoolEntity)
         For Each directoryServiceAttributeRestriction As Restriction(Of AttributePoolEntity) In directoryServiceAttributeRestictions
-            _directoryServiceAttributeRestrictions.Add(directoryServiceAttributeRestriction, ObjectSource.Database)
+            _directoryServiceAttributeRestrictions.Add(directoryServiceAttributeRestriction, ObjectSource.Loaded)
         Next
         AddHandler _directoryServiceAttributeRestrictions.Modified, AddressOf DirectoryServiceAttributeChanged
 
         _registryRestrictions = New RestrictionCollection(Of RegistryPoolEntity)
         For Each registryRestriction As Restriction(Of RegistryPoolEntity) In registryRestrictions
-            _registryRestrictions.Add(registryRestriction, ObjectSource.Database)
+            _registryRestrictions.Add(registryRestriction, ObjectSource.Loaded)
         Next
         AddHandler _registryRestrictions.Modified, AddressOf RegistryChanged
 
         _emailRecipients = New EmailPoolEntityCollection
         For Each emailaccount As EmailPoolEntity In emailRecipients
-            _emailRecipients.Add(emailaccount, ObjectSource.Database)
+            _emailRecipients.Add(emailaccount, ObjectSource.Loaded)
         Next
         AddHandler _emailRecipients.Modified, AddressOf EmailRecipientsChanged
 
         _microsoftTeamsRecipients = New MicrosoftTeamsPoolEntityCollection
         For Each channelaccount As MicrosoftTeamsPoolEntity In microsoftTeamsRecipients
-            _microsoftTeamsRecipients.Add(channelaccount, ObjectSource.Database)
+            _microsoftTeamsRecipients.Add(channelaccount, ObjectSource.Loaded)
         Next
         AddHandler _microsoftTeamsRecipients.Modified, AddressOf TeamsRecipientsChanged
 
         _tags = New TagsCollection
         For Each tagItem As Tag In tags
-            _tags.Add(tagItem, ObjectSource.Database)
+            _tags.Add(tagItem, ObjectSource.Loaded)
         Next
         AddHandler _tags.Modified, AddressOf TagsChanged
 
@@ -931,7 +931,7 @@ Public Class Remark
     End Sub
 
     Private Sub MarkRemarkGroup()
-        If _persistenceStatus <> PersistenceStatus.None AndAlso ImpactsPublication(False) Then
+        If _persistenceStatus <> PersistenceStatus.[New] AndAlso ImpactsPublication(False) Then
             _remarkGroup.MarkAsPendingForPublication()
         End If
     End Sub
@@ -1201,10 +1201,10 @@ Public Class Remark
             newRemark.MicrosoftTeamsRecipients.Add(teamsRecipient)
         Next
 
-        ' Tags are added with ObjectSource.Database, unlike the other collections of the new
+        ' Tags are added with ObjectSource.Loaded, unlike the other collections of the new
         ' remark.
         For Each tagItem As Tag In Tags.Values.OfType(Of Tag)
-            newRemark.Tags.Add(tagItem.Copy, ObjectSource.Database)
+            newRemark.Tags.Add(tagItem.Copy, ObjectSource.Loaded)
         Next
 
         Return newRemark
@@ -2035,6 +2035,10 @@ Public Class Remark
         Dim isUpdated As Boolean = False
         _impact = Impacts.UpdateImpact(Id, newRemarkImpact, RemarkGroupType.Default, _remarkGroup.ID, isUpdated)
         Return isUpdated
+    End Function
+
+    Public Function GetReadingConfirmationUrl() As Uri Implements IReadingConfirmationRemark.GetReadingConfirmationUrl
+        Return Impacts.GetReadingConfirmationUrl(RemarkGroup)
     End Function
 
     ''' <summary>

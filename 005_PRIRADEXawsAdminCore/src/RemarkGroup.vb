@@ -361,7 +361,7 @@ Public Class RemarkGroup
             Dim lastEncryptedPublicationDate = Date.MinValue
             Dim hasGotEncryptedOutputFormats = False
             For Each endpoint In Endpoints
-                If endpoint.Value.OutputFormat.Type = OutputFormatBase.OutputFormatType.Default Then
+                If endpoint.Value.OutputFormat.Type = OutputFormatType.Default Then
                     If DirectCast(endpoint.Value.OutputFormat, OutputFormatDefault).EncryptionOption = EncryptionOption.Encrypt Then
                         hasGotEncryptedOutputFormats = True
 
@@ -409,7 +409,7 @@ Public Class RemarkGroup
         If _persistenceStatus = Utils.Persistency.PersistenceStatus.New Then
             provider.AddRemarkGroup(Me)
             MyBase.MarkAsLoaded()
-        ElseIf _persistenceStatus = Utils.Persistency.PersistenceStatus.Changed Then
+        ElseIf _persistenceStatus = Utils.Persistency.PersistenceStatus.Modified Then
             provider.EditRemarkGroup(Me)
             MyBase.MarkAsLoaded()
         End If

@@ -46,10 +46,10 @@ Public Class RemarkGroups
 
         For Each group As RemarkGroup In list
             ' The loader wires the events itself because it uses the base Add overload with
-            ' ObjectSource.Storage, which skips the Add overload below.
+            ' ObjectSource.Loaded, which skips the Add overload below.
             AddHandler group.PublicationRequired, AddressOf Me.RemarkGroupRequiresPublication
             AddHandler group.PublicationPerformed, AddressOf Me.RemarkGroupPerformedPublication
-            MyBase.Add(group.ID, group, Utils.Collections.ObjectSource.Storage)
+            MyBase.Add(group.ID, group, Utils.Collections.ObjectSource.Loaded)
         Next
         ' Groups just read from storage must not count as added or modified, or the next Store
         ' would write them all back and raise PublicationRequired for each.

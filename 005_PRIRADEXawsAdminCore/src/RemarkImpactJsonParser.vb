@@ -22,7 +22,7 @@ Friend Class RemarkImpactJsonParser
 
 			Dim jremarkImpact As JObject = jconfirmation.GetValue(Of JObject)("remark", Nothing)
 			If jremarkImpact IsNot Nothing Then
-				remarkImpacts(remarkId).MainImpact = GetImpact(jremarkImpact)
+				remarkImpacts(remarkId).RemarkImpact = GetImpact(jremarkImpact)
 			End If
 
 			Dim jwarnings As JArray = jconfirmation.GetValue(Of JArray)("warnings", Nothing)

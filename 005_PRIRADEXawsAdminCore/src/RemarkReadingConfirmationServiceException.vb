@@ -7,11 +7,11 @@ Public Class RemarkReadingConfirmationServiceException
     Public Sub New(ByVal sourceId As String, ByVal statusCode As HttpStatusCode, responseContent As String)
         ' Missing response text becomes an empty string so the message arguments never hold
         ' Nothing.
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Unhandled, New String() {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, ErrorSeverity.Highest, New String() {statusCode.ToString(), If(responseContent, String.Empty)}, Nothing, Nothing)
     End Sub
 
     Public Sub New(ByVal sourceId As String, ByVal ex As Exception, responseContent As String)
-        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Unhandled, New String() {If(responseContent, String.Empty)}, Nothing, ex)
+        MyBase.New(ExMsg.HttpExceptionOccurred, sourceId, ErrorSeverity.Highest, New String() {If(responseContent, String.Empty)}, Nothing, ex)
     End Sub
 
     <Flags()> _

@@ -78,7 +78,7 @@ Public Class RemarkTemplateFolder
   End Sub
 
   ''' <summary>
-  ''' Builds a folder from stored data. Items are added with ObjectSource.Database so they do not
+  ''' Builds a folder from stored data. Items are added with ObjectSource.Loaded so they do not
   ''' count as pending additions, and the folder ends up marked as loaded rather than new.
   ''' </summary>
   Friend Sub New(id As Guid, name As String, notice As String, templates As List(Of RemarkTemplate), templateFolders As List(Of RemarkTemplateFolder))
@@ -87,12 +87,12 @@ Public Class RemarkTemplateFolder
     Me._notice = notice
     Me._templates = New RemarkTemplateCollection
     For Each template As RemarkTemplate In templates
-      _templates.Add(template.ID, template, ObjectSource.Database)
+      _templates.Add(template.ID, template, ObjectSource.Loaded)
     Next
     Me._templateFolders = New RemarkTemplateFolderCollection
     For Each templateFolder As RemarkTemplateFolder In templateFolders
       templateFolder.ParentFolder = Me
-      _templateFolders.Add(templateFolder.ID, templateFolder, ObjectSource.Database)
+      _templateFolders.Add(templateFolder.ID, templateFolder, ObjectSource.Loaded)
     Next
     ' Handlers are attached only after the collections are filled, so the initial items cannot
     ' mark this folder modified.

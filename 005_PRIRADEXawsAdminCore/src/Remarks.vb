@@ -31,7 +31,7 @@ Public Class Remarks
    ''' <remarks>This implementation assures only one moment of synchronization for Remarks Collection</remarks>
    Friend Overrides Sub LoadRemarks(ByVal remarkGroup As RemarkGroup)
       For Each v In MyBase.Provider.GetRemarks(remarkGroup)
-         MyBase.Add(v.Id, v, ObjectSource.LoadFromDatabase)
+         MyBase.Add(v.Id, v, ObjectSource.Loaded)
       Next
       ' Called once after all items are added, so the freshly loaded items do not count as
       ' pending changes.

@@ -20,7 +20,7 @@ Public Class RemovedMobileRemarks
 
 		Dim removedRemarks As List(Of MobileRemark) = Provider.GetRemovedMobileRemarks(remarkGroup)
 		For Each removedRemark As MobileRemark In removedRemarks
-			Add(removedRemark.Id, removedRemark, ObjectSource.Storage)
+			Add(removedRemark.Id, removedRemark, ObjectSource.Loaded)
 		Next
 
 		MarkAsNotModified()

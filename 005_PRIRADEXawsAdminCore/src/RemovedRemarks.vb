@@ -20,7 +20,7 @@ Public Class RemovedRemarks
 
 		Dim removedRemarks As List(Of Remark) = Provider.GetRemovedRemarks(remarkGroup)
 		For Each removedRemark As Remark In removedRemarks
-			Add(removedRemark.Id, removedRemark, ObjectSource.Storage)
+			Add(removedRemark.Id, removedRemark, ObjectSource.Loaded)
 		Next
 
 		MarkAsNotModified()

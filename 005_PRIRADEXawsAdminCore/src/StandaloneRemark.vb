@@ -154,7 +154,7 @@ Public Class StandaloneRemark
 
       _applicationGroups = New ApplicationGroupCollection
       For Each group In applicationGroups
-         _applicationGroups.Add(group, ObjectSource.LoadFromDatabase)
+         _applicationGroups.Add(group, ObjectSource.Loaded)
       Next
       ' The handler is attached only after the loaded groups are added, so filling the
       ' collection can never reach ApplicationGroupsChanged.
@@ -162,7 +162,7 @@ Public Class StandaloneRemark
 
       _applications = New ApplicationCollection
       For Each item In applications
-         _applications.Add(item, ObjectSource.LoadFromDatabase)
+         _applications.Add(item, ObjectSource.Loaded)
       Next
       AddHandler _applications.Modified, AddressOf ApplicationsChanged
 
@@ -174,7 +174,7 @@ Public Class StandaloneRemark
    'Overloaded function for creating copies of remarks and clones
    '</summary>
    '<param name="isClone">If False, target object will have new ID (copy). If True, target object will have same ID (clone)</param>
-   Private Function Copy(ByVal isClone As Boolean) As StandaloneRemark
+   Private Overloads Function Copy(ByVal isClone As Boolean) As StandaloneRemark
       ' Values are assigned through the setters, so each one that differs from the
       ' constructor's state is recorded in _modifiedProperties.
       Dim copyingRemark = New StandaloneRemark(If(isClone, Id, Guid.NewGuid))
@@ -193,10 +193,10 @@ Public Class StandaloneRemark
       ' Items are added with LoadFromDatabase, and the same application and group objects are
       ' placed into the new collections.
       For Each app In Applications.Values
-         copyingRemark.Applications.Add(app, ObjectSource.LoadFromDatabase)
+         copyingRemark.Applications.Add(app, ObjectSource.Loaded)
       Next
       For Each appgroup In ApplicationGroups.Values
-         copyingRemark.ApplicationGroups.Add(appgroup, ObjectSource.LoadFromDatabase)
+         copyingRemark.ApplicationGroups.Add(appgroup, ObjectSource.Loaded)
       Next
 
       Return copyingRemark

@@ -89,7 +89,7 @@ Public Class StandaloneRemarks
       MyBase.Clear()
 
       For Each remark In _provider.GetStandaloneRemarks
-         MyBase.Add(remark.Id, remark, ObjectSource.LoadFromDatabase)
+         MyBase.Add(remark.Id, remark, ObjectSource.Loaded)
       Next
 
       ' Marks the loaded remarks as not modified, so they are not pending changes for the next

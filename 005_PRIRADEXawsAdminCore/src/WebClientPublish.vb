@@ -135,7 +135,7 @@ Friend Class WebClientPublish
 						If comparison = VersionComparison.LessThan Then
 							Return True
 						ElseIf comparison = VersionComparison.GreaterThan Then
-							Throw New PublishException(PublishException.ExMsg.WebClientVersionOnTargetIsNewer, "CEA2")
+							Throw New PublishException(PublishException.ExMsg.WebClientVersionOnTargetIsNewer, "CEA2", Utils.ExceptionHandling.ErrorSeverity.Normal)
 						End If
 					End If
 				End If

@@ -22,7 +22,7 @@ Public Class WebDavException
     ''' </summary>
     Public Sub New(sourceId As String, ByVal statusCode As HttpStatusCode, ByVal responseContent As String)
 
-        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Standard, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
+        MyBase.New(ExMsg.UnexpectedStatusCode, sourceId, Utils.ExceptionHandling.ErrorSeverity.Normal, {statusCode.ToString, If(responseContent, String.Empty)}, Nothing, Nothing)
 
     End Sub
 

@@ -244,7 +244,7 @@ Public Class XmlRemarkDataProcessor
                 End Using
             End Using
         Catch ex As Exception
-            Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.FileSaveException, "3932", ErrorSeverity.Critical, New String() {templatePath}, ex)
+            Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.FileSaveException, "3932", ErrorSeverity.Highest, New String() {templatePath}, ex)
         End Try
     End Sub
 
@@ -284,7 +284,7 @@ Public Class XmlRemarkDataProcessor
                         xslt.Load(XmlReader.Create(gzs))
                     End Using
                 Catch ex As Exception
-                    Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.StylesheetMissing, "31B4", ErrorSeverity.Notice, {xsltResource}, ex)
+                    Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.StylesheetMissing, "31B4", ErrorSeverity.Lower, {xsltResource}, ex)
                 End Try
 
                 Try
@@ -292,7 +292,7 @@ Public Class XmlRemarkDataProcessor
                     ' document. The output goes into updatedTemplateDocument through the writer.
                     xslt.Transform(remarkNode.CreateReader(), w)
                 Catch ex As Exception
-                    Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.TransformationFailed, "E777", ErrorSeverity.Notice, {xsltResource}, ex)
+                    Throw New Exceptions.XmlException(Exceptions.XmlException.ExMsg.TransformationFailed, "E777", ErrorSeverity.Lower, {xsltResource}, ex)
                 End Try
             End Using
 
@@ -1041,12 +1041,12 @@ Public Class XmlRemarkDataProcessor
     End Sub
 
     ''' <summary>
-    ''' A comparison type of None means no value comparison, and Nothing is returned. When the value
-    ''' comparison type is None, the element text is ignored and the value defaults to Nothing, 0UI
+    ''' A comparison type of Key means no value comparison, and Nothing is returned. When the value
+    ''' comparison type is Any, the element text is ignored and the value defaults to Nothing, 0UI
     ''' or 0UL, depending on the registry value type.
     ''' </summary>
     Friend Shared Function GetRegistryComparisonValue(comparisonNode As XElement) As RegistryComparisonValue
-        If CType([Enum].Parse(GetType(RegistryComparisonType), comparisonNode.@type), RegistryComparisonType) = RegistryComparisonType.None Then
+        If CType([Enum].Parse(GetType(RegistryComparisonType), comparisonNode.@type), RegistryComparisonType) = RegistryComparisonType.Key Then
             Return Nothing
         Else
             Dim valueType As RegistryValueType = CType([Enum].Parse(GetType(RegistryValueType), comparisonNode.<value>.@type), RegistryValueType)
@@ -1055,28 +1055,28 @@ Public Class XmlRemarkDataProcessor
             Dim value As String = Nothing
             Select Case valueType
                 Case RegistryValueType.String, RegistryValueType.ExpandableString
-                    value = If(comparisonType = RegistryValueComparisonType.None, Nothing, comparisonNode.<value>.Value)
+                    value = If(comparisonType = RegistryValueComparisonType.Any, Nothing, comparisonNode.<value>.Value)
                     Return New RegistryComparisonValueString(name, value, valueType, comparisonType)
                 Case RegistryValueType.DWord
                     ' DWord text must parse as UInteger (0 to 4294967295). Negative or larger
                     ' numbers throw.
-                    Dim iValue As UInteger = If(comparisonType = RegistryValueComparisonType.None, 0UI, UInteger.Parse(comparisonNode.<value>.Value))
+                    Dim iValue As UInteger = If(comparisonType = RegistryValueComparisonType.Any, 0UI, UInteger.Parse(comparisonNode.<value>.Value))
                     Return New RegistryComparisonValueInteger(name, iValue, valueType, comparisonType)
                 Case RegistryValueType.MultiString
                     ' Multi-string text carries escaped line breaks. They are unescaped and the
                     ' text is split on Environment.NewLine. StringSplitOptions.None keeps empty
                     ' lines, so "a", empty, "b" stay three entries.
-                    Dim mValue As String() = If(comparisonType = RegistryValueComparisonType.None, Nothing, comparisonNode.<value>.Value.UnescapeLineBreaks().Split(New String() {Environment.NewLine}, StringSplitOptions.None))
+                    Dim mValue As String() = If(comparisonType = RegistryValueComparisonType.Any, Nothing, comparisonNode.<value>.Value.UnescapeLineBreaks().Split(New String() {Environment.NewLine}, StringSplitOptions.None))
                     Return New RegistryComparisonValueMultiLineString(name, mValue, valueType, comparisonType)
                 Case RegistryValueType.QWord
-                    Dim ulValue As ULong = If(comparisonType = RegistryValueComparisonType.None, 0UL, ULong.Parse(comparisonNode.<value>.Value))
+                    Dim ulValue As ULong = If(comparisonType = RegistryValueComparisonType.Any, 0UL, ULong.Parse(comparisonNode.<value>.Value))
                     Return New RegistryComparisonValueLong(name, ulValue, valueType, comparisonType)
                 Case RegistryValueType.Binary
-                    value = If(comparisonType = RegistryValueComparisonType.None, Nothing, comparisonNode.<value>.Value)
+                    value = If(comparisonType = RegistryValueComparisonType.Any, Nothing, comparisonNode.<value>.Value)
                     Return New RegistryComparisonValueBinary(name, value, valueType, comparisonType)
                 ' Types without their own case keep the raw element text, just like Binary.
                 Case Else
-                    value = If(comparisonType = RegistryValueComparisonType.None, Nothing, comparisonNode.<value>.Value)
+                    value = If(comparisonType = RegistryValueComparisonType.Any, Nothing, comparisonNode.<value>.Value)
                     Return New RegistryComparisonValueBinary(name, value, valueType, comparisonType)
             End Select
         End If

@@ -24,7 +24,7 @@ Public Class XmlTemplateException
 	''' Severity is always Error.
 	''' </summary>
 	Public Sub New(messageId As ExMsg, sourceId As String, Optional innerException As Exception = Nothing)
-		MyBase.New(messageId, sourceId, ErrorSeverity.Error, Nothing, Nothing, innerException)
+		MyBase.New(messageId, sourceId, ErrorSeverity.Higher, Nothing, Nothing, innerException)
 	End Sub
 
 	Protected Overrides Function GetMessageID() As Int32

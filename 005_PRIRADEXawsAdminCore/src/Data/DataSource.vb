@@ -91,7 +91,7 @@ Namespace Data
                 ' let exceptions pass through unchanged.
                 _provider.Create()
             Catch ex As Exception
-                Throw New DataSourceException(DataSourceException.ExMsg.CreationFailed, "5F89", ErrorSeverity.Severe, {_provider.GetLocation()}, ex)
+                Throw New DataSourceException(DataSourceException.ExMsg.CreationFailed, "5F89", ErrorSeverity.Highest, {_provider.GetLocation()}, ex)
             End Try
         End Sub
         Public Sub Update()
@@ -204,7 +204,7 @@ Namespace Data
             ' information.
             Dim appInfoInDb = _provider.GetStartupApplicationInformation()
 
-            If dataSourceVersionComparisonResult <> VersionComparison.Equals Then
+            If dataSourceVersionComparisonResult <> VersionComparison.Equal Then
                 Dim appInfoInCode = ApplicationInformation.LoadCurrentApplicationInformation()
                 ' OrElse stops at the first client kind that needs an update, so the later checks
                 ' may not run.
@@ -458,7 +458,7 @@ Namespace Data
             If _provider Is Nothing Then
                 Select Case providerType
                     Case ProviderType.Xml : _provider = New PRIRADEX.aws.Admin.Core.Data.Xml.XmlDataProvider()
-                    Case Else : Throw New DataSourceException(DataSourceException.ExMsg.InvalidProviderType, "0757", ErrorSeverity.Information, Nothing)
+                    Case Else : Throw New DataSourceException(DataSourceException.ExMsg.InvalidProviderType, "0757", ErrorSeverity.Lower, Nothing)
                 End Select
             End If
 
@@ -466,7 +466,7 @@ Namespace Data
         End Function
         Friend Shared Function GetCurrentProvider() As IDataProvider
             ' Throws until GetProvider has created a provider at least once.
-            If _provider Is Nothing Then Throw New DataSourceException(DataSourceException.ExMsg.NoProviderAvailable, "A004", ErrorSeverity.Information, Nothing)
+            If _provider Is Nothing Then Throw New DataSourceException(DataSourceException.ExMsg.NoProviderAvailable, "A004", ErrorSeverity.Lower, Nothing)
 
             Return _provider
         End Function

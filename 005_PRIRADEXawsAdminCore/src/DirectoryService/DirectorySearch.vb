@@ -82,6 +82,18 @@ Public Class DirectorySearch
     End Enum
 
     ''' <summary>
+    ''' The kind of directory items a search looks for. The values are those of
+    ''' <see cref="ObjectType"/>, which FindItems receives.
+    ''' </summary>
+    Public Enum CategoryTypes
+        None = ObjectType.None
+        Users = ObjectType.User
+        Groups = ObjectType.Group
+        Computers = ObjectType.Computer
+        OrganisationalUnits = ObjectType.OrganisationalUnit
+    End Enum
+
+    ''' <summary>
     ''' One flag serves every operation on this instance. CancelSearch affects all searches in
     ''' progress and stays set until ResetSearch is called.
     ''' </summary>
@@ -89,6 +101,13 @@ Public Class DirectorySearch
 
     Public Sub New()
     End Sub
+
+    ''' <summary>
+    ''' Gets the domains of the current Active Directory forest as entry points.
+    ''' </summary>
+    Public Shared Function GetForestDomains() As List(Of EntryPoint)
+        Return ActiveDirectorySource.GetForestDomains()
+    End Function
 
     ''' <summary>
     ''' Resets all operations of the search object.

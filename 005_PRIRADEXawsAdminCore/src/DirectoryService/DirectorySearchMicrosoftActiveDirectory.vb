@@ -149,9 +149,9 @@ Public Class DirectorySearchMicrosoftActiveDirectory
                 Next
             Next
         Catch ex As ArgumentException
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Error, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "D270", ErrorSeverity.Higher, ex)
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Error, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "56F3", ErrorSeverity.Higher, ex)
         End Try
 
 
@@ -301,9 +301,9 @@ Public Class DirectorySearchMicrosoftActiveDirectory
                 End If
             Next
         Catch ex As ArgumentException
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "4C6A", ErrorSeverity.Error, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.InvalidSearchPattern, "4C6A", ErrorSeverity.Higher, ex)
         Catch ex As Exception
-            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "8310", ErrorSeverity.Error, ex)
+            Throw New ActiveDirectoryException(ActiveDirectoryException.ExMsg.SearchFailed, "8310", ErrorSeverity.Higher, ex)
         End Try
 
         Return entries

@@ -116,9 +116,9 @@ Friend MustInherit Class FilePublishBase
         Next
 
         ' save in db
-        Provider.GetCurrentProvider().MarkRemarksAsPublished(remarkGroup, remarks, publishDate)
+        Data.Provider.GetCurrentProvider().MarkRemarksAsPublished(remarkGroup, remarks, publishDate)
         ' Both database calls share the same timestamp, taken after the post-script has finished.
-        Provider.GetCurrentProvider().MarkEndPointAsPublished(remarkGroup, _endpoint, publishedBy, publishDate)
+        Data.Provider.GetCurrentProvider().MarkEndPointAsPublished(remarkGroup, _endpoint, publishedBy, publishDate)
         remarkGroup.MarkAsPublished(_endpoint)
 
         ' update endpoint
@@ -176,8 +176,8 @@ Friend MustInherit Class FilePublishBase
         Next
 
         ' save in db
-        Provider.GetCurrentProvider().MarkMobileRemarksAsPublished(remarkGroup, remarks, publishDate)
-        Provider.GetCurrentProvider().MarkEndPointAsPublished(remarkGroup, _endpoint, publishedBy, publishDate)
+        Data.Provider.GetCurrentProvider().MarkMobileRemarksAsPublished(remarkGroup, remarks, publishDate)
+        Data.Provider.GetCurrentProvider().MarkEndPointAsPublished(remarkGroup, _endpoint, publishedBy, publishDate)
         remarkGroup.MarkAsPublished(_endpoint)
     End Sub
 
@@ -240,7 +240,7 @@ Friend MustInherit Class FilePublishBase
         Dim currentLicence = Licence.GetLicence(Licence.ProductType.DesktopClients)
 
         If currentLicence.IsExpired Then
-            Throw New PublishException(PublishException.ExMsg.RemarkOutOfDemoPeriod, "0738", ErrorSeverity.Error, Nothing)
+            Throw New PublishException(PublishException.ExMsg.RemarkOutOfDemoPeriod, "0738", ErrorSeverity.Higher)
         End If
 
         Dim xmlFile = New StandaloneXmlFile(currentLicence, remark, remark.Timeout)

@@ -26,7 +26,7 @@ Namespace Publish
                         Case Endpoints.FileEndpoint.FilePublishMethod.MoveCreate
                             Return New Publish.Xml.FilePublishMoveCreate(fileEndpoint)
                         Case Else
-                            Throw New Exceptions.PublishException(Exceptions.PublishException.ExMsg.InvalidProviderType, "FB94", Utils.ExceptionHandling.ErrorSeverity.Standard, Nothing)
+                            Throw New Exceptions.PublishException(Exceptions.PublishException.ExMsg.InvalidProviderType, "FB94", Utils.ExceptionHandling.ErrorSeverity.Normal)
                     End Select
                 Case TypeOf endpoint Is Endpoints.FtpEndpoint
                     Return New Xml.FtpPublish(DirectCast(endpoint, Endpoints.FtpEndpoint))
@@ -40,7 +40,7 @@ Namespace Publish
                     Return New Xml.MongoDbAtlasPublish(DirectCast(endpoint, Endpoints.MongoDbAtlasEndpoint))
                 ' An unrecognised endpoint type throws rather than returning Nothing.
                 Case Else
-                    Throw New Exceptions.PublishException(Exceptions.PublishException.ExMsg.InvalidProviderType, "95DF", Utils.ExceptionHandling.ErrorSeverity.Standard, Nothing)
+                    Throw New Exceptions.PublishException(Exceptions.PublishException.ExMsg.InvalidProviderType, "95DF", Utils.ExceptionHandling.ErrorSeverity.Normal)
             End Select
 
         End Function

@@ -13,5 +13,23 @@ Friend Module Extensions
 
 	End Function
 
+	''' <summary>
+	''' Encrypts (wraps) a key with the certificate's public RSA key, OAEP padding.
+	''' </summary>
+	<Runtime.CompilerServices.Extension()> Friend Function RSAEncrypt(ByVal certificate As X509Certificate2, ByVal input As Byte()) As Byte()
+		Using rsa = certificate.GetRSAPublicKey()
+			Return rsa.Encrypt(input, Global.System.Security.Cryptography.RSAEncryptionPadding.OaepSHA1)
+		End Using
+	End Function
+
+	''' <summary>
+	''' Decrypts what RSAEncrypt wrapped; needs the certificate's private key.
+	''' </summary>
+	<Runtime.CompilerServices.Extension()> Friend Function RSADecrypt(ByVal certificate As X509Certificate2, ByVal input As Byte()) As Byte()
+		Using rsa = certificate.GetRSAPrivateKey()
+			Return rsa.Decrypt(input, Global.System.Security.Cryptography.RSAEncryptionPadding.OaepSHA1)
+		End Using
+	End Function
+
 End Module
 End Namespace

@@ -162,17 +162,17 @@ Namespace Security
             Select Case targetProduct
                 Case ProductType.DesktopClients
                     If product.Equals(PRODUCT_NAME_DESKTOP_CLIENTS) = False Then _
-                        Throw New LicenceException(LicenceException.ExMsg.InvalidProductName, "E608", ErrorSeverity.Error, Nothing)
+                        Throw New LicenceException(LicenceException.ExMsg.InvalidProductName, "E608", ErrorSeverity.Higher)
                     Exit Select
                 Case ProductType.MobileClients
                     If product.Equals(PRODUCT_NAME_MOBILE_CLIENTS) = False Then _
-                        Throw New LicenceException(LicenceException.ExMsg.InvalidProductName, "38AC", ErrorSeverity.Error, Nothing)
+                        Throw New LicenceException(LicenceException.ExMsg.InvalidProductName, "38AC", ErrorSeverity.Higher)
 
                 Case Else
                     Throw New NotImplementedException(targetProduct.ToString)
             End Select
 
-            If (CheckVersion(version) = False) Then Throw New LicenceException(LicenceException.ExMsg.KeyFileVersionExpired, "68FC", ErrorSeverity.Error, Nothing)
+            If (CheckVersion(version) = False) Then Throw New LicenceException(LicenceException.ExMsg.KeyFileVersionExpired, "68FC", ErrorSeverity.Higher)
 
             ' The old entry is removed before the customer check so that a reload is not compared
             ' with itself. If the check then throws, the product is left with no entry and
@@ -182,7 +182,7 @@ Namespace Security
             loadedLicence = Licences.Values.FirstOrDefault(Function(l) l.IsDemoLicence = False)
             If (loadedLicence IsNot Nothing) Then
                 If (loadedLicence.CustomerId <> customerId OrElse loadedLicence.Licencee <> licencee) Then _
-                    Throw New LicenceException(LicenceException.ExMsg.KeyFileCustomerMismatch, "595D", ErrorSeverity.Error, Nothing)
+                    Throw New LicenceException(LicenceException.ExMsg.KeyFileCustomerMismatch, "595D", ErrorSeverity.Higher)
             End If
 
             Licences.Add(targetProduct, New Licence(targetProduct, licencee, version, customerId, licenceType, expiryDate))
@@ -244,7 +244,7 @@ Namespace Security
             If (Licences.ContainsKey(targetProduct)) Then
                 Return Licences(targetProduct)
             Else
-                Throw New LicenceException(LicenceException.ExMsg.NoLicenceAvailable, "B1B4", ErrorSeverity.Information, Nothing)
+                Throw New LicenceException(LicenceException.ExMsg.NoLicenceAvailable, "B1B4", ErrorSeverity.Lower)
             End If
         End Function
 
@@ -273,7 +273,7 @@ Namespace Security
                 fullFileName = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, fileName)
 
             If (File.Exists(fullFileName) = False) Then
-                Throw New LicenceException(LicenceException.ExMsg.KeyFileMissing, "5F7B", ErrorSeverity.Error, Nothing)
+                Throw New LicenceException(LicenceException.ExMsg.KeyFileMissing, "5F7B", ErrorSeverity.Higher)
             End If
 
             Dim licenceData As New List(Of String)
@@ -317,7 +317,7 @@ Namespace Security
             If (licenceData.Count >= 6) Then
                 If Not Date.TryParseExact(licenceData(4), "yyyy-MM-dd", CultureInfo.InvariantCulture, DateTimeStyles.None, expiryDate) OrElse
                     expiryDate < DateTime.Today Then
-                    Throw New LicenceException(LicenceException.ExMsg.KeyFileCustomerMismatch, "0BBA", ErrorSeverity.Error, Nothing)
+                    Throw New LicenceException(LicenceException.ExMsg.KeyFileCustomerMismatch, "0BBA", ErrorSeverity.Higher)
                 End If
             Else
                 expiryDate = DateTime.MaxValue
@@ -349,7 +349,7 @@ Namespace Security
                 certificateBase = New X509Certificate(CERT_PUBLIC_KEY)
                 certificate = New X509Certificate2(certificateBase)
             Catch ex As Exception
-                Throw New LicenceException(LicenceException.ExMsg.GatheringCertificateDataFailure, "68A8", ErrorSeverity.Error, ex)
+                Throw New LicenceException(LicenceException.ExMsg.GatheringCertificateDataFailure, "68A8", ErrorSeverity.Higher, ex)
             End Try
 
             Try
@@ -361,7 +361,7 @@ Namespace Security
                 Return signatureVerificationSucces
 
             Catch ex As Exception ' Catches CryptographicException, FormatException, or (unlikely) basic exceptions
-                Throw New LicenceException(LicenceException.ExMsg.VerificationFailure, "8B2B", ErrorSeverity.Error, ex)
+                Throw New LicenceException(LicenceException.ExMsg.VerificationFailure, "8B2B", ErrorSeverity.Higher, ex)
             End Try
         End Function
     End Class

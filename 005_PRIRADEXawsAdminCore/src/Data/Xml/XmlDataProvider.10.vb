@@ -161,16 +161,16 @@ Namespace Data.Xml
                         Where attributeElement.@id IsNot Nothing
                         Let attributeType = If(attributeElement.<type>.Any(), DirectCast([Enum].Parse(GetType(Attribute.AttributeType), attributeElement.<type>.Value), Attribute.AttributeType), Attribute.AttributeType.String)
                         Let comparisonType = DirectCast([Enum].Parse(GetType(AttributeComparisonType), attributeElement.<value>.@comparisonType), AttributeComparisonType)
-                        Let source = If(attributeElement.@source Is Nothing, Nothing, CType(DirectoryServiceSources.List(New Guid(attributeElement.@source)), IDirectoryServiceSource))
+                        Let source = If(attributeElement.@source Is Nothing, Nothing, CType(DirectoryServiceSources.List(attributeElement.@source), IDirectoryServiceSource))
                         Select New Attribute(New Guid(attributeElement.@id),
+                                             source,
                                              attributeElement.<name>.Value,
-                                             DirectCast([Enum].Parse(GetType(ObjectType), attributeElement.<objectType>.Value), ObjectType),
+                                             DirectCast([Enum].Parse(GetType(DirectoryService.ObjectType), attributeElement.<objectType>.Value), DirectoryService.ObjectType),
                                              attributeElement.<description>.Value.UnescapeLineBreaks(),
                                              attributeElement.<attributeName>.Value,
-                                             attributeType,
-                                             comparisonType,
                                              GetComparisonValue(attributeElement, source, attributeType, comparisonType),
-                                             source)).ToList()
+                                             comparisonType,
+                                             attributeType)).ToList()
             Finally
                 CloseXmlFileIfNotAdmin()
             End Try
@@ -178,9 +178,9 @@ Namespace Data.Xml
 
         Private Function GetComparisonValue(attributeElement As XElement, source As IDirectoryServiceSource, attributeType As Attribute.AttributeType, comparisonType As AttributeComparisonType) As AttributeComparisonValue
             Dim result As AttributeComparisonValue
-            ' Comparison type None always yields a Nothing value, whatever the stored text or
+            ' Comparison type Any always yields a Nothing value, whatever the stored text or
             ' attribute type.
-            If comparisonType = AttributeComparisonType.None Then
+            If comparisonType = AttributeComparisonType.Any Then
                 result = Nothing
             Else
                 ' The Parse calls below use the current culture, like the ToString calls in
@@ -206,7 +206,7 @@ Namespace Data.Xml
                         ' A missing source attribute (Nothing) is treated the same as an Active
                         ' Directory source. The lookup uses the stored name element, not
                         ' attributeName.
-                        If source Is Nothing OrElse source.Type = DirectoryServiceSourceType.ActiveDirectory Then
+                        If source Is Nothing OrElse source.Type = DirectoryServiceType.ActiveDirectory Then
                             If ActiveDirectorySource.LARGE_INTEGER_AS_DATETIME_ATTRIBUTES.Contains(attributeElement.<name>.Value) Then
                                 isDateTime = True
                                 ' Rounds down to whole seconds, since 10,000,000 ticks of 100 ns
@@ -285,7 +285,7 @@ Namespace Data.Xml
             Dim valueElement = <value comparisonType=<%= attribute.ComparisonType.ToString() %>></value>
             ' With no comparison, or a Nothing value, an empty value element still carries
             ' comparisonType so the reader can parse it.
-            If attribute.ComparisonType = AttributeComparisonType.None OrElse attribute.Value Is Nothing Then
+            If attribute.ComparisonType = AttributeComparisonType.Any OrElse attribute.Value Is Nothing Then
                 result = valueElement
             Else
                 If TypeOf attribute.Value Is AttributeComparisonValueString Then

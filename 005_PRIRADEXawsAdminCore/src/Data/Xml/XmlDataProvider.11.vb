@@ -95,8 +95,8 @@ Namespace Data.Xml
                         Where Not o.IsEmpty
                         Select New EmailAddress(Guid.Parse(o.Attribute("id").Value),
                                                 o.Elements("name").Value,
-                                                GetLanguageById(Integer.Parse(o.Elements("language").Value)),
-                                                GetTimezoneById(Integer.Parse(o.Elements("timezone").Value)),
+                                                GetCulture(o.Elements("language").Value),
+                                                GetTimezone(o.Elements("timezone").Value),
                                                 o.Elements("description").Value.UnescapeLineBreaks(),
                                                 o.Elements("value").Elements("address").Value)).ToList()
             Finally
@@ -267,20 +267,16 @@ Namespace Data.Xml
             Try
                 OpenXmlFile(False)
 
-                ' A comparison without a value child yields Nothing for the value attributes and
-                ' text through the VB axis properties, rather than throwing.
+                ' A comparison without a value child (a key comparison) has no comparison value.
                 Return (From r In _xmlDoc.Elements("root").Elements("registryPool").Elements("registryEntries").Elements("registryEntry")
                         Where Not r.IsEmpty
                         Select New RegistryEntry(Guid.Parse(r.Attribute("id").Value),
                                                  r.Elements("name").Value,
-                                                 r.Elements("description").Value,
+                                                 r.Elements("description").Value.UnescapeLineBreaks(),
                                                  r.Elements("hive").Value,
                                                  r.Elements("path").Value,
-                                                 CType(Integer.Parse(r.Elements("comparison").@type), RegistryComparisonType),
-                                                 r.Elements("comparison").Elements("value").@comparisonType,
-                                                 r.Elements("comparison").Elements("value").@type,
-                                                 r.Elements("comparison").Elements("value").@name,
-                                                 r.Elements("comparison").Elements("value").Value)).ToList
+                                                 CType([Enum].Parse(GetType(RegistryComparisonType), r.Elements("comparison").@type), RegistryComparisonType),
+                                                 If(r.Elements("comparison").Elements("value").Any, XmlRemarkDataProcessor.GetRegistryComparisonValue(r.Elements("comparison").First), Nothing))).ToList
             Finally
                 CloseXmlFileIfNotAdmin()
             End Try
@@ -342,10 +338,10 @@ Namespace Data.Xml
             End With
 
             If registryEntry.ComparisonType = RegistryComparisonType.Value Then
-                ' Content stays Nothing for an Undefined compare type, which gives an empty value
+                ' Content stays Nothing for the None compare type, which gives an empty value
                 ' element that still carries its attributes.
                 Dim content As String = Nothing
-                If Not registryEntry.ComparisonValue.ComparisonType = RegistryValueCompareType.Undefined Then
+                If Not registryEntry.ComparisonValue.ComparisonType = RegistryValueComparisonType.Any Then
                     Select Case registryEntry.ComparisonValue.Type
                         Case RegistryValueType.String, RegistryValueType.ExpandableString
                             content = DirectCast(registryEntry.ComparisonValue, RegistryComparisonValueString).Value

@@ -65,7 +65,7 @@ Namespace Data.Xml
                         Dim remarkFragment As ExportedRemarkFragmentCollection = remarkFragmentPair.Value
 
                         ' Ta inte med fragment som tagits bort
-                        If remarkFragment.PersistenceStatus <> PRIRADEX.Utils.Persistency.PersistenceStatus.RemovePending Then
+                        If remarkFragment.PersistenceStatus <> PRIRADEX.Utils.Persistency.PersistenceStatus.Deleted Then
                             Dim remarkFragmentsNode As XElement = remarkGroupNode.<remarkFragments>.FirstOrDefault(Function(node As XElement) node.@id = remarkId.ToString)
 
                             ' An existing fragment node for the same remark is dropped and rebuilt
@@ -108,7 +108,7 @@ Namespace Data.Xml
                 If directoryServiceObjectFavoritesNode Is Nothing Then Return results
 
                 For Each userNode In directoryServiceObjectFavoritesNode.<user>
-                    Dim objectIdentifier As ObjectIdentifier = Utils.DirectoryServiceUtils.ObjectIdentifier.Parse(userNode.@objectIdentifier)
+                    Dim objectIdentifier As ObjectIdentifier = ObjectIdentifier.Parse(userNode.@objectIdentifier)
                     ' The source attribute is absent for non-settings sources, so Nothing may be
                     ' passed here.
                     Dim directoryServiceSource As IDirectoryServiceSource = XmlRemarkDataProcessor.QueryDirectoryServiceSource(userNode.@source, objectIdentifier)
@@ -134,7 +134,7 @@ Namespace Data.Xml
                 ' Results come grouped by type in this fixed order (users, groups, computers,
                 ' units), not in document order.
                 For Each groupNode In directoryServiceObjectFavoritesNode.<group>
-                    Dim objectIdentifier As ObjectIdentifier = Utils.DirectoryServiceUtils.ObjectIdentifier.Parse(groupNode.@objectIdentifier)
+                    Dim objectIdentifier As ObjectIdentifier = ObjectIdentifier.Parse(groupNode.@objectIdentifier)
                     Dim directoryServiceSource As IDirectoryServiceSource = XmlRemarkDataProcessor.QueryDirectoryServiceSource(groupNode.@source, objectIdentifier)
                     Dim favorite As New Favorite(groupNode.<customName>.Value, groupNode.<customNotice>.Value)
 
@@ -151,7 +151,7 @@ Namespace Data.Xml
                 Next
 
                 For Each computerNode In directoryServiceObjectFavoritesNode.<computer>
-                    Dim objectIdentifier As ObjectIdentifier = Utils.DirectoryServiceUtils.ObjectIdentifier.Parse(computerNode.@objectIdentifier)
+                    Dim objectIdentifier As ObjectIdentifier = ObjectIdentifier.Parse(computerNode.@objectIdentifier)
                     Dim directoryServiceSource As IDirectoryServiceSource = XmlRemarkDataProcessor.QueryDirectoryServiceSource(computerNode.@source, objectIdentifier)
                     Dim favorite As New Favorite(computerNode.<customName>.Value, computerNode.<customNotice>.Value)
 
@@ -168,7 +168,7 @@ Namespace Data.Xml
                 Next
 
                 For Each organisationUnitNode In directoryServiceObjectFavoritesNode.<organisationalUnit>
-                    Dim objectIdentifier As ObjectIdentifier = Utils.DirectoryServiceUtils.ObjectIdentifier.Parse(organisationUnitNode.@objectIdentifier)
+                    Dim objectIdentifier As ObjectIdentifier = ObjectIdentifier.Parse(organisationUnitNode.@objectIdentifier)
                     Dim directoryServiceSource As IDirectoryServiceSource = XmlRemarkDataProcessor.QueryDirectoryServiceSource(organisationUnitNode.@source, objectIdentifier)
                     Dim favorite As New Favorite(organisationUnitNode.<customName>.Value, organisationUnitNode.<customNotice>.Value)
 

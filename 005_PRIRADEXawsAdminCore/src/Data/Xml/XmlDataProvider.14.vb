@@ -184,7 +184,7 @@ Namespace Data.Xml
                                         xsl.Load(System.Xml.XmlReader.Create(reader))
                                     End Using
                                 Catch ex As Exception
-                                    Throw New XmlException(XmlException.ExMsg.StylesheetMissing, "3B1A", ErrorSeverity.Debug, New Object() {resourceName}, ex)
+                                    Throw New XmlException(XmlException.ExMsg.StylesheetMissing, "3B1A", ErrorSeverity.Lowest, New Object() {resourceName}, ex)
                                 End Try
 
                                 Try
@@ -192,7 +192,7 @@ Namespace Data.Xml
                                     xsl.Transform(_xmlDoc.CreateReader(), helperObjectArg, newXmlDoc_Writer)
 
                                 Catch ex As Exception
-                                    Throw New XmlException(XmlException.ExMsg.TransformationFailed, "13BB", ErrorSeverity.Debug, New Object() {resourceName}, ex)
+                                    Throw New XmlException(XmlException.ExMsg.TransformationFailed, "13BB", ErrorSeverity.Lowest, New Object() {resourceName}, ex)
                                 End Try
 
                             End Using
@@ -213,7 +213,7 @@ Namespace Data.Xml
 
                 ElseIf Me.IsValidDataSourceVersion = VersionComparison.GreaterThan Then
                     ' The data file is newer than this executable and is left untouched.
-                    Throw New DataSourceException(DataSourceException.ExMsg.ExpiredExecutable, "F80D", ErrorSeverity.Debug, New String() {GetCurrentDataSourceVersion()}, Nothing)
+                    Throw New DataSourceException(DataSourceException.ExMsg.ExpiredExecutable, "F80D", ErrorSeverity.Lowest, New String() {GetCurrentDataSourceVersion()}, Nothing)
                 End If
 
             Finally
@@ -367,7 +367,7 @@ Namespace Data.Xml
 
         Private Function RetrieveFileEndpoint(fileEndpoint As XElement) As FileEndpoint
 
-            ' An absent exportMethod falls back to FileSystem and an absent exportTimeout to 5;
+            ' An absent exportMethod falls back to DeleteCreate and an absent exportTimeout to 5;
             ' prePublishScript, postPublishScript, path, outputFormat and publishedBy are
             ' required, since First throws when they are missing.
             Return New FileEndpoint(
@@ -379,9 +379,9 @@ Namespace Data.Xml
                         fileEndpoint.Elements(XName.Get("postPublishScript", "")).First.Value.Trim(),
                         fileEndpoint.Elements(XName.Get("path", "")).First.Value.Trim(),
                         If(Not String.IsNullOrEmpty(fileEndpoint.@exportMethod),
-                                        DirectCast([Enum].Parse(GetType(FileEndpoint.FilePublishMethod),
-                                                     fileEndpoint.@exportMethod), FileEndpoint.FilePublishMethod),
-                                        FileEndpoint.FilePublishMethod.FileSystem),
+                                        DirectCast([Enum].Parse(GetType(Endpoints.FileEndpoint.FilePublishMethod),
+                                                     fileEndpoint.@exportMethod), Endpoints.FileEndpoint.FilePublishMethod),
+                                        Endpoints.FileEndpoint.FilePublishMethod.DeleteCreate),
                         If(Not String.IsNullOrEmpty(fileEndpoint.@exportTimeout), Integer.Parse(fileEndpoint.@exportTimeout), 5),
                         RetrieveOutputFormat(fileEndpoint.Elements(XName.Get("outputFormat", "")).First),
                         Integer.Parse(fileEndpoint.Elements(XName.Get("expiredRemarkPublicationOffset", "")).Value),

@@ -13,7 +13,7 @@ Namespace Data.Xml
                 id:=New Guid(applicationGroup.@id),
                 name:=applicationGroup.Elements("name").Value,
                 description:=applicationGroup.Elements("description").Value.UnescapeLineBreaks,
-                applications:=(From xApplication In applicationGroup.Elements("applications").Elements("application") Select RetrieveApplication(xApplication)).ToList
+                applications:=(From xApplication In applicationGroup.Elements("applications").Elements("application") Select RetrieveApplicationReference(xApplication)).ToList
             )
         End Function
 
@@ -160,7 +160,7 @@ Namespace Data.Xml
 #End Region
 
 #Region " Remark "
-        Friend Function GetRemark(remarkGroup As Data.RemarkGroup, remarkId As Guid) As Objects.Remark Implements IDataProvider.GetRemark
+        Friend Function GetRemark(remarkGroup As RemarkGroup, remarkId As Guid) As Remark Implements IDataProvider.GetRemark
             Try
                 OpenXmlFile(False)
 
@@ -183,7 +183,7 @@ Namespace Data.Xml
             End Try
         End Function
 
-        Friend Function GetRemarks(locationRef As Data.RemarkGroup) As List(Of Objects.Remark) Implements IDataProvider.GetRemarks
+        Friend Function GetRemarks(locationRef As RemarkGroup) As List(Of Remark) Implements IDataProvider.GetRemarks
             Try
                 OpenXmlFile(False)
 
@@ -202,7 +202,7 @@ Namespace Data.Xml
             End Try
         End Function
 
-        Friend Function GetRemovedRemarks(locationRef As Data.RemarkGroup) As List(Of Objects.Remark) Implements IDataProvider.GetRemovedRemarks
+        Friend Function GetRemovedRemarks(locationRef As RemarkGroup) As List(Of Remark) Implements IDataProvider.GetRemovedRemarks
             Try
                 OpenXmlFile(False)
 
@@ -218,7 +218,7 @@ Namespace Data.Xml
             End Try
         End Function
 
-        Friend Function GetArchivedRemarks(locationRef As Data.RemarkGroup) As List(Of Objects.Remark) Implements IDataProvider.GetArchivedRemarks
+        Friend Function GetArchivedRemarks(locationRef As RemarkGroup) As List(Of Remark) Implements IDataProvider.GetArchivedRemarks
             Try
                 OpenXmlFile(False)
 
@@ -240,7 +240,7 @@ Namespace Data.Xml
         ''' <param name="remarkGroupId">The remark group ID.</param>
         ''' <param name="remarkId">The Remark ID.</param>
         ''' <returns>The Remark Impact.</returns>
-        Public Function GetRemarkImpact(remarkGroupId As Guid, remarkId As Guid) As Objects.RemarkImpact Implements IDataProvider.GetRemarkImpact
+        Public Function GetRemarkImpact(remarkGroupId As Guid, remarkId As Guid) As RemarkImpact Implements IDataProvider.GetRemarkImpact
             Try
                 OpenXmlFile(False)
 

@@ -47,23 +47,13 @@ Partial Friend Class XmlDataProvider
         ' resolveMessage, confirmation and tags, which use FirstOrDefault.
         Dim reason As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remark.Elements("reason").First)
         Dim message As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remark.Elements("message").First)
-        Dim warnings As List(Of Warning) = (From warning In remark.Elements("warnings").Elements("warning") Select New Warning() With {
-                .WarningBeforeInSeconds = CInt(warning.@warningBeforeInSeconds),
-                .MessageBeforeStart = XmlRemarkDataProcessor.GetLocalizedText(warning.Elements("messageBeforeStart").First),
-                .MessageBeforeEnd = XmlRemarkDataProcessor.GetLocalizedText(warning.Elements("messageBeforeEnd").First)
-                }).ToList()
-        ' Each status update takes its RemarkID from the parent remark's id, not from the XML.
-        Dim statusUpdates As List(Of StatusUpdate) = (From statusUpdate In remark.Elements("statusUpdates").Elements("statusUpdate") Select New StatusUpdate() With {
-                .ID = Guid.Parse(statusUpdate.@id),
-                .RemarkID = id,
-                .TypeCode = CShort(statusUpdate.@typeCode),
-                .CreationDate = XmlStatusUpdateDataProcessor.GetDateTime(statusUpdate.Element("creationDate"), Nothing),
-                .CreatedBy = statusUpdate.Element("createdBy").Value,
-                .Description = XmlStatusUpdateDataProcessor.GetLocalizedText(statusUpdate.Element("description"), Nothing)
-                }).ToList()
+        ' Warnings and status updates are read in the layout CreateWarningsNode and
+        ' CreateStatusUpdateNode write.
+        Dim warnings As List(Of Warning) = (From warningNode In remark.<warnings>.<warning> Select New Warning(New Guid(warningNode.@id), XmlRemarkDataProcessor.GetWarningTime(remark.<timeSpecification>.Value, warningNode.<time>.@type, warningNode.<time>.Value), CType([Enum].Parse(GetType(PresentationType), warningNode.<presentationType>.Value), PresentationType), XmlRemarkDataProcessor.GetLocalizedText(warningNode.<message>.First), DateTime.Parse(warningNode.<creationDate>.Value), DateTime.Parse(warningNode.<modificationDate>.Value))).ToList()
+        Dim statusUpdates As List(Of StatusUpdate) = (From statusUpdateNode In remark.<statusUpdates>.<statusUpdate> Select New StatusUpdate(New Guid(statusUpdateNode.@id), XmlRemarkDataProcessor.GetStatusUpdateTime(remark.<timeSpecification>.Value, statusUpdateNode.<time>.@type, statusUpdateNode.<time>.Value), CType([Enum].Parse(GetType(PresentationType), statusUpdateNode.<presentationType>.Value), PresentationType), XmlRemarkDataProcessor.GetLocalizedText(statusUpdateNode.<message>.First), DateTime.Parse(statusUpdateNode.<creationDate>.Value), DateTime.Parse(statusUpdateNode.<modificationDate>.Value))).ToList()
         Dim killType As KillType = DirectCast([Enum].Parse(GetType(KillType), remark.Elements("applications").@killType), KillType)
-        Dim applicationGroups As List(Of ApplicationGroup) = (From applicationGroup In remark.Elements("applications").Elements("group") Select ApplicationDataProcessor.GetApplicationGroup(applicationGroup)).ToList()
-        Dim applications As List(Of Entities.Application) = (From application In remark.Elements("applications").Elements("application") Select ApplicationDataProcessor.GetApplication(application)).ToList()
+        Dim applicationGroups As List(Of ApplicationGroup) = (From applicationGroup In remark.Elements("applications").Elements("group") Select RetrieveApplicationGroupReference(applicationGroup)).ToList()
+        Dim applications As List(Of Application) = (From application In remark.Elements("applications").Elements("application") Select RetrieveApplicationReference(application)).ToList()
         Dim networkRestrictions As List(Of Restriction(Of NetworkPoolEntity)) = XmlRemarkDataProcessor.GetNetworkRestrictions(remark.Elements("restrictions").First, False)
         Dim directoryServiceObjectRestrictions As List(Of Restriction(Of DirectoryService.Entity)) = XmlRemarkDataProcessor.GetDirectoryServiceObjectRestrictions(remark.Elements("restrictions").First, False)
         Dim directoryServiceAttributeRestrictions As List(Of Restriction(Of AttributePoolEntity)) = XmlRemarkDataProcessor.GetDirectoryServiceAttributeRestrictions(remark.Elements("restrictions").First, False)
@@ -80,7 +70,7 @@ Partial Friend Class XmlDataProvider
         Dim lastPublicationDate As DateTime? = If(String.IsNullOrEmpty(remark.Elements("lastPublicationDate").Value), New DateTime?, DateTime.Parse(remark.Elements("lastPublicationDate").Value))
         Dim externalId As String = remark.Elements("externalId").Value
         Dim origin As String = remark.Elements("origin").Value
-        Dim tags As List(Of Tag) = XmlRemarkDataProcessor.GetTags(remark.Elements("tags").FirstOrDefault)
+        Dim tags As HashSet(Of Tag) = XmlRemarkDataProcessor.GetTags(remark.Elements("tags").FirstOrDefault)
         Dim contentType As RemarkContentType = DirectCast([Enum].Parse(GetType(RemarkContentType), remark.Elements("contentType").Value), RemarkContentType)
         Dim insertionDuration As Duration? = ParseInsertionDuration(remark.Elements("insertionDuration").FirstOrDefault)
         Dim fullscreenCountdown As Integer? = ParseFullscreenCountdown(remark.Elements("fullscreenCountdown").FirstOrDefault)
@@ -222,7 +212,7 @@ Partial Friend Class XmlDataProvider
             Dim remarkFragment = exportRemark?.<remarkFragments>.FirstOrDefault(Function(x) New Guid(x.@id) = remark.ID)
             remarkFragment?.Remove()
 
-            Dim impact = _xmlDoc.<root>.<impacts>.<remarkGroup>.Where(Function(x) New Guid(x.@id) = remark.RemarkGroup.ID).<remarkImpact>.FirstOrDefault(Function(x) New Guid(x.@remark_id) = remark.ID)
+            Dim impact = _xmlDoc.<root>.<impacts>.<remarkGroup>.Where(Function(x) New Guid(x.@id) = remark.RemarkGroup.ID).<remarkImpact>.FirstOrDefault(Function(x) New Guid(x.@id) = remark.ID)
             impact?.Remove()
 
             remarkGroup.@lastUpdate = XmlRemarkDataProcessor.GenerateLastUpdateTimestamp()

@@ -11,7 +11,7 @@ Namespace Data.Xml
             Try
                 Me.OpenXmlFile(False)
                 ' First throws if no group has this id. In that case nothing is changed or saved.
-                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.GroupId.ToString())
+                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.RemarkGroup.ID.ToString())
                 Dim archive = remarkGroup.Elements("archivedRemarks").First()
                 Dim remarkNode = CreateRemark(remark)
                 archive.Add(remarkNode)
@@ -32,7 +32,7 @@ Namespace Data.Xml
         Friend Sub EditArchivedRemark(remark As Remark) Implements IDataProvider.EditArchivedRemark
             Try
                 Me.OpenXmlFile(False)
-                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.GroupId.ToString())
+                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.RemarkGroup.ID.ToString())
                 Dim archive = remarkGroup.Elements("archivedRemarks").First()
                 Dim archivedRemark As XElement = archive.Elements("remark").FirstOrDefault(Function(match) CStr(match.Attribute("id")) = remark.Id.ToString())
                 If archivedRemark IsNot Nothing Then
@@ -40,7 +40,7 @@ Namespace Data.Xml
                     ' caller's, the remark was changed elsewhere, so the edit is refused and the
                     ' file is not saved.
                     If Not String.Equals(CStr(archivedRemark.Attribute("lastUpdate")), remark.LastUpdate) Then
-                        Throw New Exceptions.DataSourceException(Exceptions.DataSourceException.ExMsg.DataItemChangedOutsideInstance, "CF52", PRIRADEX.Utils.ExceptionHandling.ErrorSeverity.Warning, New Object() {remark.Id}, Nothing)
+                        Throw New Exceptions.DataSourceException(Exceptions.DataSourceException.ExMsg.DataItemChangedOutsideInstance, "CF52", PRIRADEX.Utils.ExceptionHandling.ErrorSeverity.Normal, New Object() {remark.Id}, Nothing)
                     Else
                         archivedRemark.Remove()
                     End If
@@ -63,7 +63,7 @@ Namespace Data.Xml
             Try
                 Me.OpenXmlFile(False)
 
-                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.GroupId.ToString())
+                Dim remarkGroup = Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup").First(Function(match) CStr(match.Attribute("id")) = remark.RemarkGroup.ID.ToString())
                 Dim archivedRemarks = remarkGroup.Elements("archivedRemarks").Elements("remark").Where(Function(match) CStr(match.Attribute("id")) = remark.Id.ToString())
                 ' Removing a remark that is not there does nothing, but the group timestamp is
                 ' still refreshed and the file saved.
@@ -78,13 +78,13 @@ Namespace Data.Xml
 
 
 #Region "Retrieve"
-        Private Function RetrieveRemarkImpact(remarkImpactsNode As XElement) As Remark.RemarkImpact
+        Private Function RetrieveRemarkImpact(remarkImpactsNode As XElement) As RemarkImpact
             If remarkImpactsNode Is Nothing Then
                 Return Nothing
             End If
 
             ' The Guid constructor throws if the id attribute is missing or malformed.
-            Dim result As New Remark.RemarkImpact(New System.Guid(CStr(remarkImpactsNode.Attribute("id"))))
+            Dim result As New RemarkImpact(New System.Guid(CStr(remarkImpactsNode.Attribute("id"))))
             ' An empty lastServiceCheck element is what CreateRemarkImpact writes when there is no
             ' value. It leaves LastServiceCheck unset.
             If Not String.IsNullOrWhiteSpace(remarkImpactsNode.<lastServiceCheck>.Value) Then
@@ -92,7 +92,7 @@ Namespace Data.Xml
             End If
             ' The top-level and resolve impacts are optional (FirstOrDefault). Each warning and
             ' status update must have an impact child, or First throws.
-            result.Impact = XmlRemarkDataProcessor.GetImpact(remarkImpactsNode.Elements("impact").FirstOrDefault())
+            result.RemarkImpact = XmlRemarkDataProcessor.GetImpact(remarkImpactsNode.Elements("impact").FirstOrDefault())
 
             For Each warningNode As XElement In remarkImpactsNode.Elements("warnings").Elements("warning")
                 result.WarningImpacts.Add(New System.Guid(CStr(warningNode.Attribute("id"))), XmlRemarkDataProcessor.GetImpact(warningNode.Elements("impact").First()))
@@ -124,7 +124,7 @@ Namespace Data.Xml
 #Region "Update"
 
 
-        Friend Sub EditRemarkImpact(remarkGroupId As System.Guid, remarkImpact As Remark.RemarkImpact) Implements IDataProvider.EditRemarkImpact
+        Friend Sub EditRemarkImpact(remarkGroupId As System.Guid, remarkImpact As RemarkImpact) Implements IDataProvider.EditRemarkImpact
             Try
                 Me.OpenXmlFile(False)
                 ' A sequence, not a single element. First below throws if the file has no impacts
@@ -156,7 +156,7 @@ Namespace Data.Xml
         ''' Public and outside IDataProvider. It uses the same open, change, save and close sequence
         ''' as the interface methods.
         ''' </summary>
-        Public Sub EditMobileRemarkImpact(remarkGroupId As System.Guid, remarkImpact As Remark.RemarkImpact)
+        Public Sub EditMobileRemarkImpact(remarkGroupId As System.Guid, remarkImpact As RemarkImpact) Implements IDataProvider.EditMobileRemarkImpact
             Try
                 Me.OpenXmlFile(False)
                 Dim impactRoot = Me._xmlDoc.Elements("root").Elements("impacts")
@@ -181,7 +181,7 @@ Namespace Data.Xml
             End Try
         End Sub
 
-        Public Function GetRemarkImpactsLastUpdate(remarkGroupId As System.Guid) As String
+        Public Function GetRemarkImpactsLastUpdate(remarkGroupId As System.Guid) As String Implements IDataProvider.GetRemarkImpactsLastUpdate
             Try
                 Me.OpenXmlFile(False)
                 Dim impactRoot = Me._xmlDoc.Elements("root").Elements("impacts")
@@ -199,7 +199,7 @@ Namespace Data.Xml
 #End Region
 
 #Region "Create"
-        Private Function CreateRemarkImpact(remarkImpact As Remark.RemarkImpact) As XElement
+        Private Function CreateRemarkImpact(remarkImpact As RemarkImpact) As XElement
             Dim result = <remarkImpact id=<%= remarkImpact.RemarkId %>/> 'ID des Remarks
             Dim lastServiceCheckNode As New XElement("lastServiceCheck")
             If remarkImpact.LastServiceCheck.HasValue Then
@@ -215,8 +215,8 @@ Namespace Data.Xml
             Dim statusUpdateRootNode As XElement = Nothing
             Dim statusUpdateNode As XElement = Nothing
 
-            If remarkImpact.Impact IsNot Nothing Then
-                node = XmlRemarkDataProcessor.CreateImpact(remarkImpact.Impact)
+            If remarkImpact.RemarkImpact IsNot Nothing Then
+                node = XmlRemarkDataProcessor.CreateImpact(remarkImpact.RemarkImpact)
                 result.Add(node)
             End If
 
@@ -224,7 +224,7 @@ Namespace Data.Xml
             ' as no warning impacts.
             If remarkImpact.WarningImpacts.Any Then
                 warningRootNode = New XElement("warnings")
-                For Each kvp As KeyValuePair(Of System.Guid, Remark.Impact) In remarkImpact.WarningImpacts
+                For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.WarningImpacts
                     warningNode = <warning id=<%= kvp.Key %>></warning>
                     ' Same element as warningNode, not a child. The impact is added directly under
                     ' the warning.
@@ -237,7 +237,7 @@ Namespace Data.Xml
 
             If remarkImpact.StatusUpdateImpacts.Any Then
                 statusUpdateRootNode = New XElement("statusUpdates")
-                For Each kvp As KeyValuePair(Of System.Guid, Remark.Impact) In remarkImpact.StatusUpdateImpacts
+                For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.StatusUpdateImpacts
                     statusUpdateNode = <statusUpdate id=<%= kvp.Key %>></statusUpdate>
                     Dim impactNode = statusUpdateNode
                     impactNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
@@ -259,7 +259,7 @@ Namespace Data.Xml
         ''' Same layout as CreateRemarkImpact but without a warnings section. The reader copes
         ''' because warnings is optional there.
         ''' </summary>
-        Private Function CreateMobileRemarkImpact(remarkImpact As Remark.RemarkImpact) As XElement
+        Private Function CreateMobileRemarkImpact(remarkImpact As RemarkImpact) As XElement
             Dim result = <mobileRemarkImpact id=<%= remarkImpact.RemarkId %>/> 'ID des Remarks
             Dim lastServiceCheckNode As New XElement("lastServiceCheck")
             If remarkImpact.LastServiceCheck.HasValue Then
@@ -271,14 +271,14 @@ Namespace Data.Xml
             Dim statusUpdateRootNode As XElement = Nothing
             Dim statusUpdateNode As XElement = Nothing
 
-            If remarkImpact.Impact IsNot Nothing Then
-                node = XmlRemarkDataProcessor.CreateImpact(remarkImpact.Impact)
+            If remarkImpact.RemarkImpact IsNot Nothing Then
+                node = XmlRemarkDataProcessor.CreateImpact(remarkImpact.RemarkImpact)
                 result.Add(node)
             End If
 
             If remarkImpact.StatusUpdateImpacts.Any Then
                 statusUpdateRootNode = New XElement("statusUpdates")
-                For Each kvp As KeyValuePair(Of System.Guid, Remark.Impact) In remarkImpact.StatusUpdateImpacts
+                For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.StatusUpdateImpacts
                     statusUpdateNode = <statusUpdate id=<%= kvp.Key %>></statusUpdate>
                     Dim impactNode = statusUpdateNode
                     impactNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))

@@ -22,7 +22,7 @@ Namespace Data.Xml
 
 #Region "Methods"
 #Region "Methods (Remark Group)"
-        Public Overloads Function LoadRemarkGroup(remarkGroupId As Guid) As RemarkGroup
+        Public Overloads Function LoadRemarkGroup(remarkGroupId As Guid) As RemarkGroup Implements IDataProvider.LoadRemarkGroup
 
             Dim remarkGroup As RemarkGroup
 
@@ -256,7 +256,7 @@ Namespace Data.Xml
 
         End Sub
 
-        Public Overloads Function GetRemarkGroupLastUpdate(remarkGroupId As Guid) As String
+        Public Overloads Function GetRemarkGroupLastUpdate(remarkGroupId As Guid) As String Implements IDataProvider.GetRemarkGroupLastUpdate
 
             Try
 

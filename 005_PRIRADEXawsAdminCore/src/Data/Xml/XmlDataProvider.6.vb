@@ -159,7 +159,7 @@ Namespace Data.Xml
 			End Try
 		End Function
 
-		Public Function GetRemarkTemplateLastUpdate(id As Guid) As String
+		Public Function GetRemarkTemplateLastUpdate(id As Guid) As String Implements IDataProvider.GetRemarkTemplateLastUpdate
 			Try
 				OpenXmlFile(False)
 				Dim template = _xmlDoc.Elements(XName.Get("root")).Elements(XName.Get("remarkTemplates")).Descendants("template").FirstOrDefault(Function(t) New Guid(t.@id) = id)
@@ -174,7 +174,7 @@ Namespace Data.Xml
 			End Try
 		End Function
 
-		Public Function GetRemarkTemplatesLastUpdate() As String
+		Public Function GetRemarkTemplatesLastUpdate() As String Implements IDataProvider.GetRemarkTemplatesLastUpdate
 			Try
 				OpenXmlFile(False)
 				Dim remarkTemplatesNode As XElement = _xmlDoc.Elements(XName.Get("root")).Elements(XName.Get("remarkTemplates")).First()

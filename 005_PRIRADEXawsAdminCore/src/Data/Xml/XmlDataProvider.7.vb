@@ -37,7 +37,7 @@ Namespace Data.Xml
         ''' Handles the removal of a standalone remark.
         ''' </summary>
         ''' <param name="remark">The standalone remark.</param>
-        Public Sub RemoveStandaloneRemark(ByVal remark As StandaloneRemark)
+        Public Sub RemoveStandaloneRemark(ByVal remark As StandaloneRemark) Implements IDataProvider.RemoveStandaloneRemark
 
             Try
                 OpenXmlFile(False)
@@ -139,7 +139,7 @@ Namespace Data.Xml
         ''' Gets the last update timestamp of the standalone remarks.
         ''' </summary>
         ''' <returns>The last update timestamp of the standalone remarks.</returns>
-        Public Function GetStandaloneRemarksLastUpdate() As String
+        Public Function GetStandaloneRemarksLastUpdate() As String Implements IDataProvider.GetStandaloneRemarksLastUpdate
 
             Try
                 OpenXmlFile(False)
@@ -277,7 +277,7 @@ Namespace Data.Xml
         ''' <param name="remarkGroupId">The remark's group id.</param>
         ''' <param name="remarkId">The remark's id.</param>
         ''' <returns>The impact of the remark.</returns>
-        Public Function GetMobileRemarkImpact(ByVal remarkGroupId As Guid, ByVal remarkId As Guid) As RemarkImpact
+        Public Function GetMobileRemarkImpact(ByVal remarkGroupId As Guid, ByVal remarkId As Guid) As RemarkImpact Implements IDataProvider.GetMobileRemarkImpact
 
             Try
                 OpenXmlFile(False)
@@ -293,7 +293,7 @@ Namespace Data.Xml
                     ' Impact entries are matched against their name attribute, not an id
                     ' attribute. A name that is not a GUID throws a FormatException.
                     Dim q2 As IEnumerable(Of XElement) = From x As XElement In r.<mobileRemarkImpact> _
-                                                         Where New Guid(x.@name) = remarkId
+                                                         Where New Guid(x.@id) = remarkId
                     Dim remarkImpactNode As XElement = q2.FirstOrDefault()
                     Return RetrieveRemarkImpact(remarkImpactNode)
                 Else
@@ -380,7 +380,7 @@ Namespace Data.Xml
             ' First() requires both the reason and message elements; a remark without them throws.
             Dim reason As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remark.<reason>.First())
             Dim message As MultilingualString = XmlRemarkDataProcessor.GetLocalizedText(remark.<message>.First())
-            Dim statusUpdates As List(Of MobileStatusUpdate) = (From s In remark.<statusUpdates>.<statusUpdate> Select XmlRemarkDataProcessor.GetMobileStatusUpdate(s)).ToList()
+            Dim statusUpdates As List(Of MobileStatusUpdate) = (From s In remark.<statusUpdates>.<statusUpdate> Select RetrieveMobileStatusUpdate(s)).ToList()
             ' Both startTime and endTime must carry a visible attribute. Boolean.Parse accepts
             ' "True" or "False" in any case and throws on a missing value.
             Dim startTimeVisible As Boolean = Boolean.Parse(remark.<startTime>.@visible)
@@ -393,12 +393,12 @@ Namespace Data.Xml
             Dim impact As RemarkImpact = If(remarkGroup IsNot Nothing, (GetMobileRemarkImpact(remarkGroup.ID, id)), Nothing)
             Dim lastPublicationDate As DateTime? = If(Not String.IsNullOrEmpty(remark.<lastPublicationDate>.Value), New DateTime?(DateTime.Parse(remark.<lastPublicationDate>.Value)), CType(Nothing, DateTime?))
             Dim categoryReferences As List(Of CategoryReference) = remark.<categories>.<category>.Select(
-                Function(c) XmlRemarkDataProcessor.GetCategoryReference(c)).ToList()
+                Function(c) RetrieveCategoryReference(c)).ToList()
             Dim registrationOptions As List(Of RegistrationOptionReference) = XmlRemarkDataProcessor.GetRegistrationOptionReferences(remark.<registrationOptions>.FirstOrDefault(), remarkGroup)
 
             Dim externalId As String = remark.<externalId>.Value
             Dim origin As String = remark.<origin>.Value
-            Dim tags As List(Of String) = XmlRemarkDataProcessor.GetTags(remark.<tags>.FirstOrDefault())
+            Dim tags As HashSet(Of Tag) = XmlRemarkDataProcessor.GetTags(remark.<tags>.FirstOrDefault())
             Dim contentType As RemarkContentType = CType([Enum].Parse(GetType(RemarkContentType), remark.<contentType>.Value), RemarkContentType)
 
             ' Kept on the object so that EditMobileRemark can later detect changes made by another
@@ -431,7 +431,7 @@ Namespace Data.Xml
                 ' The remark's group must already exist in the file, or First() throws and nothing
                 ' is saved.
                 Dim mobileRemarkGroupNode As XElement = (From g As XElement In _xmlDoc.<root>.<remarkGroups>.<mobileRemarkGroup> _
-                                                         Where New Guid(g.@id) = remark.LocationRef.ID
+                                                         Where New Guid(g.@id) = remark.RemarkGroup.ID
                                                         ).First()
 
                 ' The group must already contain a remarks element; it is not created here.
@@ -471,7 +471,7 @@ Namespace Data.Xml
                 OpenXmlFile(False)
 
                 Dim mobileRemarkGroupNode As XElement = (From g As XElement In _xmlDoc.<root>.<remarkGroups>.<mobileRemarkGroup> _
-                                                         Where New Guid(g.@id) = remark.LocationRef.ID
+                                                         Where New Guid(g.@id) = remark.RemarkGroup.ID
                                                         ).First()
 
                 Dim remarksElement As XElement = mobileRemarkGroupNode.<remarks>.First()
@@ -483,7 +483,7 @@ Namespace Data.Xml
                     ' caller read when it loaded the remark. If another instance saved the remark
                     ' since then, the edit is refused before the document is touched or saved.
                     If Not String.Equals(mobileRemarkNode.@lastUpdate, remark.LastUpdate) Then
-                        Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "D2B8", ErrorSeverity.Error, New Object() {remark.Id}, Nothing)
+                        Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "D2B8", ErrorSeverity.Higher, New Object() {remark.Id}, Nothing)
                     End If
 
                     ' The edit is a remove followed by a re-add, so the edited remark moves to the

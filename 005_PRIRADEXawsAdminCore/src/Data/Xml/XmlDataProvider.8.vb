@@ -55,14 +55,14 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Go to the remarkNode to delete
                 Dim remarkNode As XElement =
                         mobileRemarkGroupNode.Elements(XName.Get("remarks", "")).
                             Elements(XName.Get("mobileRemark", "")).
                             Where(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id).FirstOrDefault
+                                r) = remark.Id).FirstOrDefault
 
                 If remarkNode IsNot Nothing Then
                     ' Delete the node
@@ -78,13 +78,13 @@ Namespace Data.Xml
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             Where(
                                 Function(r) GetUniqueIdentifierNodeValue(
-                                    r.Elements(XName.Get("uniqueIdentifier", "")).First) =
+                                    r) =
                                     GetUniqueIdentifierNodeValue(
-                                        mobileRemarkGroupNode.Elements(XName.Get("uniqueIdentifier", "")).First)).
+                                        mobileRemarkGroupNode)).
                             Elements(XName.Get("mobileRemarkImpact", "")).
                             FirstOrDefault(
                                 Function(r) GetUniqueIdentifierNodeValue(
-                                    r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id)
+                                    r) = remark.Id)
 
                 ' Delete the impact node if exists
                 If impactSectionNode IsNot Nothing Then
@@ -119,7 +119,7 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Add the remark node in the removed remarks section
                 Dim removedRemarksSectionNode As XElement = mobileRemarkGroupNode.Elements(XName.Get("removedRemarks", "")).First
@@ -157,7 +157,7 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Go to the removed remarks section of the remark group
                 Dim remarksSectionNode As XElement = mobileRemarkGroupNode.Elements(XName.Get("removedRemarks", "")).First
@@ -165,7 +165,7 @@ Namespace Data.Xml
                 ' Go to the remark to update
                 Dim remarkNode As XElement = remarksSectionNode.Elements(XName.Get("mobileRemark", "")).
                             FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id)
+                                r) = remark.Id)
 
                 ' Delete the remark if it exists
                 If remarkNode IsNot Nothing Then
@@ -173,7 +173,7 @@ Namespace Data.Xml
                     ' instance changed the remark after it was read. The throw comes before any
                     ' change, so nothing is saved. When no node exists the check is skipped and
                     ' the edit acts as an add.
-                    If Not String.Equals(remarkNode.@lastUpdate, remark.LastUpdate) Then Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "E842", ErrorSeverity.Warning, New Object() {remark.Id}, Nothing)
+                    If Not String.Equals(remarkNode.@lastUpdate, remark.LastUpdate) Then Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "E842", ErrorSeverity.Normal, New Object() {remark.Id}, Nothing)
                     remarkNode.Remove()
                 End If
 
@@ -205,14 +205,14 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                            r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                            r) = remark.RemarkGroup.ID)
 
                 ' Go to the removed remark to delete
                 Dim remarkNode As XElement =
                         mobileRemarkGroupNode.Elements(XName.Get("removedRemarks", "")).
                             Elements(XName.Get("mobileRemark", "")).
                                 FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id)
+                                r) = remark.Id)
 
 
                 ' Delete the node
@@ -241,7 +241,7 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Add the remark node in the archived remarks section
                 Dim remarksSectionNode As XElement = mobileRemarkGroupNode.Elements(XName.Get("archivedRemarks", "")).First
@@ -273,7 +273,7 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Go to the archived remarks section of the remark group
                 Dim remarksSectionNode As XElement = mobileRemarkGroupNode.Elements(XName.Get("archivedRemarks", "")).First
@@ -281,13 +281,13 @@ Namespace Data.Xml
                 ' Go to the remark to update
                 Dim remarkNode As XElement = remarksSectionNode.Elements(XName.Get("mobileRemark", "")).
                             FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id)
+                                r) = remark.Id)
 
                 ' Delete the remark if it exists
                 If remarkNode IsNot Nothing Then
                     ' Same stamp comparison as for removed remarks. A mismatch throws before the
                     ' node is touched.
-                    If Not String.Equals(remarkNode.@lastUpdate, remark.LastUpdate) Then Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "B7B2", ErrorSeverity.Warning, New Object() {remark.Id}, Nothing)
+                    If Not String.Equals(remarkNode.@lastUpdate, remark.LastUpdate) Then Throw New DataSourceException(DataSourceException.ExMsg.DataItemChangedOutsideInstance, "B7B2", ErrorSeverity.Normal, New Object() {remark.Id}, Nothing)
                     remarkNode.Remove()
                 End If
 
@@ -319,14 +319,14 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             First(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.MobileRemarkGroup.Id)
+                                r) = remark.RemarkGroup.ID)
 
                 ' Go to the remark to delete
                 Dim remarkNode As XElement =
                         mobileRemarkGroupNode.Elements(XName.Get("archivedRemarks", "")).
                             Elements(XName.Get("mobileRemark", "")).
                                 FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remark.Id)
+                                r) = remark.Id)
 
                 ' Delete the node
                 If remarkNode IsNot Nothing Then remarkNode.Remove()
@@ -444,7 +444,7 @@ Namespace Data.Xml
                                 Elements(XName.Get("impacts", "")).
                                 Elements(XName.Get("mobileRemarkGroup", "")).
                             FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remarkGroup.Id)
+                                r) = remarkGroup.Id)
 
                 ' Delete the node in the impacts section
                 If impactsSectionNode IsNot Nothing Then impactsSectionNode.Remove()
@@ -455,7 +455,7 @@ Namespace Data.Xml
                             Elements(XName.Get("remarkGroups", "")).
                             Elements(XName.Get("mobileRemarkGroup", "")).
                             Where(Function(r) GetUniqueIdentifierNodeValue(
-                                r.Elements(XName.Get("uniqueIdentifier", "")).First) = remarkGroup.Id).Select(Function(l) l).FirstOrDefault
+                                r) = remarkGroup.Id).Select(Function(l) l).FirstOrDefault
 
                 ' Delete the node in the remark group section
                 If remarkGroupNode IsNot Nothing Then remarkGroupNode.Remove()
@@ -474,7 +474,7 @@ Namespace Data.Xml
         ''' </summary>
         ''' <param name="remarkGroupId">The remark group Id</param>
         ''' <returns>MobileRemarkGroup</returns>
-        Public Function LoadMobileRemarkGroup(ByVal remarkGroupId As Guid) As MobileRemarkGroup
+        Public Function LoadMobileRemarkGroup(ByVal remarkGroupId As Guid) As MobileRemarkGroup Implements IDataProvider.LoadMobileRemarkGroup
             Dim remarkGroup As MobileRemarkGroup
             Try
                 OpenXmlFile(False)
@@ -484,7 +484,7 @@ Namespace Data.Xml
                                            Elements(XName.Get("remarkGroups", "")).
                                            Elements(XName.Get("mobileRemarkGroup", "")).
                                            Where(Function(r) GetUniqueIdentifierNodeValue(
-                                           r.Elements(XName.Get("uniqueIdentifier", "")).First) = remarkGroupId).
+                                           r) = remarkGroupId).
                                            Select(Function(l) l).FirstOrDefault
 
                 remarkGroup = RetrieveMobileRemarkGroup(remarkGroupNode)
@@ -500,7 +500,7 @@ Namespace Data.Xml
         ''' </summary>
         ''' <param name="remarkGroupId">The remark group Id</param>
         ''' <returns>String</returns>
-        Public Function GetMobileRemarkGroupLastUpdate(ByVal remarkGroupId As Guid) As String
+        Public Function GetMobileRemarkGroupLastUpdate(ByVal remarkGroupId As Guid) As String Implements IDataProvider.GetMobileRemarkGroupLastUpdate
             Try
                 OpenXmlFile(False)
 
@@ -510,7 +510,7 @@ Namespace Data.Xml
                                            Elements(XName.Get("remarkGroups", "")).
                                            Elements(XName.Get("mobileRemarkGroup", "")).
                                            First(Function(r) GetUniqueIdentifierNodeValue(
-                                           r.Elements(XName.Get("uniqueIdentifier", "")).First) = remarkGroupId)
+                                           r) = remarkGroupId)
 
                 ' Nothing when the group has no lastUpdate attribute.
                 Return remarkGroupNode.@lastUpdate
@@ -527,7 +527,7 @@ Namespace Data.Xml
         ''' Sets the given active remarks to Published with the publication date, then stamps and
         ''' saves the group.
         ''' </summary>
-        Public Sub MarkMobileRemarksAsPublished(ByVal remarkGroup As MobileRemarkGroup, ByVal remarks As IEnumerable(Of MobileRemark), ByVal publicationDate As DateTime)
+        Public Sub MarkMobileRemarksAsPublished(ByVal remarkGroup As MobileRemarkGroup, ByVal remarks As IEnumerable(Of MobileRemark), ByVal publicationDate As DateTime) Implements IDataProvider.MarkMobileRemarksAsPublished
             Try
                 OpenXmlFile(False)
 
@@ -537,13 +537,13 @@ Namespace Data.Xml
                         Elements(XName.Get("remarkGroups", "")).
                         Elements(XName.Get("mobileRemarkGroup", "")).
                     First(Function(r) GetUniqueIdentifierNodeValue(
-                                  r.Elements(XName.Get("uniqueIdentifier", "")).First) = remarkGroup.Id)
+                                  r) = remarkGroup.Id)
 
 
                 For Each remark As MobileRemark In remarks
                     Dim tempRemark = remark
                     Dim remarkNode = remarkGroupNode.Elements(XName.Get("remarks", "")).Elements(XName.Get("mobileRemark", "")).
-                        FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(r.Elements(XName.Get("uniqueIdentifier", "")).First) = tempRemark.Id)
+                        FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(r) = tempRemark.Id)
 
                     'Update the remark
                     If remarkNode IsNot Nothing AndAlso remarkNode.@lastUpdate = tempRemark.LastUpdate AndAlso tempRemark.Status <> RemarkStatus.Unmodified Then
@@ -570,7 +570,7 @@ Namespace Data.Xml
         ''' Moves published active remarks back to Unmodified after a push and clears the group's
         ''' pendingPush flag.
         ''' </summary>
-        Public Sub MarkMobileRemarkGroupAndRemarksAsPushed(ByVal mobileRemarkGroup As MobileRemarkGroup, ByVal remarks As IEnumerable(Of MobileRemark))
+        Public Sub MarkMobileRemarkGroupAndRemarksAsPushed(ByVal mobileRemarkGroup As MobileRemarkGroup, ByVal remarks As IEnumerable(Of MobileRemark)) Implements IDataProvider.MarkMobileRemarkGroupAndRemarksAsPushed
             Try
                 OpenXmlFile(False)
 
@@ -580,15 +580,14 @@ Namespace Data.Xml
                         Elements(XName.Get("remarkGroups", "")).
                         Elements(XName.Get("mobileRemarkGroup", "")).
                         First(Function(r) GetUniqueIdentifierNodeValue(
-                              r.Elements(XName.Get("uniqueIdentifier", "")).First) = mobileRemarkGroup.Id)
+                              r) = mobileRemarkGroup.Id)
 
                 For Each remark As MobileRemark In remarks
                     Dim tempRemark = remark
                     Dim remarkNode =
                         remarkGroupNode.Elements(XName.Get("remarks", "")).Elements(XName.Get("mobileRemark", "")).
                             FirstOrDefault(Function(r) GetUniqueIdentifierNodeValue(
-                                                           r.Elements(XName.Get("uniqueIdentifier", "")).
-                                                               First) = tempRemark.Id)
+                                                           r) = tempRemark.Id)
 
                     If remarkNode IsNot Nothing AndAlso String.Equals(remarkNode.@lastUpdate, tempRemark.LastUpdate) Then
                         ' With publishing this forms a cycle: a changed remark becomes Published,

@@ -197,15 +197,10 @@ Namespace Data.Xml
                 OpenXmlFile(False)
 
                 ' Only an attribute valued exactly "true" hides an address. Any other value,
-                ' including "True", stays listed. The element's text content becomes the fourth
-                ' constructor argument. A missing city, street or zip attribute throws.
+                ' including "True", stays listed.
                 Return _xmlDoc.Elements("root").Elements("addressPool").Elements("addresses").Elements("address").Where( _
                     Function(a) Not a.Attributes().Any(Function(s) s.Name = "deprecated" AndAlso s.Value = "true") _
-                        ).Select(Function(a) New Address( _
-                    a.Attribute("city").Value, _
-                    a.Attribute("street").Value, _
-                    a.Attribute("zip").Value, _
-                    a.Value)).ToList
+                        ).Select(Function(a) RetrieveAddress(a)).ToList
             Finally
                 CloseXmlFileIfNotAdmin()
             End Try
@@ -236,11 +231,10 @@ Namespace Data.Xml
             Try
                 OpenXmlFile(False)
 
-                ' The element is found through Address.Equals against the passed address.
-                ' Deprecated entries are searched too, unlike in GetAddresses. First() throws when
-                ' nothing matches. Only the first equal element is replaced.
+                ' The element is found by the address id. Deprecated entries are searched too,
+                ' unlike in GetAddresses. First() throws when nothing matches.
                 _xmlDoc.Elements("root").Elements("addressPool").Elements("addresses").Elements("address").Where( _
-                    Function(a) GetAddress(a).Equals(address)).First().ReplaceWith(CreateAddress(address))
+                    Function(a) a.@id = address.ID.ToString()).First().ReplaceWith(CreateAddress(address))
 
                 SaveXmlFile()
             Finally
@@ -256,10 +250,9 @@ Namespace Data.Xml
             Try
                 OpenXmlFile(False)
 
-                ' An address with no equal element is a no-op, but the file is still saved. Only
-                ' the first equal element is removed, so duplicates remain.
+                ' An address with no element of its id is a no-op, but the file is still saved.
                 _xmlDoc.Elements("root").Elements("addressPool").Elements("addresses").Elements("address").Where( _
-                    Function(a) GetAddress(a).Equals(address)).FirstOrDefault()?.Remove()
+                    Function(a) a.@id = address.ID.ToString()).FirstOrDefault()?.Remove()
 
                 SaveXmlFile()
             Finally

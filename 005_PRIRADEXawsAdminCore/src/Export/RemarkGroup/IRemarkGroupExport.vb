@@ -8,7 +8,7 @@ Namespace Export.RemarkGroup
     ''' structures below, not the Core enums. RemarkGroup is fully qualified because the enclosing
     ''' namespace is also named RemarkGroup.
     ''' </summary>
-    Sub Export(ByVal remarks As List(Of Remark),
+    Sub Export(ByVal remarks As List(Of Core.Remark),
                ByVal remarkGroup As PRIRADEX.aws.Admin.Core.RemarkGroup,
                ByVal culture As Globalization.CultureInfo,
                ByVal timezone As TimeZoneInfo,

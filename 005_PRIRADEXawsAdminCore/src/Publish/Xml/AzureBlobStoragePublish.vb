@@ -31,7 +31,7 @@ Namespace Publish.Xml
             If remarks Is Nothing Then Throw New ArgumentNullException("remarks")
             ' Only the XML output format is handled. Any other format throws before anything is
             ' uploaded.
-            If _endpoint.OutputFormat.Type <> OutputFormatType.Xml Then Throw New NotImplementedException("10DE")
+            If _endpoint.OutputFormat.Type <> OutputFormatType.Default Then Throw New NotImplementedException("10DE")
 
             Dim licence As Security.Licence = Security.Licence.GetLicence(Security.Licence.ProductType.DesktopClients)
             Dim outputFormat As OutputFormatDefault = _endpoint.OutputFormat.OfType(Of OutputFormatDefault)()
@@ -80,7 +80,7 @@ Namespace Publish.Xml
 
         Public Sub PublishRestart(remarkGroup As RemarkGroup) Implements IPublish.PublishRestart
             If remarkGroup Is Nothing Then Throw New ArgumentNullException("remarkGroup")
-            If _endpoint.OutputFormat.Type <> OutputFormatType.Xml Then Throw New NotSupportedException("CEDF")
+            If _endpoint.OutputFormat.Type <> OutputFormatType.Default Then Throw New NotSupportedException("CEDF")
 
             Dim licence As Security.Licence = Security.Licence.GetLicence(Security.Licence.ProductType.DesktopClients)
 

@@ -25,7 +25,7 @@ Namespace Publish.Xml
         Private ReadOnly _remarkGroup As RemarkGroup
 
         Private _directoryServices As Dictionary(Of String, IDirectoryServiceSource)
-        Private _directoryServicesAttributes As Dictionary(Of String, HashSet(Of DirectoryService.Attribute))
+        Private _directoryServicesAttributes As Dictionary(Of String, HashSet(Of Core.Attribute))
 
         Private _Remarks As List(Of Remark)
         Private _lastRestartTimestamp As Integer
@@ -185,7 +185,7 @@ Namespace Publish.Xml
                 ' original failure is kept as the inner exception.
                 XmlSecurity.VerifyXml(xmlData, remarkGroup)
             Catch ex As Exception
-                Throw New PublishException(PublishException.ExMsg.InvalidSignature, "C119", ErrorSeverity.Error, ex)
+                Throw New PublishException(PublishException.ExMsg.InvalidSignature, "C119", ErrorSeverity.Higher, ex)
             End Try
 
             ' Whitespace is preserved so the text nodes stay as they were in the verified string
@@ -198,7 +198,7 @@ Namespace Publish.Xml
                 ' from the decrypted tree.
                 XmlSecurity.DecryptXmlIfNecessary(_xmlDoc, remarkGroup, customKey)
             Catch ex As Exception
-                Throw New PublishException(PublishException.ExMsg.DecryptionFailed, "A7F8", ErrorSeverity.Error, ex)
+                Throw New PublishException(PublishException.ExMsg.DecryptionFailed, "A7F8", ErrorSeverity.Higher, ex)
             End Try
 
             ' The root version attribute and the executionMode, lastUpdate, lastRestart, shutdown
@@ -308,7 +308,7 @@ Namespace Publish.Xml
                 ' global restrictions. They must be reset here, before those steps, and read only
                 ' after them, when the directoryServices element is filled below.
                 _directoryServices = New Dictionary(Of String, IDirectoryServiceSource)
-                _directoryServicesAttributes = New Dictionary(Of String, HashSet(Of DirectoryService.Attribute))
+                _directoryServicesAttributes = New Dictionary(Of String, HashSet(Of Core.Attribute))
 
                 _xmlDoc = New XDocument()
 
@@ -387,7 +387,7 @@ Namespace Publish.Xml
 
                 For Each directoryServiceSource In Me._directoryServices.Values
 
-                    Dim directoryServiceAttributes As HashSet(Of DirectoryService.Attribute)
+                    Dim directoryServiceAttributes As HashSet(Of Core.Attribute)
                     Dim id As String
 
                     ' The key rule must match the one in AddDirectoryServiceRestrictions and
@@ -533,12 +533,12 @@ Namespace Publish.Xml
                     ' Attribute groups are flattened into single attribute nodes. Pool entities of
                     ' any other type are skipped without error.
                     Select Case True
-                        Case TypeOf entity Is DirectoryService.Attribute
-                            Dim attribute As DirectoryService.Attribute = entity
+                        Case TypeOf entity Is Core.Attribute
+                            Dim attribute As Core.Attribute = entity
                             directoryServiceNodeAttribute = CreateDirectoryServiceAttributeNode(attribute, restriction.Scope, _directoryServices, _directoryServicesAttributes)
                             directoryServiceNode.<attributes>.First.Add(directoryServiceNodeAttribute)
-                        Case TypeOf entity Is DirectoryService.AttributeGroup
-                            Dim attributeGroup As DirectoryService.AttributeGroup = entity
+                        Case TypeOf entity Is Core.AttributeGroup
+                            Dim attributeGroup As Core.AttributeGroup = entity
                             For Each attribute In attributeGroup.Attributes.Values
                                 directoryServiceNodeAttribute = CreateDirectoryServiceAttributeNode(attribute, restriction.Scope, _directoryServices, _directoryServicesAttributes)
                                 directoryServiceNode.<attributes>.First.Add(directoryServiceNodeAttribute)
@@ -553,7 +553,7 @@ Namespace Publish.Xml
         ''' Builds one entry for the directoryServices setting. Sources not submitted to clients are
         ''' always written as activeDirectory with the default id, whatever their type.
         ''' </summary>
-        Private Function CreateDirectoryServiceSourceNode(source As IDirectoryServiceSource, attributes As HashSet(Of DirectoryService.Attribute)) As XElement
+        Private Function CreateDirectoryServiceSourceNode(source As IDirectoryServiceSource, attributes As HashSet(Of Core.Attribute)) As XElement
 
             Dim directoryServiceSourceNode As XElement
 
@@ -609,7 +609,7 @@ Namespace Publish.Xml
 
 
                                 Dim attributeNode As XElement = <attribute><%= attribute.AttributeName %></attribute>
-                                If attribute.Type <> DirectoryService.Attribute.AttributeType.None Then
+                                If attribute.Type <> Core.Attribute.AttributeType.Unknown Then
                                     attributeNode.SetAttributeValue("type", attribute.Type.ToString)
                                 End If
 
@@ -623,7 +623,7 @@ Namespace Publish.Xml
 
 
                                 Dim attributeNode As XElement = <attribute><%= attribute.AttributeName %></attribute>
-                                If attribute.Type <> DirectoryService.Attribute.AttributeType.None Then
+                                If attribute.Type <> Core.Attribute.AttributeType.Unknown Then
                                     attributeNode.SetAttributeValue("type", attribute.Type.ToString)
                                 End If
 
@@ -1024,7 +1024,7 @@ Namespace Publish.Xml
         ''' Builds the restriction node and records the attribute under its source id. The
         ''' directoryServices setting later publishes the attribute list for each source.
         ''' </summary>
-        Private Function CreateDirectoryServiceAttributeNode(attribute As DirectoryService.Attribute, scope As RestrictionScope, directoryServices As Dictionary(Of String, IDirectoryServiceSource), directoryServicesAttributes As Dictionary(Of String, HashSet(Of DirectoryService.Attribute))) As XElement
+        Private Function CreateDirectoryServiceAttributeNode(attribute As Core.Attribute, scope As RestrictionScope, directoryServices As Dictionary(Of String, IDirectoryServiceSource), directoryServicesAttributes As Dictionary(Of String, HashSet(Of Core.Attribute))) As XElement
 
             'Root-Element der Attribut node erstellen
             Dim attributeNode As XElement
@@ -1054,13 +1054,13 @@ Namespace Publish.Xml
             ' restriction.
             If Not directoryServices.ContainsKey(sourceID) Then
                 directoryServices.Add(sourceID, attribute.Source)
-                Dim attributes As New HashSet(Of DirectoryService.Attribute)
+                Dim attributes As New HashSet(Of Core.Attribute)
                 attributes.Add(attribute)
                 directoryServicesAttributes.Add(sourceID, attributes)
             Else
-                Dim directoryServiceAttributes As HashSet(Of DirectoryService.Attribute)
+                Dim directoryServiceAttributes As HashSet(Of Core.Attribute)
                 If Not directoryServicesAttributes.ContainsKey(sourceID) Then
-                    directoryServiceAttributes = New HashSet(Of DirectoryService.Attribute)
+                    directoryServiceAttributes = New HashSet(Of Core.Attribute)
                     directoryServicesAttributes.Add(sourceID, directoryServiceAttributes)
                 Else
                     directoryServiceAttributes = directoryServicesAttributes.Item(sourceID)
@@ -1073,12 +1073,12 @@ Namespace Publish.Xml
             Return attributeNode
 
         End Function
-        Private Function CreateAttributeValue(attribute As DirectoryService.Attribute) As XElement
+        Private Function CreateAttributeValue(attribute As Core.Attribute) As XElement
 
             Dim node As XElement = <value comparisonType=<%= attribute.ComparisonType.ToString %>></value>
 
             ' With no comparison or no value, only the comparisonType attribute is written.
-            If attribute.ComparisonType = ComparisonType.NotSet OrElse attribute.Value Is Nothing Then
+            If attribute.ComparisonType = AttributeComparisonType.Any OrElse attribute.Value Is Nothing Then
                 Return node
             End If
 

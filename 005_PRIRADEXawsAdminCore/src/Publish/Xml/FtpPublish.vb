@@ -295,7 +295,7 @@ Namespace Publish.Xml
         Private Sub WriteDefaultFile(xmlFile As XmlFileBase, encryptionOption As EncryptionOption)
             Using memoryStream As New MemoryStream()
                 Using writer As New StreamWriter(memoryStream, Encoding.UTF8)
-                    xmlFile.Save(writer, encryptionOption)
+                    xmlFile.Save(writer, encryptionOption, False)
                     ' The upload happens inside the writer's Using block because disposing a
                     ' StreamWriter also closes the MemoryStream under it.
                     UploadFile(_endpoint.Target, memoryStream)
@@ -318,6 +318,13 @@ Namespace Publish.Xml
                     UploadFile(_endpoint.Target, stream)
                 End Using
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' Uploads the whole content of the stream to url, creating missing folders on the way.
+        ''' </summary>
+        Private Sub UploadFile(url As Uri, content As Stream)
+            IWebClientPublish_CreateFile(url, content)
         End Sub
 
         Private Sub PublishWebClient(remarkGroupId As Guid)

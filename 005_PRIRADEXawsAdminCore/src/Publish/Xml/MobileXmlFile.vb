@@ -166,7 +166,7 @@ Namespace Publish.Xml
 
             Dim mySignature As Byte() = Nothing
             'Sign the XML that's about to be encoded
-            If encryptionOption <> EncryptionOption.NoEncryption Then
+            If encryptionOption <> EncryptionOption.None Then
                 ' The signature comes from the encryption step. Without encryption, Nothing is
                 ' passed on, and Nothing is also passed as the key name when there is no remark
                 ' group.

@@ -87,7 +87,7 @@ Friend Class StandaloneXmlFile
             ' Every option other than None takes the same path, because the option value itself is
             ' not passed on.
             If encryptionOption <> EncryptionOption.None Then
-                bytes = XmlSecurity.EncryptXml(doc, Nothing, False)
+                bytes = XmlSecurity.EncryptXml(doc, CStr(Nothing), False)
             End If
 
             Dim xmlString = XmlSecurity.GenerateSignedXmlString(doc, bytes)

@@ -252,6 +252,14 @@ Namespace Publish.Xml
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Uploads the whole content of the stream to url with a PUT, creating missing collections
+        ''' on the way.
+        ''' </summary>
+        Private Sub UploadFile(url As Uri, content As Stream)
+            Me.CreateFileImpl(url, content)
+        End Sub
+
         Private Sub PublishWebClient(remarkGroupId As Guid)
             Dim webClientPublish As New WebClientPublish(Me, remarkGroupId, Me._endpoint.Target)
             webClientPublish.Publish()

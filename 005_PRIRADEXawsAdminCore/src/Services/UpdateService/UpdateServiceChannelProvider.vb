@@ -70,7 +70,7 @@ Namespace Services.UpdateService
                                                       ' the Else branch.
                                                       If webResponse IsNot Nothing AndAlso webResponse.StatusCode = HttpStatusCode.ProxyAuthenticationRequired Then
                                                           _searching = False
-                                                          updateErrorCallback.Invoke(New UpdateErrorEventArgs(New UpdateException(UpdateException.ExMsg.ProxyAuthenticationRequired, "E2A0", ErrorSeverity.Eventlog, ex)))
+                                                          updateErrorCallback.Invoke(New UpdateErrorEventArgs(New UpdateException(UpdateException.ExMsg.ProxyAuthenticationRequired, "E2A0", ErrorSeverity.Normal, ex)))
                                                       Else
                                                           _searching = False
                                                           updateErrorCallback.Invoke(New UpdateErrorEventArgs(ex))
@@ -89,7 +89,7 @@ Namespace Services.UpdateService
         End Sub
 
         Private Shared Function GetChannel(username As String, password As String) As IUpdateService
-            Dim endpointAddress = New EndpointAddress("https://update.example/UpdateService.svc")
+            Dim endpointAddress = New EndpointAddress(ApplicationSettings.UpdateServiceUrl)
             ' A binding named BasicHttpBinding_IUpdateService in the exe config replaces the
             ' defaults, but the security mode is forced to Transport in both cases.
             Dim config = BindingsSection.GetSection(ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None))

@@ -345,7 +345,7 @@ Namespace Export.Remark.HTML
 
 			' Fails with MailTemplateNotFound and the last tried path when even the fallback is
 			' missing.
-			If Not IO.File.Exists(xslt) Then Throw New ExportException(ExportException.ExMsg.MailTemplateNotFound, "DC0C", PRIRADEX.Utils.ExceptionHandling.ErrorSeverity.Error, Nothing, New String() {xslt})
+			If Not IO.File.Exists(xslt) Then Throw New ExportException(ExportException.ExMsg.MailTemplateNotFound, "DC0C", PRIRADEX.Utils.ExceptionHandling.ErrorSeverity.Higher, Nothing, New String() {xslt})
 			xsltXml.Load(xslt)
 			Dim xslTransform As New XslCompiledTransform()
 			' The template is loaded and compiled on every export that misses the cache.

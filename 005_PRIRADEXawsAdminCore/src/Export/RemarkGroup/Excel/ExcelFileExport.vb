@@ -58,7 +58,7 @@ Public Class ExcelFileExport
                 ' is rethrown as ExcelNotInstalled.
                 objExcel = Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046")))
             Catch ex As Exception
-                Throw New ExcelException(ExcelException.ExMsg.ExcelNotInstalled, "67AF", Utils.ExceptionHandling.ErrorSeverity.Error, ex)
+                Throw New ExcelException(ExcelException.ExMsg.ExcelNotInstalled, "67AF", Utils.ExceptionHandling.ErrorSeverity.Higher, ex)
             End Try
             ' Excel stays hidden and does not redraw or hand control to a user while the sheet is
             ' built.
@@ -216,16 +216,16 @@ Public Class ExcelFileExport
                     SetCellValue(sheet, spalte, zeile, remark.Notice)
                     spalte += 1
                     ' Counts are shown only when a confirmation is required and an impact with
-                    ' BasicQuantityResults exists. Negative counts and all other cases are written
+                    ' RemarkImpact exists. Negative counts and all other cases are written
                     ' as "-", so an AffectedCount of -1 shows "-".
-                    Dim isConfirmation As Boolean = Not remark.RequiredConfirmation = RequiredConfirmation.no
+                    Dim isConfirmation As Boolean = Not remark.RequiredConfirmation = ConfirmationType.None
                     Dim impact As RemarkImpact = If(isConfirmation, Impacts.GetRemarkImpact(remark.RemarkGroup.ID, remark.Id), Nothing)
-                    isConfirmation = isConfirmation AndAlso impact IsNot Nothing AndAlso impact.BasicQuantityResults IsNot Nothing 'catch missing remark impact with message + notice (TFS bug 8351 error case 4)
-                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.BasicQuantityResults.AffectedCount >= 0, impact.BasicQuantityResults.AffectedCount.ToString(), "-"))
+                    isConfirmation = isConfirmation AndAlso impact IsNot Nothing AndAlso impact.RemarkImpact IsNot Nothing 'catch missing remark impact with message + notice (TFS bug 8351 error case 4)
+                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.RemarkImpact.AffectedCount >= 0, impact.RemarkImpact.AffectedCount.ToString(), "-"))
                     spalte += 1
-                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.BasicQuantityResults.DisplayedCount >= 0, impact.BasicQuantityResults.DisplayedCount.ToString(), "-"))
+                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.RemarkImpact.DisplayedCount >= 0, impact.RemarkImpact.DisplayedCount.ToString(), "-"))
                     spalte += 1
-                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.BasicQuantityResults.ReadCount >= 0, impact.BasicQuantityResults.ReadCount.ToString(), "-"))
+                    SetCellValue(sheet, spalte, zeile, If(isConfirmation AndAlso impact.RemarkImpact.ReadCount >= 0, impact.RemarkImpact.ReadCount.ToString(), "-"))
                     spalte += 1
                     SetCellValue(sheet, spalte, zeile, remark.CreatedBy)
                     spalte += 1

@@ -1,0 +1,237 @@
+Imports System.IO
+Imports PRIRADEX.aws.Admin.Core
+Imports PRIRADEX.aws.Admin.Core.Data
+Imports Xunit
+
+''' <summary>
+''' The data source through DataSource as the program opens it. The data source, its provider and
+''' the lists are process-wide singletons, so every program start runs in its own application
+''' domain; the domains of one process share the file locks as two programs would.
+''' </summary>
+Public Class DataSourceTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-data-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _domains As New List(Of AppDomain)
+
+    Private Function StartProgram() As DataSourceSession
+        Dim domain As AppDomain = AppDomain.CreateDomain("program" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
+        _domains.Add(domain)
+        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(DataSourceSession).Assembly.FullName, GetType(DataSourceSession).FullName), DataSourceSession)
+        session.SetDataFolder(_folder)
+        Return session
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each domain In _domains
+            Try
+                AppDomain.Unload(domain)
+            Catch
+            End Try
+        Next
+        Try
+            Directory.Delete(_folder, True)
+        Catch
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CreatedDataSourceKeepsRemarkGroupAndAddressGroupAcrossRestart()
+        Dim first = StartProgram()
+        Assert.Equal("unavailable;opened", first.Open(createIfMissing:=True, restoreIfCorrupt:=False))
+        Dim ids As String() = first.StoreSampleData()
+        first.Close()
+
+        Dim second = StartProgram()
+        Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+        Assert.Equal("Service desk: Mail server maintenance, Network outage; Head office", second.ReadBack(ids))
+    End Sub
+
+    <Fact>
+    Public Sub SecondAdminOpenReportsTheLockAndWhoHoldsIt()
+        Dim holder = StartProgram()
+        Assert.Equal("unavailable;opened", holder.Open(createIfMissing:=True, restoreIfCorrupt:=False))
+
+        Dim second = StartProgram()
+        Assert.Equal("locked by admin: " & Environment.UserName & "@" & Environment.MachineName, second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+
+        holder.Close()
+        Dim third = StartProgram()
+        Assert.Equal("opened", third.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+    End Sub
+
+    <Fact>
+    Public Sub CorruptDataFileIsReportedAndRestoredFromItsBackup()
+        Dim first = StartProgram()
+        first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
+        Dim ids As String() = first.StoreSampleData()
+        first.Close()
+        ' Every successful open keeps the file as it was loaded as the latest backup.
+        Dim second = StartProgram()
+        Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+        second.Close()
+
+        File.WriteAllText(Path.Combine(_folder, "Data.xml"), "<root version=""1.30.4""><remarkGroups>")
+
+        Dim third = StartProgram()
+        Assert.Equal("corrupt (backup available)", third.Open(createIfMissing:=False, restoreIfCorrupt:=True))
+        third.Close()
+
+        Dim fourth = StartProgram()
+        Assert.Equal("opened", fourth.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+        Assert.Equal("Service desk: Mail server maintenance, Network outage; Head office", fourth.ReadBack(ids))
+    End Sub
+
+
+    <Fact>
+    Public Sub EditOfRemarkChangedByAnotherProgramIsRefused()
+        Dim setup = StartProgram()
+        setup.Open(createIfMissing:=True, restoreIfCorrupt:=False)
+        Dim ids As String() = setup.StoreSampleData()
+        setup.Close()
+
+        ' Without admin mode each program locks the file only while it reads or writes.
+        Dim first = StartProgram()
+        Assert.Equal("opened", first.Open(createIfMissing:=False, restoreIfCorrupt:=False, isAdminMode:=False))
+        first.ReadBack(ids)
+        Dim second = StartProgram()
+        Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False, isAdminMode:=False))
+
+        Assert.Equal("stored", second.EditNotice(ids, "Network outage", "changed by the second program"))
+        Assert.Equal("DataItemChangedOutsideInstance", first.EditNotice(ids, "Network outage", "changed by the first program"))
+    End Sub
+
+    <Fact>
+    Public Sub OlderDataFileIsReportedAsObsolete()
+        Dim first = StartProgram()
+        first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
+        first.Close()
+
+        Dim dataFile As String = Path.Combine(_folder, "Data.xml")
+        Dim document As XDocument = XDocument.Load(dataFile)
+        document.Root.@version = "1.29"
+        document.Save(dataFile)
+
+        Dim second = StartProgram()
+        Assert.Equal("obsolete 1.29", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+    End Sub
+
+End Class
+
+''' <summary>
+''' One program start: opens the data source with the handlers the program passes and works on
+''' the lists.
+''' </summary>
+Public Class DataSourceSession
+    Inherits MarshalByRefObject
+
+    Private ReadOnly _events As New List(Of String)
+    Private _createIfMissing As Boolean
+    Private _restoreIfCorrupt As Boolean
+
+    Public Sub SetDataFolder(folder As String)
+        ApplicationSettings.TenantPath = folder
+    End Sub
+
+    ''' <summary>
+    ''' The handlers reported, then "opened" when Open succeeded.
+    ''' </summary>
+    Public Function Open(createIfMissing As Boolean, restoreIfCorrupt As Boolean, Optional isAdminMode As Boolean = True) As String
+        _createIfMissing = createIfMissing
+        _restoreIfCorrupt = restoreIfCorrupt
+
+        If DataSource.GetDataSource(Provider.ProviderType.Xml).Open(isAdminMode,
+                                                                    New DataSource.UnavailableDataSourceDelegate(AddressOf Unavailable),
+                                                                    New DataSource.LockedDataSourceDelegate(AddressOf Locked),
+                                                                    New DataSource.CorruptDataSourceDelegate(AddressOf Corrupt),
+                                                                    New DataSource.ObsoleteDataSourceDelegate(AddressOf Obsolete),
+                                                                    New DataSource.InaccessibleDataSourceDelegate(AddressOf Inaccessible),
+                                                                    Nothing) Then
+            _events.Add("opened")
+        End If
+
+        Return String.Join(";", _events)
+    End Function
+
+    Public Sub Close()
+        DataSource.Current.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Stores a remark group with two remarks and an address group; returns their ids.
+    ''' </summary>
+    Public Function StoreSampleData() As String()
+        Dim group As RemarkGroup = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
+        group.Name = "Service desk"
+        RemarkGroups.List.Add(group.ID, group)
+        RemarkGroups.List.Store()
+
+        For Each reason In {"Mail server maintenance", "Network outage"}
+            Dim remark As Remark = Remark.CreateRemark(Guid.NewGuid(), group)
+            remark.Reason.Default = reason
+            remark.Message.Default = reason & " details"
+            group.Remarks.Add(remark)
+        Next
+        group.Remarks.Store()
+
+        Dim addressGroup As AddressGroup = AddressGroup.CreateAddressGroup(Guid.NewGuid())
+        addressGroup.Name = "Head office"
+        AddressGroups.List.Add(addressGroup)
+        AddressGroups.List.Store()
+
+        Return {group.ID.ToString(), addressGroup.ID.ToString()}
+    End Function
+
+    Public Function ReadBack(ids As String()) As String
+        Dim group As RemarkGroup = RemarkGroups.List(New Guid(ids(0)))
+        Dim reasons = group.Remarks.Values.Select(Function(r) r.Reason.Default).OrderBy(Function(r) r)
+        Return $"{group.Name}: {String.Join(", ", reasons)}; {AddressGroups.List(New Guid(ids(1))).Name}"
+    End Function
+
+    ''' <summary>
+    ''' Changes the notice of the remark with that reason; returns "stored" or the message of the
+    ''' data source exception.
+    ''' </summary>
+    Public Function EditNotice(ids As String(), reason As String, notice As String) As String
+        Dim group As RemarkGroup = RemarkGroups.List(New Guid(ids(0)))
+        group.Remarks.Values.First(Function(r) r.Reason.Default = reason).Notice = notice
+        Try
+            group.Remarks.Store()
+            Return "stored"
+        Catch ex As Exceptions.DataSourceException
+            Return ex.MessageID.ToString()
+        End Try
+    End Function
+
+    Private Sub Unavailable(e As UnavailableDataSourceEventArgs)
+        _events.Add("unavailable")
+        If _createIfMissing Then
+            e.DataSource.Create()
+        Else
+            e.Cancel = True
+        End If
+    End Sub
+
+    Private Sub Locked(e As LockedDataSourceEventArgs)
+        If e.IsLockedByAdminProcess Then
+            _events.Add("locked by admin: " & String.Join(", ", e.LockingUsersInformation.Select(Function(u) u.UserName & "@" & u.MachineName)))
+        Else
+            _events.Add("locked by unknown process")
+        End If
+    End Sub
+
+    Private Sub Corrupt(e As CorruptDataSourceEventArgs)
+        _events.Add("corrupt" & If(e.IsBackupAvailable, " (backup available)", String.Empty))
+        If _restoreIfCorrupt AndAlso e.IsBackupAvailable Then e.DataSource.Restore(e.LatestBackup)
+    End Sub
+
+    Private Sub Obsolete(e As ObsoleteDataSourceEventArgs)
+        _events.Add("obsolete " & e.Version)
+        e.Cancel = True
+    End Sub
+
+    Private Sub Inaccessible(e As InaccessibleDataSourceEventArgs)
+        _events.Add("inaccessible")
+    End Sub
+
+End Class
