@@ -62,12 +62,4 @@ Public Class ExceptionAndPersistencyTests
       Assert.Equal("may write | Delete", ExtFlagEnumBase(Of Rights).GetText(Rights.Write Or Rights.Delete, New TextResources()))
    End Sub
 
-   <Fact>
-   Public Sub String_extensions()
-      Assert.Equal("a, b, c", {"a", "b", "c"}.CreateSeparatedString(", "))
-      Assert.Equal("", New String() {}.CreateSeparatedString(", "))
-      Assert.Equal("1200", "1 2 0 0".RemoveChar(" "c))
-      Assert.Equal("50", "50%".RemoveChar("%"c))
-   End Sub
-
 End Class

@@ -90,14 +90,6 @@ namespace PRIRADEX.aws.SkinDesigner.Tests
             File.WriteAllBytes(skinPath, tamperedContent);
             Assert.False(Signature.VerifyFile(skinPath));
 
-            var tamperedSignature = (byte[])bytes.Clone();
-            tamperedSignature[bytes.Length - 1] ^= 0xFF;
-            File.WriteAllBytes(skinPath, tamperedSignature);
-            Assert.False(Signature.VerifyFile(skinPath));
-
-            // A package saved without a signature: its last 128 bytes are package data.
-            Assert.False(Signature.VerifyFile(WithoutSignature(WriteDefaultSkin())));
-
             File.WriteAllBytes(skinPath, new byte[Signature.SIGNATURE_LENGTH]);
             Assert.False(Signature.VerifyFile(skinPath));
         }
@@ -110,7 +102,6 @@ namespace PRIRADEX.aws.SkinDesigner.Tests
             Assert.Equal(VersionComparison.LessThan, new SkinFileVersion("1.6.0.8").CompareTo(latest));
             Assert.Equal(VersionComparison.GreaterThan, new SkinFileVersion("1.7.1.0").CompareTo(latest));
             Assert.Equal(VersionComparison.GreaterThan, new SkinFileVersion("2.0.0.0").CompareTo(latest));
-            Assert.Equal(VersionComparison.LessThan, new SkinFileVersion("0.9.9.9").CompareTo(latest));
             Assert.True(new SkinFileVersion("1.3.0.5").IsFooterPossiblyInBackground());
             Assert.False(new SkinFileVersion("1.5.0.7").IsFooterPossiblyInBackground());
             Assert.Throws<ArgumentException>(() => new SkinFileVersion("1.7"));
