@@ -41,3 +41,15 @@ Public MustInherit Class CommandLineActionParameter
         Me.ActionType = actionType
     End Sub
 End Class
+
+''' <summary>
+''' The action a command-line request hands on to the user interface in FullUI mode.
+''' </summary>
+Public Enum CommandLineActionParameterType
+    CreateRemark
+    CreateMobileRemark
+    DisableRemarks
+    ResolveRemarks
+    Publish
+    ArchiveRemark
+End Enum

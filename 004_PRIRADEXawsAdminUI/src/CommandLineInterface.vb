@@ -486,6 +486,13 @@ Public Class CommandLineInterface
     End Sub
 
     ''' <summary>
+    ''' The number of decimal digits of a non-negative number, e.g. 15 gives 2.
+    ''' </summary>
+    Private Function GetLength(value As Integer) As Integer
+        Return Math.Abs(value).ToString(Globalization.CultureInfo.InvariantCulture).Length
+    End Function
+
+    ''' <summary>
     ''' Errors always go to the log and the console. The dialog appears only in the UI modes.
     ''' </summary>
     Private Sub LogError(ByVal ex As Exception, ByVal priradexId As String)
@@ -1809,9 +1816,9 @@ Public Class CommandLineInterface
                     publishedMobileRemarks.Add(publishedMobileRemark.Id, publishedMobileRemark)
                 End If
 
-                ' Only messages going to JSON endpoints feed the notification restrictions below.
+                ' Only messages going to default-format (full document) endpoints feed the notification restrictions below.
                 ' Other formats are published but never trigger a push.
-                If endpoint.Value.OutputFormat.Type = OutputFormat.Types.JSON Then
+                If endpoint.Value.OutputFormat.Type = OutputFormatType.Default Then
                     hasPublishToAnyMobileEndpoint = True
 
                     If Not publishedMobileRemarksWithFullDocument.ContainsKey(publishedMobileRemark.Id) Then

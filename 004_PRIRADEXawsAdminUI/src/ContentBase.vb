@@ -286,7 +286,7 @@ Class ContentBase
     ''' <summary>
     ''' InitializeOnce comes first so Showing handlers see an initialized, sized control.
     ''' </summary>
-    Public Sub SignalShowing()
+    Public Sub SignalShowing() Implements IContent.SignalShowing
         InitializeOnce()
         RaiseEvent Showing()
 

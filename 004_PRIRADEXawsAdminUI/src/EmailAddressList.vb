@@ -265,7 +265,7 @@ Friend Class EmailAddressList
                 Exit Sub
             End If
 
-            For Each id In _addressesToSelect
+            For Each id As Guid In _addressesToSelect
                 ' Ids whose entries vanished in the reload have no row and are dropped silently.
                 Dim rowToSelect = Me.dgvAddressList.TryGetRow(id)
                 If rowToSelect IsNot Nothing Then

@@ -36,7 +36,7 @@ Public Class EnhancedDataGridView
 
     Public Sub New()
         ' Theme mode applies only on Windows NT 6 or later with visual styles enabled.
-        If (Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version.Major >= 6 AndAlso Application.RenderWithVisualStyles) Then
+        If (Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version.Major >= 6 AndAlso System.Windows.Forms.Application.RenderWithVisualStyles) Then
             _themeMode = True
             MyBase.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
         Else

@@ -944,8 +944,8 @@ Friend Module ExtensionMethods
     ''' <returns>The caption text a <see cref="String"/>.</returns>
     <Extension>
     Public Function GetCaption(ByVal outputFormat As OutputFormatType) As String
-        ' Unknown shows the default output format caption. Other values show the enum name.
-        If outputFormat = OutputFormatType.Unknown Then
+        ' Default shows the default output format caption. Other values show the enum name.
+        If outputFormat = OutputFormatType.Default Then
             Return My.Resources.Endpoint_OutputFormat_Default
         Else
             Return outputFormat.ToString
@@ -1640,6 +1640,7 @@ Friend Module ExtensionMethods
     ''' list is cleared first, so a list view without that comparer leaves it empty. The list
     ''' must already exist.
     ''' </summary>
+    <Extension()>
     Public Sub SaveSortingSettings(ByVal listView As ListView, ByRef settings As List(Of ListViewSortingSettings))
 
         settings.Clear()
@@ -1883,10 +1884,10 @@ Friend Module ExtensionMethods
     Private Function GenerateCountString(ByVal relevantConfirmationType As ConfirmationType, ByVal confirmationType As ConfirmationType, ByVal impact As Impact) As String
 
         Dim result As String
-        ' A count whose type is not part of confirmationType, or whose type is Unknown, shows
+        ' A count whose type is not part of confirmationType, or whose type is None, shows
         ' the not-available indicator instead of a number. Example: with confirmationType
         ' Affected Or Displayed, Read shows the indicator.
-        If Not confirmationType.HasFlag(relevantConfirmationType) OrElse relevantConfirmationType = Core.ConfirmationType.Unknown Then
+        If Not confirmationType.HasFlag(relevantConfirmationType) OrElse relevantConfirmationType = Core.ConfirmationType.None Then
             result = My.Resources.RemarkList_Impact_NotAvailableIndicator
         Else
 
@@ -2016,5 +2017,16 @@ Friend Module ExtensionMethods
 #End Region
 
 #End Region
+
+    ''' <summary>
+    ''' The value stored under key, or Nothing when the key is absent (callers write
+    ''' dict.TryGetValue(key) and fall back with If(..., default)).
+    ''' </summary>
+    <Extension>
+    Public Function TryGetValue(Of TKey, TValue)(dictionary As IDictionary(Of TKey, TValue), key As TKey) As TValue
+        Dim value As TValue = Nothing
+        dictionary.TryGetValue(key, value)
+        Return value
+    End Function
 
 End Module

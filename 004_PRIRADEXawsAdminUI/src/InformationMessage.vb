@@ -33,7 +33,7 @@ Public Class InformationMessage
     ''' The enum's numeric value is the sort key, so Warning (0) sorts before
     ''' PendingMobileReadingConfirmationRefresh (5). Reordering the enum changes the display order.
     ''' </summary>
-    Public ReadOnly Property SortIndex() As Integer
+    Public ReadOnly Property SortIndex() As Integer Implements IInformationListBoxItem.SortIndex
         Get
             Return Me.Type
         End Get

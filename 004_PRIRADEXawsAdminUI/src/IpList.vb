@@ -753,7 +753,7 @@ Friend Class IpList
         '
         'refresh all updatable rows
         '
-        For Each id In rowsToUpdate
+        For Each id As Guid In rowsToUpdate
             If _addressGroups.ContainsKey(id) Then
                 Dim row = dgvAddressList.GetRow(id)
                 EditAddressGroupRow(row, _addressGroups(id))

@@ -53,7 +53,7 @@ Partial Friend Class MicrosoftTeamsList
 
 #Region "Event Handlers"
 
-    Public Event ItemChanged(sender As OptionBase) Implements IChangeableOptions.ItemChanged
+    Public Event ItemChanged(sender As Object) Implements IChangeableOptions.ItemChanged
 
 #End Region
 

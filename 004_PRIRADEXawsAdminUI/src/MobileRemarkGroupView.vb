@@ -27,7 +27,7 @@ Friend Class MobileRemarkGroupView
         Help
     End Enum
 
-    Public Event ItemChanged(ByVal [option] As OptionBase, ByVal item As Object) Implements IChangeableOptions.ItemChanged
+    Public Event ItemChanged(ByVal item As Object) Implements IChangeableOptions.ItemChanged
 
 #End Region
 

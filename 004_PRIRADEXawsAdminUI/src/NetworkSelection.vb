@@ -1,7 +1,7 @@
 Imports PRIRADEX.aws.Admin.Core
 Imports PRIRADEX.Utils
 
-<System.ComponentModel.DefaultEvent(NameOf(AddingItem))>
+<System.ComponentModel.DefaultEvent(NameOf(NetworkSelection.AddingItem))>
 Public Class NetworkSelection
 
     Public Event AddingItem(ByVal sender As Object, ByVal args As EventArgs)

@@ -54,26 +54,26 @@ Public Class RegistryValueInputContainer
     ''' </summary>
     Public Function GetComparisonValueInput(ByVal valueName As String, ByVal valueType As RegistryValueType, ByVal valueComparisonType As RegistryValueComparisonType) As RegistryComparisonValue
 
-        ' With IsNothing, the field content is ignored. For DWord and QWord, the If expression has
+        ' With Any, the field content is ignored. For DWord and QWord, the If expression has
         ' the numeric type, so Nothing arrives as 0, not as a null reference.
         Select Case valueType
             Case RegistryValueType.Binary
-                Return New RegistryComparisonValueBinary(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
+                Return New RegistryComparisonValueBinary(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
             Case RegistryValueType.DWord
-                Return New RegistryComparisonValueInteger(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueUInteger.Value), valueType, valueComparisonType)
+                Return New RegistryComparisonValueInteger(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueUInteger.Value), valueType, valueComparisonType)
             Case RegistryValueType.QWord
-                Return New RegistryComparisonValueLong(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueULong.Value), valueType, valueComparisonType)
+                Return New RegistryComparisonValueLong(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueULong.Value), valueType, valueComparisonType)
             Case RegistryValueType.String, RegistryValueType.ExpandableString
-                Return New RegistryComparisonValueString(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
+                Return New RegistryComparisonValueString(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
             Case RegistryValueType.MultiString
                 ' Environment.NewLine is CRLF on Windows, and StringSplitOptions.None keeps empty
                 ' lines. For example, "a", CRLF, CRLF, "b" gives three entries: "a", "", "b". An
                 ' empty field gives one empty entry.
-                Return New RegistryComparisonValueMultiLineString(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueString.Value.Split({Environment.NewLine}, StringSplitOptions.None)), valueType, valueComparisonType)
+                Return New RegistryComparisonValueMultiLineString(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueString.Value.Split({Environment.NewLine}, StringSplitOptions.None)), valueType, valueComparisonType)
             Case Else
                 ' Unknown types are built as binary from the string field, which matches the cast
                 ' in SetValue.
-                Return New RegistryComparisonValueBinary(valueName, If(valueComparisonType = RegistryValueComparisonType.IsNothing, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
+                Return New RegistryComparisonValueBinary(valueName, If(valueComparisonType = RegistryValueComparisonType.Any, Nothing, inputRegistryValueString.Value), valueType, valueComparisonType)
         End Select
 
 

@@ -55,7 +55,7 @@ Public Class RegistryValueInputString
 
     Private _isMultiline As Boolean = False
 
-    Public Property IsMultiline As Boolean Implements IRegistryValueInput(Of String).IsMultiline
+    Public Property IsMultiline As Boolean
         Get
             Return _isMultiline
         End Get

@@ -392,7 +392,7 @@ Friend Class RemarkGroupList
             remarkGroupIds.AddRange(_mobileRemarkGroups.Keys)
             ' ToList fixes the set of ids before RemoveRow changes the RowIdentifier collection
             ' that Except is reading from.
-            For Each id In dgvRemarkGroupsList.RowIdentifier.Except(remarkGroupIds).ToList
+            For Each id As Guid In dgvRemarkGroupsList.RowIdentifier.Except(remarkGroupIds).ToList
                 dgvRemarkGroupsList.RemoveRow(id)
             Next
         End If

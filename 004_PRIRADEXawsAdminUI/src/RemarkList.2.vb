@@ -163,14 +163,16 @@ Partial Friend Class RemarkList
                  Try
                    'archive all marked remarks
                    For Each remarkId As Guid In selectedRemarks
-                     CurrentRemarkList(remarkId).RemarkState = RemarkState.Archived
+                     _remarkGroup.ArchivedRemarks.Add(CurrentRemarkList(remarkId))
+                     CurrentRemarkList.Remove(remarkId)
                    Next
+                   _remarkGroup.ArchivedRemarks.Store()
                    CurrentRemarkList.Store()
                    Data.DataSource.Current.CommitTransaction()
                  Catch ex As Exception
-                   ' Rollback undoes only the store; the RemarkState values were already changed
-                   ' on the in-memory remarks, so the group is force-refreshed before the
-                   ' exception is rethrown to the outer handler.
+                   ' Rollback undoes only the store; the in-memory lists were already changed,
+                   ' so the group is force-refreshed before the exception is rethrown to the
+                   ' outer handler.
                    Data.DataSource.Current.RollbackTransaction()
                    _remarkGroup.ForceRefresh()
                    Throw
@@ -588,7 +590,7 @@ Partial Friend Class RemarkList
                        Dim remarkCopy As Remark = sourceItem.Copy(_remarkGroup, Nothing)
                        ' Makes the pasted Reason.Default unique within this list, because copy
                        ' and paste into the same group is allowed.
-                       remarkCopy.Reason.Default = ExtensionMethods.FindNextPossibleName(CurrentRemarkList, String.Format("{0}.{1}", "Reason", "Default"), remarkCopy.Reason.Default)
+                       remarkCopy.Reason.Default = Global.PRIRADEX.aws.Admin.Core.ExtensionMethods.FindNextPossibleName(CurrentRemarkList, String.Format("{0}.{1}", "Reason", "Default"), remarkCopy.Reason.Default)
                        ' The pasted copy takes the target group's confirmation setting, as
                        ' remarks created from templates do.
                        remarkCopy.RequiredConfirmation = _remarkGroup.RequiredConfirmation

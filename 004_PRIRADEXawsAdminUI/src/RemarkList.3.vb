@@ -183,12 +183,15 @@ Partial Friend Class RemarkList
                  For Each restoreRemarkId In deletedRemarkIds
                    Dim restoreRemark = CurrentRemarkList(restoreRemarkId)
 
-                   restoreRemark.Activate()
+                   ' Back into the group's remarks, without its removal or archival data.
+                   _remarkGroup.Remarks.Add(restoreRemark)
+                   CurrentRemarkList.Remove(restoreRemarkId)
+                   restoreRemark.ClearArchivalAndRemovalInformation()
                  Next
 
-                 ' One Store after all remarks are activated. If an Activate throws, Store is
-                 ' not reached.
+                 ' One Store of both lists after all remarks are moved.
                  CurrentRemarkList.Store()
+                 _remarkGroup.Remarks.Store()
 
                  If IsHandleCreated Then
                    BeginInvoke(New Action(Sub()
@@ -494,7 +497,7 @@ Partial Friend Class RemarkList
     Dim remarkId As Guid = DirectCast(dgvRemarks.SelectedRows(0).Cells(clmID.Name).Value, Guid)
     ' A copy is used so that clearing warnings, updates and the resolve message does not alter
     ' the listed remark.
-    Dim remark As Remark = CurrentRemarkList(remarkId).Copy(Nothing)
+    Dim remark As Remark = CurrentRemarkList(remarkId).Copy()
 
     'Remove unneccesary data for the preview
     remark.Warnings.Clear()

@@ -98,7 +98,7 @@ Public Class RemarkTemplateSelector
 
         ' Subfolders are built recursively in ascending name order. Each child attaches itself to
         ' its parent, so only the root comes back unattached for the caller to add.
-        For Each subTemplateFolder In templateFolder.TemplateFolders.SortedValues("Name", SortDirection.Ascending)
+        For Each subTemplateFolder In templateFolder.TemplateFolders.SortedValues("Name", SortDirection.ASC)
             CreateRemarkTemplateFolderNode(subTemplateFolder, node)
         Next
 

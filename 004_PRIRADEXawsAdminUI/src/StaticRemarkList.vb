@@ -114,7 +114,7 @@ Partial Friend Class StaticRemarkList
             Logger.Instance.Log(ex, "003F")
             ShowError(ex)
 
-            Common.ExceptionHandler.CheckExceptionSeverity(ex, False)
+            ExceptionHandler.CheckExceptionSeverity(ex, False)
 
             Return
         End If
@@ -439,7 +439,7 @@ Partial Friend Class StaticRemarkList
             ' Gives the copy a reason that is not yet used in the collection. The property path
             ' passed here is "Reason.Default".
             remark.Reason.Default = Global.PRIRADEX.aws.Admin.Core.ExtensionMethods.FindNextPossibleName(_staticRemarks,
-                                                                          $"{NameOf(StandaloneRemark.Reason)}.{NameOf(DefaultValue.Default)}",
+                                                                          $"{NameOf(StandaloneRemark.Reason)}.{NameOf(MultilingualString.Default)}",
                                                                           remark.Reason.Default)
 
             _staticRemarks.Add(remark.Id, remark)
@@ -545,7 +545,7 @@ Partial Friend Class StaticRemarkList
                 Return
             End If
 
-            For Each id In _remarksToSelect
+            For Each id As Guid In _remarksToSelect
                 Dim row = dgvRemarks.TryGetRow(id)
                 If row IsNot Nothing Then
                     row.Selected = True

@@ -246,4 +246,12 @@ Partial Public Class WatermarkTextBox
 
 #End Region
 
+    ''' <summary>
+    ''' The control before this one in its parent's tab order, or Nothing.
+    ''' </summary>
+    Private Shared Function GetPreviousControl(control As Control) As Control
+        If control.Parent Is Nothing Then Return Nothing
+        Return control.Parent.GetNextControl(control, False)
+    End Function
+
 End Class

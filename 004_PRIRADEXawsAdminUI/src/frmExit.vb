@@ -28,3 +28,12 @@ Public Class frmExit
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 End Class
+
+''' <summary>
+''' What the user chose in frmExit.
+''' </summary>
+Public Enum ActionResult
+    None
+    ExitApplication
+    ShowRemarkGroups
+End Enum

@@ -18,10 +18,4 @@ Partial Public Class frmExternalRecipientsContentSelector
         End Get
     End Property
 
-    ''' <summary>
-    ''' Auto-implemented, so it is False until a caller sets it. Being Public and writable, any
-    ''' caller can change it at any time.
-    ''' </summary>
-    Public Property ShowReloadedMessage As Boolean
-
 End Class

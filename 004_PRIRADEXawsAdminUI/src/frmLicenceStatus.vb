@@ -23,7 +23,7 @@ Public Class frmLicenceStatus
             newRow.CreateCells(dgvLicences)
 
             ' Any product other than DesktopClient is labelled as mobile clients.
-            newRow.Cells(clmLicenceType.Index).Value = If(licence.Key = ProductType.DesktopClient,
+            newRow.Cells(clmLicenceType.Index).Value = If(licence.Key = ProductType.DesktopClients,
                                                           My.Resources.DesktopClients,
                                                           My.Resources.MobileClients)
             Select Case licence.Value

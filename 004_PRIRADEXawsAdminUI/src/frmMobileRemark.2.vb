@@ -13,27 +13,15 @@ Partial Friend Class frmMobileRemark
 #Region "Fields"
     'Interaction between UI and Remark
 
-    'UI Elements
-    Private _cp As New PRIRADEX.Utils.UI.Forms.CalloutProvider(False)
-
-    ''' <summary>
-    ''' New remarks start with times in local time.
-    ''' </summary>
-    Private _currentTimeSpecification As TimeSpecification = Core.TimeSpecification.Local
+    ' _cp, _currentTimeSpecification, _clipboard and _currentTags are declared in frmMobileRemark.3.vb.
     Private _currentResolveMessageMessage As New MultilingualString
     Private _currentReason As New MultilingualString
     Private _currentMessage As New MultilingualString
     Private _editOptions As RemarkEditOptions = RemarkEditOptions.None
     ''' <summary>
-    ''' Field initializers run before the constructor body, so Main.MainForm must already exist when
-    ''' this dialog is created.
-    ''' </summary>
-    Private _clipboard As System.Windows.Forms.Clipboard = Main.MainForm.Clipboard
-    ''' <summary>
     ''' Gives a refresh of the impact estimate 5 seconds.
     ''' </summary>
     Private _impactRefreshTimeout As TimeSpan = TimeSpan.FromSeconds(5)
-    Private _currentTags As New Core.TagsCollection
 
     'used to selectively refresh impact only if service was started since last check
     Private _lastServiceCheck As Date = Date.MinValue

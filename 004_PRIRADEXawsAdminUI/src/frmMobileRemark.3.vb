@@ -808,12 +808,4 @@ Partial Friend Class frmMobileRemark
         e.Cancel = True
     End Sub
 
-#Region "Properties"
-
-    Friend ReadOnly Property PublishRequested As Boolean = False
-
-    Friend ReadOnly Property ImpactRefreshed As Boolean = False
-
-#End Region
-
 End Class

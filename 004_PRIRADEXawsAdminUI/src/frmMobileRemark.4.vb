@@ -613,8 +613,8 @@ Partial Friend Class frmMobileRemark
         End If
 
         ' Tags are added in the collection's enumeration order.
-        For Each tag In tagsCollection
-            AddTag(tag.Value.Content)
+        For Each remarkTag In tagsCollection
+            AddTag(remarkTag.Value.Content)
         Next
     End Sub
 

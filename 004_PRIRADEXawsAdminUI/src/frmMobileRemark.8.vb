@@ -257,7 +257,7 @@ Partial Friend Class frmMobileRemark
 				If Not result.Confirmed Then Return Nothing
 				' Without a group there is nothing to restore from, so a copy is saved
 				' instead.
-				If result.SaveMode.Value = frmSaveRemovedRemark.SaveOption.RestoreRemovedRemark AndAlso Not _remark.RemarkGroup Is Nothing Then
+				If result.SaveMode.Value = frmSaveRemovedRemark.SaveOption.RestoreAndUpdate AndAlso Not _remark.RemarkGroup Is Nothing Then
 					If _remark.RemarkGroup.RemovedRemarks.ContainsKey(_remark.Id) Then
 						_remark.RemarkGroup.RemovedRemarks.Remove(_remark.Id)
 						_remark.RemarkGroup.RemovedRemarks.Store()

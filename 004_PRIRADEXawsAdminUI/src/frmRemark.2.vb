@@ -99,7 +99,7 @@ Partial Friend Class frmRemark
          cmbRemarkContentType.Items.Add(item)
 
          ' Set the default selected item
-         If contentType = RemarkContentType.Normal Then
+         If contentType = RemarkContentType.Default Then
             cmbRemarkContentType.SelectedItem = item
          End If
       Next
@@ -119,7 +119,7 @@ Partial Friend Class frmRemark
          cmbResolveMessageContentType.Items.Add(item)
 
          ' Set the default selected item
-         If contentType = RemarkContentType.Normal Then
+         If contentType = ResolveMessageContentType.Default Then
             cmbResolveMessageContentType.SelectedItem = item
          End If
       Next
@@ -297,8 +297,8 @@ Partial Friend Class frmRemark
       End If
 
       ' Do not overwrite tags, but load new tags
-      For Each tag In _remark.Tags
-         AddTag(tag.Value.Content)
+      For Each remarkTag In _remark.Tags
+         AddTag(remarkTag.Value.Content)
       Next
 
       UpdateIncludeInWebOutput(_remark.IncludeInWebOutput)
@@ -532,9 +532,9 @@ Partial Friend Class frmRemark
          Me.flpTags.Controls.Add(addTagButton)
       End If
 
-      For Each tag In tagsCollection
+      For Each remarkTag In tagsCollection
          ' Do not overwrite tags, but load new tags
-         AddTag(tag.Value.Content)
+         AddTag(remarkTag.Value.Content)
       Next
    End Sub
 

@@ -167,7 +167,7 @@ Partial Class frmRemark
         CommitUiChangesToRemark(remark)
         ' Placeholders in the plain-text message are resolved against the notice's start and end
         ' times and this warning's own time.
-        row.Cells(clmWarningMessage.Index).Value = VariableResolver.Resolve(warning.Message.GetLocalization(culture).XmlToPlainText(True),
+        row.Cells(clmWarningMessage.Index).Value = VariableResolver.Resolve(Core.TextConverter.XmlToPlainText(warning.Message.GetLocalization(culture), True),
                                                                             dtpStartTime.Value,
                                                                             dtpEndTime.Value,
                                                                             GetRemarkCurrentEndTime(),
@@ -256,7 +256,7 @@ Partial Class frmRemark
                 items.Add(New Clipboard(Of ClipboardContext).Item(remark, DirectCast(row.Cells(clmWarning.Index).Value, Warning)))
             Next
 
-            _clipboard.AddItems(ClipboardContext.Warnings, items)
+            _clipboard.AddItems(ClipboardContext.Warnings, items, False)
 
             ' Enables the insert menu item now that the clipboard holds warnings.
             tmiWarningInsert.Enabled = True
@@ -460,7 +460,7 @@ Partial Class frmRemark
         row.Cells(clmStatusUpdatePresentationType.Index).ToolTipText = typeIcon.ToolTip
         row.Cells(clmStatusUpdatePresentationTypeValue.Index).Value = typeIcon.SortIndex
 
-        row.Cells(clmWarningMessage.Index).Value = VariableResolver.Resolve(statusUpdate.Message.GetLocalization(culture).XmlToPlainText(True),
+        row.Cells(clmWarningMessage.Index).Value = VariableResolver.Resolve(Core.TextConverter.XmlToPlainText(statusUpdate.Message.GetLocalization(culture), True),
                                                                             dtpStartTime.Value,
                                                                             dtpEndTime.Value,
                                                                             GetRemarkCurrentEndTime(),

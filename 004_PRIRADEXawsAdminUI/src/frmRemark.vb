@@ -49,7 +49,7 @@ Partial Friend Class frmRemark
     ''' ReadOnly, so this collection object is created once with the form; its contents can change
     ''' but the reference cannot.
     ''' </summary>
-    Private ReadOnly _directoryServiceObjectRestrictions As DirectoryServiceObjectRestrictionCollection
+    Private ReadOnly _directoryServiceObjectRestrictions As RestrictionCollection(Of Core.DirectoryService.Entity)
     ''' <summary>
     ''' Same rules as the network restrictions: fixed reference, Add throws on a Guid already
     ''' present, the indexer replaces.

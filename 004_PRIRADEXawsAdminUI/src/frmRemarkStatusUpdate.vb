@@ -215,7 +215,7 @@ Public Class frmRemarkStatusUpdate
 #Region "Instance methods"
 
     Private Sub SetupUI()
-        Me.Icon = Drawing.Icon.FromHandle(My.Resources.RemarkTypeUpdateSmall.GetHicon)
+        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.RemarkTypeUpdateSmall.GetHicon)
 
         Select Case _editMode
             Case EditMode.Create

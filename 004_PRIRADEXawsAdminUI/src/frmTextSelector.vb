@@ -579,7 +579,7 @@ Public Class frmTextSelector
         currentNode.Text = If(parentNode Is Nothing, My.Resources.frmMain_Navigation_NodeTemplates, templateFolder.Name)
         currentNode.Name = templateFolder.ID.ToString()
 
-        For Each subfolder As RemarkTemplateFolder In templateFolder.TemplateFolders.SortedValues("Name", SortDirection.Ascending)
+        For Each subfolder As RemarkTemplateFolder In templateFolder.TemplateFolders.SortedValues("Name", SortDirection.ASC)
             CreateRemarkTemplateFolderNode(subfolder, currentNode)
         Next
 
@@ -601,7 +601,7 @@ Public Class frmTextSelector
         remarkGroupsNode.Text = My.Resources.frmMain_Navigation_NodeRemarkGroups
         remarkGroupsNode.Name = ImageKeyRemarkGroups
 
-        For Each remarkGroup As RemarkGroup In RemarkGroups.List.SortedValues("Name", SortDirection.Ascending)
+        For Each remarkGroup As RemarkGroup In RemarkGroups.List.SortedValues("Name", SortDirection.ASC)
             Dim remarkGroupNode As New TreeNode()
             remarkGroupNode.Tag = remarkGroup
             remarkGroupNode.ImageKey = ImageKeyRemarkGroup
@@ -611,7 +611,7 @@ Public Class frmTextSelector
             remarkGroupsNode.Nodes.Add(remarkGroupNode)
         Next
 
-        For Each mobileRemarkGroup As MobileRemarkGroup In MobileRemarkGroups.List.SortedValues("Name", SortDirection.Ascending)
+        For Each mobileRemarkGroup As MobileRemarkGroup In MobileRemarkGroups.List.SortedValues("Name", SortDirection.ASC)
             Dim mobileRemarkGroupNode As New TreeNode()
             mobileRemarkGroupNode.Tag = mobileRemarkGroup
             mobileRemarkGroupNode.ImageKey = ImageKeyMobileRemarkGroup
@@ -1048,7 +1048,7 @@ Public Class frmTextSelector
 
         ' Results come in this order: desktop groups by name, mobile groups by name, then
         ' templates grouped by folder path.
-        For Each remarkGroup In RemarkGroups.List.SortedValues("Name", SortDirection.Ascending)
+        For Each remarkGroup In RemarkGroups.List.SortedValues("Name", SortDirection.ASC)
             For Each remark In remarkGroup.Remarks.Values
                 If remark.MatchesSearch(pattern) Then
                     dgvTextSources.AddRow(remark.Id, CreateRemarkRow(remark))
@@ -1056,7 +1056,7 @@ Public Class frmTextSelector
             Next
         Next
 
-        For Each remarkGroup In MobileRemarkGroups.List.SortedValues("Name", SortDirection.Ascending)
+        For Each remarkGroup In MobileRemarkGroups.List.SortedValues("Name", SortDirection.ASC)
             For Each remark In remarkGroup.Remarks.Values
                 If remark.MatchesSearch(pattern) Then
                     dgvTextSources.AddRow(remark.Id, CreateMobileRemarkRow(remark))

@@ -14,7 +14,9 @@ Public Class ModuleInitializer
         'Check for Satellite-Assemblies
 
         Dim resourceName As String
-        If (Not assemblyName.CultureInfo.IsNeutralCulture) Then
+        ' Only an assembly without a culture is a main assembly; every satellite (neutral "de" or
+        ' specific "de-DE") is looked up under its language.
+        If (assemblyName.CultureInfo Is Nothing OrElse String.IsNullOrEmpty(assemblyName.CultureInfo.Name)) Then
             resourceName = String.Format("{0}.dll", assemblyName.Name)
         Else
             resourceName = String.Format("{0}.{1}.dll", assemblyName.Name, assemblyName.CultureInfo.TwoLetterISOLanguageName)

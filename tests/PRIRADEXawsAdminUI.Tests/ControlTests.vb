@@ -1,0 +1,86 @@
+Imports PRIRADEX.aws.Admin.UI
+Imports Xunit
+
+''' <summary>
+''' The search box that filters every list, and the tab control of the message editors whose
+''' optional tabs are hidden and shown again.
+''' </summary>
+Public Class ControlTests
+
+    <Fact>
+    Public Sub SearchBoxRunsOnEnterAndAFilterAlsoOnClearing()
+        Using box As New SearchBox With {.IsFilter = True}
+            Dim executed = 0
+            Dim cleared = 0
+            AddHandler box.Executed, Sub() executed += 1
+            AddHandler box.Cleared, Sub() cleared += 1
+
+            box.Text = "mail"
+            box.PerformSearch()
+            Assert.Equal(1, executed)
+
+            ' Clearing a filter shows every row again.
+            box.Text = String.Empty
+            Assert.Equal(2, executed)
+            Assert.Equal(1, cleared)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchBoxIgnoresAnEmptySearchUnlessAllowed()
+        Using box As New SearchBox
+            Dim executed = 0
+            AddHandler box.Executed, Sub() executed += 1
+
+            box.PerformSearch()
+            Assert.Equal(0, executed)
+
+            box.AllowEmptySearch = True
+            box.PerformSearch()
+            Assert.Equal(1, executed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HiddenTabReturnsToItsDesignedPlaceAndTheAddButtonFollows()
+        Using form As New Windows.Forms.Form, tabs As New CustomTabControl With {.ShowAddButtonIfNotAllTabsAreVisible = True}
+            Dim common As New Windows.Forms.TabPage("Common") With {.Name = "tabCommon"}
+            Dim warning As New Windows.Forms.TabPage("Warning") With {.Name = "tabWarning"}
+            Dim restrictions As New Windows.Forms.TabPage("Restrictions") With {.Name = "tabRestrictions"}
+            tabs.TabPages.AddRange({common, warning, restrictions})
+            form.Controls.Add(tabs)
+            form.Show()
+
+            tabs.HideTab(warning)
+            Assert.False(tabs.IsTabVisible(warning))
+            Assert.True(tabs.IsAddButtonVisible)
+
+            tabs.ShowTab(warning)
+            Assert.Equal({"tabCommon", "tabWarning", "tabRestrictions"}, tabs.TabPages.Cast(Of Windows.Forms.TabPage).Select(Function(t) t.Name).ToArray())
+            Assert.False(tabs.IsAddButtonVisible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingATabIsCancelledByItsHandlerAndRefusedWithoutCloser()
+        Using form As New Windows.Forms.Form, tabs As New CustomTabControl
+            tabs.DisplayStyleProvider.ShowTabCloser = True
+            tabs.DisplayStyleProvider.TabPagesWithoutCloser = {"tabCommon"}
+            Dim common As New Windows.Forms.TabPage("Common") With {.Name = "tabCommon"}
+            Dim warning As New Windows.Forms.TabPage("Warning") With {.Name = "tabWarning"}
+            tabs.TabPages.AddRange({common, warning})
+            form.Controls.Add(tabs)
+            form.Show()
+
+            Assert.False(tabs.CanTabBeClosed(0))
+            Dim cancel = True
+            AddHandler tabs.TabClosing, Sub(sender, e) e.Cancel = cancel
+            tabs.CloseTab(1)
+            Assert.True(tabs.IsTabVisible(warning))
+
+            cancel = False
+            tabs.CloseTab(1)
+            Assert.False(tabs.IsTabVisible(warning))
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,107 @@
+Imports System.IO
+Imports PRIRADEX.aws.Admin.Core
+Imports PRIRADEX.aws.Admin.Core.Security
+Imports Xunit
+
+''' <summary>
+''' The start of aws Admin as Main runs it: licences and data source. The data source is a
+''' process-wide singleton, so every start runs in its own application domain; the domains of one
+''' process share the file locks as two programs would.
+''' </summary>
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-start-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _domains As New List(Of AppDomain)
+
+    Private Function StartProgram() As StartSession
+        Dim domain As AppDomain = AppDomain.CreateDomain("start" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
+        _domains.Add(domain)
+        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(StartSession).Assembly.FullName, GetType(StartSession).FullName), StartSession)
+        session.SetDataFolder(_folder)
+        Return session
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each domain In _domains
+            Try
+                AppDomain.Unload(domain)
+            Catch
+            End Try
+        Next
+        Try
+            Directory.Delete(_folder, True)
+        Catch
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FreshStartCreatesTheDataSourceAndRunsOnTheDemoLicence()
+        Dim session = StartProgram()
+
+        Assert.Equal("demo licence;opened", session.Start())
+        Assert.True(File.Exists(Path.Combine(_folder, "Data.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartWhileTheFirstHoldsTheLockReportsTheLock()
+        Dim first = StartProgram()
+        Assert.Equal("demo licence;opened", first.Start())
+
+        Dim second = StartProgram()
+        Dim result = second.Start()
+
+        Assert.StartsWith("demo licence;frmDataSourceLocked", result)
+        Assert.Contains(Environment.UserName, result)
+        Assert.DoesNotContain("opened", result)
+    End Sub
+End Class
+
+''' <summary>
+''' One program start in admin mode: loads the licences as Main does and opens the data source
+''' through Main's handlers. A dialog the start shows is recorded (type and texts) and closed.
+''' </summary>
+Public Class StartSession
+    Inherits MarshalByRefObject
+
+    Public Sub SetDataFolder(folder As String)
+        ApplicationSettings.TenantPath = folder
+        ApplicationSettings.IsAdminModeEnabled = True
+    End Sub
+
+    Public Function Start() As String
+        Dim events As New List(Of String)
+
+        LicenceLoader.LoadDesktopClientsLicence()
+        LicenceLoader.LoadMobileClientsLicence()
+        If Licence.GetLicence(Licence.ProductType.DesktopClients).IsDemoLicence Then events.Add("demo licence")
+
+        Dim dialogs As New List(Of String)
+        Dim watcher As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler watcher.Tick, Sub()
+                                     For Each form As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                         dialogs.Add(form.GetType().Name & ":" & String.Join(" ", GetTexts(form)))
+                                         form.Close()
+                                     Next
+                                 End Sub
+        watcher.Start()
+        Try
+            Dim isOpen = PRIRADEX.aws.Admin.UI.Main.OpenDataSource(Nothing)
+            events.AddRange(dialogs)
+            If isOpen Then events.Add("opened")
+        Finally
+            watcher.Stop()
+        End Try
+
+        Return String.Join(";", events)
+    End Function
+
+    Private Shared Iterator Function GetTexts(control As Windows.Forms.Control) As IEnumerable(Of String)
+        For Each child As Windows.Forms.Control In control.Controls
+            If Not String.IsNullOrEmpty(child.Text) Then Yield child.Text
+            For Each text In GetTexts(child)
+                Yield text
+            Next
+        Next
+    End Function
+End Class
