@@ -58,6 +58,18 @@ Public Class ApplicationGroup
     End Get
   End Property
 
+  Public ReadOnly Property HasApplicationWithBlockedProcessTermination As Boolean
+    Get
+      Return _applications.Values.Any(Function(a) a.BlockProcessTermination)
+    End Get
+  End Property
+
+  Public ReadOnly Property IsEmpty As Boolean
+    Get
+      Return _applications.Count = 0
+    End Get
+  End Property
+
   Private Sub New(id As Guid)
     _id = id
     _name = String.Empty

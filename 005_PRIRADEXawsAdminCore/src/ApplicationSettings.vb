@@ -111,6 +111,23 @@ Public Class ApplicationSettings
     End Function
 
     ''' <summary>
+    ''' Google OAuth 2.0 token address for the Firebase service-account token (appSetting
+    ''' GoogleOAuthTokenUrl); also the audience of the signed assertion.
+    ''' </summary>
+    Public Shared ReadOnly Property GoogleOAuthTokenUrl As Uri
+        Get
+            If _googleOAuthTokenUrl Is Nothing Then _googleOAuthTokenUrl = InitializeGoogleOAuthTokenUrl()
+            Return _googleOAuthTokenUrl
+        End Get
+    End Property
+    Private Shared _googleOAuthTokenUrl As Uri = Nothing
+    Private Shared Function InitializeGoogleOAuthTokenUrl() As Uri
+        Dim url As String = ConfigurationManager.AppSettings("GoogleOAuthTokenUrl")
+        If String.IsNullOrEmpty(url) Then url = "https://oauth2.googleapis.com/token"
+        Return New Uri(url)
+    End Function
+
+    ''' <summary>
     ''' A fixed value that is not read from the configuration.
     ''' </summary>
     Public Shared ReadOnly Property ReadingConfirmationOffsetInDays As Integer = 1
@@ -304,11 +321,15 @@ Public Class ApplicationSettings
     Private Shared Function InitializeMicrosoftGraphUrl() As Uri
         ' Keep the trailing slash: a relative path resolved against this base would otherwise
         ' replace the "v1.0" segment.
-        Return New Uri("https://graph.microsoft.com/v1.0/")
+        Dim url As String = ConfigurationManager.AppSettings("MicrosoftGraphUrl")
+        If String.IsNullOrEmpty(url) Then url = "https://graph.microsoft.com/v1.0/"
+        Return New Uri(url)
     End Function
 
     Private Shared Function InitializeMicrosoftOnlineLoginUrl() As Uri
-        Return New Uri("https://login.microsoftonline.com/")
+        Dim url As String = ConfigurationManager.AppSettings("MicrosoftOnlineLoginUrl")
+        If String.IsNullOrEmpty(url) Then url = "https://login.microsoftonline.com/"
+        Return New Uri(url)
     End Function
 
     Private Shared Function InitializeUserAgent() As String

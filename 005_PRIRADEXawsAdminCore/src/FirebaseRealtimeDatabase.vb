@@ -84,7 +84,7 @@ Public Class FirebaseRealtimeDatabase
 		' Expiration Time
 		Dim expirationTime As DateTimeOffset = currentTime.AddSeconds(expireInSeconds)
 
-		Dim jwtBody As JObject = JObject.FromObject(New With {.iss = serviceAccount.Email, .[sub] = serviceAccount.Email, .scope = "https://www.googleapis.com/auth/userinfo.email" & " " & "https://www.googleapis.com/auth/firebase.database", .aud = "https://oauth2.googleapis.com/token", .exp = expirationTime.ToUnixTimeSeconds(), .iat = currentTime.ToUnixTimeSeconds()})
+		Dim jwtBody As JObject = JObject.FromObject(New With {.iss = serviceAccount.Email, .[sub] = serviceAccount.Email, .scope = "https://www.googleapis.com/auth/userinfo.email" & " " & "https://www.googleapis.com/auth/firebase.database", .aud = ApplicationSettings.GoogleOAuthTokenUrl.ToString(), .exp = expirationTime.ToUnixTimeSeconds(), .iat = currentTime.ToUnixTimeSeconds()})
 
 		Dim jwtHeader64 As String = Base64Url.Encode(Encoding.UTF8.GetBytes(jwtHeader.ToString()))
 
@@ -106,14 +106,14 @@ Public Class FirebaseRealtimeDatabase
 		' *** /GET JWT ***
 
 		' Get OAuth 2.0 Access Token
-		Dim client As New RestClient("https://oauth2.googleapis.com") With
+		Dim client As New RestClient(ApplicationSettings.GoogleOAuthTokenUrl) With
 		{
 			.UserAgent = ApplicationSettings.UserAgent
 		}
 
 		SetupProxy(client)
 
-		Dim request As New RestRequest("token", Method.[POST])
+		Dim request As New RestRequest(Method.[POST])
 		request.AddHeader("Accept", "application/json")
 		request.AddHeader("Content-Type", "application/x-www-form-urlencoded")
 		request.AddParameter("grant_type", "urn:ietf:params:oauth:grant-type:jwt-bearer", ParameterType.GetOrPost)

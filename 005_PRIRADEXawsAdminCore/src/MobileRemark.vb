@@ -1052,7 +1052,12 @@ Public Class MobileRemark
             Return StartTime
         End If
     End Function
+    ''' <summary>Whether the remark is shown at the given time: from StartTime until CurrentEndTime.</summary>
+    Public Function IsActive(time As Date) As Boolean
+        Return StartTime <= time AndAlso time < CurrentEndTime
+    End Function
     Public Function UpdateImpact(newRemarkImpact As RemarkImpact) As Boolean Implements IReadingConfirmationRemark.UpdateImpact
+
         Dim impactDetailsUpdated As Boolean = False
         ' _remarkGroup must not be Nothing here. The returned flag is whatever
         ' Impacts.UpdateImpact leaves in impactDetailsUpdated, which starts as False.

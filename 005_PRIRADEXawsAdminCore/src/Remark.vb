@@ -551,6 +551,11 @@ Public Class Remark
         End Get
     End Property
 
+    ''' <summary>
+    ''' The fragments of this message sent by e-mail (frmEmailContentSelector).
+    ''' </summary>
+    Public ReadOnly Property ExportedEmailFragments As New ExportedRemarkFragmentCollection
+
     Public Property ContentType As RemarkContentType
         Get
             Return _contentType

@@ -62,7 +62,15 @@ Public Class Warning
 		Return New Warning(_id, _time, _presentationType, DirectCast(_message.Clone(), MultilingualString), _creationDate, _modificationDate)
 	End Function
 
+	''' <summary>Gets the impact recorded for this warning in the remark's impact, else the default impact.</summary>
+	Public Function GetImpact(remark As IReadingConfirmationRemark) As Impact
+		Dim result As Impact = Nothing
+		If remark.Impact IsNot Nothing Then remark.Impact.WarningImpacts.TryGetValue(ID, result)
+		Return If(result, Impact.CreateDefaultImpact())
+	End Function
+
 	Public Function Copy() As Warning
+
 		' Gets a fresh id, and its creation and modification dates are taken from the current
 		' time.
 		Return New Warning(Guid.NewGuid, _time, _presentationType, DirectCast(_message.Clone(), MultilingualString))

@@ -3,6 +3,7 @@ Imports PRIRADEX.aws.Admin.Core
 Imports PRIRADEX.aws.Admin.Core.Data
 Imports PRIRADEX.aws.Admin.Core.Endpoints
 Imports PRIRADEX.aws.Admin.Core.Security
+Imports Newtonsoft.Json.Linq
 Imports Xunit
 
 ''' <summary>
@@ -15,8 +16,17 @@ Public Class PublishTests
     Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-publish-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _domains As New List(Of AppDomain)
 
-    Private Function StartProgram() As PublishSession
-        Dim domain As AppDomain = AppDomain.CreateDomain("publish" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Private Function StartProgram(Optional appSettings As Dictionary(Of String, String) = Nothing) As PublishSession
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        If appSettings IsNot Nothing Then
+            ' The program reads its service addresses from the appSettings of its configuration file.
+            Dim config = XDocument.Load(setup.ConfigurationFile)
+            config.Root.Add(<appSettings><%= From s In appSettings Select <add key=<%= s.Key %> value=<%= s.Value %>/> %></appSettings>)
+            setup.ConfigurationFile = Path.Combine(_folder, "program" & _domains.Count & ".config")
+            Directory.CreateDirectory(_folder)
+            config.Save(setup.ConfigurationFile)
+        End If
+        Dim domain As AppDomain = AppDomain.CreateDomain("publish" & _domains.Count, Nothing, setup)
         _domains.Add(domain)
         Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(PublishSession).Assembly.FullName, GetType(PublishSession).FullName), PublishSession)
         session.Open(Path.Combine(_folder, "data"))
@@ -99,6 +109,107 @@ Public Class PublishTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FileEndpoint_WebOutput_WritesWebClientAndRemarksScript()
+        Dim folder = Path.Combine(_folder, "web")
+        Dim program = StartProgram()
+        program.CreateWebFileGroup(Path.Combine(folder, "servicedesk.js"), {"Mail server maintenance", "Network outage"})
+
+        program.Publish()
+
+        Dim index = File.ReadAllText(Path.Combine(folder, "index.html"))
+        Assert.Contains("src=""servicedesk.js?", index)
+        Assert.Contains("<meta name=""priradex-aws-webclient-version""", index)
+        Assert.True(File.Exists(Path.Combine(folder, "PRIRADEX.aws.WebClient", "webclient.js")))
+        ' The script runs as the web client loads it and hands over the group with its remarks.
+        Dim reasons = RunNode("global.window = global; eval(require('fs').readFileSync(process.argv[1], 'utf8'));" &
+                              "console.log(priradexAws.remarkGroups[0].remarks.map(function (r) { return r.reason['default'] + '|' + r.message['default'] + '|' + (r.startTime < r.endTime); }).join('\n'));",
+                              Path.Combine(folder, "servicedesk.js"))
+        Assert.Equal({"Mail server maintenance|Please save your work.|true", "Network outage|Please save your work.|true"}, reasons.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+        Assert.True(program.AreRemarksPublished())
+    End Sub
+
+    <Fact>
+    Public Sub AzureBlobStorageEndpoint_UploadsEncryptedGroupToTheContainer()
+        Using server As New AzuriteServer(Path.Combine(_folder, "azurite"))
+            Dim program = StartProgram()
+            program.CreateAzureGroup(server.ContainerUrl, "servicedesk.xml", server.SasToken)
+
+            program.Publish()
+
+            Dim uploaded = New Net.WebClient().DownloadString(server.ContainerUrl & "/servicedesk.xml?" & server.SasToken)
+            Assert.DoesNotContain("Network outage", uploaded)
+            Assert.Equal({"Mail server maintenance", "Network outage"}, program.DecryptRemarks(uploaded))
+            Assert.True(program.AreRemarksPublished())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MongoDbAtlasEndpoint_StoresEncryptedGroupAsDocument()
+        Using server As New PublishStandIn("MongoDbAtlasDataApi/data_api.py", "admin-key")
+            Dim program = StartProgram()
+            program.CreateMongoDbAtlasGroup(server.Url & "data/v1", "admin-key")
+
+            program.Publish()
+
+            Dim request = New JObject From {{"dataSource", "Cluster0"}, {"database", "aws"}, {"collection", "Data"}, {"filter", New JObject From {{"_id", program.GroupId.ToString()}}}}
+            Dim client As New Net.WebClient()
+            client.Headers.Add("api-key", "admin-key")
+            client.Headers.Add("Content-Type", "application/json")
+            Dim found = JObject.Parse(client.UploadString(server.Url & "data/v1/action/findOne", request.ToString()))
+            Dim stored = Text.Encoding.UTF8.GetString(Convert.FromBase64String(found("document")("remarks").ToString()))
+            Assert.Equal({"Mail server maintenance", "Network outage"}, program.DecryptRemarks(stored))
+            Assert.True(program.AreRemarksPublished())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FirebaseRealtimeDatabaseEndpoint_StoresEncryptedGroupWithServiceAccountToken()
+        Using server As New PublishStandIn("FirebaseRealtimeDatabase/firebase.py")
+            Dim program = StartProgram(New Dictionary(Of String, String) From {{"GoogleOAuthTokenUrl", server.Url & "token"}})
+            program.CreateFirebaseGroup(server.Url, "publisher@project.iam.gserviceaccount.example", CreatePkcs8Key())
+
+            Try
+                program.Publish()
+            Catch ex As NotImplementedException When Type.GetType("Mono.Runtime") IsNot Nothing
+                ' Mono does not implement the CNG key import (CngKey.Import) that signs the token
+                ' request, so the publication stops before anything is sent or marked.
+                Assert.False(program.AreRemarksPublished())
+                Return
+            End Try
+
+            Dim client As New Net.WebClient()
+            client.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
+            Dim claims = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("{""aud"":""" & server.Url & "token"",""exp"":4102444800}")).TrimEnd("="c).Replace("+"c, "-"c).Replace("/"c, "_"c)
+            Dim token = JObject.Parse(client.UploadString(server.Url & "token", "grant_type=urn%3Aietf%3Aparams%3Aoauth%3Agrant-type%3Ajwt-bearer&assertion=e30." & claims & ".x"))("access_token").ToString()
+            Dim stored = JToken.Parse(New Net.WebClient().DownloadString(server.Url & "_.json?access_token=" & token)).ToString()
+            Assert.Equal({"Mail server maintenance", "Network outage"}, program.DecryptRemarks(stored))
+            Assert.True(program.AreRemarksPublished())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A new RSA key as Base64 PKCS#8 without PEM lines, the form of a service account's private key.
+    ''' </summary>
+    Private Function CreatePkcs8Key() As String
+        Dim keyFile = Path.Combine(_folder, "service-account.key")
+        Directory.CreateDirectory(_folder)
+        Using openssl = Process.Start(New ProcessStartInfo("openssl", "genpkey -algorithm RSA -pkeyopt rsa_keygen_bits:2048 -outform DER -out """ & keyFile & """") With {.UseShellExecute = False})
+            openssl.WaitForExit()
+        End Using
+        Return Convert.ToBase64String(File.ReadAllBytes(keyFile))
+    End Function
+
+    Private Shared Function RunNode(script As String, argument As String) As String
+        Dim start As New ProcessStartInfo("node", "-e """ & script.Replace("""", "\""") & """ """ & argument & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using node = Process.Start(start)
+            Dim output = node.StandardOutput.ReadToEnd()
+            node.WaitForExit()
+            Assert.Equal(0, node.ExitCode)
+            Return output
+        End Using
+    End Function
+
 End Class
 
 ''' <summary>
@@ -110,6 +221,7 @@ Public Class PublishSession
 
     Private _group As RemarkGroup
     Private _endpoint As PublishEndpoint
+    Private ReadOnly _sharedKey As New SecureString(Encryption.GenerateAesKeyBase64Encoded())
 
     Public Sub Open(folder As String)
         ApplicationSettings.TenantPath = folder
@@ -144,7 +256,64 @@ Public Class PublishSession
         CreateGroup(endpoint, reasons)
     End Sub
 
+    Public Sub CreateWebFileGroup(target As String, reasons As String())
+        Dim endpoint = FileEndpoint.CreateFileEndpoint(Guid.NewGuid())
+        endpoint.Path = target
+        endpoint.PublishMethod = FileEndpoint.FilePublishMethod.DeleteCreate
+        endpoint.OutputFormat = New OutputFormatWeb(True)
+        CreateGroup(endpoint, reasons)
+    End Sub
+
+    Public Sub CreateAzureGroup(containerUrl As String, fileName As String, sasToken As String)
+        Dim endpoint = AzureBlobStorageEndpoint.CreateAzureBlobStorageEndpoint(Guid.NewGuid(), _sharedKey)
+        endpoint.AzureStorageContainerUrl = New Uri(containerUrl)
+        endpoint.RemarksFileName = fileName
+        endpoint.AdminSasToken = New SecureString(sasToken)
+        endpoint.ClientSasToken = New SecureString(sasToken)
+        endpoint.OutputFormat = New OutputFormatDefault(EncryptionOption.EncryptWithSharedKey)
+        CreateGroup(endpoint, {"Mail server maintenance", "Network outage"})
+    End Sub
+
+    Public Sub CreateMongoDbAtlasGroup(dataApiUrl As String, apiKey As String)
+        Dim endpoint = MongoDbAtlasEndpoint.CreateMongoDbAtlasEndpoint(Guid.NewGuid(), _sharedKey)
+        endpoint.DataApiUrl = New Uri(dataApiUrl)
+        endpoint.DataSource = "Cluster0"
+        endpoint.DatabaseName = "aws"
+        endpoint.AdminApiKey = New SecureString(apiKey)
+        endpoint.ClientApiKey = New SecureString(apiKey)
+        endpoint.OutputFormat = New OutputFormatDefault(EncryptionOption.EncryptWithSharedKey)
+        CreateGroup(endpoint, {"Mail server maintenance", "Network outage"})
+    End Sub
+
+    Public Sub CreateFirebaseGroup(databaseUrl As String, email As String, privateKey As String)
+        Dim endpoint = FirebaseRealtimeDatabaseEndpoint.CreateFirebaseRealtimeDatabaseEndpoint(Guid.NewGuid(), _sharedKey)
+        endpoint.Target = New Uri(databaseUrl)
+        endpoint.ServiceAccount = FirebaseServiceAccount.Create(email, privateKey)
+        endpoint.OutputFormat = New OutputFormatDefault(EncryptionOption.EncryptWithSharedKey)
+        CreateGroup(endpoint, {"Mail server maintenance", "Network outage"})
+    End Sub
+
+    Public ReadOnly Property GroupId As Guid
+        Get
+            Return _group.ID
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Checks the signature of a published file, decrypts it with the endpoint's shared key and
+    ''' returns the default reasons of its remarks.
+    ''' </summary>
+    Public Function DecryptRemarks(published As String) As String()
+        XmlSecurity.VerifyXml(published, _group)
+        Dim document = XDocument.Parse(published, LoadOptions.PreserveWhitespace)
+        Assert.Equal(EncryptionOption.EncryptWithSharedKey, XmlSecurity.DecryptXmlIfNecessary(document, _group, _sharedKey))
+        Return document.<root>.<remarks>.<remark>.Select(Function(r) r.<reason>.<localization>.First().Value).ToArray()
+    End Function
+
     Private Sub CreateGroup(endpoint As PublishEndpoint, reasons As String())
+        ' The endpoint dialogs hand in the text of their (empty) script boxes.
+        endpoint.PrePublishScript = String.Empty
+        endpoint.PostPublishScript = String.Empty
         _endpoint = endpoint
         _group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
         _group.Name = "Service desk"
@@ -158,6 +327,7 @@ Public Class PublishSession
             remark.Message.Default = "<Text>Please save your work.</Text>"
             remark.StartTime = Date.Now.AddHours(-1)
             remark.EndTime = Date.Now.AddHours(1)
+            remark.IncludeInWebOutput = True
             _group.Remarks.Add(remark)
         Next
         _group.Remarks.Store()

@@ -20,6 +20,10 @@ Namespace Exceptions
       MyBase.New(message, sourceID, severity, Nothing, infoObjects, innerException)
     End Sub
 
+    Public Sub New(message As DataSourceException.ExMsg, sourceID As String, innerException As Exception)
+      MyBase.New(message, sourceID, Utils.ExceptionHandling.ErrorSeverity.Higher, Nothing, Nothing, innerException)
+    End Sub
+
     <Flags()>
     <EditorBrowsable(EditorBrowsableState.Advanced)>
     Public Enum ExMsg
@@ -29,6 +33,11 @@ Namespace Exceptions
       DataItemChangedOutsideInstance = 8
       DataItemNotExisting = 16
       ExpiredExecutable = 32
+      Unavailable = 64
+      Locked = 128
+      Corrupt = 256
+      Obsolete = 512
+      Inaccessible = 1024
     End Enum
 
     Protected Overrides Function GetMessageID() As Integer
