@@ -48,12 +48,24 @@ Public Module Main
         End If
 
         SetSplashStatus(My.Resources.Status_LoadingUI)
+        Try
+            RunMainForm()
+        Finally
+            CloseSplash()
+            DataSource.Current?.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A method of its own: compiling it loads frmMain and its WPF host, which must not keep the
+    ''' start before it from running where WPF is missing.
+    ''' </summary>
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Sub RunMainForm()
         MainForm = New frmMain()
         CloseSplash()
 
         System.Windows.Forms.Application.Run(MainForm)
-
-        DataSource.Current?.Close()
     End Sub
 
     ''' <summary>

@@ -144,7 +144,6 @@ Partial Friend Class RemarkList
 
   Private Sub ArchiveRemarksAsync()
     Dim selectedRemarks As New HashSet(Of Guid)
-    LoadingMessage = My.Resources.Common_Message_ProcessingData
     'do in different thread so not the entire UI will hang
     For Each row As DataGridViewRow In dgvRemarks.SelectedRows
       Dim remarkId As Guid = DirectCast(row.Cells(clmID.Name).Value, Guid)
@@ -244,7 +243,6 @@ Partial Friend Class RemarkList
   Private Sub RemoveRemarksAsync(isPermanentRemove As Boolean)
     'Check if the async operation is already happening (for undo)
     If LoadingMessage IsNot Nothing Then Return
-    LoadingMessage = My.Resources.Common_Message_ProcessingData
     Dim selectedRemarks As New HashSet(Of Guid)
     'do in different thread so not the entire UI will hang
     For Each row As DataGridViewRow In dgvRemarks.SelectedRows

@@ -279,10 +279,10 @@ Public Class frmActiveDirectoryImport
 
                 ' An entity already in the cache is replaced by the cached instance, so callers
                 ' share one object per entity.
-                If Not Core.DirectoryServiceEntityCache.ContainsEntity(entity) Then
+                If Not Core.DirectoryServiceEntityCache.ContainsEntity(entity.Source.ID, entity.ObjectIdentifier.Value) Then
                     Core.DirectoryServiceEntityCache.AddOrUpdate(entity)
                 Else
-                    entity = Core.DirectoryServiceEntityCache.GetEntity(entity)
+                    entity = Core.DirectoryServiceEntityCache.GetEntity(entity.Source.ID, entity.ObjectIdentifier.Value)
                 End If
 
                 result.Add(entity)
@@ -732,7 +732,7 @@ Public Class frmActiveDirectoryImport
 
             Dim result As Dictionary(Of String, Core.DirectoryService.Entity)
             If param.SearchType = SearchType.DistinguishedNames Then
-                result = Me._directorySearch.FindDistinguishedNames(param.EntryPoint, param.Values)
+                result = Me._directorySearch.FindByDistinguishedNames(param.EntryPoint, param.Values)
             Else
                 result = Me._directorySearch.FindItems(param.EntryPoint, param.Values, param.Category)
             End If

@@ -84,7 +84,7 @@ Public Class frmAttributeDetails
         End If
 
         'Check distinguished name definitions
-        If comparisonType <> AttributeComparisonType.None AndAlso
+        If comparisonType <> AttributeComparisonType.Any AndAlso
                 comparisonType <> AttributeComparisonType.Exact AndAlso
                 definition.Type = Core.Attribute.AttributeType.DistinguishedName Then
             ShowPreviewMessage(My.Resources.frmAttribute_PreviewMessage_InvalidCombination)
@@ -106,7 +106,7 @@ Public Class frmAttributeDetails
         Logger.Instance.Log(ex, "05E0")
 
         'Invalid filters will be display as preview message
-        If Me.Attribute.ComparisonType <> AttributeComparisonType.None Then
+        If Me.Attribute.ComparisonType <> AttributeComparisonType.Any Then
             ' Directory, LDAP and argument errors from a filtering search are reported as an
             ' invalid criterion rather than as an error. When the control is ignoring the filter,
             ' such errors still go to the error dialog.

@@ -281,7 +281,7 @@ Partial Class frmDirectoryService
         resources.ApplyResources(Me.lnkHelp, "lnkHelp")
         Me.lnkHelp.BackColor = System.Drawing.Color.Transparent
         Me.lnkHelp.Name = "lnkHelp"
-        Me.lnkHelp.Target = PRIRADEX.aws.Admin.Core.Help.HelpLinkType.DirectoryService
+        Me.lnkHelp.Target = PRIRADEX.aws.Admin.Core.Help.HelpLinkType.SettingsDirectoryServices
         '
         'btnCancel
         '

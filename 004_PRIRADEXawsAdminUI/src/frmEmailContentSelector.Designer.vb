@@ -454,7 +454,7 @@ Partial Class frmEmailContentSelector
         resources.ApplyResources(Me.lnkHelp, "lnkHelp")
         Me.lnkHelp.BackColor = System.Drawing.SystemColors.Control
         Me.lnkHelp.Name = "lnkHelp"
-        Me.lnkHelp.Target = PRIRADEX.aws.Admin.Core.Help.HelpLinkType.RemarkAsEmailContentSelection
+        Me.lnkHelp.Target = PRIRADEX.aws.Admin.Core.Help.HelpLinkType.NotifyExternalRecipients
         '
         'frmEmailContentSelector
         '

@@ -195,7 +195,7 @@ Public Class frmEmailContentSelector
                     exportedFragmentId = Guid.NewGuid
                     ' The lookup below by exportedFragmentId relies on the added fragment being
                     ' reachable under that new ID.
-                    _remarks(emailFragmentIdAndRecipients.Key).ExportedEmailFragments.Add(New ExportedRemarkFragment(exportedFragmentId, itemsExportedContent.SelectedRemarkExportContent, itemsExportedContent.ContentId, New List(Of EmailRecipientInformation)))
+                    _remarks(emailFragmentIdAndRecipients.Key).ExportedEmailFragments.Add(New ExportedRemarkFragment(exportedFragmentId, itemsExportedContent.SelectedRemarkExportContent, itemsExportedContent.ContentId, New List(Of ExternalRecipientInformation)))
                 Else
                     ' Use already existing fragmentId
                     exportedFragmentId = exportedFragment.Key
@@ -210,7 +210,7 @@ Public Class frmEmailContentSelector
                     End If
 
                     ' Add recipient
-                    _remarks(emailFragmentIdAndRecipients.Key).ExportedEmailFragments(exportedFragmentId).Recipients.Add(New EmailRecipientInformation(recipient, Date.Now))
+                    _remarks(emailFragmentIdAndRecipients.Key).ExportedEmailFragments(exportedFragmentId).Recipients.Add(New ExternalRecipientInformation(recipient, Date.Now, ExternalRecipientType.Email))
                 Next
             Next
 

@@ -76,7 +76,7 @@ Partial Class frmFirebaseRealtimeDatabaseEndpoint
         Me.toolTipEncryptionNoActiveCertificate = New System.Windows.Forms.ToolTip(Me.components)
         Me.tlpMain = New System.Windows.Forms.TableLayoutPanel()
         Me.tlpFormActions = New System.Windows.Forms.TableLayoutPanel()
-        Me.lnkHelp = New PRIRADEX.aws.Admin.HelpLink()
+        Me.lnkHelp = New PRIRADEX.aws.Admin.UI.HelpLink()
         Me.oftServiceAccountJsonFileSelector = New System.Windows.Forms.OpenFileDialog()
         CType(Me.errProvider, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tlpGeneral.SuspendLayout()

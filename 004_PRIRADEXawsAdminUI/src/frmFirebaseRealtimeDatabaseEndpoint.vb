@@ -81,7 +81,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                     Dim defaultOutputFormat As OutputFormatDefault = _firebaseRealtimeDatabaseEndpoint.OutputFormat.OfType(Of OutputFormatDefault)()
                     InitializeEncryptionOption(defaultOutputFormat.EncryptionOption)
                 Case Else
-                    Throw New NotImplementedException(CODE_THIS_METHOD)
+                    Throw New NotImplementedException("F1B3")
             End Select
         Else
             numExpiredRemarkPublicationOffset.Value = 0D
@@ -294,7 +294,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                 Try
                     IO.File.WriteAllText(sfd.FileName, connectionToken, New UTF8Encoding(True))
                 Catch ex As Exception
-                    Logger.Instance.Log(ex)
+                    Logger.Instance.Log(ex, "F1B4")
 
                     Forms.ErrorDialog.ShowError(ex)
                 End Try

@@ -261,8 +261,8 @@ Partial Friend Class frmMobileRemark
         For Each contentType As ResolveMessageContentType In [Enum].GetValues(GetType(ResolveMessageContentType))
             Dim item = New ResolveMessageContentTypeItem(contentType.GetCaption(), contentType)
             cmbResolveMessageContentType.Items.Add(item)
-            ' First is preselected as the initial resolve message content type.
-            If contentType = ResolveMessageContentType.First Then cmbResolveMessageContentType.SelectedItem = item
+            ' Default is preselected as the initial resolve message content type.
+            If contentType = ResolveMessageContentType.Default Then cmbResolveMessageContentType.SelectedItem = item
         Next
 
         ' Show category and registration remark group if edit remark template
@@ -713,7 +713,7 @@ Partial Friend Class frmMobileRemark
         ' last publication date. An empty collection hides it.
         If requiredConfirmation <> ConfirmationType.None AndAlso isRemarkPublishedOnce _
             AndAlso statusUpdates.Any(
-            Function(statusUpdateItem) statusUpdateItem.Value.HasBeenSaved AndAlso
+            Function(statusUpdateItem) statusUpdateItem.Value.PersistenceStatus <> PRIRADEX.Utils.Persistency.PersistenceStatus.[New] AndAlso
                                         statusUpdateItem.Value.IsPublishedOnce(remarkLastPublicationDate)) Then
             tlpStatusUpdateImpact.Visible = True
             UpdateStatusUpdateImpactChart()

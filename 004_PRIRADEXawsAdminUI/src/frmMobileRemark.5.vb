@@ -19,7 +19,7 @@ Partial Friend Class frmMobileRemark
 
         Select Case resolveMessage.StartTime.Type
 
-            Case ResolveMessageTime.TimeType.EndTimeMinusOffset
+            Case ResolveMessageTime.TimeType.RemarkEndTime
 
                 rdbResolveMessageStartTimeRemarkEndTime.Checked = True
                 dtpResolveMessageStartTime.Enabled = False

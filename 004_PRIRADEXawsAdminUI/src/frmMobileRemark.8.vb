@@ -265,6 +265,7 @@ Partial Friend Class frmMobileRemark
 						_remark.RemarkGroup.ArchivedRemarks.Remove(_remark.Id)
 						_remark.RemarkGroup.ArchivedRemarks.Store()
 					End If
+					If Not _remark.RemarkGroup.Remarks.ContainsKey(_remark.Id) Then _remark.RemarkGroup.Remarks.Add(_remark)
 				Else
 					Dim tmp = _remark.Copy()
 					_remark = tmp

@@ -85,6 +85,11 @@ Public Class frmMobileRemarkGroup
             _remarkGroup.Description = txtDescription.Text.Trim
             _remarkGroup.PublicClientAccessLocation = location
             _remarkGroup.Endpoints.AddOrUpdate(eplEndpoints.Endpoints)
+            ' A new group is stored here; an edited one is stored by the list that opened the dialog.
+            If _editMode = EditMode.Create Then
+                MobileRemarkGroups.List.Add(_remarkGroup.ID, _remarkGroup)
+                MobileRemarkGroups.List.Store()
+            End If
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
             Logger.Instance.Log(ex, "A61C")

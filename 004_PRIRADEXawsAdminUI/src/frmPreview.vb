@@ -109,7 +109,7 @@ Public Class frmPreview
             ' Shows the form and pumps messages so the hint is painted before preview creation and
             ' client start block the UI thread.
             Show()
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' Fixed path, so each preview overwrites the last one. It is deleted when the form
             ' closes.

@@ -454,7 +454,7 @@ Public Class frmPublish
 		' Only desktop remarks can be previewed. tsbPreview is enabled under the same rule.
 		If item IsNot Nothing AndAlso TypeOf item.Tag Is Remark Then
 			' modified copy
-			Dim copyRemark As Remark = DirectCast(item.Tag, Remark).Copy(Nothing)
+			Dim copyRemark As Remark = DirectCast(item.Tag, Remark).Copy(CType(Nothing, RemarkGroup))
 
 			' ungrouped warnings still present in clone have to be reset to allow complete clearing in preview
 			copyRemark.Warnings.Clear()

@@ -16,7 +16,7 @@ Partial Friend Class frmRemark
         Me.New(Remark.CreateRemark(Guid.NewGuid(), remarkGroup), editOptions, EditMode.Create)
         _initialRemarkType = remarkType
         InitializeRemark(remarkType)
-        _initialRemark = _remark.Copy()
+        _initialRemark = _remark.Clone()
         UpdateDialogValues()
     End Sub
 
@@ -26,7 +26,7 @@ Partial Friend Class frmRemark
     Public Sub New(remark As Remark, editOptions As RemarkEditOptions)
         Me.New(remark, editOptions, EditMode.Modify)
         _initialRemarkType = remark.Type
-        _initialRemark = remark.Copy()
+        _initialRemark = remark.Clone()
         UpdateDialogValues()
         If editOptions.HasFlag(RemarkEditOptions.IsResolve) AndAlso tbcSettingsTabs.IsTabVisible(tabResolveMessage) Then
             tbcSettingsTabs.SelectTab(tabResolveMessage)
@@ -382,7 +382,7 @@ Partial Friend Class frmRemark
     ''' Ending the applications only applies to application-specific remarks.
     ''' </summary>
     Private Sub UpdateRemarkKillTypeState()
-        tkbKillType.Enabled = tbcSettingsTabs.IsTabVisible(tabApplications)
+        tkbKillType.Enabled = tbcSettingsTabs.IsTabVisible(tabApplications) AndAlso (dgvApplications.ContainsApplications OrElse dgvApplications.ContainsNonEmptyApplicationGroups)
     End Sub
 
     Private Sub UpdateStatusUpdateImpactChart()
@@ -419,11 +419,19 @@ Partial Friend Class frmRemark
     End Sub
 
     Private Sub dgvWarnings_SelectionChanged(sender As Object, e As EventArgs) Handles dgvWarnings.SelectionChanged
-        UpdateWarningImpactChart()
+        tmiWarningEditItem.Enabled = dgvWarnings.SelectedRows.Count = 1
+        tmiWarningPreview.Enabled = dgvWarnings.SelectedRows.Count = 1
+        tmiWarningRemoveItem.Enabled = dgvWarnings.SelectedRows.Count > 0
+        tmiWarningCopy.Enabled = dgvWarnings.SelectedRows.Count > 0
+        If bclWarningImpact.Visible Then UpdateWarningImpactChart()
     End Sub
 
     Private Sub dgvStatusUpdates_SelectionChanged(sender As Object, e As EventArgs) Handles dgvStatusUpdates.SelectionChanged
-        UpdateStatusUpdateImpactChart()
+        tmiStatusUpdateEditItem.Enabled = dgvStatusUpdates.SelectedRows.Count = 1
+        tmiStatusUpdatePreview.Enabled = dgvStatusUpdates.SelectedRows.Count = 1
+        tmiStatusUpdateRemoveItem.Enabled = dgvStatusUpdates.SelectedRows.Count > 0
+        tmiStatusUpdateCopy.Enabled = dgvStatusUpdates.SelectedRows.Count > 0
+        If bclStatusUpdateImpact.Visible Then UpdateStatusUpdateImpactChart()
     End Sub
 
     ''' <summary>

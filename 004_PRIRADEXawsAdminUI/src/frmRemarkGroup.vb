@@ -67,6 +67,11 @@ Public Class frmRemarkGroup
             _remarkGroup.Name = name
             _remarkGroup.Description = txtDescription.Text.Trim
             _remarkGroup.Endpoints.AddOrUpdate(eplEndpoints.Endpoints)
+            ' A new group is stored here; an edited one is stored by the list that opened the dialog.
+            If _editMode = EditMode.Create Then
+                RemarkGroups.List.Add(_remarkGroup.ID, _remarkGroup)
+                RemarkGroups.List.Store()
+            End If
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
             Logger.Instance.Log(ex, "A61C")

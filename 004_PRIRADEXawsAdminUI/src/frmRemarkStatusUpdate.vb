@@ -430,9 +430,9 @@ Public Class frmRemarkStatusUpdate
     End Sub
 
     Private Sub EditVariable(variable As Variable, isValid As Boolean)
-        ' Only RemarkDateTime placeholders can be edited; clicks on other types do nothing.
+        ' Only DateTime placeholders can be edited; clicks on other types do nothing.
         Select Case variable.Type
-            Case VariableType.RemarkDateTime
+            Case VariableType.DateTime
                 EditDateTimeVariable(variable, isValid)
         End Select
     End Sub

@@ -753,7 +753,7 @@ Public Class frmSettings
 
                 'Check, if directory service is used by at least one remark group / remark microsoft teams or attribute
                 If RemarkGroups.List.GetRemarkGroupsReferencingTo(ds, True, True).Count > 0 OrElse
-                   RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(ds, True).Count > 0 OrElse
+                   RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(ds).Count > 0 OrElse
                     (Attributes.List.GetAttributesReferencingTo(ds).Count > 0) OrElse
                     (DirectoryServiceObjectFavorites.List.GetFavoritesReferencingTo(ds).Count > 0) Then
                     DirectoryServiceAtLeastInUse = True

@@ -107,4 +107,26 @@ Public Class VersionDetectionPattern
     Return Not Object.Equals(left, right)
   End Operator
 
+  ''' <summary>
+  ''' Compares part by part as numbers: a missing part counts as 0, and a wildcard part ends the comparison as equal.
+  ''' </summary>
+  Private Shared Function Compare(left As VersionDetectionPattern, right As VersionDetectionPattern) As Integer
+    For i = 0 To Math.Max(left._parts.Length, right._parts.Length) - 1
+      Dim leftPart = If(i < left._parts.Length, left._parts(i), "0")
+      Dim rightPart = If(i < right._parts.Length, right._parts(i), "0")
+      If leftPart = "*" OrElse rightPart = "*" Then Return 0
+      Dim difference = Integer.Parse(leftPart, Globalization.CultureInfo.InvariantCulture).CompareTo(Integer.Parse(rightPart, Globalization.CultureInfo.InvariantCulture))
+      If difference <> 0 Then Return difference
+    Next
+    Return 0
+  End Function
+
+  Public Shared Operator >(left As VersionDetectionPattern, right As VersionDetectionPattern) As Boolean
+    Return Compare(left, right) > 0
+  End Operator
+
+  Public Shared Operator <(left As VersionDetectionPattern, right As VersionDetectionPattern) As Boolean
+    Return Compare(left, right) < 0
+  End Operator
+
 End Class

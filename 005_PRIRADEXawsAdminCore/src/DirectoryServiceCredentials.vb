@@ -16,6 +16,13 @@ Public Class DirectoryServiceCredentials
         _passwordEncrypted = passwordEncrypted
     End Sub
 
+    ''' <summary>
+    ''' Credentials from a user name and a plain password, which is kept encrypted.
+    ''' </summary>
+    Public Shared Function Create(username As String, password As String) As DirectoryServiceCredentials
+        Return New DirectoryServiceCredentials(username, Nothing) With {.Password = password}
+    End Function
+
     Public Property Username As String
         Get
             Return _username

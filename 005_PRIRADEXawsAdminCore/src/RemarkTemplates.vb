@@ -170,9 +170,9 @@ Public Class RemarkTemplates
     ' stamp is kept and the next Refresh loads again rather than missing that change.
     Dim currentLastUpdate As String = _provider.GetRemarkTemplatesLastUpdate()
 
-    ' String.Equals treats two Nothing values as equal and Nothing versus text as different, so
-    ' the first call always loads.
-    If Not String.Equals(_lastUpdate, currentLastUpdate) Then
+    ' The first call always loads, also when a new data file has no stamp yet (String.Equals
+    ' treats two Nothing values as equal).
+    If _rootTemplateFolder Is Nothing OrElse Not String.Equals(_lastUpdate, currentLastUpdate) Then
       LoadRemarkTemplates()
       ' Set only after a successful load. If LoadRemarkTemplates throws, the old stamp stays and
       ' the next Refresh retries.

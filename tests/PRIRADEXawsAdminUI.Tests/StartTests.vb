@@ -99,8 +99,8 @@ Public Class StartSession
     Private Shared Iterator Function GetTexts(control As Windows.Forms.Control) As IEnumerable(Of String)
         For Each child As Windows.Forms.Control In control.Controls
             If Not String.IsNullOrEmpty(child.Text) Then Yield child.Text
-            For Each text In GetTexts(child)
-                Yield text
+            For Each childText In GetTexts(child)
+                Yield childText
             Next
         Next
     End Function
