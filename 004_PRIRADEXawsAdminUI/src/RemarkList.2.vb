@@ -151,9 +151,8 @@ Partial Friend Class RemarkList
     Next
     Task.Run(Sub()
                Try
-                 ' Polls every 500 ms until LoadingMessage is Nothing and only then starts the
-                 ' work, so this worker waits for whatever clears the message; SetLoadingMessage
-                 ' then shows it again for the duration of the store.
+                 ' Polls every 500 ms until another operation's LoadingMessage is cleared and only
+                 ' then starts the work; SetLoadingMessage shows it for the duration of the store.
                  Do While LoadingMessage IsNot Nothing
                    Threading.Thread.Sleep(500)
                  Loop

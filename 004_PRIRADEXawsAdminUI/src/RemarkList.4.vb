@@ -202,6 +202,73 @@ Partial Friend Class RemarkList
 
     End Sub
 
+    ' A second ArchiveRemarks of another design (names that exist nowhere); the one built is in
+    ' RemarkList.2.vb. Kept here out of the build.
+#If False Then
+    ''' <summary>
+    ''' Moves the selected remarks into the group's ArchivedRemarks in one transaction once the user
+    ''' confirms.
+    ''' </summary>
+    Private Sub ArchiveRemarks()
+        Dim selectedRemarks = GetSelectedItems(Of Remark)().ToV2Dictionary(Function(c) c.Id).ReadOnly
+        Dim MessageValidRemarks = selectedRemarks.Select(Function(remark) remark.Value).Where(Function(currentRemark) currentRemark.EmailRecipients.Any()).ToList()
+        ' Remarks that have email recipients are listed, and answering No cancels the whole
+        ' archive.
+        If MessageValidRemarks.Any AndAlso CType((ContentContainer.Form.ShowQuestionDialog(stRemarkSendMailOmittedArchived, field1:=MessageValidRemarks.ToListString())), System.Windows.Forms.DialogResult) = DialogResult.No Then Exit Sub
+
+        If selectedRemarks Is Nothing OrElse selectedRemarks.Count = 0 Then Exit Sub
+
+        ' With three remarks selected, the question reads "3 Remark(s)".
+        If ContentContainer.ShowQuestionDialog(stRemarkArchiveNotely, $"{selectedRemarks.Count} Remark(s)") = DialogResult.No Then Exit Sub
+
+        Dim remarksToArchive = New HashSet(Of Guid)
+
+        For Each remark In selectedRemarks.Values
+            remarksToArchive.Add(remark.Id)
+        Next
+
+        LoadingMessage = stArchiveSelectedRemarksFromContent
+
+        BackgroundThread.Invoke(Sub()
+
+                                    Try
+                                        Try
+                                            DataSource.Current.BeginTransaction()
+
+                                            For Each remarkId In remarksToArchive
+
+                                                If ContentContainer.Clipboard.ContainsItem(ClipboardContext.Remarks, New Clipboard(Of ClipboardContext).Item(CurrentRemarkList, CurrentRemarkList.Item(remarkId))) Then _
+                                                    ContentContainer.Clipboard.RemoveItem(New Clipboard(Of ClipboardContext).Item(CurrentRemarkList, CurrentRemarkList.Item(remarkId)))
+
+                                                ' Add comes before Remove because the remark is read
+                                                ' from CurrentRemarkList.
+                                                _remarkGroup.ArchivedRemarks.Add(CurrentRemarkList.Item(remarkId))
+                                                CurrentRemarkList.Remove(remarkId)
+
+                                            Next
+
+                                            ' The archive list and the current list are committed
+                                            ' together or rolled back together.
+                                            _remarkGroup.ArchivedRemarks.Store()
+                                            CurrentRemarkList.Store()
+
+                                            DataSource.Current.CommitTransaction()
+                                        Catch
+                                            DataSource.Current.RollbackTransaction()
+                                            _remarkGroup.ForceRefresh()
+                                            Throw
+                                        End Try
+
+                                        If IsHandleCreated Then BeginInvoke(New Action(Sub() ArchiveRemarksAsyncCompleted(Nothing))) Else LoadingMessage = Nothing
+
+                                    Catch ex As Exception
+                                        If IsHandleCreated Then BeginInvoke(New Action(Of Exception)(AddressOf ArchiveRemarksAsyncCompleted), ex) Else LoadingMessage = Nothing
+                                    End Try
+                                End Sub)
+
+    End Sub
+#End If
+
 #End Region
 
 End Class

@@ -83,11 +83,11 @@ Public Class WpfRichTextBox
         ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_Copy, .Command = ApplicationCommands.Copy})
         ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_Paste, .Command = ApplicationCommands.Paste})
         ContextMenu.Items.Add(New Separator())
-        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_AddHyperlink, .Command = HyperlinkCommands.AddHyperlink})
-        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_EditHyperlink, .Command = HyperlinkCommands.EditHyperlink})
-        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_OpenHyperlink, .Command = HyperlinkCommands.OpenHyperlink})
-        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_CopyHyperlink, .Command = HyperlinkCommands.CopyHyperlink})
-        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_DeleteHyperlink, .Command = HyperlinkCommands.DeleteHyperlink})
+        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_AddHyperlink, .Command = WPF.HyperlinkCommands.AddHyperlink})
+        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_EditHyperlink, .Command = WPF.HyperlinkCommands.EditHyperlink})
+        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_OpenHyperlink, .Command = WPF.HyperlinkCommands.OpenHyperlink})
+        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_CopyHyperlink, .Command = WPF.HyperlinkCommands.CopyHyperlink})
+        ContextMenu.Items.Add(New MenuItem() With {.Header = My.Resources.Common_Option_DeleteHyperlink, .Command = WPF.HyperlinkCommands.DeleteHyperlink})
 
         ' Hyperlink NavigateUri is not a dependency property?!
         Me.AddHandler(Hyperlink.RequestNavigateEvent, New RequestNavigateEventHandler(AddressOf HandleRequestNavigate))
@@ -96,11 +96,11 @@ Public Class WpfRichTextBox
         CommandBindings.Add(New CommandBinding(ApplicationCommands.Paste, AddressOf PasteText, AddressOf PasteCanExecute))
 
         ' handle hyperlink
-        CommandBindings.Add(New CommandBinding(HyperlinkCommands.DeleteHyperlink, AddressOf DeleteHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
-        CommandBindings.Add(New CommandBinding(HyperlinkCommands.EditHyperlink, AddressOf EditHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
-        CommandBindings.Add(New CommandBinding(HyperlinkCommands.AddHyperlink, AddressOf AddHyperlinkExecuted, AddressOf AddHyperlinkCanExecute))
-        CommandBindings.Add(New CommandBinding(HyperlinkCommands.OpenHyperlink, AddressOf OpenHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
-        CommandBindings.Add(New CommandBinding(HyperlinkCommands.CopyHyperlink, AddressOf CopyHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
+        CommandBindings.Add(New CommandBinding(WPF.HyperlinkCommands.DeleteHyperlink, AddressOf DeleteHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
+        CommandBindings.Add(New CommandBinding(WPF.HyperlinkCommands.EditHyperlink, AddressOf EditHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
+        CommandBindings.Add(New CommandBinding(WPF.HyperlinkCommands.AddHyperlink, AddressOf AddHyperlinkExecuted, AddressOf AddHyperlinkCanExecute))
+        CommandBindings.Add(New CommandBinding(WPF.HyperlinkCommands.OpenHyperlink, AddressOf OpenHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
+        CommandBindings.Add(New CommandBinding(WPF.HyperlinkCommands.CopyHyperlink, AddressOf CopyHyperlinkExecuted, AddressOf CheckHyperlinkCanExecute))
 
         ' handle undo
         CommandBindings.Add(New CommandBinding(ApplicationCommands.Undo, AddressOf UndoExecuted, AddressOf UndoCanExecute))

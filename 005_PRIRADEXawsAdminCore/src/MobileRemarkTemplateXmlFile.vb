@@ -172,6 +172,8 @@ Public Class MobileRemarkTemplateXmlFile
             .Add(XmlRemarkDataProcessor.CreateStartTimeNode(remark.ShowStartTime, remark.StartTime, remark.TimeSpecification))
             .Add(XmlRemarkDataProcessor.CreateEndTimeNode(remark.ShowEndTime, remark.EndTime, remark.TimeSpecification))
             .Add(XmlRemarkDataProcessor.CreateTimeSpecificationNode(timeSpecification:=remark.TimeSpecification))
+            ' Reason localizations are not written, so a save followed by a load keeps only
+            ' the default reason text.
             .Add(XmlRemarkDataProcessor.CreateReasonNode(remark, False))
             .Add(XmlRemarkDataProcessor.CreateMessageNode(remark, True))
             .Add(XmlRemarkDataProcessor.CreateNoticeNode(remark))

@@ -290,8 +290,8 @@ Namespace Data.Xml
                 Dim r As XElement = q.FirstOrDefault()
                 If (r IsNot Nothing) Then
 
-                    ' Impact entries are matched against their name attribute, not an id
-                    ' attribute. A name that is not a GUID throws a FormatException.
+                    ' Impact entries are matched against their id attribute. An id that is not a
+                    ' GUID throws a FormatException.
                     Dim q2 As IEnumerable(Of XElement) = From x As XElement In r.<mobileRemarkImpact> _
                                                          Where New Guid(x.@id) = remarkId
                     Dim remarkImpactNode As XElement = q2.FirstOrDefault()
