@@ -1,8 +1,10 @@
 ''' <summary>
-''' A flat button that shows only its image.
+''' A flat button that shows only its image. The designers initialise it as an
+''' ISupportInitialize, which needs nothing here.
 ''' </summary>
 Public Class ImageButton
     Inherits Button
+    Implements System.ComponentModel.ISupportInitialize
 
     Public Sub New()
         MyBase.New()
@@ -13,5 +15,11 @@ Public Class ImageButton
         BackColor = Color.Transparent
         Size = New Size(22, 22)
         Text = String.Empty
+    End Sub
+
+    Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+    End Sub
+
+    Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
     End Sub
 End Class

@@ -15,10 +15,19 @@ Public Class ProgramDomains
     Private ReadOnly _domains As New List(Of AppDomain)
 
     ''' <summary>
-    ''' A session of type T in a new domain, with a data source created in admin mode.
+    ''' A session of type T in a new domain, with a data source created in admin mode; appSettings
+    ''' go into the domain's configuration file as the program's exe config holds them.
     ''' </summary>
-    Public Function Start(Of T As ProgramSession)() As T
-        Dim domain As AppDomain = AppDomain.CreateDomain("ui" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Public Function Start(Of T As ProgramSession)(Optional appSettings As Dictionary(Of String, String) = Nothing) As T
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        If appSettings IsNot Nothing Then
+            Directory.CreateDirectory(_folder)
+            setup.ConfigurationFile = Path.Combine(_folder, "program" & _domains.Count & ".config")
+            Call New XDocument(<configuration><appSettings>
+                                                  <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
+                                              </appSettings></configuration>).Save(setup.ConfigurationFile)
+        End If
+        Dim domain As AppDomain = AppDomain.CreateDomain("ui" & _domains.Count, Nothing, setup)
         _domains.Add(domain)
         Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
         session.Open(_folder)

@@ -264,9 +264,18 @@ Public Class RemarkGroupSession
         Return group.Remarks(item.Id)
     End Function
 
+    ''' <summary>
+    ''' The deletion runs in the dialog's Shown handler, which pumps messages itself; Close is
+    ''' clicked from a timer once it has ended, not from a nested wait inside it.
+    ''' </summary>
     Private Shared Sub CloseWhenDone(dialog As frmRemarkGroupsDeletion)
-        If Not PumpUntil(Function() dialog.btnClose.Enabled, 20000) Then Throw New TimeoutException("The deletion did not end.")
-        Click(dialog.btnClose)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   If Not dialog.btnClose.Enabled OrElse dialog.lvwItems.Items.Count = 0 Then Return
+                                   timer.Dispose()
+                                   Click(dialog.btnClose)
+                               End Sub
+        timer.Start()
     End Sub
 
     ''' <summary>

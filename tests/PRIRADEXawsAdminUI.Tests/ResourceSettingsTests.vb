@@ -1,0 +1,84 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports PRIRADEX.aws.Admin.UI
+Imports Xunit
+Imports AdminResources = PRIRADEX.aws.Admin.UI.My.Resources.Resources
+Imports AdminSettings = PRIRADEX.aws.Admin.UI.My.MySettings
+
+''' <summary>
+''' The program's resources and its user settings, which MySettingsProvider keeps in user.config
+''' below the roaming application data; and a list's sorting kept there between two starts.
+''' </summary>
+Public Class ResourceSettingsTests
+    Implements IDisposable
+
+    ' The provider's folder is fixed; a user.config found there is put back afterwards.
+    Private ReadOnly _configFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "CYSAREX AG", "PRIRADEX-aws", "Admin", "user.config")
+    Private ReadOnly _savedConfig As String = If(File.Exists(_configFile), File.ReadAllText(_configFile), Nothing)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _savedConfig Is Nothing Then
+            If File.Exists(_configFile) Then File.Delete(_configFile)
+        Else
+            File.WriteAllText(_configFile, _savedConfig)
+        End If
+        AdminSettings.Default.Reload()
+    End Sub
+
+    <Fact>
+    Public Sub ResourcesGiveTextAndAFormatStringWithItsPlaceholders()
+        Assert.Equal("aws Admin", AdminResources.Common_ProductName)
+        Assert.False(String.IsNullOrWhiteSpace(AdminResources.ProductTitle))
+        Assert.Equal("40 of 57", String.Format(AdminResources.Common_X_From_Y, 40, 57))
+    End Sub
+
+    <Fact>
+    Public Sub SettingIsReadBackAfterAReload()
+        AdminSettings.Default.Language = "de-CH"
+        AdminSettings.Default.Save()
+        AdminSettings.Default.Language = "fr"
+        AdminSettings.Default.Reload()
+
+        Assert.Equal("de-CH", AdminSettings.Default.Language)
+        Assert.Contains("de-CH", File.ReadAllText(_configFile))
+    End Sub
+
+    <Fact>
+    Public Sub ListSortsByAColumnAndItsSortingIsRestoredAfterAReload()
+        Using form As New Form With {.ShowInTaskbar = False}, list As New PRIRADEX.Utils.UI.Forms.ListView With {.View = View.Details}, restored As New PRIRADEX.Utils.UI.Forms.ListView With {.View = View.Details}
+            For Each view In {list, restored}
+                view.Columns.Add("Name")
+                view.Columns.Add("Endpoint")
+                view.Items.AddRange({New ListViewItem({"Chur", "b"}), New ListViewItem({"Aarau", "c"}), New ListViewItem({"Bern", "a"})})
+                form.Controls.Add(view)
+            Next
+            form.Show()
+
+            ' A second sort on the same column turns the order round.
+            OnMono(Sub() list.Sort(1, SortOrder.Ascending))
+            Assert.Equal({"a", "b", "c"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+            OnMono(Sub() list.Sort(1, SortOrder.Ascending))
+            Assert.Equal({"c", "b", "a"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+
+            ' As the publication dialog keeps its lists' sorting between two starts.
+            list.SaveSortingSettings(AdminSettings.Default.PublicationEndpointSortingColumnSettings)
+            AdminSettings.Default.Save()
+            AdminSettings.Default.PublicationEndpointSortingColumnSettings.Clear()
+            AdminSettings.Default.Reload()
+            OnMono(Sub() restored.RestoreSortingSettings(AdminSettings.Default.PublicationEndpointSortingColumnSettings, 0, SortOrder.Ascending))
+
+            Assert.Equal({"c", "b", "a"}, restored.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Sort sets the comparer first and then marks the header's sort arrow through user32, which
+    ''' has no native header to reach under Mono.
+    ''' </summary>
+    Private Shared Sub OnMono(sort As Action)
+        Try
+            sort()
+        Catch ex As System.ComponentModel.Win32Exception When Type.GetType("Mono.Runtime") IsNot Nothing
+        End Try
+    End Sub
+End Class
