@@ -176,7 +176,7 @@ Friend Class AttributeList
                         ' fields, but the grid is not built.
                         If Me.IsHandleCreated Then
                             ' Passing Nothing as the exception marks a successful load.
-                            Me.BeginInvoke(New Action(Of Exception)(AddressOf LoadDataAsyncCompleted), Nothing)
+                            Me.BeginInvoke(New Action(Of Exception)(AddressOf LoadDataAsyncCompleted), CType(Nothing, Exception))
                         Else
                             LoadingMessage = Nothing
                         End If

@@ -27,7 +27,13 @@ Public Class frmApplication
             Text = My.Resources.frmApplication_Title_CreateApplication
         Else
             _originalId = application.ID
-            _Application = application.Copy()
+            ' Copy() gives a new ID; the edit keeps the entry's ID so that it replaces the stored one.
+            _Application = Core.Application.CreateApplication(application.ID)
+            _Application.Name = application.Name
+            _Application.Description = application.Description
+            _Application.BlockProcessTermination = application.BlockProcessTermination
+            application.Executables.CopyTo(_Application.Executables)
+            application.WindowTitles.CopyTo(_Application.WindowTitles)
             Text = My.Resources.frmApplication_Title_EditApplication
         End If
 

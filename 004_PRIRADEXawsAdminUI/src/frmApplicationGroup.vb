@@ -21,7 +21,13 @@ Public Class frmApplicationGroup
             Text = My.Resources.frmApplicationGroup_Title_CreateApplicationGroup
         Else
             _originalId = group.ID
-            _ApplicationGroup = group.Copy()
+            ' Copy() gives a new ID; the edit keeps the group's ID so that it replaces the stored one.
+            _ApplicationGroup = Core.ApplicationGroup.CreateApplicationGroup(group.ID)
+            _ApplicationGroup.Name = group.Name
+            _ApplicationGroup.Description = group.Description
+            For Each application In group.Applications.Values
+                _ApplicationGroup.Applications.Add(application)
+            Next
             Text = My.Resources.frmApplicationGroup_Title_EditApplicationGroup
         End If
 

@@ -1,13 +1,12 @@
 Imports PRIRADEX.aws.Admin.Core
 
 ''' <summary>
-''' Creates or edits one RegistryGroup of the pool, in the style of frmAddressGroup. On OK, RegistryGroup holds the
-''' created or changed group; the caller stores it.
+''' Creates or edits one RegistryGroup of the pool in frmPoolGroup. On OK, RegistryGroup holds the created or changed group.
 ''' </summary>
 Public Class frmRegistryGroup
+    Inherits frmPoolGroup
 
-    Private ReadOnly _cp As New PRIRADEX.Utils.UI.Forms.CalloutProvider(True)
-    Private ReadOnly _editMode As EditMode
+    Friend WithEvents selRegistry As New RegistrySelection()
     Private ReadOnly _group As RegistryGroup
 
     Public ReadOnly Property RegistryGroup As RegistryGroup
@@ -17,16 +16,14 @@ Public Class frmRegistryGroup
     End Property
 
     Public Sub New()
-        InitializeComponent()
+        MyBase.New(EditMode.Create)
         _group = RegistryGroup.CreateRegistryGroup(Guid.NewGuid())
-        _editMode = EditMode.Create
         SetupUI()
     End Sub
 
     Public Sub New(group As RegistryGroup)
-        InitializeComponent()
+        MyBase.New(EditMode.Modify)
         _group = group
-        _editMode = EditMode.Modify
         SetupUI()
         txtName.Text = _group.Name
         txtDescription.Text = _group.Description
@@ -34,32 +31,20 @@ Public Class frmRegistryGroup
     End Sub
 
     Private Sub SetupUI()
-        Me.Text = If(_editMode = EditMode.Create, My.Resources.frmRegistryGroup_Title_Create, My.Resources.frmRegistryGroup_Title_Edit)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Registry.GetHicon)
+        MyBase.SetupUI(selRegistry, My.Resources.frmRegistryGroup_Title_Create, My.Resources.frmRegistryGroup_Title_Edit, My.Resources.Registry)
         selRegistry.AllowNewItems = False
         selRegistry.AllowGroupSelection = False
         selRegistry.ShowMenu = True
     End Sub
 
-    Private Function IsValidUserInput() As Boolean
-        If txtName.Text.Trim.Length = 0 Then
-            txtName.Select()
-            Dim message = String.Format(My.Resources.Common_RequiredField, lblName.Text.TrimEnd(":"c))
-            _cp.Show(Me, My.Resources.Common_IncompleteInput, message, False)
-            Return False
-        End If
-        _cp.Hide()
-        Return True
-    End Function
-
-    Private Function CheckModifications() As Boolean
+    Protected Overrides Function CheckModifications() As Boolean
         If _group.Name <> txtName.Text.Trim Then Return True
         If _group.Description <> txtDescription.Text.Trim Then Return True
         If selRegistry.RegistryPoolEntities.Count <> _group.RegistryEntries.Count Then Return True
         Return selRegistry.RegistryPoolEntities.Keys.Any(Function(id) Not _group.RegistryEntries.ContainsKey(id))
     End Function
 
-    Private Sub UpdateGroupChanges()
+    Protected Overrides Sub UpdateGroupChanges()
         _group.Name = txtName.Text.Trim
         _group.Description = txtDescription.Text.Trim
         ' AddOrUpdate also drops the entries that are no longer selected.
@@ -67,29 +52,8 @@ Public Class frmRegistryGroup
         _group.RegistryEntries.AddOrUpdate(entries)
     End Sub
 
-    Private Sub Form_Load(sender As Object, e As EventArgs) Handles Me.Load
-        If _editMode = EditMode.Create Then txtName.Select()
-    End Sub
-
     Private Sub Form_Closing() Handles Me.Closing
         selRegistry.CloseView()
-    End Sub
-
-    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
-        If Not IsValidUserInput() Then Return
-        UpdateGroupChanges()
-        Me.DialogResult = DialogResult.OK
-    End Sub
-
-    Private Sub Form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.ApplicationExitCall OrElse Me.DialogResult = DialogResult.OK Then Return
-        Dim result = DialogResult.OK
-        If CheckModifications() Then result = New frmUnsavedChanges().ShowDialog()
-        If result = DialogResult.OK Then
-            Me.DialogResult = DialogResult.Cancel
-        Else
-            e.Cancel = True
-        End If
     End Sub
 
 End Class

@@ -78,6 +78,14 @@ Public Class MobileDialogTests
 
         Assert.Equal("anna.berg: done;service: tom.meyer", session.DeregisterDevice("anna.berg"))
     End Sub
+
+    <Fact>
+    Public Sub CategoryListAddsAGroupAndACategoryAndRemovesTheCategoryAtTheService()
+        Dim session = Start()
+
+        Assert.Equal("added Sites, Berlin office rows;removed: rows Sites;service: groups Sites, categories none",
+                     session.CategoryList())
+    End Sub
 End Class
 
 Public Class MobileDialogSession
@@ -137,6 +145,42 @@ Public Class MobileDialogSession
         Dim loaded = MobileService.Instance.LoadCategorizationHierarchy(_group.PermissionToken, _group.ID).RootGroup
         result.Add("service: " & String.Join(", ", loaded.Groups.Values.Select(
             Function(g) $"{g.Caption.Default} [{String.Join(", ", g.Categories.Values.Select(Function(c) $"{c.Caption.Default}{If(c.IsPreselected, " preselected", "")}{If(c.IsHidden, " hidden", "")} notice {c.Notice}"))}]")))
+        Return String.Join(";", result)
+    End Function
+
+    Public Function CategoryList() As String
+        Dim result As New List(Of String)
+        Dim container As New TestContainer
+        Dim list As New UI.CategoryList(Nothing, _group)
+        container.Show(list)
+        Dim rows = Function() String.Join(", ", list.dgvContent.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(list.clmName.Index).Value)))
+        Drive(Sub() TestContainer.RunOption(list, PRIRADEX.aws.Admin.UI.My.Resources.CategoryList_Option_CategoryGroupCreate),
+              [On](Of frmCategoryGroup)(Sub(dialog)
+                                            dialog.txtCaption.Text = "Sites"
+                                            Click(dialog.btnSave)
+                                        End Sub))
+        Drive(Sub() TestContainer.RunOption(list, PRIRADEX.aws.Admin.UI.My.Resources.CategoryList_Option_CategoryCreate),
+              [On](Of frmCategory)(Sub(dialog)
+                                       dialog.txtCaption.Text = "Berlin office"
+                                       Click(dialog.btnSave)
+                                   End Sub))
+        result.Add($"added {rows()} rows")
+
+        Dim office = list.dgvContent.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(list.clmName.Index).Value) = "Berlin office")
+        list.dgvContent.ClearSelection()
+        office.Selected = True
+        System.Windows.Forms.Application.DoEvents()
+        Drive(Sub() TestContainer.RunOption(list, PRIRADEX.aws.Admin.UI.My.Resources.Common_Option_Delete),
+              [On](Of frmEntryConfirmation)(Sub(dialog) Click(dialog.btnConfirm)),
+              [On](Of frmCategorizationEntityDeletion)(Sub(dialog)
+                                                           PumpUntil(Function() dialog.btnClose.Enabled, 10000)
+                                                           Click(dialog.btnClose)
+                                                       End Sub))
+        result.Add($"removed: rows {rows()}")
+
+        Dim loaded = MobileService.Instance.LoadCategorizationHierarchy(_group.PermissionToken, _group.ID).RootGroup
+        result.Add($"service: groups {String.Join(", ", loaded.Groups.Values.Select(Function(g) g.Caption.Default))}, categories {If(loaded.Categories.Any(), String.Join(", ", loaded.Categories.Values.Select(Function(c) c.Caption.Default)), "none")}")
+        container.Close()
         Return String.Join(";", result)
     End Function
 

@@ -4,6 +4,10 @@ Imports PRIRADEX.aws.Admin.Core
 Imports PRIRADEX.aws.Admin.Core.Data
 Imports PRIRADEX.aws.Admin.UI
 
+' Mono's WinForms (one X11 driver per application domain) and the program's single user.config
+' are not made for several program domains at once: the tests run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Program starts for the view and dialog tests. The data source is a process-wide singleton, so
 ''' every start runs in its own application domain with its own data folder.

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class frmEDirectorySource
+Partial Class frmDirectorySource
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -69,7 +69,7 @@ Partial Class frmEDirectorySource
         Me.cbxIgnoreCertificateErrors.UseVisualStyleBackColor = True
         Me.rdbDefaultAuthentication.Location = New System.Drawing.Point(170, 126)
         Me.rdbDefaultAuthentication.Name = "rdbDefaultAuthentication"
-        Me.rdbDefaultAuthentication.Text = "Anonymous"
+        Me.rdbDefaultAuthentication.Text = "Current Windows user"
         Me.rdbDefaultAuthentication.AutoSize = True
         Me.rdbDefaultAuthentication.UseVisualStyleBackColor = True
         Me.rdbCredentials.Location = New System.Drawing.Point(170, 153)
@@ -80,7 +80,7 @@ Partial Class frmEDirectorySource
         Me.lblUsername.AutoSize = True
         Me.lblUsername.Location = New System.Drawing.Point(12, 183)
         Me.lblUsername.Name = "lblUsername"
-        Me.lblUsername.Text = "User name (DN):"
+        Me.lblUsername.Text = "User name:"
         Me.txtUsername.Location = New System.Drawing.Point(170, 180)
         Me.txtUsername.Name = "txtUsername"
         Me.txtUsername.Size = New System.Drawing.Size(318, 23)
@@ -136,8 +136,8 @@ Partial Class frmEDirectorySource
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Name = "frmEDirectorySource"
-        Me.Text = "eDirectory"
+        Me.Name = "frmDirectorySource"
+        Me.Text = "Active Directory"
         Me.Controls.Add(Me.lblServer)
         Me.Controls.Add(Me.txtServer)
         Me.Controls.Add(Me.lblPort)

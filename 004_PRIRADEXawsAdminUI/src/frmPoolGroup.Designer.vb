@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class frmEmailAddressGroup
+Partial Class frmPoolGroup
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -24,8 +24,7 @@ Partial Class frmEmailAddressGroup
         Me.txtName = New System.Windows.Forms.TextBox()
         Me.lblDescription = New System.Windows.Forms.Label()
         Me.txtDescription = New System.Windows.Forms.TextBox()
-        Me.lblEmailAddressCaption = New System.Windows.Forms.Label()
-        Me.selEmailAddress = New EmailAddressSelection()
+        Me.lblCaption = New System.Windows.Forms.Label()
         Me.btnSave = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -47,14 +46,10 @@ Partial Class frmEmailAddressGroup
         Me.txtDescription.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.txtDescription.Multiline = True
         Me.txtDescription.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.lblEmailAddressCaption.AutoSize = True
-        Me.lblEmailAddressCaption.Location = New System.Drawing.Point(12, 119)
-        Me.lblEmailAddressCaption.Name = "lblEmailAddressCaption"
-        Me.lblEmailAddressCaption.Text = "Content:"
-        Me.selEmailAddress.Location = New System.Drawing.Point(12, 139)
-        Me.selEmailAddress.Name = "selEmailAddress"
-        Me.selEmailAddress.Size = New System.Drawing.Size(536, 220)
-        Me.selEmailAddress.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.lblCaption.AutoSize = True
+        Me.lblCaption.Location = New System.Drawing.Point(12, 119)
+        Me.lblCaption.Name = "lblCaption"
+        Me.lblCaption.Text = "Content:"
         Me.btnSave.Anchor = CType(System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.btnSave.Location = New System.Drawing.Point(392, 375)
         Me.btnSave.Name = "btnSave"
@@ -77,14 +72,12 @@ Partial Class frmEmailAddressGroup
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Name = "frmEmailAddressGroup"
-        Me.Text = My.Resources.frmEmailAddressGroup_Title_CreateAddressGroup
+        Me.Name = "frmPoolGroup"
         Me.Controls.Add(Me.lblName)
         Me.Controls.Add(Me.txtName)
         Me.Controls.Add(Me.lblDescription)
         Me.Controls.Add(Me.txtDescription)
-        Me.Controls.Add(Me.lblEmailAddressCaption)
-        Me.Controls.Add(Me.selEmailAddress)
+        Me.Controls.Add(Me.lblCaption)
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.btnCancel)
         Me.ResumeLayout(False)
@@ -95,8 +88,7 @@ Partial Class frmEmailAddressGroup
     Friend WithEvents txtName As System.Windows.Forms.TextBox
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents txtDescription As System.Windows.Forms.TextBox
-    Friend WithEvents lblEmailAddressCaption As System.Windows.Forms.Label
-    Friend WithEvents selEmailAddress As EmailAddressSelection
+    Friend WithEvents lblCaption As System.Windows.Forms.Label
     Friend WithEvents btnSave As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 End Class
