@@ -4,21 +4,33 @@ Imports PRIRADEX.aws.Admin.Core.Data
 Imports Xunit
 
 ''' <summary>
-''' The data source through DataSource as the program opens it. The data source, its provider and
-''' the lists are process-wide singletons, so every program start runs in its own application
-''' domain; the domains of one process share the file locks as two programs would.
+''' Program starts. The data source, its provider and the lists are process-wide singletons, so
+''' every start runs in its own application domain with the data folder of this instance; the
+''' domains of one process share the file locks as two programs would.
 ''' </summary>
-Public Class DataSourceTests
+Public Class ProgramDomains
     Implements IDisposable
 
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-data-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "priradex-core-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _domains As New List(Of AppDomain)
 
-    Private Function StartProgram() As DataSourceSession
-        Dim domain As AppDomain = AppDomain.CreateDomain("program" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
+    ''' <summary>
+    ''' A session of type T in a new domain, opened on the data folder; appSettings go into the
+    ''' domain's configuration file as the program's exe config holds them.
+    ''' </summary>
+    Public Function Start(Of T As ProgramSession)(Optional appSettings As Dictionary(Of String, String) = Nothing) As T
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        If appSettings IsNot Nothing Then
+            Directory.CreateDirectory(Folder)
+            setup.ConfigurationFile = Path.Combine(Folder, "program" & _domains.Count & ".config")
+            Call New XDocument(<configuration><appSettings>
+                                                  <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
+                                              </appSettings></configuration>).Save(setup.ConfigurationFile)
+        End If
+        Dim domain As AppDomain = AppDomain.CreateDomain("program" & _domains.Count, Nothing, setup)
         _domains.Add(domain)
-        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(DataSourceSession).Assembly.FullName, GetType(DataSourceSession).FullName), DataSourceSession)
-        session.SetDataFolder(_folder)
+        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
+        session.Open(Folder)
         Return session
     End Function
 
@@ -30,54 +42,88 @@ Public Class DataSourceTests
             End Try
         Next
         Try
-            Directory.Delete(_folder, True)
+            Directory.Delete(Folder, True)
         Catch
         End Try
+    End Sub
+End Class
+
+''' <summary>
+''' One program start with the data source created in admin mode in the data folder.
+''' </summary>
+Public Class ProgramSession
+    Inherits MarshalByRefObject
+
+    Public Overridable Sub Open(folder As String)
+        ApplicationSettings.TenantPath = folder
+        Directory.CreateDirectory(folder)
+        LicenceLoader.LoadDesktopClientsLicence()
+        Dim opened = DataSource.GetDataSource(Provider.ProviderType.Xml).Open(True,
+                                        New DataSource.UnavailableDataSourceDelegate(Sub(e) e.DataSource.Create()),
+                                        New DataSource.LockedDataSourceDelegate(Sub(e) Throw New InvalidOperationException("locked")),
+                                        New DataSource.CorruptDataSourceDelegate(Sub(e) Throw New InvalidOperationException("corrupt")),
+                                        New DataSource.ObsoleteDataSourceDelegate(Sub(e) Throw New InvalidOperationException("obsolete")),
+                                        New DataSource.InaccessibleDataSourceDelegate(Sub(e) Throw New InvalidOperationException("inaccessible")),
+                                        Nothing)
+        If Not opened Then Throw New InvalidOperationException("The data source did not open.")
+    End Sub
+End Class
+
+''' <summary>
+''' The data source through DataSource as the program opens it.
+''' </summary>
+Public Class DataSourceTests
+    Implements IDisposable
+
+    Private ReadOnly _program As New ProgramDomains
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _program.Dispose()
     End Sub
 
     <Fact>
     Public Sub CreatedDataSourceKeepsRemarkGroupAndAddressGroupAcrossRestart()
-        Dim first = StartProgram()
+        Dim first = _program.Start(Of DataSourceSession)()
         Assert.Equal("unavailable;opened", first.Open(createIfMissing:=True, restoreIfCorrupt:=False))
         Dim ids As String() = first.StoreSampleData()
         first.Close()
 
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
         Assert.Equal("Service desk: Mail server maintenance, Network outage; Head office", second.ReadBack(ids))
     End Sub
 
     <Fact>
     Public Sub SecondAdminOpenReportsTheLockAndWhoHoldsIt()
-        Dim holder = StartProgram()
+        Dim holder = _program.Start(Of DataSourceSession)()
         Assert.Equal("unavailable;opened", holder.Open(createIfMissing:=True, restoreIfCorrupt:=False))
 
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of DataSourceSession)()
         Assert.Equal("locked by admin: " & Environment.UserName & "@" & Environment.MachineName, second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
 
         holder.Close()
-        Dim third = StartProgram()
+        Dim third = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", third.Open(createIfMissing:=False, restoreIfCorrupt:=False))
     End Sub
 
     <Fact>
     Public Sub CorruptDataFileIsReportedAndRestoredFromItsBackup()
-        Dim first = StartProgram()
+        Dim first = _program.Start(Of DataSourceSession)()
         first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
         Dim ids As String() = first.StoreSampleData()
         first.Close()
         ' Every successful open keeps the file as it was loaded as the latest backup.
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
         second.Close()
 
-        File.WriteAllText(Path.Combine(_folder, "Data.xml"), "<root version=""1.30.4""><remarkGroups>")
+        File.WriteAllText(Path.Combine(_program.Folder, "Data.xml"), "<root version=""1.30.4""><remarkGroups>")
 
-        Dim third = StartProgram()
+        Dim third = _program.Start(Of DataSourceSession)()
         Assert.Equal("corrupt (backup available)", third.Open(createIfMissing:=False, restoreIfCorrupt:=True))
         third.Close()
 
-        Dim fourth = StartProgram()
+        Dim fourth = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", fourth.Open(createIfMissing:=False, restoreIfCorrupt:=False))
         Assert.Equal("Service desk: Mail server maintenance, Network outage; Head office", fourth.ReadBack(ids))
     End Sub
@@ -85,16 +131,16 @@ Public Class DataSourceTests
 
     <Fact>
     Public Sub EditOfRemarkChangedByAnotherProgramIsRefused()
-        Dim setup = StartProgram()
+        Dim setup = _program.Start(Of DataSourceSession)()
         setup.Open(createIfMissing:=True, restoreIfCorrupt:=False)
         Dim ids As String() = setup.StoreSampleData()
         setup.Close()
 
         ' Without admin mode each program locks the file only while it reads or writes.
-        Dim first = StartProgram()
+        Dim first = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", first.Open(createIfMissing:=False, restoreIfCorrupt:=False, isAdminMode:=False))
         first.ReadBack(ids)
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of DataSourceSession)()
         Assert.Equal("opened", second.Open(createIfMissing:=False, restoreIfCorrupt:=False, isAdminMode:=False))
 
         Assert.Equal("stored", second.EditNotice(ids, "Network outage", "changed by the second program"))
@@ -103,16 +149,16 @@ Public Class DataSourceTests
 
     <Fact>
     Public Sub OlderDataFileIsReportedAsObsolete()
-        Dim first = StartProgram()
+        Dim first = _program.Start(Of DataSourceSession)()
         first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
         first.Close()
 
-        Dim dataFile As String = Path.Combine(_folder, "Data.xml")
+        Dim dataFile As String = Path.Combine(_program.Folder, "Data.xml")
         Dim document As XDocument = XDocument.Load(dataFile)
         document.Root.@version = "1.29"
         document.Save(dataFile)
 
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of DataSourceSession)()
         Assert.Equal("obsolete 1.29", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
     End Sub
 
@@ -123,20 +169,23 @@ End Class
 ''' the lists.
 ''' </summary>
 Public Class DataSourceSession
-    Inherits MarshalByRefObject
+    Inherits ProgramSession
 
     Private ReadOnly _events As New List(Of String)
     Private _createIfMissing As Boolean
     Private _restoreIfCorrupt As Boolean
 
-    Public Sub SetDataFolder(folder As String)
+    ''' <summary>
+    ''' Only sets the data folder: the tests open the data source with their own handlers.
+    ''' </summary>
+    Public Overrides Sub Open(folder As String)
         ApplicationSettings.TenantPath = folder
     End Sub
 
     ''' <summary>
     ''' The handlers reported, then "opened" when Open succeeded.
     ''' </summary>
-    Public Function Open(createIfMissing As Boolean, restoreIfCorrupt As Boolean, Optional isAdminMode As Boolean = True) As String
+    Public Overloads Function Open(createIfMissing As Boolean, restoreIfCorrupt As Boolean, Optional isAdminMode As Boolean = True) As String
         _createIfMissing = createIfMissing
         _restoreIfCorrupt = restoreIfCorrupt
 

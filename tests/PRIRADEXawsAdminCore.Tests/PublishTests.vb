@@ -13,37 +13,10 @@ Imports Xunit
 Public Class PublishTests
     Implements IDisposable
 
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-publish-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _domains As New List(Of AppDomain)
-
-    Private Function StartProgram(Optional appSettings As Dictionary(Of String, String) = Nothing) As PublishSession
-        Dim setup = AppDomain.CurrentDomain.SetupInformation
-        If appSettings IsNot Nothing Then
-            ' The program reads its service addresses from the appSettings of its configuration file.
-            Dim config = XDocument.Load(setup.ConfigurationFile)
-            config.Root.Add(<appSettings><%= From s In appSettings Select <add key=<%= s.Key %> value=<%= s.Value %>/> %></appSettings>)
-            setup.ConfigurationFile = Path.Combine(_folder, "program" & _domains.Count & ".config")
-            Directory.CreateDirectory(_folder)
-            config.Save(setup.ConfigurationFile)
-        End If
-        Dim domain As AppDomain = AppDomain.CreateDomain("publish" & _domains.Count, Nothing, setup)
-        _domains.Add(domain)
-        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(PublishSession).Assembly.FullName, GetType(PublishSession).FullName), PublishSession)
-        session.Open(Path.Combine(_folder, "data"))
-        Return session
-    End Function
+    Private ReadOnly _program As New ProgramDomains
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each domain In _domains
-            Try
-                AppDomain.Unload(domain)
-            Catch
-            End Try
-        Next
-        Try
-            Directory.Delete(_folder, True)
-        Catch
-        End Try
+        _program.Dispose()
     End Sub
 
     <Theory>
@@ -51,8 +24,8 @@ Public Class PublishTests
     <InlineData(FileEndpoint.FilePublishMethod.Replace)>
     <InlineData(FileEndpoint.FilePublishMethod.MoveCreate)>
     Public Sub FileEndpoint_PublishesGroupAndReplacesThePreviousFile(method As FileEndpoint.FilePublishMethod)
-        Dim target = Path.Combine(_folder, "share", "servicedesk.xml")
-        Dim program = StartProgram()
+        Dim target = Path.Combine(_program.Folder, "share", "servicedesk.xml")
+        Dim program = _program.Start(Of PublishSession)()
         program.CreateFileGroup(target, method, {"Mail server maintenance", "Network outage"})
 
         program.Publish()
@@ -81,8 +54,8 @@ Public Class PublishTests
 
     <Fact>
     Public Sub FtpEndpoint_UploadsGroupToTheServer()
-        Using server As New FtpServer(Path.Combine(_folder, "ftp"))
-            Dim program = StartProgram()
+        Using server As New FtpServer(Path.Combine(_program.Folder, "ftp"))
+            Dim program = _program.Start(Of PublishSession)()
             program.CreateFtpGroup(server.Url & "pub/notices/servicedesk.xml", {"Mail server maintenance", "Network outage"})
 
             program.Publish()
@@ -96,8 +69,8 @@ Public Class PublishTests
 
     <Fact>
     Public Sub WebDavEndpoint_UploadsGroupToTheServer()
-        Using server As New WebDavServer(Path.Combine(_folder, "webdav"))
-            Dim program = StartProgram()
+        Using server As New WebDavServer(Path.Combine(_program.Folder, "webdav"))
+            Dim program = _program.Start(Of PublishSession)()
             program.CreateWebDavGroup(server.Url & "notices/servicedesk.xml", {"Mail server maintenance", "Network outage"})
 
             program.Publish()
@@ -111,8 +84,8 @@ Public Class PublishTests
 
     <Fact>
     Public Sub FileEndpoint_WebOutput_WritesWebClientAndRemarksScript()
-        Dim folder = Path.Combine(_folder, "web")
-        Dim program = StartProgram()
+        Dim folder = Path.Combine(_program.Folder, "web")
+        Dim program = _program.Start(Of PublishSession)()
         program.CreateWebFileGroup(Path.Combine(folder, "servicedesk.js"), {"Mail server maintenance", "Network outage"})
 
         program.Publish()
@@ -131,8 +104,8 @@ Public Class PublishTests
 
     <Fact>
     Public Sub AzureBlobStorageEndpoint_UploadsEncryptedGroupToTheContainer()
-        Using server As New AzuriteServer(Path.Combine(_folder, "azurite"))
-            Dim program = StartProgram()
+        Using server As New AzuriteServer(Path.Combine(_program.Folder, "azurite"))
+            Dim program = _program.Start(Of PublishSession)()
             program.CreateAzureGroup(server.ContainerUrl, "servicedesk.xml", server.SasToken)
 
             program.Publish()
@@ -147,7 +120,7 @@ Public Class PublishTests
     <Fact>
     Public Sub MongoDbAtlasEndpoint_StoresEncryptedGroupAsDocument()
         Using server As New PublishStandIn("MongoDbAtlasDataApi/data_api.py", "admin-key")
-            Dim program = StartProgram()
+            Dim program = _program.Start(Of PublishSession)()
             program.CreateMongoDbAtlasGroup(server.Url & "data/v1", "admin-key")
 
             program.Publish()
@@ -166,7 +139,7 @@ Public Class PublishTests
     <Fact>
     Public Sub FirebaseRealtimeDatabaseEndpoint_StoresEncryptedGroupWithServiceAccountToken()
         Using server As New PublishStandIn("FirebaseRealtimeDatabase/firebase.py")
-            Dim program = StartProgram(New Dictionary(Of String, String) From {{"GoogleOAuthTokenUrl", server.Url & "token"}})
+            Dim program = _program.Start(Of PublishSession)(New Dictionary(Of String, String) From {{"GoogleOAuthTokenUrl", server.Url & "token"}})
             program.CreateFirebaseGroup(server.Url, "publisher@project.iam.gserviceaccount.example", CreatePkcs8Key())
 
             Try
@@ -192,8 +165,8 @@ Public Class PublishTests
     ''' A new RSA key as Base64 PKCS#8 without PEM lines, the form of a service account's private key.
     ''' </summary>
     Private Function CreatePkcs8Key() As String
-        Dim keyFile = Path.Combine(_folder, "service-account.key")
-        Directory.CreateDirectory(_folder)
+        Dim keyFile = Path.Combine(_program.Folder, "service-account.key")
+        Directory.CreateDirectory(_program.Folder)
         Using openssl = Process.Start(New ProcessStartInfo("openssl", "genpkey -algorithm RSA -pkeyopt rsa_keygen_bits:2048 -outform DER -out """ & keyFile & """") With {.UseShellExecute = False})
             openssl.WaitForExit()
         End Using
@@ -217,25 +190,11 @@ End Class
 ''' endpoint.
 ''' </summary>
 Public Class PublishSession
-    Inherits MarshalByRefObject
+    Inherits ProgramSession
 
     Private _group As RemarkGroup
     Private _endpoint As PublishEndpoint
     Private ReadOnly _sharedKey As New SecureString(Encryption.GenerateAesKeyBase64Encoded())
-
-    Public Sub Open(folder As String)
-        ApplicationSettings.TenantPath = folder
-        Directory.CreateDirectory(folder)
-        LicenceLoader.LoadDesktopClientsLicence()
-        Dim opened = DataSource.GetDataSource(Provider.ProviderType.Xml).Open(True,
-                                        New DataSource.UnavailableDataSourceDelegate(Sub(e) e.DataSource.Create()),
-                                        New DataSource.LockedDataSourceDelegate(Sub(e) Throw New InvalidOperationException("locked")),
-                                        New DataSource.CorruptDataSourceDelegate(Sub(e) Throw New InvalidOperationException("corrupt")),
-                                        New DataSource.ObsoleteDataSourceDelegate(Sub(e) Throw New InvalidOperationException("obsolete")),
-                                        New DataSource.InaccessibleDataSourceDelegate(Sub(e) Throw New InvalidOperationException("inaccessible")),
-                                        Nothing)
-        If Not opened Then Throw New InvalidOperationException("The data source did not open.")
-    End Sub
 
     Public Sub CreateFileGroup(target As String, method As FileEndpoint.FilePublishMethod, reasons As String())
         Dim endpoint = FileEndpoint.CreateFileEndpoint(Guid.NewGuid())
@@ -375,17 +334,7 @@ Public NotInheritable Class FtpServer
             "pasv_max_port=" & (port + 20), "seccomp_sandbox=NO", "secure_chroot_dir=" & empty})
         _process = Process.Start(New ProcessStartInfo("/usr/sbin/vsftpd", config) With {.UseShellExecute = False})
         Url = "ftp://127.0.0.1:" & port & "/"
-        ' Wait until the server accepts connections.
-        For attempt = 1 To 50
-            Try
-                Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
-                    Return
-                End Using
-            Catch ex As Net.Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
-        Throw New InvalidOperationException("vsftpd did not start.")
+        PublishStandIn.WaitForPort(port, "vsftpd")
     End Sub
 
     Friend Shared Function FreePort() As Integer
@@ -435,16 +384,7 @@ Public NotInheritable Class WebDavServer
             "<Directory " & Folder & ">", "Dav On", "Require all granted", "</Directory>"})
         _process = Process.Start(New ProcessStartInfo("/usr/sbin/apache2", "-f """ & _config & """ -DFOREGROUND") With {.UseShellExecute = False})
         Url = "http://127.0.0.1:" & port & "/"
-        For attempt = 1 To 50
-            Try
-                Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
-                    Return
-                End Using
-            Catch ex As Net.Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
-        Throw New InvalidOperationException("apache2 did not start.")
+        PublishStandIn.WaitForPort(port, "apache2")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

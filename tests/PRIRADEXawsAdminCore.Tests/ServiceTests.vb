@@ -22,8 +22,7 @@ Imports Xunit
 Public Class ServiceTests
     Implements IDisposable
 
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-services-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _domains As New List(Of AppDomain)
+    Private ReadOnly _program As New ProgramDomains
     Private ReadOnly _standIns As New List(Of ServiceStandIn)
 
     Private Function StartStandIn(script As String, ParamArray arguments As String()) As ServiceStandIn
@@ -32,35 +31,11 @@ Public Class ServiceTests
         Return standIn
     End Function
 
-    Private Function StartProgram(appSettings As Dictionary(Of String, String)) As ServiceSession
-        Directory.CreateDirectory(_folder)
-        Dim config = Path.Combine(_folder, "program" & _domains.Count & ".config")
-        Call New XDocument(<configuration><appSettings>
-                                              <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
-                                          </appSettings></configuration>).Save(config)
-        Dim setup = AppDomain.CurrentDomain.SetupInformation
-        setup.ConfigurationFile = config
-        Dim domain As AppDomain = AppDomain.CreateDomain("services" & _domains.Count, Nothing, setup)
-        _domains.Add(domain)
-        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(ServiceSession).Assembly.FullName, GetType(ServiceSession).FullName), ServiceSession)
-        session.Open(Path.Combine(_folder, "data"))
-        Return session
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each domain In _domains
-            Try
-                AppDomain.Unload(domain)
-            Catch
-            End Try
-        Next
         For Each standIn In _standIns
             standIn.Dispose()
         Next
-        Try
-            Directory.Delete(_folder, True)
-        Catch
-        End Try
+        _program.Dispose()
     End Sub
 
     Private Shared Function Post(url As String, json As String) As String
@@ -74,7 +49,7 @@ Public Class ServiceTests
     Public Sub MobileService_RegistersGroupListsTheDeviceThatRegisteredAndPushesToIt()
         Dim service = StartStandIn("mobile.py")
         Dim baseUrl = $"http://127.0.0.1:{service.Port}/api/v2"
-        Dim program = StartProgram(New Dictionary(Of String, String) From {{"MobileServiceUrl", baseUrl}})
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String) From {{"MobileServiceUrl", baseUrl}})
         Dim groupId = Guid.NewGuid()
 
         Dim token = program.RegisterMobileGroup(groupId)
@@ -91,7 +66,7 @@ Public Class ServiceTests
     Public Sub ReadingConfirmationService_CountsTheReadConfirmationsOfTheRemark()
         Dim service = StartStandIn("count.py")
         Dim baseUrl = $"http://127.0.0.1:{service.Port}"
-        Dim program = StartProgram(New Dictionary(Of String, String) From {{"ReadingConfirmationServiceUrl", baseUrl}})
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String) From {{"ReadingConfirmationServiceUrl", baseUrl}})
         Dim remarkId = Guid.NewGuid()
         Dim customer = Encryption.CreateSha1Hash("Demo")
         For Each confirmation In {"client-1 read", "client-2 read", "client-2 read", "client-3 displayed"}
@@ -105,29 +80,29 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub UpdateService_OffersTheNewestReleaseAboveTheRunningVersion()
-        Dim releases = Path.Combine(_folder, "releases.json")
-        Directory.CreateDirectory(_folder)
+        Dim releases = Path.Combine(_program.Folder, "releases.json")
+        Directory.CreateDirectory(_program.Folder)
         File.WriteAllText(releases, "[{""version"": ""9000.1.0.0"", ""critical"": true, ""publishingLocation"": ""https://downloads.example/9000.1""}," &
                                     " {""version"": ""9000.2.0.0"", ""critical"": false, ""publishingLocation"": ""https://downloads.example/9000.2""}," &
                                     " {""version"": ""0.1.0.0"", ""critical"": true}]")
         Dim service = StartStandIn("update.py", "--releases", releases)
-        Dim program = StartProgram(New Dictionary(Of String, String) From {{"UpdateServiceUrl", $"https://127.0.0.1:{service.Port}/UpdateService.svc"}})
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String) From {{"UpdateServiceUrl", $"https://127.0.0.1:{service.Port}/UpdateService.svc"}})
 
         Assert.Equal("newer 9000.2.0.0, critical True, https://downloads.example/9000.2", program.CheckForUpdates())
     End Sub
 
     <Fact>
     Public Sub AzureActiveDirectorySource_SignsInWithItsCertificateAndFindsUsers()
-        Dim directoryFile = Path.Combine(_folder, "directory.json")
+        Dim directoryFile = Path.Combine(_program.Folder, "directory.json")
         Dim service = StartStandIn("graph.py", "--data", directoryFile)
-        Dim program = StartProgram(New Dictionary(Of String, String) From {
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String) From {
             {"MicrosoftGraphUrl", $"http://127.0.0.1:{service.Port}/v1.0/"},
             {"MicrosoftOnlineLoginUrl", $"http://127.0.0.1:{service.Port}/"}})
         ' The application's certificate, made with openssl: under Mono 6.8 Certificate.Generate
         ' (no CertificateRequest) and CertificateSecurity.LoadCertificateFromFile (X509Certificate2.Import
         ' is not supported) cannot give one.
-        Dim pfx = Path.Combine(_folder, "aws-admin.p12")
-        Dim pem = Path.Combine(_folder, "aws-admin.pem")
+        Dim pfx = Path.Combine(_program.Folder, "aws-admin.p12")
+        Dim pem = Path.Combine(_program.Folder, "aws-admin.pem")
         Process.Start("openssl", $"req -x509 -newkey rsa:2048 -nodes -days 1 -subj /CN=aws-admin -keyout ""{pem}"" -out ""{pem}.crt""").WaitForExit()
         Process.Start("openssl", $"pkcs12 -export -keypbe PBE-SHA1-3DES -certpbe PBE-SHA1-3DES -macalg sha1 -passout pass:secret -inkey ""{pem}"" -in ""{pem}.crt"" -out ""{pfx}""").WaitForExit()
         Dim publicKey = program.CreateAzureSource("contoso-tenant", "aws-admin-app", pfx, "secret")
@@ -143,9 +118,9 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub EmailProcessor_SendsTheRemarkToTheRecipientThroughTheSmtpServerOfTheSettings()
-        Dim store = Path.Combine(_folder, "mails")
+        Dim store = Path.Combine(_program.Folder, "mails")
         Dim server = StartStandIn("smtp.py", "--store", store)
-        Dim program = StartProgram(New Dictionary(Of String, String))
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String))
 
         Dim errors = program.SendEmail(server.Port, "it-staff@contoso.example", "Mail server maintenance")
         Assert.True(errors = "", errors)
@@ -159,9 +134,9 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub MicrosoftTeamsProcessor_PostsTheRemarkToTheChannelWebhook()
-        Dim store = Path.Combine(_folder, "posts")
+        Dim store = Path.Combine(_program.Folder, "posts")
         Dim service = StartStandIn("teams.py", "--store", store)
-        Dim program = StartProgram(New Dictionary(Of String, String))
+        Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String))
 
         Dim errors = program.SendTeamsPost($"http://127.0.0.1:{service.Port}/webhookb2/it-staff?key=1", "Mail server maintenance")
         Assert.True(errors = "", errors)
@@ -177,23 +152,13 @@ End Class
 ''' One program start with a data source in a folder of its own; calls the services as the program does.
 ''' </summary>
 Public Class ServiceSession
-    Inherits MarshalByRefObject
+    Inherits ProgramSession
 
     Private _azureSource As AzureActiveDirectorySource
 
-    Public Sub Open(folder As String)
-        ApplicationSettings.TenantPath = folder
-        Directory.CreateDirectory(folder)
-        LicenceLoader.LoadDesktopClientsLicence()
+    Public Overrides Sub Open(folder As String)
+        MyBase.Open(folder)
         LicenceLoader.LoadMobileClientsLicence()
-        Dim opened = DataSource.GetDataSource(Provider.ProviderType.Xml).Open(True,
-                                        New DataSource.UnavailableDataSourceDelegate(Sub(e) e.DataSource.Create()),
-                                        New DataSource.LockedDataSourceDelegate(Sub(e) Throw New InvalidOperationException("locked")),
-                                        New DataSource.CorruptDataSourceDelegate(Sub(e) Throw New InvalidOperationException("corrupt")),
-                                        New DataSource.ObsoleteDataSourceDelegate(Sub(e) Throw New InvalidOperationException("obsolete")),
-                                        New DataSource.InaccessibleDataSourceDelegate(Sub(e) Throw New InvalidOperationException("inaccessible")),
-                                        Nothing)
-        If Not opened Then Throw New InvalidOperationException("The data source did not open.")
         ' The export stylesheets of the mail and Teams texts, in the tenant's Resources folder.
         Dim resources = Directory.CreateDirectory(Path.Combine(folder, "Resources")).FullName
         For Each stylesheet In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Resources"))
@@ -281,23 +246,7 @@ Public Class ServiceSession
         address.Value = recipient
         address.Language = New CultureInfo("en-US")
         address.Timezone = TimeZoneInfo.Utc
-        Dim errors As New List(Of String)
-        Dim done As New ManualResetEventSlim()
-        Dim processor As New EmailProcessor(CreateRemark(reason), RemarkExportContent.Message, Nothing, "mail-",
-                                            Sub(id, index, total)
-                                            End Sub,
-                                            Sub(id, ex)
-                                                If ex IsNot Nothing Then errors.Add(ex.ToString())
-                                            End Sub,
-                                            Nothing,
-                                            Sub(withErrors) done.Set(),
-                                            Sub(ex)
-                                                errors.Add(ex.ToString())
-                                                done.Set()
-                                            End Sub)
-        processor.SendEmails({address})
-        done.Wait(TimeSpan.FromSeconds(60))
-        Return String.Join(Environment.NewLine, errors)
+        Return CollectErrors(Sub(progress, itemCompleted, completed, failed) Call New EmailProcessor(CreateRemark(reason), RemarkExportContent.Message, Nothing, "mail-", progress, itemCompleted, Nothing, completed, failed).SendEmails({address}))
     End Function
 
     Public Function SendTeamsPost(webhook As String, reason As String) As String
@@ -305,21 +254,27 @@ Public Class ServiceSession
         channel.WebhookUri = New Uri(webhook)
         channel.Language = New CultureInfo("en-US")
         channel.Timezone = TimeZoneInfo.Utc
+        Return CollectErrors(Sub(progress, itemCompleted, completed, failed) Call New MicrosoftTeamsProcessor(CreateRemark(reason), RemarkExportContent.Message, Nothing, "teams-", progress, itemCompleted, Nothing, completed, failed).SendMicrosoftTeamsMessages({channel}))
+    End Function
+
+    ''' <summary>
+    ''' Runs send with the processor's handlers and waits for the end; returns the errors reported
+    ''' for the recipients, empty when none.
+    ''' </summary>
+    Private Shared Function CollectErrors(send As Action(Of ExternalRecipientProcessor.ProcessingItemChangedDelegate, ExternalRecipientProcessor.ItemProcessingCompletedDelegate,
+                                                            ExternalRecipientProcessor.ProcessingCompletedDelegate, ExternalRecipientProcessor.ProcessingExceptionOccurredDelegate)) As String
         Dim errors As New List(Of String)
         Dim done As New ManualResetEventSlim()
-        Dim processor As New MicrosoftTeamsProcessor(CreateRemark(reason), RemarkExportContent.Message, Nothing, "teams-",
-                                                     Sub(id, index, total)
-                                                     End Sub,
-                                                     Sub(id, ex)
-                                                         If ex IsNot Nothing Then errors.Add(ex.ToString())
-                                                     End Sub,
-                                                     Nothing,
-                                                     Sub(withErrors) done.Set(),
-                                                     Sub(ex)
-                                                         errors.Add(ex.ToString())
-                                                         done.Set()
-                                                     End Sub)
-        processor.SendMicrosoftTeamsMessages({channel})
+        send(Sub(id, index, total)
+             End Sub,
+             Sub(id, ex)
+                 If ex IsNot Nothing Then errors.Add(ex.ToString())
+             End Sub,
+             Sub(withErrors) done.Set(),
+             Sub(ex)
+                 errors.Add(ex.ToString())
+                 done.Set()
+             End Sub)
         done.Wait(TimeSpan.FromSeconds(60))
         Return String.Join(Environment.NewLine, errors)
     End Function
@@ -338,7 +293,7 @@ Public NotInheritable Class ServiceStandIn
     Public ReadOnly Property Port As Integer
 
     Public Sub New(script As String, arguments As String())
-        Dim folder = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(SourceFile()), "..", "..", "stubs", "PRIRADEXawsAdminCore.Services"))
+        Dim folder = Path.Combine(PublishStandIn.StubsFolder, "PRIRADEXawsAdminCore.Services")
         Dim info As New ProcessStartInfo("python3", String.Join(" ", {script}.Concat(arguments.Select(Function(a) """" & a & """")))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = folder}
         _process = Process.Start(info)
@@ -348,10 +303,6 @@ Public NotInheritable Class ServiceStandIn
         End If
         Port = Integer.Parse(line.Substring("listening on ".Length))
     End Sub
-
-    Private Shared Function SourceFile(<Runtime.CompilerServices.CallerFilePath> Optional path As String = Nothing) As String
-        Return path
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try

@@ -9,13 +9,7 @@ Imports Texts = PRIRADEX.aws.Admin.UI.My.Resources.Resources
 ''' and their dialogs' results.
 ''' </summary>
 Public Class ContentListTests
-    Implements IDisposable
-
-    Private ReadOnly _program As New ProgramDomains
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _program.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub AttributeListAddsEditsAndRemovesAnAttribute()

@@ -8,13 +8,7 @@ Imports PRIRADEX.aws.Admin.UI
 ''' they hand back the Core object with the entered values.
 ''' </summary>
 Public Class DialogTests
-    Implements IDisposable
-
-    Private ReadOnly _program As New ProgramDomains
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _program.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub FileEndpointTakesPathMethodAndWebFormatAndRefusesAPathInUse()

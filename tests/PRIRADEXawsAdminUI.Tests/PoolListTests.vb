@@ -8,13 +8,7 @@ Imports Texts = PRIRADEX.aws.Admin.UI.My.Resources.Resources
 ''' through the lists' options and their dialogs' results.
 ''' </summary>
 Public Class PoolListTests
-    Implements IDisposable
-
-    Private ReadOnly _program As New ProgramDomains
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _program.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub EmailAddressListAddsEditsAndRemovesAGroupMemberThroughTheReferenceEditor()

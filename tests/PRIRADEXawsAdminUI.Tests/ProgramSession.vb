@@ -15,7 +15,7 @@ Imports PRIRADEX.aws.Admin.UI
 Public Class ProgramDomains
     Implements IDisposable
 
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-ui-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "priradex-ui-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _domains As New List(Of AppDomain)
 
     ''' <summary>
@@ -25,8 +25,8 @@ Public Class ProgramDomains
     Public Function Start(Of T As ProgramSession)(Optional appSettings As Dictionary(Of String, String) = Nothing) As T
         Dim setup = AppDomain.CurrentDomain.SetupInformation
         If appSettings IsNot Nothing Then
-            Directory.CreateDirectory(_folder)
-            setup.ConfigurationFile = Path.Combine(_folder, "program" & _domains.Count & ".config")
+            Directory.CreateDirectory(Folder)
+            setup.ConfigurationFile = Path.Combine(Folder, "program" & _domains.Count & ".config")
             Call New XDocument(<configuration><appSettings>
                                                   <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
                                               </appSettings></configuration>).Save(setup.ConfigurationFile)
@@ -34,7 +34,7 @@ Public Class ProgramDomains
         Dim domain As AppDomain = AppDomain.CreateDomain("ui" & _domains.Count, Nothing, setup)
         _domains.Add(domain)
         Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
-        session.Open(_folder)
+        session.Open(Folder)
         Return session
     End Function
 
@@ -46,9 +46,22 @@ Public Class ProgramDomains
             End Try
         Next
         Try
-            Directory.Delete(_folder, True)
+            Directory.Delete(Folder, True)
         Catch
         End Try
+    End Sub
+End Class
+
+''' <summary>
+''' Tests whose program starts end with each test.
+''' </summary>
+Public MustInherit Class ProgramTests
+    Implements IDisposable
+
+    Protected ReadOnly _program As New ProgramDomains
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _program.Dispose()
     End Sub
 End Class
 
@@ -59,7 +72,7 @@ End Class
 Public Class ProgramSession
     Inherits MarshalByRefObject
 
-    Public Sub Open(folder As String)
+    Public Overridable Sub Open(folder As String)
         ApplicationSettings.TenantPath = folder
         ApplicationSettings.IsAdminModeEnabled = True
         Dim opened = DataSource.GetDataSource(Provider.ProviderType.Xml).Open(True,

@@ -15,18 +15,10 @@ Public Class RemarkGroupTests
     Implements IDisposable
 
     Private ReadOnly _program As New ProgramDomains
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-groups-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _domains As New List(Of AppDomain)
     Private _mobileService As Process
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _program.Dispose()
-        For Each domain In _domains
-            Try
-                AppDomain.Unload(domain)
-            Catch
-            End Try
-        Next
         If _mobileService IsNot Nothing Then
             Try
                 If Not _mobileService.HasExited Then _mobileService.Kill()
@@ -34,27 +26,23 @@ Public Class RemarkGroupTests
             End Try
             _mobileService.Dispose()
         End If
-        Try
-            Directory.Delete(_folder, True)
-        Catch
-        End Try
     End Sub
 
     <Fact>
     Public Sub DesktopGroupIsCreatedWithAFileEndpointEditedAndDeleted()
         Dim session = _program.Start(Of RemarkGroupSession)()
 
-        Assert.Equal("created Service desk [remarks.priradex] row stored;edited Second floor;removed, not stored", session.DesktopGroup(Path.Combine(_folder, "desktop")))
+        Assert.Equal("created Service desk [remarks.priradex] row stored;edited Second floor;removed, not stored", session.DesktopGroup(Path.Combine(_program.Folder, "desktop")))
     End Sub
 
     <Fact>
     Public Sub MobileGroupIsRegisteredAtTheServiceEditedAndDeletedThere()
         Dim port = StartMobileService()
         Dim baseUrl = $"http://127.0.0.1:{port}/api/v2"
-        Dim session = StartWithSettings(New Dictionary(Of String, String) From {{"MobileServiceUrl", baseUrl}})
+        Dim session = _program.Start(Of RemarkGroupSession)(New Dictionary(Of String, String) From {{"MobileServiceUrl", baseUrl}})
 
         Assert.Equal("created Field staff [remarks.priradex] http://127.0.0.1/remarks.xml row;service knows group: True;edited http://127.0.0.1/field.xml;removed;service knows group: False",
-                     session.MobileGroup(Path.Combine(_folder, "mobile"), baseUrl))
+                     session.MobileGroup(Path.Combine(_program.Folder, "mobile"), baseUrl))
     End Sub
 
     <Fact>
@@ -77,24 +65,6 @@ Public Class RemarkGroupTests
         Dim line = _mobileService.StandardOutput.ReadLine()
         If line Is Nothing OrElse Not line.StartsWith("listening on ") Then Throw New InvalidOperationException("The mobile service stand-in did not start.")
         Return Integer.Parse(line.Substring("listening on ".Length))
-    End Function
-
-    ''' <summary>
-    ''' A program start whose configuration file holds the given app settings, as the exe config would.
-    ''' </summary>
-    Private Function StartWithSettings(appSettings As Dictionary(Of String, String)) As RemarkGroupSession
-        Directory.CreateDirectory(_folder)
-        Dim config = Path.Combine(_folder, "program" & _domains.Count & ".config")
-        Call New XDocument(<configuration><appSettings>
-                                              <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
-                                          </appSettings></configuration>).Save(config)
-        Dim setup = AppDomain.CurrentDomain.SetupInformation
-        setup.ConfigurationFile = config
-        Dim domain As AppDomain = AppDomain.CreateDomain("groups" & _domains.Count, Nothing, setup)
-        _domains.Add(domain)
-        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(RemarkGroupSession).Assembly.FullName, GetType(RemarkGroupSession).FullName), RemarkGroupSession)
-        session.Open(Path.Combine(_folder, "data"))
-        Return session
     End Function
 
     Private Shared Function SourceFile(<Runtime.CompilerServices.CallerFilePath> Optional path As String = Nothing) As String

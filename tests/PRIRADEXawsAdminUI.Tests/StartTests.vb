@@ -9,46 +9,22 @@ Imports Xunit
 ''' process share the file locks as two programs would.
 ''' </summary>
 Public Class StartTests
-    Implements IDisposable
-
-    Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath(), "priradex-start-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _domains As New List(Of AppDomain)
-
-    Private Function StartProgram() As StartSession
-        Dim domain As AppDomain = AppDomain.CreateDomain("start" & _domains.Count, Nothing, AppDomain.CurrentDomain.SetupInformation)
-        _domains.Add(domain)
-        Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(StartSession).Assembly.FullName, GetType(StartSession).FullName), StartSession)
-        session.SetDataFolder(_folder)
-        Return session
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each domain In _domains
-            Try
-                AppDomain.Unload(domain)
-            Catch
-            End Try
-        Next
-        Try
-            Directory.Delete(_folder, True)
-        Catch
-        End Try
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub FreshStartCreatesTheDataSourceAndRunsOnTheDemoLicence()
-        Dim session = StartProgram()
+        Dim session = _program.Start(Of StartSession)()
 
         Assert.Equal("demo licence;opened", session.Start())
-        Assert.True(File.Exists(Path.Combine(_folder, "Data.xml")))
+        Assert.True(File.Exists(Path.Combine(_program.Folder, "Data.xml")))
     End Sub
 
     <Fact>
     Public Sub SecondStartWhileTheFirstHoldsTheLockReportsTheLock()
-        Dim first = StartProgram()
+        Dim first = _program.Start(Of StartSession)()
         Assert.Equal("demo licence;opened", first.Start())
 
-        Dim second = StartProgram()
+        Dim second = _program.Start(Of StartSession)()
         Dim result = second.Start()
 
         Assert.StartsWith("demo licence;frmDataSourceLocked", result)
@@ -62,9 +38,12 @@ End Class
 ''' through Main's handlers. A dialog the start shows is recorded (type and texts) and closed.
 ''' </summary>
 Public Class StartSession
-    Inherits MarshalByRefObject
+    Inherits ProgramSession
 
-    Public Sub SetDataFolder(folder As String)
+    ''' <summary>
+    ''' Only sets the data folder: Start opens the data source as Main does.
+    ''' </summary>
+    Public Overrides Sub Open(folder As String)
         ApplicationSettings.TenantPath = folder
         ApplicationSettings.IsAdminModeEnabled = True
     End Sub

@@ -8,13 +8,7 @@ Imports Texts = PRIRADEX.aws.Admin.UI.My.Resources.Resources
 ''' as the main window's action links run them.
 ''' </summary>
 Public Class ViewTests
-    Implements IDisposable
-
-    Private ReadOnly _program As New ProgramDomains
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        _program.Dispose()
-    End Sub
+    Inherits ProgramTests
 
     <Fact>
     Public Sub RemarkListListsFiltersEnablesAndArchivesRemarks()
