@@ -1,63 +1,12 @@
-Partial Friend Class ApplicationView
-    Inherits ContentBase
-    Implements IChangeableOptions
+''' <summary>
+''' The start page of the application pool.
+''' </summary>
+Friend Class ApplicationView
+    Inherits PoolView
 
-#Region "Constructor"
     Public Sub New()
-        MyBase.New(My.Resources.frmMain_Navigation_NodeApplicationPool, My.Resources.ApplicationPoolBig)
+        MyBase.New(My.Resources.frmMain_Navigation_NodeApplicationPool, My.Resources.ApplicationPoolBig, My.Resources.ApplicationPoolBackground,
+                   My.Resources.frmMain_Navigation_NodeApplications, My.Resources.Application, "PoolApplications",
+                   My.Resources.frmMain_Navigation_NodeApplicationGroups, My.Resources.ApplicationPackage, "PoolApplicationsGroups")
     End Sub
-
-#End Region
-
-#Region "Private methods"
-    Private Sub RegisterOptions()
-        ' When ShowTutorial is off, no Help option is registered at all.
-        If My.Settings.ShowTutorial Then OptionsManager.RegisterOption(OptionKeys.Help, New GlobalOption(My.Resources.Common_Option_VideoTutorial, My.Resources.Tutorial, AddressOf Help))
-    End Sub
-#End Region
-
-#Region "Interface functions"
-    ''' <summary>
-    ''' An item that is not a Boolean leaves the option's Enabled state as it was.
-    ''' </summary>
-    Public Sub CheckItem([option] As OptionBase, item As Object) Implements IChangeableOptions.CheckItem
-        If TypeOf item Is Boolean Then
-            [option].Enabled = CBool(item)
-        End If
-    End Sub
-#End Region
-
-#Region "EventHandler"
-    Private Sub aclApplications_LinkClicked() Handles aclApplications.LinkClicked
-        ' These keys must match the sub-page names known to SubContent.
-        ContentContainer.ContentRequest(SubContent("PoolApplications").ID)
-    End Sub
-    Private Sub aclApplicationGroups_LinkClicked() Handles aclApplicationGroups.LinkClicked
-        ContentContainer.ContentRequest(SubContent("PoolApplicationsGroups").ID)
-    End Sub
-
-    Private Sub Me_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
-        ' Below 450 pixels the picture panel is hidden.
-        If pnlPicture IsNot Nothing Then pnlPicture.Visible = Me.Width >= 450
-    End Sub
-
-    ''' <summary>
-    ''' As in the other pool views, the controls are created in Load.
-    ''' </summary>
-    Private Sub ApplicationView_Load(sender As Object, e As EventArgs) Handles Me.Load
-        InitializeComponent()
-        RegisterOptions()
-    End Sub
-#End Region
-
-#Region "Events"
-    Public Event ItemChanged As IChangeableOptions.ItemChangedEventHandler Implements IChangeableOptions.ItemChanged
-#End Region
-
-#Region "Members"
-    Private Enum OptionKeys
-        Help
-    End Enum
-#End Region
-
 End Class

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class IpView
+Partial Class PoolView
     Inherits ContentBase
 
     <System.Diagnostics.DebuggerNonUserCode()>
@@ -22,8 +22,8 @@ Partial Class IpView
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.tlpDetails = New System.Windows.Forms.TableLayoutPanel()
         Me.lblCaption = New System.Windows.Forms.Label()
-        Me.aclAddresses = New PRIRADEX.aws.Admin.UI.ActionLink()
-        Me.aclAddressGroups = New PRIRADEX.aws.Admin.UI.ActionLink()
+        Me.aclEntries = New PRIRADEX.aws.Admin.UI.ActionLink()
+        Me.aclGroups = New PRIRADEX.aws.Admin.UI.ActionLink()
         Me.tlpContent.SuspendLayout()
         Me.pnlPicture.SuspendLayout()
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -50,7 +50,6 @@ Partial Class IpView
         '
         'PictureBox1
         '
-        Me.PictureBox1.Image = My.Resources.IpPoolBackground
         Me.PictureBox1.Dock = System.Windows.Forms.DockStyle.Top
         Me.PictureBox1.Size = New System.Drawing.Size(200, 200)
         Me.PictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
@@ -67,8 +66,8 @@ Partial Class IpView
         Me.tlpDetails.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.AutoSize))
         Me.tlpDetails.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tlpDetails.Controls.Add(Me.lblCaption, 0, 0)
-        Me.tlpDetails.Controls.Add(Me.aclAddresses, 0, 1)
-        Me.tlpDetails.Controls.Add(Me.aclAddressGroups, 0, 2)
+        Me.tlpDetails.Controls.Add(Me.aclEntries, 0, 1)
+        Me.tlpDetails.Controls.Add(Me.aclGroups, 0, 2)
         Me.tlpDetails.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpDetails.Name = "tlpDetails"
         '
@@ -77,30 +76,25 @@ Partial Class IpView
         Me.lblCaption.AutoSize = True
         Me.lblCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
         Me.lblCaption.Name = "lblCaption"
-        Me.lblCaption.Text = My.Resources.frmMain_Navigation_NodeIpPool
         '
-        'aclAddresses
+        'aclEntries
         '
-        Me.aclAddresses.BackColor = System.Drawing.Color.Transparent
-        Me.aclAddresses.Image = My.Resources.Ip
-        Me.aclAddresses.LinkText = My.Resources.frmMain_Navigation_NodeAddresses
-        Me.aclAddresses.Name = "aclAddresses"
-        Me.aclAddresses.OptionBehind = Nothing
+        Me.aclEntries.BackColor = System.Drawing.Color.Transparent
+        Me.aclEntries.Name = "aclEntries"
+        Me.aclEntries.OptionBehind = Nothing
         '
-        'aclAddressGroups
+        'aclGroups
         '
-        Me.aclAddressGroups.BackColor = System.Drawing.Color.Transparent
-        Me.aclAddressGroups.Image = My.Resources.IpPackage
-        Me.aclAddressGroups.LinkText = My.Resources.frmMain_Navigation_NodeAddressGroups
-        Me.aclAddressGroups.Name = "aclAddressGroups"
-        Me.aclAddressGroups.OptionBehind = Nothing
+        Me.aclGroups.BackColor = System.Drawing.Color.Transparent
+        Me.aclGroups.Name = "aclGroups"
+        Me.aclGroups.OptionBehind = Nothing
         '
-        'IpView
+        'PoolView
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.BackColor = System.Drawing.SystemColors.Window
         Me.Controls.Add(Me.tlpContent)
-        Me.Name = "IpView"
+        Me.Name = "PoolView"
         Me.Size = New System.Drawing.Size(600, 400)
         Me.tlpContent.ResumeLayout(False)
         Me.pnlPicture.ResumeLayout(False)
@@ -115,6 +109,6 @@ Partial Class IpView
     Friend WithEvents tlpDetails As TableLayoutPanel
     Friend WithEvents pnlPicture As Panel
     Friend WithEvents PictureBox1 As PictureBox
-    Friend WithEvents aclAddresses As ActionLink
-    Friend WithEvents aclAddressGroups As ActionLink
+    Friend WithEvents aclEntries As ActionLink
+    Friend WithEvents aclGroups As ActionLink
 End Class
