@@ -94,7 +94,7 @@ Public Class DesignerSession
     Private Shared ReadOnly WpfAssemblies As String() = {"PresentationFramework", "PresentationCore", "WindowsBase", "System.Xaml", "WindowsFormsIntegration", "PRIRADEXawsAdminUIWPF"}
 
     ''' <summary>
-    ''' The program's classes with designer code: controls and forms with an InitializeComponent.
+    ''' The program's classes with designer code: controls and forms with an InitializeComponent of their own or of a base.
     ''' </summary>
     Public Shared Function DesignerTypes() As IEnumerable(Of Type)
         Dim types As Type()
@@ -103,9 +103,21 @@ Public Class DesignerSession
         Catch ex As ReflectionTypeLoadException
             types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
         End Try
-        Return types.Where(Function(t) IsControl(t) AndAlso Not t.IsAbstract AndAlso Not t.ContainsGenericParameters AndAlso
-                                       t.GetMethod("InitializeComponent", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly) IsNot Nothing).
+        Return types.Where(Function(t) IsControl(t) AndAlso Not t.IsAbstract AndAlso Not t.ContainsGenericParameters AndAlso HasDesignerCode(t)).
                      OrderBy(Function(t) t.FullName)
+    End Function
+
+    ''' <summary>
+    ''' The class or a program base class of it declares an InitializeComponent: the layout of a
+    ''' shared base form is opened through the forms built on it.
+    ''' </summary>
+    Private Shared Function HasDesignerCode(type As Type) As Boolean
+        Dim program = type.Assembly
+        While type IsNot Nothing AndAlso type.Assembly Is program
+            If type.GetMethod("InitializeComponent", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly) IsNot Nothing Then Return True
+            type = type.BaseType
+        End While
+        Return False
     End Function
 
     ''' <summary>
