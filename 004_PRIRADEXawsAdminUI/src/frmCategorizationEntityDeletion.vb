@@ -7,6 +7,7 @@ Imports PRIRADEX.aws.Admin.Core.Services
 ''' DeletedEntries holds the IDs of the entries that were deleted.
 ''' </summary>
 Public Class frmCategorizationEntityDeletion
+    Inherits frmProgress
 
     Private ReadOnly _remarkGroup As MobileRemarkGroup
     Private ReadOnly _contentContainer As IContentContainer
@@ -16,7 +17,7 @@ Public Class frmCategorizationEntityDeletion
     Public ReadOnly Property DeletedEntries As New List(Of Guid)
 
     Public Sub New(remarkGroup As MobileRemarkGroup, contentContainer As IContentContainer, parentGroup As CategoryGroup, entities As IEnumerable(Of CategorizationEntity))
-        InitializeComponent()
+        MyBase.New(My.Resources.Common_Progress_EntryDeletion)
         _remarkGroup = remarkGroup
         _contentContainer = contentContainer
         _parentGroup = parentGroup
@@ -44,34 +45,6 @@ Public Class frmCategorizationEntityDeletion
     Private Sub Form_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         RunItems(_entities, Function(entity) entity.Caption.Default, AddressOf DeleteEntity)
         If DeletedEntries.Any() AndAlso _parentGroup IsNot Nothing Then _contentContainer.RefreshCategoryGroup(_parentGroup)
-    End Sub
-
-    ''' <summary>
-    ''' Runs the work once the dialog is visible: one list row per item with its state, the
-    ''' progress bar advancing per item. An item that fails is logged and marked; the others go on.
-    ''' </summary>
-    Private Sub RunItems(Of T)(items As IList(Of T), caption As Func(Of T, String), work As Action(Of T))
-        btnClose.Enabled = False
-        pgbProgress.Maximum = Math.Max(1, items.Count)
-        pgbProgress.Value = 0
-        Dim failed = 0
-        For Each item In items
-            Dim row = lvwItems.Items.Add(New ListViewItem({caption(item), My.Resources.Common_ProcessingState_InProgress}))
-            lblStatus.Text = caption(item)
-            System.Windows.Forms.Application.DoEvents()
-            Try
-                work(item)
-                row.SubItems(1).Text = My.Resources.Common_ProcessingState_Successful
-            Catch ex As Exception
-                Core.Logger.Instance.Log(ex, "9B41")
-                row.SubItems(1).Text = ex.Message
-                failed += 1
-            End Try
-            pgbProgress.Value = Math.Min(pgbProgress.Maximum, pgbProgress.Value + 1)
-        Next
-        lblStatus.Text = If(failed = 0, My.Resources.Common_ProcessingState_Completed, My.Resources.Common_ProcessingState_CompletedWithErrors)
-        btnClose.Enabled = True
-        btnClose.Select()
     End Sub
 
 End Class

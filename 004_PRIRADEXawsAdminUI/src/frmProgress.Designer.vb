@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class frmRemarkGroupsDeletion
+Partial Class frmProgress
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -64,8 +64,7 @@ Partial Class frmRemarkGroupsDeletion
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Name = "frmRemarkGroupsDeletion"
-        Me.Text = My.Resources.frmRemarkGroupsDeletion_Progress
+        Me.Name = "frmProgress"
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.pgbProgress)
         Me.Controls.Add(Me.lvwItems)
