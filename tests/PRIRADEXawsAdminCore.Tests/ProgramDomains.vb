@@ -10,6 +10,9 @@ Public Class ProgramDomains
 
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "priradex-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _domains As New List(Of AppDomain)
+    ' Mono builds the default domain's proxy on the first CreateDomain calls, and two test classes
+    ' that make it at once can fail with a NullReferenceException: domains are created one at a time.
+    Private Shared ReadOnly CreateLock As New Object
 
     ''' <summary>
     ''' A session of type T in a new domain, opened on the data folder; appSettings go into the
@@ -24,7 +27,10 @@ Public Class ProgramDomains
                                                   <%= From setting In appSettings Select <add key=<%= setting.Key %> value=<%= setting.Value %>/> %>
                                               </appSettings></configuration>).Save(setup.ConfigurationFile)
         End If
-        Dim domain As AppDomain = AppDomain.CreateDomain("program" & _domains.Count, Nothing, setup)
+        Dim domain As AppDomain
+        SyncLock CreateLock
+            domain = AppDomain.CreateDomain("program" & _domains.Count, Nothing, setup)
+        End SyncLock
         _domains.Add(domain)
         Dim session = DirectCast(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
         session.Open(Folder)
