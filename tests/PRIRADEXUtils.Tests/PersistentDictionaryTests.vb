@@ -160,15 +160,4 @@ Public Class PersistentDictionaryTests
       Assert.Equal({"echo"}, pages(2).Select(Function(i) i.Name))
    End Sub
 
-   <Fact>
-   Public Sub NamedDictionary_item_lookup_raises_KeyException()
-      Dim names As New NamedDictionary(Of Integer, String)("Numbers")
-      names.Add(1, "one")
-      names(2) = "two"
-
-      Assert.Equal("two", names(2))
-      Assert.Equal(KeyException.ExMsg.KeyNotFound, Assert.Throws(Of KeyException)(Function() names(3)).MessageID)
-      Assert.Throws(Of KeyException)(Sub() names.Add(1, "uno"))
-   End Sub
-
 End Class

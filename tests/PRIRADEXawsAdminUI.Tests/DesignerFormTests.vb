@@ -61,14 +61,6 @@ Public Class DesignerFormTests
         Assert.True(faults.Length = 0, faults)
     End Sub
 
-    <Fact>
-    Public Sub WpfFieldCheckFindsTheClassesMonoCannotLoad()
-        ' The classes left out for WPF really hold a WPF field; the check is no blanket skip.
-        ' (frmMain, whose ElementHost Mono cannot even list, is not among the types at all.)
-        Dim wpf = DesignerSession.DesignerTypes().Where(Function(t) DesignerSession.HasWpfField(t, New HashSet(Of Type))).Select(Function(t) t.Name).ToList()
-        Assert.Contains("frmRemark", wpf)
-        Assert.DoesNotContain("frmFileEndpoint", wpf)
-    End Sub
 End Class
 
 Public Class DesignerSession

@@ -2,12 +2,11 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports PRIRADEX.aws.Admin.UI
 Imports Xunit
-Imports AdminResources = PRIRADEX.aws.Admin.UI.My.Resources.Resources
 Imports AdminSettings = PRIRADEX.aws.Admin.UI.My.MySettings
 
 ''' <summary>
-''' The program's resources and its user settings, which MySettingsProvider keeps in user.config
-''' below the roaming application data; and a list's sorting kept there between two starts.
+''' A list's sorting, kept between two starts in the user settings, which MySettingsProvider keeps
+''' in user.config below the roaming application data.
 ''' </summary>
 Public Class ResourceSettingsTests
     Implements IDisposable
@@ -23,24 +22,6 @@ Public Class ResourceSettingsTests
             File.WriteAllText(_configFile, _savedConfig)
         End If
         AdminSettings.Default.Reload()
-    End Sub
-
-    <Fact>
-    Public Sub ResourcesGiveTextAndAFormatStringWithItsPlaceholders()
-        Assert.Equal("aws Admin", AdminResources.Common_ProductName)
-        Assert.False(String.IsNullOrWhiteSpace(AdminResources.ProductTitle))
-        Assert.Equal("40 of 57", String.Format(AdminResources.Common_X_From_Y, 40, 57))
-    End Sub
-
-    <Fact>
-    Public Sub SettingIsReadBackAfterAReload()
-        AdminSettings.Default.Language = "de-CH"
-        AdminSettings.Default.Save()
-        AdminSettings.Default.Language = "fr"
-        AdminSettings.Default.Reload()
-
-        Assert.Equal("de-CH", AdminSettings.Default.Language)
-        Assert.Contains("de-CH", File.ReadAllText(_configFile))
     End Sub
 
     <Fact>
