@@ -10,7 +10,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
     {
         private bool _isActive;
 
-        public readonly X509Certificate2 Certificate;
+        public X509Certificate2 Certificate { get; }
 
         public bool IsActive
         {

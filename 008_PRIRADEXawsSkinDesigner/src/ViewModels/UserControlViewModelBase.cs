@@ -1,6 +1,7 @@
 using System;
 using PRIRADEX.aws.SkinDesigner.CustomClasses;
 using PRIRADEX.aws.SkinDesigner.CustomTypes;
+using PRIRADEX.aws.SkinDesigner.Properties;
 
 namespace PRIRADEX.aws.SkinDesigner.ViewModels
 {
@@ -15,7 +16,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels
 	    private string _header;
         public string Header 
         {
-            get => _header;
+            // The header is a resource key; its text in the current language is shown, else the key.
+            get => Resources.ResourceManager.GetString(_header, Resources.Culture) ?? _header;
             // Private setter: the header is fixed once construction finishes.
             private set => FirePropertyChangedIfChanged(value != _header, () => _header = value);
         }

@@ -55,7 +55,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 		public ICommand ResetZoomCommand => _resetZoomCommand ?? (_resetZoomCommand = new CommandHandler(ResetZoom));
 		public ICommand DeleteSelectedItemsCommand => _deleteSelectedItemsCommand ?? (_deleteSelectedItemsCommand = new CommandHandler(DeleteSelectedItems));
 		public ICommand ToggleBackgroundCommand => _toggleBackgroundCommand ?? (_toggleBackgroundCommand = new CommandHandler(ToggleBackground));
-		public ICommand CenterSelectedSkinElementsCommand => _centerSelectedSkinElementsCommand ?? (_centerSelectedSkinElementsCommand = new CommandHandler(CenterSkinElements));
+		public ICommand CenterSelectedSkinElementsCommand => _centerSelectedSkinElementsCommand ?? (_centerSelectedSkinElementsCommand = new CommandHandler(CenterSkinElements, () => SelectedItems.Any()));
 		public ICommand EnableSkinTemplateCommand => _enableSkinTemplateCommand ?? (_enableSkinTemplateCommand = new CommandHandler(EnableSkinTemplate));
 		public ICommand DisableSkinTemplateCommand => _disableSkinTemplateCommand ?? (_disableSkinTemplateCommand = new CommandHandler(DisableSkinTemplate));
 
@@ -200,7 +200,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 		private void CenterSkinElements()
 		{
 			List<MoveItem> moveItems = new List<MoveItem>();
-			// Min and Max throw on an empty sequence, so this needs at least one selected item.
+			// Min and Max throw on an empty sequence, so the command runs only while an item is selected.
 			double itemsX = SelectedItems.Min(skinElementViewModel => skinElementViewModel.X);
 			double itemsWidth = SelectedItems.Max(skinElementViewModel => skinElementViewModel.X + skinElementViewModel.Width) - itemsX;
 			// Example: window width 800, selection spanning X 100 to 300 gives (800 - 200) / 2 -

@@ -37,6 +37,11 @@ public partial class TextProperties : Properties
 
         textPropertiesControl.rdbDynamic.Checked += textPropertiesControl.RdbDynamicOnChecked;
         textPropertiesControl.rdbStatic.Checked += textPropertiesControl.RdbStaticOnChecked;
+        // The radio button of the element's text type starts checked; its handler then returns
+        // without a change.
+        (e.NewValue is TextPropertyViewModelBase { TextType: TextValue.TextValueType.Dynamic }
+            ? textPropertiesControl.rdbDynamic
+            : textPropertiesControl.rdbStatic).IsChecked = true;
     }
 
     private void cmbStatic_SelectionChanged(object sender, SelectionChangedEventArgs e)
@@ -67,16 +72,16 @@ public partial class TextProperties : Properties
 
     private void RdbStaticOnChecked(object sender, RoutedEventArgs e)
     {
-        // Detaches the handler so that setting SelectedIndex below does not write the selection a
-        // second time.
-        cmbStatic.SelectionChanged -= cmbStatic_SelectionChanged;
-
         // Returns when there is no text view model or the type is already Static, so re-checking
         // does not reset the current selection.
         if (ViewModel is not TextPropertyViewModelBase { TextType: not TextValue.TextValueType.Static } textPropertyViewModel)
         {
             return;
         }
+
+        // Detaches the handler so that setting SelectedIndex below does not write the selection a
+        // second time.
+        cmbStatic.SelectionChanged -= cmbStatic_SelectionChanged;
 
         textPropertyViewModel.TextType = TextValue.TextValueType.Static;
         // First() throws if StaticStrings is empty.
@@ -88,14 +93,14 @@ public partial class TextProperties : Properties
 
     private void RdbDynamicOnChecked(object sender, RoutedEventArgs e)
     {
-        // Detaches the handler so that setting SelectedIndex below does not write the selection a
-        // second time.
-        cmbDynamic.SelectionChanged -= cmbDynamic_SelectionChanged;
-
         if (ViewModel is not TextPropertyViewModelBase { TextType: not TextValue.TextValueType.Dynamic } textPropertyViewModel)
         {
             return;
         }
+
+        // Detaches the handler so that setting SelectedIndex below does not write the selection a
+        // second time.
+        cmbDynamic.SelectionChanged -= cmbDynamic_SelectionChanged;
 
         textPropertyViewModel.TextType = TextValue.TextValueType.Dynamic;
         // First() throws if DynamicStrings is empty.
