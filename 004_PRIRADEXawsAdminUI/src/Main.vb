@@ -41,7 +41,7 @@ Public Module Main
 
         ShowSplash()
 
-        If Not Start(Nothing) Then
+        If Not Start(Nothing, cmdArgs) Then
             CloseSplash()
             DataSource.Current?.Close()
             Return
@@ -69,8 +69,8 @@ Public Module Main
     End Sub
 
     ''' <summary>
-    ''' pid: the instance that restarted this one is closed; language: the UI culture; admin: the
-    ''' admin mode, where the user holds its permission.
+    ''' pid: the instance that restarted this one is closed; language: the UI culture. The admin
+    ''' argument is answered in Start, once the tenant is chosen.
     ''' </summary>
     Friend Sub ApplyArguments(cmdArgs As CommandLineArguments)
         If cmdArgs.Exists("pid") Then
@@ -97,24 +97,26 @@ Public Module Main
                 Logger.Instance.Log(ex, "1A37")
             End Try
         End If
-
-        If cmdArgs.Exists("admin") AndAlso ApplicationPermissions.HasAdminModePermission() Then
-            ApplicationSettings.IsAdminModeEnabled = True
-        End If
     End Sub
 
     ''' <summary>
-    ''' Licences, tenant and data source, in this order. False when the data source could not be
-    ''' opened or the user cancelled.
+    ''' Tenant, admin mode, licences and data source, in this order: the admin permission and the
+    ''' licence files are looked up in the chosen tenant's folder. False when the data source could
+    ''' not be opened, the licence does not allow the start or the user cancelled.
     ''' </summary>
-    Friend Function Start(owner As IWin32Window) As Boolean
-        SetSplashStatus(My.Resources.Status_LoadingLicences)
-        LoadLicences(owner)
-
+    Friend Function Start(owner As IWin32Window, cmdArgs As CommandLineArguments) As Boolean
         If ApplicationSettings.MultiTenantMode Then
             SetSplashStatus(My.Resources.Status_LoadingTenants)
             If Not SelectTenant(owner) Then Return False
         End If
+
+        ' The admin argument opens the admin mode where the user holds its permission.
+        If cmdArgs.Exists("admin") AndAlso ApplicationPermissions.HasAdminModePermission() Then
+            ApplicationSettings.IsAdminModeEnabled = True
+        End If
+
+        SetSplashStatus(My.Resources.Status_LoadingLicences)
+        If Not LoadLicences(owner) Then Return False
 
         SetSplashStatus(My.Resources.Status_LoadingData)
         Return OpenDataSource(owner)
@@ -122,32 +124,38 @@ Public Module Main
 
     ''' <summary>
     ''' Loads both licences (a demo licence replaces one that fails) and shows their state: the
-    ''' licence table when a licence file is invalid or expired, the demo dialog while the desktop
-    ''' licence is a demo licence.
+    ''' licence table when a licence file is invalid or expired or the demo licence has expired,
+    ''' the demo dialog while the desktop licence is a demo licence. False when the start must end:
+    ''' the demo licence has expired, or the demo dialog was closed with Exit instead of Start.
     ''' </summary>
-    Friend Sub LoadLicences(owner As IWin32Window)
+    Friend Function LoadLicences(owner As IWin32Window) As Boolean
         Dim desktop = LicenceLoader.LoadDesktopClientsLicence()
         Dim mobile = LicenceLoader.LoadMobileClientsLicence()
+        Dim current = Licence.GetLicence(Licence.ProductType.DesktopClients)
+        Dim isDemoExpired = current.IsDemoLicence AndAlso current.IsExpired
 
-        If (desktop.IsLicenceFileExisting AndAlso Not desktop.IsLicenceValid) OrElse
+        If isDemoExpired OrElse
+           (desktop.IsLicenceFileExisting AndAlso Not desktop.IsLicenceValid) OrElse
            (mobile.IsLicenceFileExisting AndAlso Not mobile.IsLicenceValid) Then
             Dim licences As New Dictionary(Of Licence.ProductType, frmLicenceStatus.LicenceStatus) From {
-                {Licence.ProductType.DesktopClients, GetLicenceStatus(desktop)},
+                {Licence.ProductType.DesktopClients, If(isDemoExpired, frmLicenceStatus.LicenceStatus.Expired, GetLicenceStatus(desktop))},
                 {Licence.ProductType.MobileClients, GetLicenceStatus(mobile)}
             }
             HideSplash()
             Using dialog As New frmLicenceStatus(licences)
                 dialog.ShowDialog(owner)
             End Using
+            If isDemoExpired Then Return False
         End If
 
-        If Licence.GetLicence(Licence.ProductType.DesktopClients).IsDemoLicence Then
+        If current.IsDemoLicence Then
             HideSplash()
             Using dialog As New frmDemo()
-                dialog.ShowDialog(owner)
+                If dialog.ShowDialog(owner) <> DialogResult.OK Then Return False
             End Using
         End If
-    End Sub
+        Return True
+    End Function
 
     Private Function GetLicenceStatus(result As LicenceLoader.LicenceLoaderResult) As frmLicenceStatus.LicenceStatus
         If result.IsLicenceValid Then Return frmLicenceStatus.LicenceStatus.Valid
@@ -161,6 +169,8 @@ Public Module Main
     ''' Execution.Application.Restart) or from the tenant dialog.
     ''' </summary>
     Friend Function SelectTenant(owner As IWin32Window) As Boolean
+        ' A FullUI command line has already replaced the root by its tenant's folder.
+        If TenantFinder.ValidateExists(ApplicationSettings.TenantPath) Then Return True
         Dim cmdArgs As New CommandLineArguments(Environment.GetCommandLineArgs().Skip(1).ToArray())
         If cmdArgs.Exists("tenant") Then
             Dim tenantPath As String = IO.Path.Combine(ApplicationSettings.TenantPath, cmdArgs.GetValue("tenant"))
@@ -193,7 +203,8 @@ Public Module Main
         Dim dataSource As DataSource = DataSource.GetDataSource(Provider.ProviderType.Xml)
         Dim isOpen As Boolean
 
-        ' After another admin has released the data source on request, it is opened again.
+        ' After another admin has released the data source on request, or a corrupt one was
+        ' restored, it is opened again.
         Do
             handlers.RetryRequested = False
             isOpen = dataSource.Open(ApplicationSettings.IsAdminModeEnabled,
@@ -219,7 +230,8 @@ Public Module Main
         End Sub
 
         ''' <summary>
-        ''' Set when the lock was released on request, so the data source is opened again.
+        ''' Set when the lock was released on request or the data was restored from its backup, so
+        ''' the data source is opened again.
         ''' </summary>
         Public Property RetryRequested As Boolean
 
@@ -270,7 +282,7 @@ Public Module Main
         Public Sub Corrupt(e As CorruptDataSourceEventArgs)
             HideSplash()
             Using dialog As New frmDataSourceCorrupt()
-                dialog.ShowDialog(_owner, e)
+                RetryRequested = dialog.ShowDialog(_owner, e) = DialogResult.OK
             End Using
         End Sub
 

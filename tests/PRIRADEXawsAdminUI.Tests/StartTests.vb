@@ -1,5 +1,7 @@
 Imports System.IO
 Imports PRIRADEX.aws.Admin.Core
+Imports PRIRADEX.aws.Admin.Core.Data
+Imports PRIRADEX.aws.Admin.Core.Execution
 Imports PRIRADEX.aws.Admin.Core.Security
 Imports Xunit
 
@@ -30,6 +32,36 @@ Public Class StartTests
         Assert.StartsWith("demo licence;frmDataSourceLocked", result)
         Assert.Contains(Environment.UserName, result)
         Assert.DoesNotContain("opened", result)
+    End Sub
+
+    <Fact>
+    Public Sub ExitOnTheDemoDialogEndsTheStart()
+        Dim session = _program.Start(Of StartSession)()
+
+        Assert.False(session.ExitOnTheDemoDialog())
+        Assert.False(File.Exists(Path.Combine(_program.Folder, "Data.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub CorruptDataIsRestoredFromItsBackupAndOpened()
+        Dim first = _program.Start(Of StartSession)()
+        first.Start()
+        first.Close()
+        File.WriteAllText(Path.Combine(_program.Folder, "Data.xml"), "<root><broken")
+
+        Assert.True(_program.Start(Of StartSession)().RestoreTheCorruptData())
+    End Sub
+
+    <Fact>
+    Public Sub MultiTenantStartChoosesTheTenantBeforeItsLicenceIsRead()
+        For Each tenant In {"North", "South"}
+            Directory.CreateDirectory(Path.Combine(_program.Folder, tenant))
+            File.WriteAllText(Path.Combine(_program.Folder, tenant, "Data.xml"), "<root/>")
+            File.WriteAllText(Path.Combine(_program.Folder, tenant, "PRIRADEX-aws.key"), "unsigned")
+        Next
+        Dim session = _program.Start(Of StartSession)(New Dictionary(Of String, String) From {{"MultiTenantMode", "true"}})
+
+        Assert.False(session.ChooseATenantAndExit())
     End Sub
 End Class
 
@@ -73,6 +105,42 @@ Public Class StartSession
         End Try
 
         Return String.Join(";", events)
+    End Function
+
+    Public Sub Close()
+        DataSource.Current.Close()
+    End Sub
+
+    Public Function ExitOnTheDemoDialog() As Boolean
+        Return StartAsMain(Dialogs.On(Of frmDemo)(Sub(dialog) Dialogs.Click(dialog.btnExit)))
+    End Function
+
+    Public Function RestoreTheCorruptData() As Boolean
+        Return StartAsMain(Dialogs.On(Of frmDemo)(Sub(dialog) Dialogs.Click(dialog.btnStart)),
+                           Dialogs.On(Of frmDataSourceCorrupt)(Sub(dialog) Dialogs.Click(dialog.btnRestore)))
+    End Function
+
+    ''' <summary>
+    ''' The tenant dialog, then the licence table (the chosen tenant's key file fails its check),
+    ''' then Exit on the demo dialog.
+    ''' </summary>
+    Public Function ChooseATenantAndExit() As Boolean
+        Return StartAsMain(Dialogs.On(Of frmTenantSelection)(Sub(dialog)
+                                                                 dialog.dgvTenants.Rows(0).Selected = True
+                                                                 Dialogs.Click(dialog.btnApply)
+                                                             End Sub),
+                           Dialogs.On(Of frmLicenceStatus)(Sub(dialog) dialog.Close()),
+                           Dialogs.On(Of frmDemo)(Sub(dialog) Dialogs.Click(dialog.btnExit)))
+    End Function
+
+    ''' <summary>
+    ''' Main's start with no arguments; its dialogs must come in the order of the steps. True when
+    ''' it gets as far as the main window.
+    ''' </summary>
+    Private Function StartAsMain(ParamArray steps As Dialogs.DialogStep()) As Boolean
+        Dim started As Boolean
+        Dialogs.Drive(Sub() started = PRIRADEX.aws.Admin.UI.Main.Start(Nothing, New CommandLineArguments({})), steps)
+        Return started
     End Function
 
     Private Shared Iterator Function GetTexts(control As Windows.Forms.Control) As IEnumerable(Of String)
