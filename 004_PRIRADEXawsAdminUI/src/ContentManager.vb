@@ -62,11 +62,13 @@ Friend Class ContentManager
     UnregisterContent(_contentList(key))
   End Sub
   Public Sub UnregisterContent(ByVal content As IContent)
+    ' Sub-content goes with it (a deleted message group takes all its views).
+    For Each subContent In content.SubContent.Values.ToList
+      UnregisterContent(subContent)
+    Next
     If Not content.ParentContent Is Nothing Then
       content.ParentContent.SubContent.Remove(content.ContentName)
     End If
-    ' History entries of sub-content are removed as well, but the sub-content stays registered in
-    ' _contentList.
     RemoveFromHistory(content)
     RemoveHandler content.PropertyChanged, AddressOf OnPropertyChanged
     _contentList.Remove(content.ID)
@@ -144,11 +146,12 @@ Friend Class ContentManager
   End Function
 
   ''' <summary>
-  ''' Only the history position moves. _currentContent is left unchanged and nothing is appended.
+  ''' The history position moves and its content becomes the current one; nothing is appended.
   ''' </summary>
   Public Function PreviousContent() As IContent
     If IsPreviousContentAvailable() Then
       _currentHistoryNode = _currentHistoryNode.Previous
+      _currentContent = _currentHistoryNode.Value
       Return _currentHistoryNode.Value
     Else
       Throw New ArgumentOutOfRangeException("There is no previous content!")
@@ -161,6 +164,7 @@ Friend Class ContentManager
   Public Function NextContent() As IContent
     If IsNextContentAvailable() Then
       _currentHistoryNode = _currentHistoryNode.Next
+      _currentContent = _currentHistoryNode.Value
       Return _currentHistoryNode.Value
     Else
       Throw New ArgumentOutOfRangeException("There is no next content!")

@@ -256,6 +256,8 @@ Friend Class MobileRemarkGroupView
         Dim dialog As New frmMobileRemarkGroup(_remarkGroup)
 
         If dialog.ShowDialog(ParentForm) = System.Windows.Forms.DialogResult.OK Then
+            ' The dialog leaves storing an edited group to its caller, as RemarkGroupList does.
+            MobileRemarkGroups.List.Store()
             ContentContainer.EditMobileRemarkGroup(dialog.RemarkGroup)
 
             'In case refresh was initiated via sub content (e.g. registration options)
@@ -369,6 +371,13 @@ Friend Class MobileRemarkGroupView
 
         Return False
     End Function
+
+    ''' <summary>
+    ''' Dropped messages and templates go to the group's message list, which pastes them.
+    ''' </summary>
+    Protected Overrides Sub PasteItems()
+        SubContent("Remarks").PasteItems()
+    End Sub
 
 #End Region
 

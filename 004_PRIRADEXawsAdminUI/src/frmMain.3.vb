@@ -265,8 +265,7 @@ Partial Public Class frmMain
         Dim parts = path.Split("/"c)
         Dim content As IContent = _contentManager.PeekContent(parts(0)).FirstOrDefault
         If content Is Nothing Then Return False
-        ' A part that does not exist (e.g. the remark list of a mobile group) ends the path at the
-        ' deepest content found.
+        ' A part that does not exist ends the path at the deepest content found.
         For Each part In parts.Skip(1)
             Dim child As IContent = Nothing
             If content.SubContent.TryGetValue(part, child) OrElse
@@ -394,7 +393,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Brings the group's node up to date (name, published state); may be called from any thread.
+    ''' Brings the group's node up to date (name, published state; gone once the group is deleted);
+    ''' may be called from any thread.
     ''' </summary>
     Public Sub EditRemarkGroup(remarkGroup As RemarkGroup) Implements IContentContainer.EditRemarkGroup
         If InvokeRequired Then
@@ -489,8 +489,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' A mobile group: its view, and below it the registration options (domains, codes), the
-    ''' devices and the categories.
+    ''' A mobile group: its view, and below it its messages, the archive, the removed messages, the
+    ''' registration options (domains, codes), the devices and the categories.
     ''' </summary>
     Private Sub AddMobileRemarkGroup(parentNode As TreeNode, remarkGroup As MobileRemarkGroup)
         Dim parentContent As IContent = _contentManager.PeekContent(CType(parentNode.Tag, Guid))
@@ -498,6 +498,11 @@ Partial Public Class frmMain
         Dim groupNode = CreateNode(groupContent, "MobileRemarkGroup", remarkGroup.Name)
         groupNode.ImageKey = GetRemarkGroupImageKey("MobileRemarkGroup", remarkGroup)
         groupNode.SelectedImageKey = groupNode.ImageKey
+
+        Dim remarksContent = _contentManager.RegisterContent("Remarks", New MobileRemarkList(remarkGroup, RemarkList.ListCategory.All), groupContent)
+        groupNode.Nodes.Add(CreateNode(remarksContent, "Remarks", My.Resources.frmMain_Navigation_NodeRemarks))
+        groupNode.Nodes.Add(CreateNode(_contentManager.RegisterContent("ArchivedRemarks", New MobileRemarkList(remarkGroup, RemarkList.ListCategory.Archived), groupContent), "ArchivedRemarks", My.Resources.frmMain_Navigation_NodeArchivedRemarks))
+        groupNode.Nodes.Add(CreateNode(_contentManager.RegisterContent("RemovedRemarks", New MobileRemarkList(remarkGroup, RemarkList.ListCategory.Removed), groupContent), "RemovedRemarks", My.Resources.frmMain_Navigation_NodeRemovedRemarks))
 
         Dim registrationContent = _contentManager.RegisterContent("RegistrationOptions", New RegistrationOptionsView, groupContent)
         Dim registrationNode = CreateNode(registrationContent, "RegistrationOptions", My.Resources.frmMain_Navigation_NodeRegistrationOptions)
@@ -512,7 +517,7 @@ Partial Public Class frmMain
         groupNode.Nodes.Add(categoriesNode)
 
         parentNode.Nodes.Add(groupNode)
-        _remarkGroupToNodesMapping(remarkGroup.ID) = New NodeMapping With {.RemarkGroupId = remarkGroup.ID, .RemarkGroupNode = groupContent.ID}
+        _remarkGroupToNodesMapping(remarkGroup.ID) = New NodeMapping With {.RemarkGroupId = remarkGroup.ID, .RemarkGroupNode = groupContent.ID, .RemarksNode = remarksContent.ID}
 
         AddHandler remarkGroup.PublicationRequired, AddressOf MobileRemarkGroupChanged
         AddHandler remarkGroup.PublicationPerformed, AddressOf MobileRemarkGroupChanged
@@ -550,6 +555,14 @@ Partial Public Class frmMain
         If Not _remarkGroupToNodesMapping.TryGetValue(remarkGroup.ID, mapping) Then Return
         Dim node = GetNodeById(tvwNavigation.Nodes, mapping.RemarkGroupNode)
         If node Is Nothing Then Return
+
+        ' A deleted group (frmRemarkGroupsDeletion) leaves the tree with its views.
+        If Not RemarkGroups.ContainsKey(remarkGroup.ID) AndAlso Not MobileRemarkGroups.ContainsKey(remarkGroup.ID) Then
+            _contentManager.UnregisterContent(mapping.RemarkGroupNode)
+            _remarkGroupToNodesMapping.Remove(remarkGroup.ID)
+            node.Remove()
+            Return
+        End If
 
         node.ImageKey = GetRemarkGroupImageKey(imagePrefix, remarkGroup)
         node.SelectedImageKey = node.ImageKey

@@ -33,10 +33,11 @@ Partial Public Class frmMain
             ' type throws InvalidCastException here.
             If CType(node.Tag, Guid).Equals(id) Then
                 ' The flag is set before the node is selected, so it is already true while the
-                ' tree raises its selection events. It is not cleared here, and while it stays
-                ' true later calls return False without searching.
+                ' tree raises its selection events. AfterSelect clears it, but a node that is
+                ' already selected raises none, so it is cleared here too.
                 _isTreeSelectionBySystem = True
                 SelectTreeNode(node)
+                _isTreeSelectionBySystem = False
 
                 Return True
 

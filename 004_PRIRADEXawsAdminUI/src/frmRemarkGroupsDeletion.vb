@@ -4,7 +4,8 @@ Imports PRIRADEX.aws.Admin.Core.Services
 ''' <summary>
 ''' Deletes message groups, showing the progress: desktop groups from RemarkGroups; a mobile
 ''' group also at the mobile service unless only the local copy is removed. The deleted groups
-''' are taken out of their collection, which is then stored.
+''' are taken out of their collection, which is then stored, and the main window is told, which
+''' then drops their nodes and views.
 ''' </summary>
 Public Class frmRemarkGroupsDeletion
     Inherits frmProgress
@@ -41,9 +42,11 @@ Public Class frmRemarkGroupsDeletion
                          MobileRemarkGroups.List.Remove(g.ID)
                      End Sub)
             MobileRemarkGroups.List.Store()
+            _contentContainer.EditMobileRemarkGroup(_mobileRemarkGroup)
         Else
             RunItems(_remarkGroups, Function(g) g.Name, Sub(g) RemarkGroups.List.Remove(g.ID))
             RemarkGroups.List.Store()
+            _remarkGroups.ForEach(AddressOf _contentContainer.EditRemarkGroup)
         End If
     End Sub
 
