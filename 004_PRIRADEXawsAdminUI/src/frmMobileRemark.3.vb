@@ -72,7 +72,7 @@ Partial Friend Class frmMobileRemark
 
     Private Sub frmMobileRemark_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' set focus to first control
-        If _editMode = EditMode.Add Then
+        If _editMode = EditMode.Create Then
             txtReason.Select()
         End If
     End Sub

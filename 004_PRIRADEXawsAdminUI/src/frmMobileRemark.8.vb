@@ -238,7 +238,7 @@ Partial Friend Class frmMobileRemark
 
 		If Not _editOptions.HasFlag(RemarkEditOptions.IsTemplateEdit) Then 'no visiblity check for templates
 			' Cancel in the warning aborts the save and keeps the form open.
-			If (_editMode = EditMode.Add OrElse (_editMode = EditMode.Modify AndAlso (_editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) OrElse (_remark.Categories.Any() OrElse _remark.RegistrationOptions.Any())))) AndAlso Not HasVisibleRestrictionsTab Then
+			If (_editMode = EditMode.Create OrElse (_editMode = EditMode.Modify AndAlso (_editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) OrElse (_remark.Categories.Any() OrElse _remark.RegistrationOptions.Any())))) AndAlso Not HasVisibleRestrictionsTab Then
 				If ShowUnrestrictedRemarkWarning() = DialogResult.Cancel Then Return Nothing
 			End If
 		End If
@@ -316,7 +316,7 @@ Partial Friend Class frmMobileRemark
 			' created from a template and copies with a different Id are added first.
 			' Templates and pasted remarks are never stored here; for them only OK and
 			' PublishRequested are returned.
-			If _editMode = EditMode.Add OrElse (_editMode = EditMode.Modify AndAlso (_editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) OrElse _remark.Id <> _initialRemark.Id)) Then
+			If _editMode = EditMode.Create OrElse (_editMode = EditMode.Modify AndAlso (_editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) OrElse _remark.Id <> _initialRemark.Id)) Then
 				_remark.RemarkGroup.Remarks.Add(_remark)
 			End If
 			Try

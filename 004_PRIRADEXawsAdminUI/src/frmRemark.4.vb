@@ -146,6 +146,16 @@ Partial Friend Class frmRemark
                 ChangeLanguage(validationResult.Culture)
                 Return False
 
+            ' The presentation type errors carry no item, so their text comes from the error type.
+            Case RemarkValidationErrorType.PresentationTypeInvalid
+                tbcSettingsTabs.SelectedTab = tabAppereance
+                _actionAfterLoading = Sub() irbFullscreen.Select()
+                Dim errorPresentationTypeInvalid As String = validationResult.Error.GetCaption()
+                errProvider.SetError(Label1, errorPresentationTypeInvalid)
+                NotifyAccessibilityControlError(errorPresentationTypeInvalid)
+                ShowCalloutProvider(My.Resources.Common_InvalidInput, errorPresentationTypeInvalid)
+                Return False
+
             Case RemarkValidationErrorType.WarningsMissing
                 tbcSettingsTabs.SelectedTab = tabWarning
                 _actionAfterLoading = Sub() dgvWarnings.Select()
@@ -209,6 +219,15 @@ Partial Friend Class frmRemark
                 ChangeLanguage(culture)
                 Return False
 
+            Case RemarkValidationErrorType.WarningPresentationTypeInvalid
+                tbcSettingsTabs.SelectedTab = tabWarning
+                _actionAfterLoading = Sub() dgvWarnings.Select()
+                Dim errorWarningPresentationTypeInvalid As String = validationResult.Error.GetCaption()
+                errProvider.SetError(lblDescWarning, errorWarningPresentationTypeInvalid)
+                NotifyAccessibilityControlError(errorWarningPresentationTypeInvalid)
+                ShowCalloutProvider(My.Resources.Common_InvalidInput, errorWarningPresentationTypeInvalid)
+                Return False
+
             ' Unlike the warning cases, no focus target is set here.
             Case RemarkValidationErrorType.StatusUpdatesMissing
                 tbcSettingsTabs.SelectedTab = tabStatusUpdates
@@ -266,6 +285,15 @@ Partial Friend Class frmRemark
                 NotifyAccessibilityControlError(errorMissingLocalization)
                 ShowCalloutProvider(My.Resources.Common_IncompleteInput, errorMissingLocalization)
                 ChangeLanguage(culture)
+                Return False
+
+            Case RemarkValidationErrorType.StatusUpdatePresentationTypeInvalid
+                tbcSettingsTabs.SelectedTab = tabStatusUpdates
+                _actionAfterLoading = Sub() dgvStatusUpdates.Select()
+                Dim errorStatusUpdatePresentationTypeInvalid As String = validationResult.Error.GetCaption()
+                errProvider.SetError(lblDescStatusUpdate, errorStatusUpdatePresentationTypeInvalid)
+                NotifyAccessibilityControlError(errorStatusUpdatePresentationTypeInvalid)
+                ShowCalloutProvider(My.Resources.Common_InvalidInput, errorStatusUpdatePresentationTypeInvalid)
                 Return False
 
             ' This case marks the duration label and sets no focus target.

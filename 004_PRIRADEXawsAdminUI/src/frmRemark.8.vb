@@ -21,15 +21,22 @@ Partial Friend Class frmRemark
     End Sub
 
     ''' <summary>
-    ''' Edits the given remark. IsResolve opens the resolve message part.
+    ''' Edits the given remark. IsResolve sets up the resolve message; without options the
+    ''' early-resolved or the published-once warning is shown, as in frmMobileRemark.
     ''' </summary>
     Public Sub New(remark As Remark, editOptions As RemarkEditOptions)
         Me.New(remark, editOptions, EditMode.Modify)
         _initialRemarkType = remark.Type
         _initialRemark = remark.Clone()
         UpdateDialogValues()
-        If editOptions.HasFlag(RemarkEditOptions.IsResolve) AndAlso tbcSettingsTabs.IsTabVisible(tabResolveMessage) Then
-            tbcSettingsTabs.SelectTab(tabResolveMessage)
+        If editOptions.HasFlag(RemarkEditOptions.IsResolve) Then
+            SetupForResolve()
+        ElseIf editOptions = RemarkEditOptions.None AndAlso _remark.ResolveMessage IsNot Nothing AndAlso
+               _remark.ResolveMessage.StartTime.Type = ResolveMessageTime.TimeType.SpecificDate AndAlso
+               _remark.ResolveMessage.StartTime.Value < _remark.EndTime Then
+            ShowRemarkEarlyResolvedWarning()
+        ElseIf editOptions = RemarkEditOptions.None AndAlso _remark.IsRemarkPublishedOnce Then
+            ShowRemarkPublishedOnceWarning()
         End If
     End Sub
 
@@ -220,6 +227,43 @@ Partial Friend Class frmRemark
         Return PresentationType.None
     End Function
 
+    ''' <summary>
+    ''' Opens the resolve message, starting now (or, once the remark has ended, at its end with
+    ''' the time since then added to one day of display), and takes the resolve message a FullUI
+    ''' Resolve from the command line hands over.
+    ''' </summary>
+    Private Sub SetupForResolve()
+        If tbcSettingsTabs.IsTabVisible(tabResolveMessage) Then
+            tbcSettingsTabs.SelectTab(tabResolveMessage)
+        Else
+            tsmResolveMessage.PerformClick()
+        End If
+
+        Dim currentTime = DateTime.Now
+        If currentTime < _remark.EndTime Then
+            dtpResolveMessageStartTime.Value = New DateTime(currentTime.Year, currentTime.Month, currentTime.Day, currentTime.Hour, currentTime.Minute, 0)
+            rdbResolveMessageStartTimeSpecific.Checked = True
+        Else
+            rdbResolveMessageStartTimeRemarkEndTime.Checked = True
+            numResolveMessageDuration.DurationInMinutes = CInt((currentTime - _remark.EndTime).TotalMinutes) + 1440
+        End If
+
+        ' Pop removes the override, so it is applied only once.
+        If CommandLineInterface.Instance.RemarkPropertiesToOverwrite.ContainsKey(RemarkProperty.ResolveMessage) Then
+            InitializeResolveMessage(DirectCast(CommandLineInterface.Instance.RemarkPropertiesToOverwrite.Pop(RemarkProperty.ResolveMessage), ResolveMessage))
+        End If
+    End Sub
+
+    Private Sub ShowRemarkPublishedOnceWarning()
+        ShowCalloutProvider(My.Resources.frmRemark_RemarkPublishedOnceWarningCaption, My.Resources.frmRemark_RemarkPublishedOnceWarningBody)
+    End Sub
+
+    Private Sub ShowRemarkEarlyResolvedWarning()
+        ShowCalloutProvider(My.Resources.frmRemark_RemarkCompletedEarlyWarningCaption, My.Resources.frmRemark_RemarkCompletedEarlyWarningBody, My.Resources.Common_WhatDoesThisMean, New Uri(Core.Help.GenerateHelpLink(Core.Help.HelpLinkType.DesktopRemarkResolvedAheadOfSchedule)), False, ColorTranslator.FromHtml(CalloutProviderResolvedEarlyBackgroundColorString), ColorTranslator.FromHtml(CalloutProviderResolvedEarlyBackgroundLinkColorString))
+        ' Only a remark with a resolve message is resolved early, so its tab is shown.
+        tbcSettingsTabs.SelectTab(tabResolveMessage)
+    End Sub
+
 #End Region
 
 #Region "Restrictions"
@@ -240,24 +284,72 @@ Partial Friend Class frmRemark
         Return frmPoolEntryReferenceEditor.GetDisplayName(entity)
     End Function
 
-    Private Shared Function GetScopeCaption(scope As RestrictionScope) As String
-        Return If(scope = RestrictionScope.Include, My.Resources.Common_TypeImage_Include_Tooltip, My.Resources.Common_TypeImage_Exclude_Tooltip)
+    ''' <summary>
+    ''' Fills an icon column and the hidden column it sorts by.
+    ''' </summary>
+    Private Shared Sub SetImage(row As DataGridViewRow, clmImage As DataGridViewColumn, clmImageValue As DataGridViewColumn, image As IconContainer)
+        row.Cells(clmImage.Index).Value = image.Icon
+        row.Cells(clmImage.Index).ToolTipText = image.ToolTip
+        row.Cells(clmImageValue.Index).Value = image.SortIndex
+    End Sub
+
+    ''' <summary>
+    ''' The type icon of a pool entry or directory object, grayed for a global restriction.
+    ''' </summary>
+    Private Shared Function GetTypeImage(entity As Object, isGlobal As Boolean) As IconContainer
+        Select Case True
+            Case TypeOf entity Is Address : Return DirectCast(entity, Address).GetTypeImage(isGlobal)
+            Case TypeOf entity Is AddressGroup : Return DirectCast(entity, AddressGroup).GetTypeImage(isGlobal)
+            Case TypeOf entity Is DirectoryService.Entity : Return DirectCast(entity, DirectoryService.Entity).GetTypeImage(isGlobal)
+            Case TypeOf entity Is AttributePoolEntity : Return DirectCast(entity, AttributePoolEntity).GetTypeImage(isGlobal)
+            Case TypeOf entity Is RegistryPoolEntity : Return DirectCast(entity, RegistryPoolEntity).GetTypeImage(isGlobal)
+            Case TypeOf entity Is EmailAddress : Return DirectCast(entity, EmailAddress).GetTypeImage()
+            Case TypeOf entity Is EmailAddressGroup : Return DirectCast(entity, EmailAddressGroup).GetTypeImage()
+            Case Else : Return DirectCast(entity, MicrosoftTeamsPoolEntity).GetTypeImage(isGlobal)
+        End Select
     End Function
 
     ''' <summary>
-    ''' One row per restriction: scope, ID, type, name, content, description.
+    ''' The content of a pool entry as its pool list shows it.
+    ''' </summary>
+    Private Shared Function GetContent(entity As Object) As String
+        Select Case True
+            Case TypeOf entity Is Address : Return DirectCast(entity, Address).GetAddressString()
+            Case TypeOf entity Is AddressGroup : Return DirectCast(entity, AddressGroup).GetContentNames()
+            Case TypeOf entity Is Core.Attribute : Return DirectCast(entity, Core.Attribute).GetContentString()
+            Case TypeOf entity Is AttributeGroup : Return DirectCast(entity, AttributeGroup).GetContentNames()
+            Case TypeOf entity Is RegistryEntry : Return DirectCast(entity, RegistryEntry).GetContentString(True)
+            Case TypeOf entity Is RegistryGroup : Return DirectCast(entity, RegistryGroup).GetContentNames()
+            Case TypeOf entity Is EmailAddress : Return DirectCast(entity, EmailAddress).GetAddressString()
+            Case TypeOf entity Is EmailAddressGroup : Return DirectCast(entity, EmailAddressGroup).GetContentNames()
+            Case TypeOf entity Is MicrosoftTeamsChannel : Return DirectCast(entity, MicrosoftTeamsChannel).GetContentString()
+            Case TypeOf entity Is MicrosoftTeamsGroup : Return DirectCast(entity, MicrosoftTeamsGroup).GetContentNames()
+            Case Else : Return String.Empty
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The directory service of an attribute; a group has none.
+    ''' </summary>
+    Private Shared Function GetSource(entity As AttributePoolEntity) As String
+        Return If(TypeOf entity Is Core.Attribute, DirectCast(entity, Core.Attribute).Source.GetCaption(), String.Empty)
+    End Function
+
+    ''' <summary>
+    ''' One row per restriction: scope and type icons, ID, name, content, and a description (in the
+    ''' directory service grids the domain or the source).
     ''' </summary>
     Private Shared Sub AddRestrictionRow(grid As GuidKeyDataGridView, id As Guid, scope As RestrictionScope, entity As Object, content As String, description As String, isGlobal As Boolean,
                                          clmScope As DataGridViewColumn, clmId As DataGridViewColumn, clmName As DataGridViewColumn, clmContent As DataGridViewColumn, clmDescription As DataGridViewColumn,
-                                         clmScopeValue As DataGridViewColumn, clmIsGlobal As DataGridViewColumn)
+                                         clmScopeValue As DataGridViewColumn, clmIsGlobal As DataGridViewColumn, clmType As DataGridViewColumn, clmTypeValue As DataGridViewColumn)
         Dim row As New DataGridViewRow()
         row.CreateCells(grid)
-        If clmScope IsNot Nothing AndAlso TypeOf clmScope Is DataGridViewTextBoxColumn Then row.Cells(clmScope.Index).Value = GetScopeCaption(scope)
+        SetImage(row, clmScope, clmScopeValue, scope.GetTypeImage(isGlobal))
+        SetImage(row, clmType, clmTypeValue, GetTypeImage(entity, isGlobal))
         row.Cells(clmId.Index).Value = id
         row.Cells(clmName.Index).Value = GetCaption(entity)
         If clmContent IsNot Nothing Then row.Cells(clmContent.Index).Value = content
         If clmDescription IsNot Nothing Then row.Cells(clmDescription.Index).Value = description
-        row.Cells(clmScopeValue.Index).Value = scope
         row.Cells(clmIsGlobal.Index).Value = isGlobal
         row.Tag = entity
         grid.AddRow(id, row)
@@ -269,103 +361,103 @@ Partial Friend Class frmRemark
     End Function
 
     Private Sub FillNetworkList(restrictions As RestrictionCollection(Of NetworkPoolEntity))
-        dgvNetwork.Rows.Clear()
+        dgvNetwork.ClearRows()
         _networkRestrictions.Clear()
         For Each restriction In restrictions.Values
             _networkRestrictions(restriction.Value.ID) = restriction
-            AddRestrictionRow(dgvNetwork, restriction.Value.ID, restriction.Scope, restriction.Value, GetCaption(restriction.Value), GetDescription(restriction.Value), False,
-                              clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction)
+            AddRestrictionRow(dgvNetwork, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetDescription(restriction.Value), False,
+                              clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction, clmNetworkType, clmNetworkTypeValue)
         Next
         If _remark.RemarkGroup IsNot Nothing Then
             For Each restriction In _remark.RemarkGroup.GlobalNetworkRestrictions.Values
                 If Not dgvNetwork.ContainsRowIdentifier(restriction.Value.ID) Then
-                    AddRestrictionRow(dgvNetwork, restriction.Value.ID, restriction.Scope, restriction.Value, GetCaption(restriction.Value), GetDescription(restriction.Value), True,
-                                      clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction)
+                    AddRestrictionRow(dgvNetwork, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetDescription(restriction.Value), True,
+                                      clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction, clmNetworkType, clmNetworkTypeValue)
                 End If
             Next
         End If
+        dgvNetwork.RestoreColumnSettings(My.Settings.RemarkNetworkColumnSettings.OrderBy(Function(c) c.Order))
+        dgvNetwork.RestoreGridSort()
     End Sub
 
     Private Sub FillDirectoryServiceObjectList(restrictions As RestrictionCollection(Of DirectoryService.Entity))
-        dgvDirectoryServiceObjects.Rows.Clear()
+        dgvDirectoryServiceObjects.ClearRows()
         _directoryServiceObjectRestrictions.Clear()
         For Each restriction In restrictions.Values
             _directoryServiceObjectRestrictions(restriction.Value.ID) = restriction
-            AddRestrictionRow(dgvDirectoryServiceObjects, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.DistinguishedName, Nothing, False,
-                              clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, Nothing,
-                              clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction)
+            AddRestrictionRow(dgvDirectoryServiceObjects, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.DistinguishedName, restriction.Value.Source.GetCaption(), False,
+                              clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, clmDirectoryServiceObjectDomain,
+                              clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction, clmDirectoryServiceObjectType, clmDirectoryServiceObjectTypeValue)
         Next
         If _remark.RemarkGroup IsNot Nothing Then
             For Each restriction In _remark.RemarkGroup.GlobalDirectoryServiceObjectRestrictions.Values
                 If Not dgvDirectoryServiceObjects.ContainsRowIdentifier(restriction.Value.ID) Then
-                    AddRestrictionRow(dgvDirectoryServiceObjects, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.DistinguishedName, Nothing, True,
-                                      clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, Nothing,
-                                      clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction)
+                    AddRestrictionRow(dgvDirectoryServiceObjects, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.DistinguishedName, restriction.Value.Source.GetCaption(), True,
+                                      clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, clmDirectoryServiceObjectDomain,
+                                      clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction, clmDirectoryServiceObjectType, clmDirectoryServiceObjectTypeValue)
                 End If
             Next
         End If
+        dgvDirectoryServiceObjects.RestoreColumnSettings(My.Settings.RemarkDirectoryServiceObjectColumnSettings.OrderBy(Function(c) c.Order))
+        dgvDirectoryServiceObjects.RestoreGridSort()
     End Sub
 
     Private Sub FillDirectoryServiceAttributeList(restrictions As RestrictionCollection(Of AttributePoolEntity))
-        dgvDirectoryServiceAttributes.Rows.Clear()
+        dgvDirectoryServiceAttributes.ClearRows()
         _directoryServiceAttributeRestrictions.Clear()
         For Each restriction In restrictions.Values
             _directoryServiceAttributeRestrictions(restriction.Value.ID) = restriction
-            AddRestrictionRow(dgvDirectoryServiceAttributes, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.Caption, Nothing, False,
-                              clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, Nothing,
-                              clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction)
+            AddRestrictionRow(dgvDirectoryServiceAttributes, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetSource(restriction.Value), False,
+                              clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, clmDirectoryServiceAttributeSource,
+                              clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction, clmDirectoryServiceAttributeType, clmDirectoryServiceAttributeTypeValue)
         Next
         If _remark.RemarkGroup IsNot Nothing Then
             For Each restriction In _remark.RemarkGroup.GlobalDirectoryServiceAttributeRestrictions.Values
                 If Not dgvDirectoryServiceAttributes.ContainsRowIdentifier(restriction.Value.ID) Then
-                    AddRestrictionRow(dgvDirectoryServiceAttributes, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.Caption, Nothing, True,
-                                      clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, Nothing,
-                                      clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction)
+                    AddRestrictionRow(dgvDirectoryServiceAttributes, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetSource(restriction.Value), True,
+                                      clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, clmDirectoryServiceAttributeSource,
+                                      clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction, clmDirectoryServiceAttributeType, clmDirectoryServiceAttributeTypeValue)
                 End If
             Next
         End If
+        dgvDirectoryServiceAttributes.RestoreColumnSettings(My.Settings.RemarkDirectoryServiceAttributeColumnSettings.OrderBy(Function(c) c.Order))
+        dgvDirectoryServiceAttributes.RestoreGridSort()
     End Sub
 
     Private Sub FillRegistryList(restrictions As RestrictionCollection(Of RegistryPoolEntity))
-        dgvRegistry.Rows.Clear()
+        dgvRegistry.ClearRows()
         _registryRestrictions.Clear()
         For Each restriction In restrictions.Values
             _registryRestrictions(restriction.Value.ID) = restriction
-            AddRestrictionRow(dgvRegistry, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.Caption, GetDescription(restriction.Value), False,
-                              clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction)
+            AddRestrictionRow(dgvRegistry, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetDescription(restriction.Value), False,
+                              clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction, clmRegistryType, clmRegistryTypeValue)
         Next
         If _remark.RemarkGroup IsNot Nothing Then
             For Each restriction In _remark.RemarkGroup.GlobalRegistryRestrictions.Values
                 If Not dgvRegistry.ContainsRowIdentifier(restriction.Value.ID) Then
-                    AddRestrictionRow(dgvRegistry, restriction.Value.ID, restriction.Scope, restriction.Value, restriction.Value.Caption, GetDescription(restriction.Value), True,
-                                      clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction)
+                    AddRestrictionRow(dgvRegistry, restriction.Value.ID, restriction.Scope, restriction.Value, GetContent(restriction.Value), GetDescription(restriction.Value), True,
+                                      clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction, clmRegistryType, clmRegistryTypeValue)
                 End If
             Next
         End If
+        dgvRegistry.RestoreColumnSettings(My.Settings.RemarkRegistryColumnSettings.OrderBy(Function(c) c.Order))
+        dgvRegistry.RestoreGridSort()
     End Sub
 
     Private Sub FillExternalRecipientList(emailRecipients As EmailPoolEntityCollection, teamsRecipients As MicrosoftTeamsPoolEntityCollection)
-        dgvExternalRecipients.Rows.Clear()
+        dgvExternalRecipients.ClearRows()
         _emailRecipients.Clear()
         _microsoftTeamsRecipients.Clear()
-        Dim recipients As New List(Of KeyValuePair(Of Guid, Object))
         For Each recipient In emailRecipients.Values
             _emailRecipients(recipient.ID) = recipient
-            recipients.Add(New KeyValuePair(Of Guid, Object)(recipient.ID, recipient))
+            AddRecipientRow(recipient.ID, recipient)
         Next
         For Each recipient In teamsRecipients.Values
             _microsoftTeamsRecipients(recipient.ID) = recipient
-            recipients.Add(New KeyValuePair(Of Guid, Object)(recipient.ID, recipient))
+            AddRecipientRow(recipient.ID, recipient)
         Next
-        For Each recipient In recipients
-            Dim row As New DataGridViewRow()
-            row.CreateCells(dgvExternalRecipients)
-            row.Cells(clmID.Index).Value = recipient.Key
-            row.Cells(clmName.Index).Value = GetCaption(recipient.Value)
-            row.Cells(clmDescription.Index).Value = GetDescription(recipient.Value)
-            row.Tag = recipient.Value
-            dgvExternalRecipients.AddRow(recipient.Key, row)
-        Next
+        dgvExternalRecipients.RestoreColumnSettings(My.Settings.RemarkExternalRecipientColumnSettings.OrderBy(Function(c) c.Order))
+        dgvExternalRecipients.RestoreGridSort()
     End Sub
 
 #End Region
@@ -438,6 +530,7 @@ Partial Friend Class frmRemark
     ''' Shows the remark as currently entered in the desktop client (frmPreview).
     ''' </summary>
     Private Sub Preview()
+        If Not IsValidUserInput(True) Then Return
         UpdateCurrentTranslations()
         Dim previewRemark As Remark = _remark.Copy()
         CommitUiChangesToRemark(previewRemark)

@@ -118,6 +118,9 @@ Partial Friend Class frmRemark
     Private Function SaveRemark(hasPublishRequested As Boolean, Optional skipModificationCheck As Boolean = False) As DialogResult?
         If Not IsValidUserInput() Then Return Nothing
 
+        Dim cliIdCheckResult = CheckIdenticalCliRemarkExistance()
+        If cliIdCheckResult.HasValue Then Return cliIdCheckResult.Value
+
         ' Nothing changed: the save stops with Ignore, but the publish request is passed on.
         If _editMode = EditMode.Modify AndAlso Not _editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) AndAlso Not skipModificationCheck AndAlso Not CheckRemarkModifications() Then
             PublishRequested = hasPublishRequested
@@ -197,6 +200,35 @@ Partial Friend Class frmRemark
 
         PublishRequested = hasPublishRequested
         Return DialogResult.OK
+    End Function
+
+    ''' <summary>
+    ''' With the options the list passes for a command-line create, asks before a second active
+    ''' remark with the same external id or origin is saved; No ends the save with Cancel.
+    ''' </summary>
+    ''' <returns>Nothing to go on with the save, else the dialog result.</returns>
+    Private Function CheckIdenticalCliRemarkExistance() As DialogResult?
+        If InvokeRequired Then Return CType(Invoke(New Func(Of DialogResult?)(AddressOf CheckIdenticalCliRemarkExistance)), DialogResult?)
+
+        Dim checkCliId As Boolean = _editOptions.HasFlag(RemarkEditOptions.RequiresConfirmationIfActiveRemarkWithSameExternalIdExists) AndAlso Not String.IsNullOrWhiteSpace(txtExternalId.Text.Trim())
+        Dim checkOrigin As Boolean = _editOptions.HasFlag(RemarkEditOptions.RequiresConfirmationIfActiveRemarkWithSameOriginExists) AndAlso Not String.IsNullOrWhiteSpace(_remark.Origin)
+        If Not (checkCliId OrElse checkOrigin) Then Return Nothing
+
+        ' Another enabled remark of the group that is shown at the chosen start time; external
+        ' ids compare case-sensitively, origins ignore case.
+        Dim startTime As Date = dtpStartTime.Value
+        If Not _remark.RemarkGroup.Remarks.Any(Function(p) p.Key <> _remark.Id AndAlso p.Value.Enabled AndAlso
+                                                   p.Value.StartTime <= startTime AndAlso startTime < p.Value.CurrentEndTime AndAlso
+                                                   ((checkCliId AndAlso p.Value.ExternalId IsNot Nothing AndAlso String.Equals(p.Value.ExternalId, _remark.ExternalId)) OrElse
+                                                    (checkOrigin AndAlso p.Value.Origin IsNot Nothing AndAlso String.Equals(p.Value.Origin, _remark.Origin, StringComparison.OrdinalIgnoreCase)))) Then Return Nothing
+
+        Dim options As New List(Of String)
+        If checkCliId Then options.Add(My.Resources.Common_ExternalId)
+        If checkOrigin Then options.Add(My.Resources.Common_Origin)
+        Dim answer As DialogResult = MessageBox.Show(Owner, String.Format(My.Resources.frmRemark_OverlappingRemarkWithIdenticalPropertiesExsting, String.Join("', '", options)),
+                                                     My.Resources.Common_ProductName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button3)
+        If answer = DialogResult.No Then Return DialogResult.Cancel
+        Return Nothing
     End Function
 
     Private Function ShowRemarkComparer(databaseObject As Remark, databaseChangedProperties As RemarkPropertyCollection, myChangedProperties As RemarkPropertyCollection) As RemarkComparerResult
@@ -279,6 +311,14 @@ Partial Friend Class frmRemark
                 Case RemarkProperty.ShowOnlyOncePerApplication : UpdateShowOnlyOncePerApplication(databaseObject.ShowOnlyOncePerApplication)
                 Case RemarkProperty.LastPublicationDate : UpdateLastPublicationDate(databaseObject.LastPublicationDate)
                 Case RemarkProperty.AvailableCultures : UpdateAvailableCultures(databaseObject.Reason.AvailableCultures)
+                Case RemarkProperty.Type
+                    ' The type is the applications tab: an application-specific remark shows it.
+                    _initialRemarkType = databaseObject.Type
+                    UpdateApplications(databaseObject.Applications, databaseObject.ApplicationGroups)
+                Case RemarkProperty.RequiredConfirmation
+                    ' Not edited in the form; it is kept on the remark and shown by the impact chart.
+                    _remark.RequiredConfirmation = databaseObject.RequiredConfirmation
+                    UpdateRemarkImpactChart(_remark.RequiredConfirmation, _remark.IsRemarkPublishedOnce, _remark.Impact?.RemarkImpact, _remark.GetReadingConfirmationCountState(DateTime.Now))
                 Case Else
                     Throw New NotImplementedException(prop.ToString)
             End Select
@@ -945,16 +985,16 @@ Partial Friend Class frmRemark
     ''' entity gives way to the remark's own restriction.
     ''' </summary>
     Private Sub AddRestrictions(Of T As {IObjectIdentity, INeedPublication})(entities As IEnumerable(Of T), scope As RestrictionScope, restrictions As IDictionary(Of Guid, Restriction(Of T)),
-                                                                             grid As GuidKeyDataGridView, getContent As Func(Of T, String), hasDescription As Boolean,
+                                                                             grid As GuidKeyDataGridView, getContent As Func(Of T, String), getDescription As Func(Of T, String),
                                                                              clmScope As DataGridViewColumn, clmId As DataGridViewColumn, clmName As DataGridViewColumn, clmContent As DataGridViewColumn, clmDescription As DataGridViewColumn,
-                                                                             clmScopeValue As DataGridViewColumn, clmIsGlobal As DataGridViewColumn)
+                                                                             clmScopeValue As DataGridViewColumn, clmIsGlobal As DataGridViewColumn, clmType As DataGridViewColumn, clmTypeValue As DataGridViewColumn)
         grid.ClearSelection()
         For Each entity In entities
             If restrictions.ContainsKey(entity.ID) Then Continue For
             restrictions(entity.ID) = New Restriction(Of T)(entity, scope)
             If grid.ContainsRowIdentifier(entity.ID) Then grid.RemoveRow(entity.ID)
-            AddRestrictionRow(grid, entity.ID, scope, entity, getContent(entity), If(hasDescription, GetDescription(entity), Nothing), False,
-                              clmScope, clmId, clmName, clmContent, clmDescription, clmScopeValue, clmIsGlobal)
+            AddRestrictionRow(grid, entity.ID, scope, entity, getContent(entity), getDescription(entity), False,
+                              clmScope, clmId, clmName, clmContent, clmDescription, clmScopeValue, clmIsGlobal, clmType, clmTypeValue)
             grid.GetRow(entity.ID).Selected = True
         Next
         grid.RestoreGridSort()
@@ -985,8 +1025,7 @@ Partial Friend Class frmRemark
             If Not restrictions.TryGetValue(id, restriction) Then Continue For
             ' A new object, so the remark itself only changes on save.
             restrictions(id) = New Restriction(Of T)(restriction.Value, scope)
-            If TypeOf clmScope Is DataGridViewTextBoxColumn Then row.Cells(clmScope.Index).Value = GetScopeCaption(scope)
-            row.Cells(clmScopeValue.Index).Value = scope
+            SetImage(row, clmScope, clmScopeValue, scope.GetTypeImage())
         Next
         grid.RestoreGridSort()
     End Sub
@@ -1010,8 +1049,8 @@ Partial Friend Class frmRemark
     Private Sub tmiNetworkAddItem_Click(sender As Object, e As EventArgs) Handles tmiNetworkAddIncludeItem.Click, tmiNetworkAddExcludeItem.Click
         Dim dlg = BrowsePool(frmPoolBrowser.PoolType.Network, _networkRestrictions.Keys)
         If dlg Is Nothing Then Return
-        AddRestrictions(dlg.SelectedNetworkEntities, ScopeOf(DirectCast(sender, ToolStripItem), tmiNetworkAddIncludeItem), _networkRestrictions, dgvNetwork, Function(x) GetCaption(x), True,
-                        clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction)
+        AddRestrictions(dlg.SelectedNetworkEntities, ScopeOf(DirectCast(sender, ToolStripItem), tmiNetworkAddIncludeItem), _networkRestrictions, dgvNetwork, Function(x) GetContent(x), Function(x) GetDescription(x),
+                        clmNetworkRestrictionType, clmNetworkID, clmNetworkName, clmNetworkContent, clmNetworkDescription, clmNetworkRestrictionTypeValue, clmNetworkIsGlobalRestriction, clmNetworkType, clmNetworkTypeValue)
     End Sub
 
     Private Sub tmiNetworkRemoveItem_Click(sender As Object, e As EventArgs) Handles tmiNetworkRemoveItem.Click, dgvNetwork.ItemDeletionRequest
@@ -1064,9 +1103,9 @@ Partial Friend Class frmRemark
     End Sub
 
     Private Sub AddDirectoryServiceObjects(entities As IEnumerable(Of Entity), scope As RestrictionScope)
-        AddRestrictions(entities, scope, _directoryServiceObjectRestrictions, dgvDirectoryServiceObjects, Function(x) x.DistinguishedName, False,
-                        clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, Nothing,
-                        clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction)
+        AddRestrictions(entities, scope, _directoryServiceObjectRestrictions, dgvDirectoryServiceObjects, Function(x) x.DistinguishedName, Function(x) x.Source.GetCaption(),
+                        clmDirectoryServiceObjectRestrictionType, clmDirectoryServiceObjectID, clmDirectoryServiceObjectName, clmDirectoryServiceObjectPath, clmDirectoryServiceObjectDomain,
+                        clmDirectoryServiceObjectRestrictionTypeValue, clmDirectoryServiceObjectIsGlobalRestriction, clmDirectoryServiceObjectType, clmDirectoryServiceObjectTypeValue)
     End Sub
 
     Private Sub tmiDirectoryServiceObjectRemoveItem_Click(sender As Object, e As EventArgs) Handles tmiDirectoryServiceObjectRemoveItem.Click, dgvDirectoryServiceObjects.ItemDeletionRequest
@@ -1097,9 +1136,9 @@ Partial Friend Class frmRemark
         Dim dlg = BrowsePool(frmPoolBrowser.PoolType.Attribute, _directoryServiceAttributeRestrictions.Keys)
         If dlg Is Nothing Then Return
         AddRestrictions(dlg.SelectedAttributeEntities, ScopeOf(DirectCast(sender, ToolStripItem), tmiDirectoryServiceAttributeAddIncludeItem), _directoryServiceAttributeRestrictions, dgvDirectoryServiceAttributes,
-                        Function(x) x.Caption, False,
-                        clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, Nothing,
-                        clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction)
+                        Function(x) GetContent(x), Function(x) GetSource(x),
+                        clmDirectoryServiceAttributeRestrictionType, clmDirectoryServiceAttributeID, clmDirectoryServiceAttributeName, clmDirectoryServiceAttributeContent, clmDirectoryServiceAttributeSource,
+                        clmDirectoryServiceAttributeRestrictionTypeValue, clmDirectoryServiceAttributeIsGlobalRestriction, clmDirectoryServiceAttributeType, clmDirectoryServiceAttributeTypeValue)
     End Sub
 
     Private Sub tmiDirectoryServiceAttributeRemoveItem_Click(sender As Object, e As EventArgs) Handles tmiDirectoryServiceAttributeRemoveItem.Click, dgvDirectoryServiceAttributes.ItemDeletionRequest
@@ -1121,8 +1160,8 @@ Partial Friend Class frmRemark
     Private Sub tmiRegistryAddItem_Click(sender As Object, e As EventArgs) Handles tmiRegistryAddIncludeItem.Click, tmiRegistryAddExcludeItem.Click
         Dim dlg = BrowsePool(frmPoolBrowser.PoolType.Registry, _registryRestrictions.Keys)
         If dlg Is Nothing Then Return
-        AddRestrictions(dlg.SelectedRegistryEntities, ScopeOf(DirectCast(sender, ToolStripItem), tmiRegistryAddIncludeItem), _registryRestrictions, dgvRegistry, Function(x) x.Caption, True,
-                        clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction)
+        AddRestrictions(dlg.SelectedRegistryEntities, ScopeOf(DirectCast(sender, ToolStripItem), tmiRegistryAddIncludeItem), _registryRestrictions, dgvRegistry, Function(x) GetContent(x), Function(x) GetDescription(x),
+                        clmRegistryRestrictionType, clmRegistryID, clmRegistryName, clmRegistryContent, clmRegistryDescription, clmRegistryRestrictionTypeValue, clmRegistryIsGlobalRestriction, clmRegistryType, clmRegistryTypeValue)
     End Sub
 
     Private Sub tmiRegistryRemoveItem_Click(sender As Object, e As EventArgs) Handles tmiRegistryRemoveItem.Click, dgvRegistry.ItemDeletionRequest
@@ -1184,7 +1223,23 @@ Partial Friend Class frmRemark
         Dim row As New DataGridViewRow()
         row.CreateCells(dgvExternalRecipients)
         row.Cells(clmID.Index).Value = id
+        SetImage(row, clmType, clmTypeValue, GetTypeImage(entity, False))
         row.Cells(clmName.Index).Value = GetCaption(entity)
+        row.Cells(clmContent.Index).Value = GetContent(entity)
+        Select Case True
+            Case TypeOf entity Is EmailAddress
+                row.Cells(clmLanguage.Index).Value = DirectCast(entity, EmailAddress).GetLanguageString()
+                row.Cells(clmTimezone.Index).Value = DirectCast(entity, EmailAddress).GetTimezoneString()
+            Case TypeOf entity Is EmailAddressGroup
+                row.Cells(clmLanguage.Index).Value = DirectCast(entity, EmailAddressGroup).GetLanguageString()
+                row.Cells(clmTimezone.Index).Value = DirectCast(entity, EmailAddressGroup).GetTimezoneString()
+            Case TypeOf entity Is MicrosoftTeamsChannel
+                row.Cells(clmLanguage.Index).Value = DirectCast(entity, MicrosoftTeamsChannel).GetLanguageString()
+                row.Cells(clmTimezone.Index).Value = DirectCast(entity, MicrosoftTeamsChannel).GetTimezoneString()
+            Case TypeOf entity Is MicrosoftTeamsGroup
+                row.Cells(clmLanguage.Index).Value = DirectCast(entity, MicrosoftTeamsGroup).GetLanguageString()
+                row.Cells(clmTimezone.Index).Value = DirectCast(entity, MicrosoftTeamsGroup).GetTimezoneString()
+        End Select
         row.Cells(clmDescription.Index).Value = GetDescription(entity)
         row.Tag = entity
         dgvExternalRecipients.AddRow(id, row)
