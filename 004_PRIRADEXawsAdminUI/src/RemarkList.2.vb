@@ -230,7 +230,7 @@ Partial Friend Class RemarkList
       confirmation.ShowDialog()
       If confirmation.DialogResult = Windows.Forms.DialogResult.OK Then
         'remove
-        RemoveRemarksAsync(showPermanentConfirmation)
+        RemoveSelectedRemarks(showPermanentConfirmation)
       Else
         If Not ContentContainer.IsRefreshPending Then
           ContentRefreshing()

@@ -164,7 +164,7 @@ Partial Friend Class RemarkList
   Private Sub RestoreRemarks()
     If dgvRemarks.SelectedRows.Count = 0 Then Return
 
-    RestoreRemarksAsync()
+    RestoreSelectedRemarks()
   End Sub
 
   Private Sub RestoreRemarksAsync()

@@ -113,8 +113,8 @@ Partial Friend Class RemarkList
     End Sub
 
     ''' <summary>
-    ''' Deletes or archives the selected remarks. In the Removed category they are removed
-    ''' completely.
+    ''' Moves the selected remarks (confirmed in RemoveRemarks) to the removed remarks; with
+    ''' archive set (a permanent remove), and in the Removed category, they are deleted for good.
     ''' </summary>
     Private Sub RemoveSelectedRemarks(archive As Boolean)
 
@@ -164,8 +164,8 @@ Partial Friend Class RemarkList
 
                                                 ' In the Removed category the remark is dropped for
                                                 ' good. Elsewhere a delete first moves it into
-                                                ' RemovedRemarks, while an archive only takes it out
-                                                ' of the current list.
+                                                ' RemovedRemarks, while a permanent remove only takes
+                                                ' it out of the current list.
                                                 If _listCategory = ListCategory.Removed Then
                                                     CurrentRemarkList.Remove(remarkId)
                                                 Else

@@ -94,10 +94,11 @@ Partial Friend Class RemarkList
     End Property
 
     ''' <summary>
-    ''' Shows a warning; there is nothing to release afterwards.
+    ''' Shows the work about to start in the view's loading panel, not in a box to be confirmed
+    ''' after the list's own confirmation; there is nothing to release afterwards.
     ''' </summary>
     Private Function ShowWarningDialog(title As String, message As String, Optional field As String = Nothing) As IDisposable
-        MessageBox.Show(ParentForm, If(field Is Nothing, message, $"{message} ({field})"), title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        LoadingMessage = If(field Is Nothing, message, $"{message} ({field})")
         Return Nothing
     End Function
 
@@ -258,7 +259,6 @@ Partial Friend Class RemarkList
 
         ' Marked first: the actions end with a refresh, whose completion must not act again.
         actionParameter.Processed = True
-        CommandLineInterface.Instance.ActionParameter = Nothing
 
         Select Case actionParameter.ActionType
             Case CommandLineActionParameterType.CreateRemark
@@ -278,6 +278,8 @@ Partial Friend Class RemarkList
             Case CommandLineActionParameterType.Publish
                 PublishRemarks()
         End Select
+        ' Cleared only now: the editor shows Save and publish while the action is set.
+        CommandLineInterface.Instance.ActionParameter = Nothing
     End Sub
 
 #End Region
