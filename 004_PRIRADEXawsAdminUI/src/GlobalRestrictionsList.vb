@@ -149,13 +149,20 @@ Friend Class GlobalRestrictionsList
 
 #Region "Grid"
 
-    Private Shared Function GetTypeImage(value As Object) As IconContainer
+    ''' <summary>
+    ''' The type icon of a pool entry or directory object, grayed for a global restriction (also
+    ''' for the restriction and recipient grids of frmRemark).
+    ''' </summary>
+    Friend Shared Function GetTypeImage(value As Object, Optional isGlobal As Boolean = True) As IconContainer
         Select Case True
-            Case TypeOf value Is Address : Return DirectCast(value, Address).GetTypeImage(True)
-            Case TypeOf value Is AddressGroup : Return DirectCast(value, AddressGroup).GetTypeImage(True)
-            Case TypeOf value Is Entity : Return DirectCast(value, Entity).GetTypeImage(True)
-            Case TypeOf value Is AttributePoolEntity : Return DirectCast(value, AttributePoolEntity).GetTypeImage(True)
-            Case TypeOf value Is RegistryPoolEntity : Return DirectCast(value, RegistryPoolEntity).GetTypeImage(True)
+            Case TypeOf value Is Address : Return DirectCast(value, Address).GetTypeImage(isGlobal)
+            Case TypeOf value Is AddressGroup : Return DirectCast(value, AddressGroup).GetTypeImage(isGlobal)
+            Case TypeOf value Is Entity : Return DirectCast(value, Entity).GetTypeImage(isGlobal)
+            Case TypeOf value Is AttributePoolEntity : Return DirectCast(value, AttributePoolEntity).GetTypeImage(isGlobal)
+            Case TypeOf value Is RegistryPoolEntity : Return DirectCast(value, RegistryPoolEntity).GetTypeImage(isGlobal)
+            Case TypeOf value Is EmailAddress : Return DirectCast(value, EmailAddress).GetTypeImage()
+            Case TypeOf value Is EmailAddressGroup : Return DirectCast(value, EmailAddressGroup).GetTypeImage()
+            Case TypeOf value Is MicrosoftTeamsPoolEntity : Return DirectCast(value, MicrosoftTeamsPoolEntity).GetTypeImage(isGlobal)
             Case Else : Return New IconContainer(My.Resources.Exclude, String.Empty, 0)
         End Select
     End Function

@@ -294,22 +294,6 @@ Partial Friend Class frmRemark
     End Sub
 
     ''' <summary>
-    ''' The type icon of a pool entry or directory object, grayed for a global restriction.
-    ''' </summary>
-    Private Shared Function GetTypeImage(entity As Object, isGlobal As Boolean) As IconContainer
-        Select Case True
-            Case TypeOf entity Is Address : Return DirectCast(entity, Address).GetTypeImage(isGlobal)
-            Case TypeOf entity Is AddressGroup : Return DirectCast(entity, AddressGroup).GetTypeImage(isGlobal)
-            Case TypeOf entity Is DirectoryService.Entity : Return DirectCast(entity, DirectoryService.Entity).GetTypeImage(isGlobal)
-            Case TypeOf entity Is AttributePoolEntity : Return DirectCast(entity, AttributePoolEntity).GetTypeImage(isGlobal)
-            Case TypeOf entity Is RegistryPoolEntity : Return DirectCast(entity, RegistryPoolEntity).GetTypeImage(isGlobal)
-            Case TypeOf entity Is EmailAddress : Return DirectCast(entity, EmailAddress).GetTypeImage()
-            Case TypeOf entity Is EmailAddressGroup : Return DirectCast(entity, EmailAddressGroup).GetTypeImage()
-            Case Else : Return DirectCast(entity, MicrosoftTeamsPoolEntity).GetTypeImage(isGlobal)
-        End Select
-    End Function
-
-    ''' <summary>
     ''' The content of a pool entry as its pool list shows it.
     ''' </summary>
     Private Shared Function GetContent(entity As Object) As String
@@ -345,7 +329,7 @@ Partial Friend Class frmRemark
         Dim row As New DataGridViewRow()
         row.CreateCells(grid)
         SetImage(row, clmScope, clmScopeValue, scope.GetTypeImage(isGlobal))
-        SetImage(row, clmType, clmTypeValue, GetTypeImage(entity, isGlobal))
+        SetImage(row, clmType, clmTypeValue, GlobalRestrictionsList.GetTypeImage(entity, isGlobal))
         row.Cells(clmId.Index).Value = id
         row.Cells(clmName.Index).Value = GetCaption(entity)
         If clmContent IsNot Nothing Then row.Cells(clmContent.Index).Value = content

@@ -1223,7 +1223,7 @@ Partial Friend Class frmRemark
         Dim row As New DataGridViewRow()
         row.CreateCells(dgvExternalRecipients)
         row.Cells(clmID.Index).Value = id
-        SetImage(row, clmType, clmTypeValue, GetTypeImage(entity, False))
+        SetImage(row, clmType, clmTypeValue, GlobalRestrictionsList.GetTypeImage(entity, False))
         row.Cells(clmName.Index).Value = GetCaption(entity)
         row.Cells(clmContent.Index).Value = GetContent(entity)
         Select Case True
