@@ -317,7 +317,7 @@ Partial Friend Class frmMobileRemark
 			' Templates and pasted remarks are never stored here; for them only OK and
 			' PublishRequested are returned.
 			If _editMode = EditMode.Create OrElse (_editMode = EditMode.Modify AndAlso (_editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) OrElse _remark.Id <> _initialRemark.Id)) Then
-				_remark.RemarkGroup.Remarks.Add(_remark)
+				If Not _remark.RemarkGroup.Remarks.ContainsKey(_remark.Id) Then _remark.RemarkGroup.Remarks.Add(_remark)
 			End If
 			Try
 				_remark.RemarkGroup.Remarks.Store()
@@ -459,6 +459,12 @@ Partial Friend Class frmMobileRemark
 					UpdateLastPublicationDate(databaseObject.LastPublicationDate)
 				Case RemarkProperty.AvailableCultures
 					UpdateAvailableCultures(databaseObject.Reason.AvailableCultures)
+				Case RemarkProperty.Type
+					_remark.Type = databaseObject.Type
+				Case RemarkProperty.RequiredConfirmation
+					' Not edited in the form; it is kept on the remark and shown by the impact chart.
+					_remark.RequiredConfirmation = databaseObject.RequiredConfirmation
+					UpdateRemarkImpactChart(_remark.RequiredConfirmation, _remark.IsRemarkPublishedOnce, _remark.Impact?.RemarkImpact, _remark.GetReadingConfirmationCountState(Date.Now))
 				Case Else
 					Throw New NotImplementedException(prop.ToString)
 			End Select

@@ -514,7 +514,15 @@ Partial Friend Class frmRemark
     ''' Shows the remark as currently entered in the desktop client (frmPreview).
     ''' </summary>
     Private Sub Preview()
-        If Not IsValidUserInput(True) Then Return
+        If Not IsValidUserInput(True) Then
+            ' Moves the focus to the field in error, as SaveRemarkAsyncCompleted does.
+            If _actionAfterLoading IsNot Nothing Then
+                Dim action = _actionAfterLoading
+                _actionAfterLoading = Nothing
+                action()
+            End If
+            Return
+        End If
         UpdateCurrentTranslations()
         Dim previewRemark As Remark = _remark.Copy()
         CommitUiChangesToRemark(previewRemark)
