@@ -464,8 +464,7 @@ namespace PRIRADEX.helpMe.Admin.Views
             }
 
             AzureActiveDirectorySettingsViewModel.Reset();
-            // The secret box is not bound to the view model, so Reset does not clear it and it is
-            // emptied separately.
+            // The secret box is emptied as well.
             pbClientSecret.passwordBox.Clear();
         }
     }

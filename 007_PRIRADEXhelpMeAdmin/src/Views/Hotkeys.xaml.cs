@@ -1,4 +1,5 @@
 using PRIRADEX.helpMe.Admin.ViewModels;
+using PRIRADEX.helpMe.Admin.Windows;
 using System.Windows;
 using System.Windows.Controls;
 
@@ -25,6 +26,21 @@ namespace PRIRADEX.helpMe.Admin.Views
         public Hotkeys()
         {
             InitializeComponent();
+        }
+
+        /// <summary>
+        /// Opens the hotkey editor with the current hotkey; only Save replaces the view model's
+        /// hotkey with the captured one.
+        /// </summary>
+        private void btnEditGenerateSupportMessageHotKey_Click(object sender, RoutedEventArgs e)
+        {
+            wndHotkeyEditor window = new wndHotkeyEditor { Owner = Window.GetWindow(this), Hotkey = ViewModel.GenerateSupportMessageHotKey };
+            window.ShowDialog();
+
+            if (window.DialogResult != true)
+                return;
+
+            ViewModel.GenerateSupportMessageHotKey = window.Hotkey;
         }
     }
 }

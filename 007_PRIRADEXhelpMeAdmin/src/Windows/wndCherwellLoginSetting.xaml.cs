@@ -85,8 +85,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
 
                 //ViewModel
                 this.ViewModel = new wndCherwellLoginSettingViewModel(LoginSetting.Username, LoginSetting.Password, LoginSetting.ClientId, LoginSetting.AuthenticationMode);
-                // Password boxes are not bound, so their error state is pushed from the view
-                // model's errors by hand.
+                // Password boxes show no validation errors by themselves, so their error state is
+                // pushed from the view model's errors by hand.
                 this.ViewModel.ErrorsChanged += ViewModelOnErrorsChanged;
 
             }

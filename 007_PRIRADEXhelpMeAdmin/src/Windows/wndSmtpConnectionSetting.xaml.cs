@@ -82,8 +82,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                     SmtpConnectionSetting.UseSecureAuthentication,
                     SmtpConnectionSetting.AlternativePort?.ToString(),
                     SmtpConnectionSetting.AuthenticationType);
-                // The password boxes have no binding in XAML, so they cannot show validation
-                // errors by themselves. This subscription pushes the error state to them.
+                // The password boxes cannot show validation errors by themselves. This subscription pushes the error state to them.
                 ViewModel.ErrorsChanged += viewModelOnErrorsChanged;
             }
             catch (Exception ex)
