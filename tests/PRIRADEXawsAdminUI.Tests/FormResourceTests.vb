@@ -3,7 +3,8 @@ Imports PRIRADEX.aws.Admin.Core
 
 ''' <summary>
 ''' The message and group lists hosted as the main window hosts them, laid out from their .resx
-''' files: each grid fills its view and shows no id or sort-value column.
+''' files: each grid fills its view and shows no id or sort-value column. Dialogs read from the
+''' top down, captions above their fields, with whole button texts at the bottom right.
 ''' </summary>
 Public Class FormResourceTests
     Inherits ProgramTests
@@ -14,6 +15,17 @@ Public Class FormResourceTests
 
         Assert.Equal("RemarkList fills its view, shows no id or value column;RemarkGroupList fills its view, shows no id or value column",
                      session.Lists())
+    End Sub
+
+    <Fact>
+    Public Sub DialogsReadTopDownWithTheirButtonsAtTheBottomRight()
+        Dim session = _program.Start(Of FormResourceSession)()
+
+        Assert.Equal("Text: / txtLinkText / Address: / txtLinkUri / btnSave btnCancel at the bottom right;" &
+                     "Do you want to exit although some remark groups have unpublished changes? / btnSwitchToRemarkGroups btnCancel btnExit at the bottom right;" &
+                     "This remark was removed while you were editing it. / Do you want to restore it with your changes, or save your changes as a new remark? / btnRestoreAndUpdate btnSaveNewRemark btnCancel at the bottom right;" &
+                     "btnContinueUpdate btnCancel at the bottom right",
+                     session.ReadDialogs())
     End Sub
 End Class
 
@@ -35,6 +47,38 @@ Public Class FormResourceSession
         Dim remarks As New UI.RemarkList(group, UI.RemarkList.ListCategory.All)
         Dim groups As New UI.RemarkGroupList(RemarkGroups.List, MobileRemarkGroups.List)
         Return Shown(remarks, Function() remarks.dgvRemarks) & ";" & Shown(groups, Function() groups.dgvRemarkGroupsList)
+    End Function
+
+    Public Function ReadDialogs() As String
+        Dim result As New List(Of String)
+        Using hyperlink = Dialogs.Shown(New UI.frmHyperlink())
+            result.Add(Reading(hyperlink, hyperlink.Label1, hyperlink.txtLinkText, hyperlink.Label2, hyperlink.txtLinkUri, hyperlink.btnSave, hyperlink.btnCancel))
+        End Using
+        Using exitDialog = Dialogs.Shown(New UI.frmExit())
+            result.Add(Reading(exitDialog, exitDialog.lblDescription, exitDialog.btnSwitchToRemarkGroups, exitDialog.btnCancel, exitDialog.btnExit))
+        End Using
+        Using removed = Dialogs.Shown(New UI.frmSaveRemovedRemark())
+            result.Add(Reading(removed, removed.lblIntro, removed.lblOutro, removed.btnRestoreAndUpdate, removed.btnSaveNewRemark, removed.btnCancel))
+        End Using
+        ' Its Load sizes the client columns, which the .resx gives.
+        Using update = Dialogs.Shown(New UI.frmUpdateDetected(ApplicationSettings.TenantPath))
+            result.Add(Reading(update, update.btnContinueUpdate, update.btnCancel))
+        End Using
+        Return String.Join(";", result)
+    End Function
+
+    ''' <summary>
+    ''' The controls from the top down, those on one line side by side, labels by their text, a
+    ''' button whose text does not fit marked cut; and whether the last one ends at the bottom right.
+    ''' </summary>
+    Private Shared Function Reading(dialog As Form, ParamArray controls As Control()) As String
+        Dim placed = controls.Select(Function(c) New With {.Control = c, .Bounds = dialog.RectangleToClient(c.RectangleToScreen(c.ClientRectangle))}).
+                              OrderBy(Function(c) c.Bounds.Top \ 8).ThenBy(Function(c) c.Bounds.Left).ToList()
+        Dim lines = placed.GroupBy(Function(c) c.Bounds.Top \ 8).Select(Function(line) String.Join(" ", line.Select(
+            Function(c) If(TypeOf c.Control Is Label, c.Control.Text, c.Control.Name) &
+                        If(TypeOf c.Control Is Button AndAlso TextRenderer.MeasureText(c.Control.Text, c.Control.Font).Width > c.Control.Width, " (cut)", ""))))
+        Dim last = placed.Last().Bounds
+        Return String.Join(" / ", lines) & If(dialog.ClientSize.Width - last.Right < 24 AndAlso dialog.ClientSize.Height - last.Bottom < 24, " at the bottom right", $" ending at {last.Right},{last.Bottom} in {dialog.ClientSize}")
     End Function
 
     ''' <summary>
