@@ -516,11 +516,7 @@ Partial Friend Class frmRemark
     Private Sub Preview()
         If Not IsValidUserInput(True) Then
             ' Moves the focus to the field in error, as SaveRemarkAsyncCompleted does.
-            If _actionAfterLoading IsNot Nothing Then
-                Dim action = _actionAfterLoading
-                _actionAfterLoading = Nothing
-                action()
-            End If
+            RunActionAfterLoading()
             Return
         End If
         UpdateCurrentTranslations()

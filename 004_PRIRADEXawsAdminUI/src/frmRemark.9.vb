@@ -91,14 +91,20 @@ Partial Friend Class frmRemark
             Return
         End If
 
-        If _actionAfterLoading IsNot Nothing Then
-            Dim action = _actionAfterLoading
-            _actionAfterLoading = Nothing
-            BeginInvoke(action)
-        End If
+        RunActionAfterLoading()
         ' No value keeps the form open for further editing.
         If Not result.HasValue Then Return
         DialogResult = result.Value
+    End Sub
+
+    ''' <summary>
+    ''' Runs once, after the current message, the action (a focus move) that the input check left.
+    ''' </summary>
+    Private Sub RunActionAfterLoading()
+        If _actionAfterLoading Is Nothing Then Return
+        Dim action = _actionAfterLoading
+        _actionAfterLoading = Nothing
+        BeginInvoke(action)
     End Sub
 
     ''' <summary>
