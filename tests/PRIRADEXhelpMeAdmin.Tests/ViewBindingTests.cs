@@ -12,8 +12,8 @@ namespace PRIRADEX.helpMe.Admin.Tests
 {
     /// <summary>
     /// The views' and dialogs' XAML, read as WPF would join it (WPF does not run here): every input reaches its
-    /// view model, every binding path names a view model property, and MainWindow hands each page all the view
-    /// models it declares.
+    /// view model, every binding path names a view model property, and MainWindow hands each page the further view
+    /// models it reads.
     /// </summary>
     public class ViewBindingTests
     {
@@ -35,7 +35,7 @@ namespace PRIRADEX.helpMe.Admin.Tests
                 var className = ((string)document.Root.Attribute(Xaml + "Class"))?.Split('.').Last();
                 if (className == null) continue;
                 var code = codeBehind.Where(c => Regex.IsMatch(c.Value, @"partial class " + className + @"\b")).Select(c => c.Value).FirstOrDefault() ?? "";
-                var viewModel = ViewModelType(code, "ViewModel");
+                var viewModel = ViewModelType(code);
 
                 foreach (var element in document.Root.Descendants())
                 {
@@ -64,9 +64,9 @@ namespace PRIRADEX.helpMe.Admin.Tests
             Assert.True(faults.Count == 0, string.Join("\n", faults));
         }
 
-        private static Type ViewModelType(string code, string property)
+        private static Type ViewModelType(string code)
         {
-            var typeName = Regex.Match(code, @"public (\w+) " + property + @"\s*(\{|$)", RegexOptions.Multiline).Groups[1].Value;
+            var typeName = Regex.Match(code, @"public (\w+) ViewModel\s*(\{|$)", RegexOptions.Multiline).Groups[1].Value;
             return typeName == "" ? null : typeof(ViewModel).Assembly.GetType(typeof(ViewModel).Namespace + "." + typeName);
         }
 

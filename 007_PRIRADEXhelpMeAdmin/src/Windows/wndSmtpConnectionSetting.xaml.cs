@@ -82,7 +82,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
                     SmtpConnectionSetting.UseSecureAuthentication,
                     SmtpConnectionSetting.AlternativePort?.ToString(),
                     SmtpConnectionSetting.AuthenticationType);
-                // The password boxes cannot show validation errors by themselves. This subscription pushes the error state to them.
+                // The password boxes cannot show validation errors by themselves. This subscription
+                // pushes the error state to them.
                 ViewModel.ErrorsChanged += viewModelOnErrorsChanged;
             }
             catch (Exception ex)
