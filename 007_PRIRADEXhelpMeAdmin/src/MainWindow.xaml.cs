@@ -729,7 +729,7 @@ namespace PRIRADEX.helpMe.Admin
         }
         private void CloseDataSource()
         {
-            _dataSource.Close();
+            _dataSource?.Close();
         }
         #endregion
 
@@ -818,13 +818,13 @@ namespace PRIRADEX.helpMe.Admin
         
         private void root_Closing(object sender, CancelEventArgs e)
         {
-            CloseDataSource();
             if (!AskForSaveOrCancel())
             {
                 e.Cancel = true;
             }
             if (!e.Cancel)
             {
+                CloseDataSource();
                 // When the main window really closes, the dispatcher of a still open resource
                 // entry window is shut down so its thread does not keep the process alive.
                 _resourceEntryCreator?.Dispatcher.InvokeShutdown();
