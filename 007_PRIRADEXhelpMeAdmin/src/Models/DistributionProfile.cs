@@ -69,14 +69,14 @@ namespace PRIRADEX.helpMe.Admin.Models
         }
 
         /// <summary>
-        /// Delivery is copied, but the recipient collection is passed by reference, so the clone
-        /// and the source share one list and both subscribe to its changes.
+        /// Delivery and the recipient collection are deep copied, so edits to the clone's
+        /// recipients do not reach the source.
         /// </summary>
         public object Clone()
         {
             return new DistributionProfile(Id,
                                            (Delivery)Delivery.Clone(), EmailSubjectTemplate,
-                                           EmailContentTemplatePath, SendCopyToSender, EmailRecipients);
+                                           EmailContentTemplatePath, SendCopyToSender, (NotifyPropertyChangedObservableCollection<EmailRecipient>)EmailRecipients.Clone());
         }
 
         /// <summary>
