@@ -55,7 +55,7 @@ namespace PRIRADEX.helpMe.Admin.Security
 
                 CertificateRequest request = new CertificateRequest(subjectName, rsa, HashAlgorithm, RsaPadding);
                 request.CertificateExtensions.Add(new X509BasicConstraintsExtension(certificateAuthority: false, hasPathLengthConstraint: false, pathLengthConstraint: 0, critical: false));
-                request.CertificateExtensions.Add(new X509KeyUsageExtension(X509KeyUsageFlags.KeyEncipherment, critical: false));
+                request.CertificateExtensions.Add(new X509KeyUsageExtension(X509KeyUsageFlags.KeyEncipherment | X509KeyUsageFlags.DigitalSignature, critical: false));
 
                 // Builds the authority key identifier from the issuer's subject key identifier;
                 // the first two bytes of its raw data are the DER octet string tag and length.
