@@ -448,9 +448,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			// if no matching DistributionProfil exists we create a new one
 			var profileName = IdHelper.GenerateUnusedId("CategoryProfil", DistributionProfilesViewModel.UsedIds);
 
-			// The new profile is always created with delivery None, even when the category asked
-			// for another delivery type. Only the recipients are copied.
-			foundDistributionProfile = new DistributionProfile(profileName, new Delivery(DeliveryTypes.None), null, null, false, (NotifyPropertyChangedObservableCollection<EmailRecipient>)categoryEmailRecipients.Clone());
+			// The new profile is created with the delivery type the category asked for and the
+			// connection of that type, and the recipients are copied.
+			foundDistributionProfile = new DistributionProfile(profileName, new Delivery(deliveryType, config.ConnectionSettings.FirstOrDefault(c => c.Type == deliveryType)?.Name), null, null, false, (NotifyPropertyChangedObservableCollection<EmailRecipient>)categoryEmailRecipients.Clone());
 			// The generated name is registered in UsedIds so that the next generated profile gets
 			// a different name.
 			DistributionProfilesViewModel.UsedIds.Add(profileName);
