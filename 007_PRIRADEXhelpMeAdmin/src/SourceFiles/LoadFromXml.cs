@@ -1472,8 +1472,8 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
                 default:
                     // Any type other than None or MAPI needs a connection attribute; without one,
-                    // reading Value throws.
-                    var connectionName = attributes["connection"].Value;
+                    // the delivery is reported as having a wrong connection.
+                    var connectionName = attributes["connection"]?.Value;
                     // Only names registered while the connections were loaded are accepted.
                     if (!ConnectionSettingsViewModel.UsedNames.Contains(connectionName))
                     {
@@ -1970,7 +1970,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
             matchingProfile = new DistributionProfile(
                 distributionProfileId,
-                new Delivery(DeliveryTypes.None, null),
+                new Delivery(deliveryType, config.ConnectionSettings.FirstOrDefault(c => c.Type == deliveryType)?.Name),
                 null,
                 null,
                 (NotifyPropertyChangedObservableCollection<EmailRecipient>)categoryEmailRecipients.Clone());
