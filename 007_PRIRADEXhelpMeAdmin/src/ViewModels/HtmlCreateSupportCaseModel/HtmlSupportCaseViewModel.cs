@@ -100,7 +100,8 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
             // The backing field is set directly instead of through HtmlItems, because that setter
             // would unsubscribe from a collection that is still null. ConvertToViewModel returns
             // null when conversion fails.
-            _htmlItems = ConvertToViewModel(baseHtmlItems, distributionProfilesViewModel, this);
+            _htmlItems = ConvertToViewModel(baseHtmlItems, distributionProfilesViewModel, this)
+                         ?? new NotifySpecificPropertyChangedObservableCollection<BaseHtmlItemViewModel>();
             _htmlItems.CollectionChanged += HtmlItemsOnCollectionChanged;
             IsExpandedInTreeView = true;
             // This runs after HtmlItems is filled, so the conflict check sees every converted
