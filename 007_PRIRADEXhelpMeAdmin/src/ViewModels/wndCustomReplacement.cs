@@ -74,7 +74,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             return errorInfo;
         }
 
-        public override bool Save(CustomReplacement customReplacement)
+        public override bool Save(ref CustomReplacement customReplacement)
         {
             if (!TryToSave(this)) return false;
 
