@@ -122,7 +122,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         /// <summary>
         /// The fields are set directly, so the dialog starts with no changes and no errors. The
-        /// nested-object handlers are attached only through the property setters.
+        /// nested-object handlers are attached here as well as through the property setters.
         /// </summary>
         public wndJiraConnectionSetting(string name, string incidentCreationUrl, string incidentCreationBody,
                                         string attachmentUploadUrl, LoginSetting loginSetting,
@@ -134,6 +134,8 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _attachmentUploadUrl = attachmentUploadUrl;
             _loginSetting = loginSetting;
             _proxySetting = proxySetting;
+            if (_loginSetting != null) _loginSetting.PropertyChanged += OnPropertyChanged;
+            if (_proxySetting != null) _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
         public override bool Save(JiraConnectionSetting saveItem)
