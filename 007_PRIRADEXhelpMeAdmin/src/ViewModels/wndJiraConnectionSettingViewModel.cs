@@ -128,6 +128,10 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             // change the caller's instances directly.
             _loginSetting = loginSetting;
             _proxySetting = proxySetting;
+            if (_loginSetting != null)
+                _loginSetting.PropertyChanged += OnPropertyChanged;
+            if (_proxySetting != null)
+                _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
         public override bool Save(ref JiraConnectionSetting saveItem)
