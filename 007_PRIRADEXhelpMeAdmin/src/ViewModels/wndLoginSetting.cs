@@ -96,7 +96,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _controlPassword = password;
         }
 
-        public override bool Save(LoginSetting saveItem)
+        public override bool Save(ref LoginSetting saveItem)
         {
             if (!TryToSave(this)) return false;
 
