@@ -170,6 +170,8 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _attachmentUploadTableName = attachmentUploadTableName;
             _loginSetting = loginSetting;
             _proxySetting = proxySetting;
+            if (_loginSetting != null) _loginSetting.PropertyChanged += OnPropertyChanged;
+            if (_proxySetting != null) _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
 
