@@ -150,10 +150,15 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _attachmentUploadUrl = attachmentUploadUrl;
             _attachmentUploadTableName = attachmentUploadTableName;
 
-            // Fields set here are not subscribed, so edits inside the initial login or proxy
-            // settings are not forwarded until the property is assigned again.
+            // Fields set here are subscribed, so edits inside the initial login or proxy
+            // settings are forwarded as well.
             _loginSetting = loginSetting;
             _proxySetting = proxySetting;
+
+            if (_loginSetting != null)
+                _loginSetting.PropertyChanged += OnPropertyChanged;
+            if (_proxySetting != null)
+                _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
         #endregion constructors/disposer
