@@ -119,6 +119,8 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             // ProxySettings must not be null here.
             _loginSetting = (LoginSetting)topDeskConnectionSetting.LoginSettings.Clone();
             _proxySetting = (ProxySetting)topDeskConnectionSetting.ProxySettings.Clone();
+            _loginSetting.PropertyChanged += OnPropertyChanged;
+            _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
         public override bool Save(ref TopDeskConnectionSetting saveItem)
