@@ -773,6 +773,10 @@ namespace PRIRADEX.helpMe.Admin.Views
             {
                 if (AskUserToContinue() != true)
                 {
+                    if (sourceObject is HtmlDropdownViewModel movedDropDown)
+                    {
+                        sourceParent.SetErrorState(movedDropDown, movedDropDown.HasValidationError);
+                    }
                     return;
                 }
 
