@@ -135,18 +135,15 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                     propertyErrors = new List<ErrorInfo>();
                 else
                     propertyErrors.Clear();
-            }
 
-            if (errorText != null)
-            {
-                propertyErrors.Add(errorText);
+                if (errorText != null)
+                {
+                    propertyErrors.Add(errorText);
+                }
+                // A property validated without error keeps an empty list, which HasErrors and
+                // HasPropertyErrors treat as no error.
+                _propErrors[propName] = propertyErrors;
             }
-            // A property validated without error keeps an empty list, which HasErrors and
-            // HasPropertyErrors treat as no error.
-            lock (_lockObject) _propErrors[propName] = propertyErrors;
-            // ErrorsChanged is raised on the thread-pool thread, not on the thread that called
-            // Validate.
-            OnPropertyErrorsChanged(propName);
 
             lock (_lockObject)
             {
@@ -159,6 +156,9 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                 // Cleared only when no run is pending for any property.
                 IsValidating = _lastValidationProcesses.Any();
             }
+            // ErrorsChanged is raised on the thread-pool thread, not on the thread that called
+            // Validate.
+            OnPropertyErrorsChanged(propName);
         }
         private void OnPropertyErrorsChanged(string info)
         {
