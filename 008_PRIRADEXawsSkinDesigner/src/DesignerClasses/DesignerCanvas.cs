@@ -775,19 +775,20 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
         }
 
         /// <summary>
-        /// Builds items only once both Items and SkinStyle exist, because AddBackground
-        /// dereferences SkinStyle. The new collection is then watched so adds and removes rebuild
-        /// the items.
+        /// Builds items once Items exists. The background is drawn only when SkinStyle also exists,
+        /// because AddBackground dereferences SkinStyle. The new collection is then watched so adds
+        /// and removes rebuild the items.
         /// </summary>
         private static void ItemsSourcePropertyChanged(DependencyObject d, DependencyPropertyChangedEventArgs e)
         {
             var designerCanvas = (DesignerCanvas)d;
 
-            if (designerCanvas.Items == null || designerCanvas.SkinStyle == null)
+            if (designerCanvas.Items == null)
                 return;
 
             designerCanvas.AddDesignerItems();
-            designerCanvas.AddBackground();
+            if (designerCanvas.SkinStyle != null)
+                designerCanvas.AddBackground();
 
             //Hook up collection change event
             designerCanvas.Items.CollectionChanged += designerCanvas.ItemsOnCollectionChanged;
