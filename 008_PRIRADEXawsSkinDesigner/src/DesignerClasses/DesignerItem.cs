@@ -312,7 +312,8 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 			}
 			else
 			{
-				text = "{" + localizedString.Items.FirstOrDefault(languageItem => languageItem.LanguageId.Equals(Localizator.Instance.CurrentLanguage.TwoLetterISOLanguageName))?.Caption + "}";
+				string caption = localizedString.Items.FirstOrDefault(languageItem => languageItem.LanguageId.Equals(Localizator.Instance.CurrentLanguage.TwoLetterISOLanguageName))?.Caption;
+				text = caption == null ? null : "{" + caption + "}";
 			}
 
 			if (text == null)
