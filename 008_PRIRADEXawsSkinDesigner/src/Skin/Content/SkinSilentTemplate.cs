@@ -24,6 +24,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin.Content
         {
             // The tray icon element gets an empty name.
             TrayIconElement = new SkinElementTrayIcon("", silentTrayIcon);
+            TrayIconElement.Modified += ModificationsOccurred;
             // Called after creating the element so the template starts unmodified.
             MarkAsLoaded(); // donot save elements until modified
         }
@@ -42,8 +43,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin.Content
             {
                 if (disposing)
                 {
-                    // Detaches from the tray icon's Modified event; removing a handler that was
-                    // never added has no effect.
+                    // Detaches from the tray icon's Modified event attached in the constructor.
                     TrayIconElement.Modified -= ModificationsOccurred;
                 }
             }
