@@ -560,7 +560,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
         /// </summary>
         private void CopyLocalWithoutSignature(String skinFilePath, String outputPath)
         {
-            using (System.IO.FileStream inputStream = new System.IO.FileStream(skinFilePath, System.IO.FileMode.Open))
+            using (System.IO.FileStream inputStream = new System.IO.FileStream(skinFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read))
             {
                 // A file shorter than the signature cannot hold one, so it is rejected before any
                 // output file is created.
@@ -727,9 +727,9 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
         /// <returns></returns>
         private XElement CreateImageNode(String id, String path)
         {
-            // The src written is always "img/" plus the file name, matching the part name
-            // PackSkinData creates for images.
-            String fileName = System.IO.Path.GetFileName(path);
+            // The src written is always "img/" plus the file name with extension png, matching
+            // the part name PackSkinData creates for images.
+            String fileName = System.IO.Path.ChangeExtension(System.IO.Path.GetFileName(path), "png");
             String relativePath = SKIN_IMAGE_FOLDER_NAME + "/" + fileName;
             // The id is concatenated into markup and parsed. Quotes or angle brackets in it make
             // Parse throw.
