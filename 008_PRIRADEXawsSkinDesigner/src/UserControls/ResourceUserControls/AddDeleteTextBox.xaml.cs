@@ -20,15 +20,18 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
             var userControl = (AddDeleteTextBox) d;
             // Only detaches when the old value was a view model. Otherwise there is nothing to
             // remove.
-            if (e.OldValue is AddDeleteTextBoxViewModel)
+            if (e.OldValue is AddDeleteTextBoxViewModel oldViewModel)
             {
-                userControl.ViewModel.PropertyChanged -= userControl.ViewModelOnPropertyChanged;
+                oldViewModel.PropertyChanged -= userControl.ViewModelOnPropertyChanged;
             }
-            userControl.ViewModel.PropertyChanged += userControl.ViewModelOnPropertyChanged;
+            if (e.NewValue is AddDeleteTextBoxViewModel newViewModel)
+            {
+                newViewModel.PropertyChanged += userControl.ViewModelOnPropertyChanged;
+            }
         }
 
         /// <summary>
-        /// The default instance is the one the constructor subscribes to before any value is
+        /// The constructor replaces this default with an instance of its own before any value is
         /// assigned.
         /// </summary>
         public static readonly DependencyProperty ViewModelProperty =
@@ -124,9 +127,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         public AddDeleteTextBox()
         {
-            // Subscribes to the default view model. Later replacements are rewired in
-            // PropertyChangedCallback.
-            ViewModel.PropertyChanged += ViewModelOnPropertyChanged;
+            // Gives this box its own view model. The subscription and later replacements are
+            // wired in PropertyChangedCallback.
+            SetCurrentValue(ViewModelProperty, new AddDeleteTextBoxViewModel());
 
             InitializeComponent();
         }
