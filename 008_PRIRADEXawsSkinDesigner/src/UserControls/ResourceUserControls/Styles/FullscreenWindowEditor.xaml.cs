@@ -150,9 +150,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 vm.SkinWindowStyles.Remove(dataViewModel.FullscreenWindowStyle);
                 ViewModel.DataViewModels.Remove(dataViewModel);
-                // After each removal the selection moves to the first remaining entry, so it never
-                // points at a removed one.
-                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.First();
+                // After each removal the selection moves to the first remaining entry. Once none is
+                // left it stays on the removed one, because the setter ignores null.
+                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
             
             #endregion
