@@ -191,7 +191,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 vm.HeaderStyles.Remove(dataViewModel.HeaderStyle);                
                 ViewModel.DataViewModels.Remove(dataViewModel);
                 // The selection moves to the first remaining entry after each removal.
-                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.First();
+                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
             #endregion
 
