@@ -114,9 +114,6 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 return;
             }
 
-            // Read before SelectedDataViewModel is reassigned below. The zoom is applied to this
-            // instance.
-            var currentDataViewModel = (ImageEditorDataViewModel)ViewModel.SelectedDataViewModel;
             // SelectedValue is null when the selection is cleared. The handler stops there.
             if (((ListView)sender).SelectedValue is not ImageEditorDataViewModel dataViewModel)
             {
@@ -124,6 +121,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             }
 
             ViewModel.SelectedDataViewModel = dataViewModel;
+            // The zoom is applied to the newly selected instance.
+            var currentDataViewModel = dataViewModel;
             var itemsControlHeight = imgRow.ActualHeight;
             var itemsControlWidth = grdImageEditor.ActualWidth;
 
@@ -173,9 +172,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 editor.Images.Remove(item.ImageViewModel);
                 editor.DataViewModels.Remove(item);
-                // Moves the selection to the first item after each removal so it never points at a
-                // removed item.
-                editor.SelectedDataViewModel = ViewModel.DataViewModels.First();
+                // Moves the selection to the first item after each removal. Once none is left it
+                // stays on the removed item, because the setter ignores null.
+                editor.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
             editor.ValidateSelectedDataViewModel();
         }
@@ -235,8 +234,12 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
         private void btnReplaceImage_OnClick(object sender, RoutedEventArgs e)
         {
             // The file at the existing path is overwritten. ID, path and file name stay the same,
-            // and the bitmap is rebuilt so the preview shows the new content.
-            var dataViewModel = (ImageEditorDataViewModel)ViewModel.SelectedDataViewModel;
+            // and the bitmap is rebuilt so the preview shows the new content. Nothing is done
+            // while no image is selected.
+            if (ViewModel.SelectedDataViewModel is not ImageEditorDataViewModel dataViewModel)
+            {
+                return;
+            }
             var fileName = FileDialogHandler.OpenFileDialog(FileDialogHandler.FileDialogFilter.Image);
             if (string.IsNullOrEmpty(fileName))
             {
@@ -247,7 +250,11 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
             var sourcePath = fileName;
             var targetPath = viewModel.ImagePath;
-            File.Copy(sourcePath, targetPath, true);
+            // Choosing the image's own file leaves it as it is; copying a file onto itself throws.
+            if (!string.Equals(Path.GetFullPath(sourcePath), Path.GetFullPath(targetPath), StringComparison.OrdinalIgnoreCase))
+            {
+                File.Copy(sourcePath, targetPath, true);
+            }
             dataViewModel.ImageViewModel.BitmapImage = BitmapImageHelper.GenerateBitmapImage(viewModel.ImagePath);
 
             ViewModel.HasChanges = true;
@@ -255,7 +262,11 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
         private void btnExport_OnClick(object sender, RoutedEventArgs e)
         {
-            var dataViewModel = (ImageEditorDataViewModel)ViewModel.SelectedDataViewModel;
+            if (ViewModel.SelectedDataViewModel is not ImageEditorDataViewModel dataViewModel)
+            {
+                return;
+            }
+
             // The save dialog proposes the image ID as the default file name.
             var fileName = FileDialogHandler.OpenSaveDialog(FileDialogHandler.FileDialogFilter.Image, dataViewModel.ImageId);
             if (string.IsNullOrEmpty(fileName))
@@ -269,8 +280,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
         private void grd_PreviewMouseWheel(object sender, MouseWheelEventArgs e)
         {
             var dataViewModel = (ImageEditorDataViewModel)ViewModel.SelectedDataViewModel;
-            // Only Ctrl alone zooms. Ctrl+Shift or a plain wheel leaves the zoom unchanged.
-            if (Keyboard.Modifiers != ModifierKeys.Control)
+            // Only Ctrl alone zooms, and only with an image selected. Ctrl+Shift or a plain wheel
+            // leaves the zoom unchanged.
+            if (Keyboard.Modifiers != ModifierKeys.Control || dataViewModel == null)
             {
                 return;
             }
