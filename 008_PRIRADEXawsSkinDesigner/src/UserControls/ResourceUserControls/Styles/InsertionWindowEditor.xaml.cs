@@ -199,10 +199,10 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 insertionWindowEditorViewModel.SkinInsertionStyles.Remove(insertionWindowEditorDataViewModel.InsertionStyle);
                 
                 insertionWindowEditorViewModel.DataViewModels.Remove(insertionWindowEditorDataViewModel);
-                // After each removal the selection moves to the first remaining entry; First()
-                // throws if no entry is left.
+                // After each removal the selection moves to the first remaining entry; if no entry
+                // is left it stays on the removed one, because the setter ignores null.
                 insertionWindowEditorViewModel.SelectedDataViewModel = insertionWindowEditorViewModel.DataViewModels
-                    .First();
+                    .FirstOrDefault();
             }
 
             // Validation runs once, after all removals.
