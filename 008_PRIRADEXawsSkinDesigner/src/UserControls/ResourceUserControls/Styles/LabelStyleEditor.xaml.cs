@@ -179,10 +179,10 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 labelStyleEditorViewModel.LabelStyles.Remove(labelStyleEditorDataViewModel.LabelStyle);
                 labelStyleEditorViewModel.DataViewModels.Remove(labelStyleEditorDataViewModel);
-                // After each removal the selection moves to the first remaining entry; First()
-                // throws once the list is empty.
+                // After each removal the selection moves to the first remaining entry; once the
+                // list is empty it stays on the removed one, because the setter ignores null.
                 labelStyleEditorViewModel.SelectedDataViewModel = labelStyleEditorViewModel.DataViewModels
-                    .First();
+                    .FirstOrDefault();
             }
 
             // Validation runs once, after all removals.
