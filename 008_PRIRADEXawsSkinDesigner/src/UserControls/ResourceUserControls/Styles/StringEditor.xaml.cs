@@ -164,6 +164,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
 
                 dataViewModel.LocalizedString.Items.Remove(localizedStringItem);
+                ViewModel.HasChanges = true;
             }
         }
 
@@ -256,7 +257,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 foreach (var item in localizedStringCopy.Items)
                 {
                     newLanItemCollection.Add((LanguageItem) item.Clone());
-                    item.PropertyChanged += (o, args) => { ViewModel.HasChanges = true; };
+                    newLanItemCollection.Last().PropertyChanged += (o, args) => { ViewModel.HasChanges = true; };
                 }
 
                 localizedStringCopy.Items = newLanItemCollection;
