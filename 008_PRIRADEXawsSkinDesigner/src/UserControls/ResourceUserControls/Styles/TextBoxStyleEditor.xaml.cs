@@ -145,7 +145,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 textBoxStyleEditorViewModel.TextBoxStyles.Remove(textBoxStyleEditorDataViewModel.TextBoxStyle);
                 ViewModel.DataViewModels.Remove(textBoxStyleEditorDataViewModel);
                 // Each removal moves the selection to the first remaining style.
-                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.First();
+                ViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
 
             ViewModel.Validate();
