@@ -85,10 +85,12 @@ public partial class SkinEditor
                 // change is recorded.
                 _textItem = new TextItem(skinElementLabelViewModel, skinElementLabelViewModel.LocalizedString, skinElementLabelViewModel.TextType, null, TextValue.TextValueType.Static);
                 _labelStyleItem = new LabelStyleItem(skinElementLabelViewModel, skinElementLabelViewModel.Style, null);
+                _textBoxStyleItem = null;
                 break;
             case SkinElementTextboxViewModel skinElementTextboxViewModel:
                 _textItem = new TextItem(skinElementTextboxViewModel, skinElementTextboxViewModel.LocalizedString, skinElementTextboxViewModel.TextType, null, TextValue.TextValueType.Static);
                 _textBoxStyleItem = new TextBoxStyleItem(skinElementTextboxViewModel, skinElementTextboxViewModel.Style, null);
+                _labelStyleItem = null;
                 break;
             case SkinElementImageViewModel skinElementImageViewModel:
                 _imageToChange = new ImageItem(skinElementImageViewModel, skinElementImageViewModel.Image, null);
@@ -439,6 +441,7 @@ public partial class SkinEditor
         canDesigner.DeselectAll();
 
         AddAddCommand(new List<SkinElementViewModel> { viewModel });
+        AddUndoRedoObjects();
         AddPropertyWindow(ViewModel.SelectedItems);
     }
 
@@ -511,7 +514,11 @@ public partial class SkinEditor
         AddPropertyWindow(selectedItems);
 
         if (selectedItems.Any())
+        {
             AddUndoRedoObjects();
+            canDesigner.Focusable = true;
+            canDesigner.Focus();
+        }
     }
 
     private void background_OnMouseDown(object sender, MouseButtonEventArgs e)
@@ -521,7 +528,8 @@ public partial class SkinEditor
 
     private void canDesigner_ItemsDeselected(object sender, RoutedEventArgs e)
     {
-        // Focusable is turned off here and restored in PropertyChangedCallback.
+        // Focusable is turned off here and restored when items are selected again or in
+        // PropertyChangedCallback.
         canDesigner.DeselectAll();
         canDesigner.Focusable = false;
     }
