@@ -61,7 +61,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls
             // Throws if the current image path has no directory part, before anything is copied.
             var targetPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(ViewModel.ImageViewModel.ImagePath) ?? throw new InvalidOperationException(), fileName);
 
-            File.Copy(originPath, targetPath, true);
+            if (!string.Equals(System.IO.Path.GetFullPath(originPath), System.IO.Path.GetFullPath(targetPath), StringComparison.OrdinalIgnoreCase))
+                File.Copy(originPath, targetPath, true);
             ViewModel.ImageViewModel.ImagePath = targetPath;
             ViewModel.ImageViewModel.FileName = fileName;
 
