@@ -1037,7 +1037,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 
 		/// <summary>
 		/// The new skin is loaded before anything is torn down, so a failed load (null) leaves the
-		/// current skin and editors untouched. Returns false on Cancel or on load failure. Any
+		/// current skin and editors untouched. Returns false on Cancel, on a save that did not
+		/// complete, or on load failure. Any
 		/// other dialog result than Save or Cancel continues without saving.
 		/// </summary>
 		private bool OpenSkin(string path)
@@ -1049,8 +1050,12 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 				{
 					case LocalizedMessageBoxSaveBeforeExit.SaveBeforeExitResult.Save:
 						// Save may end in the SaveAs dialog or a validation message. Loading
-						// continues after Save returns, whatever its outcome.
+						// continues only if Save cleared the unsaved-data mark.
 						Save();
+						if (MainWindowViewModel.HasUnsavedData)
+						{
+							return false;
+						}
 						break;
 
 					case LocalizedMessageBoxSaveBeforeExit.SaveBeforeExitResult.Cancel:
