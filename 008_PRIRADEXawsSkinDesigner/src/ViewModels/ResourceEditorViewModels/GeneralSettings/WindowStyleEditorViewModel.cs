@@ -146,7 +146,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
                             if (skinElement.VerticalMove > 0)
                             {
                                 double factor = skinElement.VerticalMove / 100.0;
-                                if (skinElement.Y + (delta * factor) < 0 || skinElement.Y + (delta * factor) > height)
+                                if (skinElement.Y + (delta * factor) < 0 || skinElement.Y + (delta * factor) > height ||
+                                    skinElement.Y + (delta * factor) + skinElement.Height + (delta * (skinElement.VerticalResize / 100.0)) > height)
                                 {
                                     return false;
                                 }
@@ -206,7 +207,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
                             if (skinElement.HorizontalMove > 0)
                             {
                                 double factor = skinElement.HorizontalMove / 100.0;
-                                if (skinElement.X + (delta * factor) < 0 || skinElement.X + (delta * factor) > width)
+                                if (skinElement.X + (delta * factor) < 0 || skinElement.X + (delta * factor) > width ||
+                                    skinElement.X + (delta * factor) + skinElement.Width + (delta * (skinElement.HorizontalResize / 100.0)) > width)
                                 {
                                     return false;
                                 }
