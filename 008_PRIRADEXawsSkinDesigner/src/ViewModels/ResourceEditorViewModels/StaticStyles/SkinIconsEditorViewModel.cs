@@ -65,7 +65,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticSt
 
             var iconEditorViewModel =
                 new IconEditorViewModel(imageViewModel, Icons, MainWindowViewModel);
-            IconEditorViewModels.Add(iconEditorViewModel);
+            AddIconEditorViewModel(iconEditorViewModel);
             SelectedIconViewModel = iconEditorViewModel;
             HasChanges = true;
         }
