@@ -377,11 +377,11 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 
             var fullscreenEditorDataViewModel = (FullscreenWindowEditorDataViewModel)SelectedDataViewModel;
 
-            // Matches the header editor by the window style's Id, not its HeaderStyle; with no
+            // Matches the header editor by the Id of the window style's HeaderStyle; with no
             // match the header editor is left with nothing selected.
             headerStyleEditorViewModel.SelectedDataViewModel =
                 headerStyleEditorViewModel.DataViewModels.FirstOrDefault(
-                    dataViewModel => dataViewModel.Id == fullscreenEditorDataViewModel.Id);
+                    dataViewModel => dataViewModel.Id == fullscreenEditorDataViewModel.SelectedHeaderStyle?.Id);
 
             SkinEditorPageViewModel.OpenUserControlViewModelTab(headerStyleEditorViewModel);
         }
