@@ -27,7 +27,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
         #region Constructor
 
         /// <summary>
-        /// Throws from First() when every image is "None" or the list is empty, because no row is
+        /// Leaves no row selected when every image is "None" or the list is empty, because no row is
         /// created then.
         /// </summary>
         public ImageEditorViewModel(ObservableCollection<ImageViewModel> images, string localWorkingFolderPath, SkinEditorPageViewModel skinEditorPageViewModel) : base(EditorPages.TreeViewImageEditor.ToString(), skinEditorPageViewModel)
@@ -43,7 +43,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
                 }
             }
 
-            SelectedDataViewModel = DataViewModels.First();
+            SelectedDataViewModel = DataViewModels.FirstOrDefault();
             // Subscribed after the initial rows are added, so building the editor does not itself
             // mark the tab as changed.
             DataViewModels.CollectionChanged += (sender, args) => HasChanges = true;
