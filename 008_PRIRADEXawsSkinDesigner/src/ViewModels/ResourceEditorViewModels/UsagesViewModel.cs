@@ -141,9 +141,9 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
                                                                        designType == RemarkDesignType.GeneralResolve; }
                                                                                ).ToList();
 
-            // This property is given a new collection instance rather than refilled. Bindings see
-            // the new list only if they read the property again.
-            GeneralSkinUsages = new ObservableCollection<SkinUsageViewModel>(CreateSkinUsageViewModels(generalSkinEditorViewModels));
+            // This property is given a new collection instance rather than refilled, so the change
+            // is announced for bindings to read the new list.
+            FirePropertyChangedIfChanged(true, () => { GeneralSkinUsages = new ObservableCollection<SkinUsageViewModel>(CreateSkinUsageViewModels(generalSkinEditorViewModels)); }, nameof(GeneralSkinUsages));
 
             // The split uses the general list, so each active skin lands in exactly one of the two
             // groups.
@@ -151,9 +151,9 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
                 activeSkinEditorViewModels.Where(skinEditorViewModel =>
                                                     !generalSkinEditorViewModels.Contains(skinEditorViewModel));
 
-            ApplicationSpecificSkinUsages =
+            FirePropertyChangedIfChanged(true, () => { ApplicationSpecificSkinUsages =
                 new ObservableCollection<SkinUsageViewModel>(
-                    CreateSkinUsageViewModels(applicationSpecificSkinEditorViewModels));
+                    CreateSkinUsageViewModels(applicationSpecificSkinEditorViewModels)); }, nameof(ApplicationSpecificSkinUsages));
 
             // This is true when any active skin exists, whichever group it falls in.
             AnySkinUsages = activeSkinEditorViewModels.Any();
