@@ -162,9 +162,9 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
             Name = SkinElementViewModel.Name;
             Height = Math.Round(SkinElementViewModel.Height).ToString();
             Width = Math.Round(SkinElementViewModel.Width).ToString();
-            // X and Y are not rounded here, so a fractional position fails the numeric check.
-            X = SkinElementViewModel.X.ToString();
-            Y = SkinElementViewModel.Y.ToString();
+            // X and Y are rounded here too, as validation parses the text as an integer.
+            X = Math.Round(SkinElementViewModel.X).ToString();
+            Y = Math.Round(SkinElementViewModel.Y).ToString();
             HorizontalMove = SkinElementViewModel.HorizontalMove.ToString();
             HorizontalResize = SkinElementViewModel.HorizontalResize.ToString();
             VerticalMove = SkinElementViewModel.VerticalMove.ToString();
