@@ -91,9 +91,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 		{
 			if (e.PropertyName == nameof(HasChanges))
 			{
-				// Takes the value of whichever editor raised the event last, so it reflects only
-				// the most recent change.
-				HasChanges = ((SkinEditorViewModel)sender).HasChanges;
+				// Reports changes while either editor still has unsaved changes.
+				HasChanges = Fullscreen.HasChanges || Insertion.HasChanges;
 			}
 		}
 	}
