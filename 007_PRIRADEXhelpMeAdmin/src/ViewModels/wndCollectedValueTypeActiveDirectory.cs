@@ -151,7 +151,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// The model is changed only when every check passes, and the source type is fixed to
         /// ActiveDirectory.
         /// </summary>
-        public override bool Save(CollectedValue collectedValue)
+        public override bool Save(ref CollectedValue collectedValue)
         {
             if (!TryToSave(this))
             {

@@ -87,7 +87,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// This clears the directory source, so a value that used to come from the directory does
         /// not keep its old source.
         /// </summary>
-        public override bool Save(CollectedValue collectedValue)
+        public override bool Save(ref CollectedValue collectedValue)
         {
             if (!TryToSave(this))
             {

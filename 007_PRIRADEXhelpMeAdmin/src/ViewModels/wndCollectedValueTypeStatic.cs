@@ -84,7 +84,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             return errorInfo;
         }
 
-        public override bool Save(CollectedValue collectedValue)
+        public override bool Save(ref CollectedValue collectedValue)
         {
             if (!TryToSave(this)) return false;
 

@@ -174,7 +174,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             return errorInfo;
         }
 
-        public override bool Save(DistributionProfileViewModel distributionProfile)
+        public override bool Save(ref DistributionProfileViewModel distributionProfile)
         {
             if (!TryToSave(this)) return false;
 

@@ -97,7 +97,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// <summary>
         /// The recipient is left untouched when saving fails.
         /// </summary>
-        public override bool Save(EmailRecipient emailRecipient)
+        public override bool Save(ref EmailRecipient emailRecipient)
         {
             if (!TryToSave(this))
             {

@@ -138,7 +138,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             if (_proxySetting != null) _proxySetting.PropertyChanged += OnPropertyChanged;
         }
 
-        public override bool Save(JiraConnectionSetting saveItem)
+        public override bool Save(ref JiraConnectionSetting saveItem)
         {
             if (!TryToSave(this)) return false;
 

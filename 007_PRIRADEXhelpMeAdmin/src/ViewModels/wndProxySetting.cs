@@ -140,7 +140,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _controlPassword = password;
         }
 
-        public override bool Save(ProxySetting saveItem)
+        public override bool Save(ref ProxySetting saveItem)
         {
             if (!TryToSave(this)) return false;
 

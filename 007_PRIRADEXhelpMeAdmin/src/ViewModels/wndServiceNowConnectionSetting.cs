@@ -175,7 +175,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         }
 
 
-        public override bool Save(ServiceNowConnectionSetting saveItem)
+        public override bool Save(ref ServiceNowConnectionSetting saveItem)
         {
             // Nothing is written to saveItem unless every check passes, so a rejected save leaves
             // the stored setting untouched.

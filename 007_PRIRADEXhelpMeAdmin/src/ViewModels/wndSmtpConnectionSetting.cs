@@ -199,7 +199,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         }
 
 
-        public override bool Save(SmtpConnectionSetting saveItem)
+        public override bool Save(ref SmtpConnectionSetting saveItem)
         {
             if (!TryToSave(this))
                 return false;
