@@ -1747,8 +1747,8 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
 				default:
 					// A connection-based delivery requires a connection attribute. When it is
-					// missing, reading Value throws.
-					var connection = attributes["connection"].Value;
+					// missing, the delivery is reported as having a wrong connection.
+					var connection = attributes["connection"]?.Value;
 
 					if (!ConnectionSettingsViewModel.UsedNames.Contains(connection))
 					{
