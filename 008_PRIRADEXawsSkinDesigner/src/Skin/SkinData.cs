@@ -801,9 +801,9 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
         /// <returns></returns>
         private XElement CreateIconNode(CustomTypes.ImageViewModel icon)
         {
-            String fileName = System.IO.Path.GetFileName(icon.ImagePath);
-            // Gives the same "img/name" shape as images. PackSkinData names the icon part with the
-            // extension ico.
+            // Gives the same "img/name" shape as images, with extension ico, matching the part name
+            // PackSkinData creates for icons.
+            String fileName = System.IO.Path.ChangeExtension(System.IO.Path.GetFileName(icon.ImagePath), "ico");
             String relativePath = String.Format("{0}/{1}", SKIN_IMAGE_FOLDER_NAME, fileName);
             return XElement.Parse(@"<icon id=""" + icon.Key + @""" src=""" + relativePath + @"""/>");
         }
