@@ -65,8 +65,12 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls
             }
             string oldFile = ViewModel.ImageViewModel.ImagePath;
             // Overwrites the file at the icon's existing path. The icon keeps its path and only
-            // the content changes.
-            File.Copy(newFile, oldFile, true);
+            // the content changes. Choosing the icon's own file leaves it as it is; copying a file
+            // onto itself throws.
+            if (!string.Equals(Path.GetFullPath(newFile), Path.GetFullPath(oldFile), System.StringComparison.OrdinalIgnoreCase))
+            {
+                File.Copy(newFile, oldFile, true);
+            }
             // The bitmap is rebuilt from the same path so the new file content is shown.
             ViewModel.ImageViewModel.BitmapImage = BitmapImageHelper.GenerateBitmapImage(oldFile);
 
