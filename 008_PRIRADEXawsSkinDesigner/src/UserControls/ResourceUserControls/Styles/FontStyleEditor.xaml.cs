@@ -94,7 +94,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 editorViewModel.FontStyles.Remove(dataViewModel.FontStyle);
                 editorViewModel.DataViewModels.Remove(dataViewModel);
-                editorViewModel.SelectedDataViewModel = editorViewModel.DataViewModels.First();
+                editorViewModel.SelectedDataViewModel = editorViewModel.DataViewModels.FirstOrDefault();
             }
 
             ViewModel.Validate();

@@ -107,7 +107,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
         private void btnAddLanguage_OnClick(object sender, RoutedEventArgs e)
         {
-            if (!(ViewModel is StringEditorViewModel languageEditorViewModel))
+            // With the list emptied, the selection still holds a removed entry, which takes no
+            // language.
+            if (!(ViewModel is StringEditorViewModel languageEditorViewModel) || !ViewModel.DataViewModels.Any())
                 return;
 
             var addLanguageWindow = new AddStringLanguage {Owner = Window.GetWindow(this)};
@@ -215,7 +217,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 languageEditorViewModel.StaticStrings.Remove(stringEditorDataViewModel.LocalizedString);
                 languageEditorViewModel.DataViewModels.Remove(stringEditorDataViewModel);
                 // After each removal, the first remaining entry becomes the selection.
-                languageEditorViewModel.SelectedDataViewModel = ViewModel.DataViewModels.First();
+                languageEditorViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
 
             ViewModel.Validate();
