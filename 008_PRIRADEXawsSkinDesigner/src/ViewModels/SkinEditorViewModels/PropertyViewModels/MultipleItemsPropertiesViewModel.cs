@@ -78,8 +78,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
 
             Height = allSameSize ? firstSelectedElement.Height.ToString() : DEFAULT_VALUE;
             Width = allSameWidth ? firstSelectedElement.Width.ToString() : DEFAULT_VALUE;
-            X = allSameXPosition ? firstSelectedElement.X.ToString() : DEFAULT_VALUE;
-            Y = allSameYPosition ? firstSelectedElement.Y.ToString() : DEFAULT_VALUE;
+            X = allSameXPosition ? System.Math.Round(firstSelectedElement.X).ToString() : DEFAULT_VALUE;
+            Y = allSameYPosition ? System.Math.Round(firstSelectedElement.Y).ToString() : DEFAULT_VALUE;
             VerticalMove = allSameVerticalMove ? firstSelectedElement.VerticalMove.ToString() : DEFAULT_VALUE;
             VerticalResize = allSameVerticalResize ? firstSelectedElement.VerticalResize.ToString() : DEFAULT_VALUE;
             HorizontalMove = allSameHorizontalMove ? firstSelectedElement.HorizontalMove.ToString() : DEFAULT_VALUE;
