@@ -225,8 +225,6 @@ public abstract class BaseNotifyAndValidation : BaseNotifyProperty, INotifyDataE
             // add new or clear _propErrors entry
             if (_propErrors.TryGetValue(propName, out propertyErrors))
             {
-                // The existing list is cleared under the lock, but the error is added below
-                // outside it, so a concurrent reader can briefly see the property without errors.
                 propertyErrors.Clear();
 
             }
@@ -234,22 +232,16 @@ public abstract class BaseNotifyAndValidation : BaseNotifyProperty, INotifyDataE
             {
                 propertyErrors = new List<ErrorInfo>();
             }
-        }
 
-        //if validation has found error add this error to the error-list of the property
-        if (errorText != null)
-        {
-            propertyErrors.Add(errorText);
-        }
+            //if validation has found error add this error to the error-list of the property
+            if (errorText != null)
+            {
+                propertyErrors.Add(errorText);
+            }
 
-        lock(_lockObject)
-        {
             //set _propErrors entry;
             _propErrors[propName] = propertyErrors;
         }
-
-        // Raised on the thread-pool thread that ran the validation, not on the UI thread.
-        OnPropertyErrorsChanged(propName);
 
         //remove the current validation process Identifier and signal finish of validation process
 
@@ -274,6 +266,9 @@ public abstract class BaseNotifyAndValidation : BaseNotifyProperty, INotifyDataE
             // spin-wait in HasErrors.
             IsValidating = _lastValidationProcesses.Any();
         }
+
+        // Raised on the thread-pool thread that ran the validation, not on the UI thread.
+        OnPropertyErrorsChanged(propName);
     }
 
 
