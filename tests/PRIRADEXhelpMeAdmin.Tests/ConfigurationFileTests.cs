@@ -4,6 +4,7 @@ using System.Linq;
 using System.Xml.Linq;
 using PRIRADEX.helpMe.Admin.Models;
 using PRIRADEX.helpMe.Admin.Models.ConnectionSettings;
+using PRIRADEX.helpMe.Admin.Models.ConnectionSettings.SMTP;
 using PRIRADEX.helpMe.Admin.Models.HtmlCreateSupportCaseModel;
 using PRIRADEX.helpMe.Admin.Security;
 using PRIRADEX.helpMe.Admin.SourceFiles;
@@ -113,6 +114,47 @@ namespace PRIRADEX.helpMe.Admin.Tests
             var reader = new ConfigurationReader(path);
             reader.LoadData();
             Assert.Throws<InvalidSignatureException>(() => reader.VerifyConfiguration(new CertificatePairCollection()));
+        }
+
+        [Fact]
+        public void DeliveryWithoutConnectionIsReportedAsANodeError()
+        {
+            var configuration = CreateNewConfiguration();
+            configuration.Delivery = new Delivery(DeliveryTypes.SMTP, "x");
+            var path = Path.Combine(_folder, "Configuration.xml");
+            new ConfigurationWriter().SaveAllChanges(path, configuration, null);
+            File.WriteAllText(path, File.ReadAllText(path).Replace(" connection=\"x\"", ""));
+
+            var reader = new ConfigurationReader(path);
+            reader.LoadData();
+            var reopened = reader.LoadConfiguration(new CertificatePairCollection());
+
+            Assert.Equal(DeliveryTypes.None, reopened.Delivery.Type);
+            Assert.Contains(reader.WrongNodes, n => n.ErrorMessage == "LoadErrorDeliveryWrongConnection");
+        }
+
+        /// <summary>
+        /// An old configuration's categories become distribution profiles: one per recipients and delivery, which
+        /// keeps its delivery and reopens without errors.
+        /// </summary>
+        [Fact]
+        public void CategoryProfileKeepsItsDeliveryAndReopens()
+        {
+            var configuration = CreateNewConfiguration();
+            configuration.Delivery = new Delivery(DeliveryTypes.MAPI);
+            configuration.ConnectionSettings.Add(new SmtpConnectionSetting { Name = "SMTP", Url = "smtp.example.org" });
+            var recipients = new NotifyPropertyChangedObservableCollection<EmailRecipient> { new EmailRecipient(SendingType.To, "a@example.org") };
+
+            var first = ConfigurationReader.GetMatchingDistributionProfile(configuration, recipients, DeliveryTypes.SMTP);
+            Assert.Same(first, ConfigurationReader.GetMatchingDistributionProfile(configuration, recipients, DeliveryTypes.SMTP));
+
+            var path = Path.Combine(_folder, "Configuration.xml");
+            new ConfigurationWriter().SaveAllChanges(path, configuration, null);
+            var reader = new ConfigurationReader(path);
+            reader.LoadData();
+            var reopened = reader.LoadConfiguration(new CertificatePairCollection());
+            Assert.Empty(reader.WrongNodes);
+            Assert.Equal(DeliveryTypes.SMTP, reopened.DistributionProfiles.Single().Delivery.Type);
         }
     }
 }
