@@ -42,38 +42,38 @@ Namespace Collections
       ''' </summary>
       Public Overloads ReadOnly Property Values(ByVal quantity As Integer) As Dictionary(Of TKey, TValue).ValueCollection()
          Get
-            Dim z As Integer = Me.Count
-            If z > 0 Then
-               Dim x As Integer = 0
+            Dim itemCount As Integer = Me.Count
+            If itemCount > 0 Then
+               Dim itemIndex As Integer = 0
                Dim number_of_pages As Integer = 0
                ' This is ceiling division. A quantity of zero throws DivideByZeroException
                ' whenever the collection holds items.
-               number_of_pages = z \ quantity
-               If z Mod quantity <> 0 Then number_of_pages += 1
+               number_of_pages = itemCount \ quantity
+               If itemCount Mod quantity <> 0 Then number_of_pages += 1
 
                Dim pages(number_of_pages - 1) As Dictionary(Of TKey, TValue).ValueCollection
 
-               Dim valueArray(z - 1) As TValue
-               Dim keyArray(z - 1) As TKey
-               ' Dictionary keys and values enumerate in the same order, so index x pairs each
-               ' value with its own key.
+               Dim valueArray(itemCount - 1) As TValue
+               Dim keyArray(itemCount - 1) As TKey
+               ' Dictionary keys and values enumerate in the same order, so index itemIndex pairs
+               ' each value with its own key.
                MyBase.Values.CopyTo(valueArray, 0)
                Me.Keys.CopyTo(keyArray, 0)
 
-               For b As Integer = 0 To pages.GetUpperBound(0)
+               For pageIndex As Integer = 0 To pages.GetUpperBound(0)
                   Dim page As New Dictionary(Of TKey, TValue)
 
-                  ' x, not z2, indexes the arrays and carries on across pages. The loop exits at
-                  ' the last item, which leaves a short final page.
-                  For z2 As Integer = b * quantity To ((b * quantity) + quantity) - 1
-                     page.Add(keyArray(x), valueArray(x))
-                     If x + 1 = z Then
+                  ' itemIndex, not slot, indexes the arrays and carries on across pages. The loop
+                  ' exits at the last item, which leaves a short final page.
+                  For slot As Integer = pageIndex * quantity To ((pageIndex * quantity) + quantity) - 1
+                     page.Add(keyArray(itemIndex), valueArray(itemIndex))
+                     If itemIndex + 1 = itemCount Then
                         Exit For
                      Else
-                        x += 1
+                        itemIndex += 1
                      End If
                   Next
-                  pages(b) = New Dictionary(Of TKey, TValue).ValueCollection(page)
+                  pages(pageIndex) = New Dictionary(Of TKey, TValue).ValueCollection(page)
                Next
                Return pages
             Else
@@ -191,12 +191,12 @@ Namespace Collections
 
       Public ReadOnly Property SortedValues(ByVal quantity As Integer, ByVal member As String(), ByVal direction As SortDirection) As List(Of TValue)()
          Get
-            Dim z As Integer = Me.Count
-            If z > 0 Then
-               Dim x As Integer = 0
+            Dim itemCount As Integer = Me.Count
+            If itemCount > 0 Then
+               Dim itemIndex As Integer = 0
                Dim number_of_pages As Integer = 0
-               number_of_pages = z \ quantity
-               If z Mod quantity <> 0 Then number_of_pages += 1
+               number_of_pages = itemCount \ quantity
+               If itemCount Mod quantity <> 0 Then number_of_pages += 1
 
                Dim pages(number_of_pages - 1) As List(Of TValue)
 
@@ -204,12 +204,12 @@ Namespace Collections
                For i As Integer = 0 To pages.GetUpperBound(0)
                   ' Same paging as Values(quantity). An empty collection yields one empty list.
                   pages(i) = New List(Of TValue)(quantity)
-                  For x2 As Integer = i * quantity To ((i * quantity) + quantity) - 1
-                     pages(i).Add(list(x))
-                     If x + 1 = z Then
+                  For slot As Integer = i * quantity To ((i * quantity) + quantity) - 1
+                     pages(i).Add(list(itemIndex))
+                     If itemIndex + 1 = itemCount Then
                         Exit For
                      Else
-                        x += 1
+                        itemIndex += 1
                      End If
                   Next
                Next
