@@ -184,7 +184,7 @@ Public MustInherit Class ExtFlagEnumBase(Of EnumType As {System.IComparable, Sys
                 ' A missing resource entry falls back to the member name for that bit, or Nothing
                 ' if no member has that bit alone.
                 If (res Is Nothing) Then
-                    res = System.Enum.GetName(GetType(EnumType), CLng(checkID))
+                    res = System.Enum.GetName(GetType(EnumType), checkID)
                 End If
 
                 resList.Add(res)
@@ -214,7 +214,7 @@ Public MustInherit Class ExtFlagEnumBase(Of EnumType As {System.IComparable, Sys
                 ' EE_ + Class.FullName + "_" + RealID => EE_Namespace.xxx.OrderState_1
                 res = resourceManager.GetString("EE_" & GetType(EnumType).FullName & "_" & checkID.ToString(), System.Globalization.CultureInfo.CurrentUICulture)
                 If (res Is Nothing) Then
-                    res = System.Enum.GetName(GetType(EnumType), CLng(checkID))
+                    res = System.Enum.GetName(GetType(EnumType), checkID)
                     ' The raw fallback shows the parameters as "Name (a|b)", since there is no
                     ' format string to put them in.
                     If Not params Is Nothing AndAlso params.Length <> 0 Then
