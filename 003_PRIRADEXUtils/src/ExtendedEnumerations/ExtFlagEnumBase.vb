@@ -10,7 +10,7 @@ Namespace ExtendedEnumerations
 ''' This class provides the possibility to assign custom values (IDs), but more importantly, 
 ''' it is possible to define culture and language dependent 
 ''' texts for a enum-value.
-''' This is done via an Exml resource file. Therefor 
+''' This is done via a .resx resource file. Therefor 
 ''' you need an instance of the ResourceManager class pointing to the resources of the 
 ''' project based on which you extend the values. This class provides 
 ''' a method to create this omstance by passing the class type of 
@@ -280,7 +280,7 @@ End Class
 ''' This class provides the possibility to assign custom values (IDs), but more importantly, 
 ''' it is possible to define culture and language dependent 
 ''' texts for a enum-value.
-''' This is done via an Exml resource file. Therefor 
+''' This is done via a .resx resource file. Therefor 
 ''' you need an instance of the ResourceManager class pointing to the resources of the 
 ''' project based on which you extend the values. This class provides 
 ''' a method to create this omstance by passing the class type of 
