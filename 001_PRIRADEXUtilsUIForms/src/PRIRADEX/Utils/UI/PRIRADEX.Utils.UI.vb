@@ -35,14 +35,12 @@ Friend Class NativeMethods
     Public Shared Function SendMessageWString(hWnd As HandleRef, msg As UInteger, lParam As String) As IntPtr
         ' The SendMessage result is discarded; both wrappers always return IntPtr.Zero.
         SendMessage(hWnd, msg, IntPtr.Zero, lParam)
-        Dim junk As IntPtr
-        Return junk
+        Return IntPtr.Zero
     End Function
 
     Public Shared Function SendMessageWInteger(hWnd As HandleRef, msg As Integer, wParam As Integer, lParam As Integer) As IntPtr
         SendMessage(hWnd, msg, wParam, lParam)
-        Dim junk As IntPtr
-        Return junk
+        Return IntPtr.Zero
     End Function
 #End Region
 #End Region
