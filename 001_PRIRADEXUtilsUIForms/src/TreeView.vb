@@ -25,9 +25,9 @@ Public Class TreeView
                     ' Reading Handle creates the window if needed. The style reaches only the
                     ' current handle; WndProc does not send it again after the handle is
                     ' recreated.
-                    Utils.UI.NativeMethods.SendMessageWInteger(New HandleRef(Me, Handle), CInt(&H112C), TVS_EX_FADEINOUTEXPANDOS, TVS_EX_FADEINOUTEXPANDOS)
+                    Utils.UI.NativeMethods.SendMessageWInteger(New HandleRef(Me, Handle), &H112C, TVS_EX_FADEINOUTEXPANDOS, TVS_EX_FADEINOUTEXPANDOS)
                 Else
-                    Utils.UI.NativeMethods.SendMessageWInteger(New HandleRef(Me, Handle), CInt(&H112C), 0, 0)
+                    Utils.UI.NativeMethods.SendMessageWInteger(New HandleRef(Me, Handle), &H112C, 0, 0)
                 End If
 
                 Invalidate()
