@@ -42,7 +42,7 @@ Public Class ClipboardSanitizer
                 ' This check runs before IsXml10Scalar so that C0 controls get the visible marker
                 ' instead of U+FFFD. Tab, LF and CR pass through unchanged.
                 If ((code >= 0 AndAlso code <= 31) AndAlso c <> ControlChars.Tab AndAlso c <> ControlChars.Lf AndAlso c <> ControlChars.Cr) Then
-                    sb.Append(Convert.ToChar("〓"c))
+                    sb.Append("〓"c)
                 Else
                     If (IsXml10Scalar(code)) Then
                         sb.Append(c)
