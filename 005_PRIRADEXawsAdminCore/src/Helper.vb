@@ -93,7 +93,7 @@ Public Class Helper
             Return String.Empty
         End If
         ' Surrounding spaces and double quotes are stripped before expansion.
-        Dim tmpPath As String = input.Trim.Trim(CType(Chr(34), Char))
+        Dim tmpPath As String = input.Trim.Trim(Chr(34))
         If tmpPath.Contains("%") Then
             tmpPath = Core.Helper.ExpandEnvironmentVariables(tmpPath)
         End If

@@ -174,7 +174,7 @@ Namespace Data
                     ' InfoObjects must be an Object array whose first element is a List(Of
                     ' UserInformation). Any other shape throws InvalidCastException from inside
                     ' this Catch.
-                    Dim lockedBy As List(Of UserInformation) = DirectCast(DirectCast(xe.InfoObjects, Object())(0), List(Of UserInformation))
+                    Dim lockedBy As List(Of UserInformation) = DirectCast(xe.InfoObjects(0), List(Of UserInformation))
                     Dim ea As New LockedDataSourceEventArgs(Me, True, xe, lockedBy)
 
                     locked(ea)

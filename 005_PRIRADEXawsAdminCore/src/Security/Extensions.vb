@@ -9,7 +9,7 @@ Friend Module Extensions
 	<Runtime.CompilerServices.Extension()> Friend Function ToEncryptedBase64String(ByVal certificate As X509Certificate2, ByVal withPrivateKey As Boolean) As String
 		Return Convert.ToBase64String(
 			SensitiveDataSecurity.Encrypt(
-				certificate.Export(CType(If(withPrivateKey, X509ContentType.Pfx, X509ContentType.Cert), X509ContentType))))
+				certificate.Export(If(withPrivateKey, X509ContentType.Pfx, X509ContentType.Cert))))
 
 	End Function
 

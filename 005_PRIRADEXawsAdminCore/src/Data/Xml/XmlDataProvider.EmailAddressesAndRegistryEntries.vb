@@ -185,7 +185,7 @@ Namespace Data.Xml
 
                 ' Unlike the plain address list, empty group elements are not filtered out here.
                 Return (From g In _xmlDoc.Elements("root").Elements("emailPool").Elements("emailAddressGroups").Elements("emailAddressGroup")
-                        Select CType(RetrieveEmailAddressGroup(g), EmailAddressGroup)).ToList
+                        Select RetrieveEmailAddressGroup(g)).ToList
             Finally
                 CloseXmlFileIfNotAdmin()
             End Try
@@ -253,8 +253,8 @@ Namespace Data.Xml
 
         Private Function RetrieveEmailAddressGroup(ByVal emailAddressGroup As XElement) As EmailAddressGroup
             Return New EmailAddressGroup(New Guid(emailAddressGroup.@id),
-                                         CStr(emailAddressGroup.Elements("name").Value),
-                                         CStr(emailAddressGroup.Elements("description").Value).UnescapeLineBreaks(),
+                                         emailAddressGroup.Elements("name").Value,
+                                         emailAddressGroup.Elements("description").Value.UnescapeLineBreaks(),
                                          (From a In emailAddressGroup.Elements("emailAddresses").Elements("emailAddress")
                                           Select RetrieveEmailAddress(a)).ToList())
         End Function
@@ -378,7 +378,7 @@ Namespace Data.Xml
                 OpenXmlFile(False)
 
                 Return (From g In _xmlDoc.Elements("root").Elements("registryPool").Elements("registryGroups").Elements("registryGroup")
-                        Select CType(RetrieveRegistryGroup(g), RegistryGroup)).ToList
+                        Select RetrieveRegistryGroup(g)).ToList
             Finally
                 CloseXmlFileIfNotAdmin()
             End Try

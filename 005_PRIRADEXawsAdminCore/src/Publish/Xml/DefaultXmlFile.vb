@@ -940,7 +940,7 @@ Namespace Publish.Xml
 
                                                                                             Select Case w.Time.Type
                                                                                                 Case WarningTime.TimeType.Offset
-                                                                                                    DTString = Me.GetDateTimeString(remark.TimeSpecification, remark.StartTime.AddMinutes(-CInt(DirectCast(w.Time, WarningTimeOffset).Value)))
+                                                                                                    DTString = Me.GetDateTimeString(remark.TimeSpecification, remark.StartTime.AddMinutes(-DirectCast(w.Time, WarningTimeOffset).Value))
                                                                                                 Case WarningTime.TimeType.Date
                                                                                                     DTString = Me.GetDateTimeString(remark.TimeSpecification, DirectCast(w.Time, WarningTimeDate).Value)
                                                                                                 Case Else
@@ -970,7 +970,7 @@ Namespace Publish.Xml
 
                                                                                                  Select Case u.Time.Type
                                                                                                      Case StatusUpdateTime.TimeType.Offset
-                                                                                                         DTString = Me.GetDateTimeString(remark.TimeSpecification, remark.StartTime.AddMinutes(CInt(DirectCast(u.Time, StatusUpdateTimeOffset).Value)))
+                                                                                                         DTString = Me.GetDateTimeString(remark.TimeSpecification, remark.StartTime.AddMinutes(DirectCast(u.Time, StatusUpdateTimeOffset).Value))
                                                                                                      Case StatusUpdateTime.TimeType.Date
                                                                                                          DTString = Me.GetDateTimeString(remark.TimeSpecification, DirectCast(u.Time, StatusUpdateTimeDate).Value)
                                                                                                      Case Else
