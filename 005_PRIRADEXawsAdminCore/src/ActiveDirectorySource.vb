@@ -1261,7 +1261,7 @@ Public Class ActiveDirectorySource
         If _port.HasValue Then
             identifier = New LdapDirectoryIdentifier(_server, _port.Value)
         Else
-            identifier = New LdapDirectoryIdentifier(_server, If(_useSSL, 636, 389))
+            identifier = New LdapDirectoryIdentifier(_server, If(_useSSL, DirectoryService.Helper.LDAP_DEFAULT_SSL_PORT, DirectoryService.Helper.LDAP_DEFAULT_PORT))
         End If
         Dim result As New LdapConnection(identifier)
         Dim credentials As DirectoryServiceCredentials = _credentials

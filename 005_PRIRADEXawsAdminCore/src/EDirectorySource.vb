@@ -900,7 +900,7 @@ Public Class EDirectorySource
            If _port.HasValue Then
                ldi = New LdapDirectoryIdentifier(_server, _port.Value)
            Else
-               ldi = New LdapDirectoryIdentifier(_server, If(_useSSL, 636, 389))
+               ldi = New LdapDirectoryIdentifier(_server, If(_useSSL, DirectoryService.Helper.LDAP_DEFAULT_SSL_PORT, DirectoryService.Helper.LDAP_DEFAULT_PORT))
            End If
            Dim ldc As New LdapConnection(ldi)
            ' Set the credentials to use when binding
