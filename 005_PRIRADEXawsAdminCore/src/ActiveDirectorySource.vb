@@ -581,7 +581,7 @@ Public Class ActiveDirectorySource
                 .Scope = SearchScope.Subtree
                 .DistinguishedName = path
                 .Filter = filter.ToString
-                .SizeLimit = 101
+                .SizeLimit = DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT
             End With
 
             Dim response As SearchResponse = Nothing
@@ -715,7 +715,7 @@ Public Class ActiveDirectorySource
                 .Scope = SearchScope.Subtree
                 .DistinguishedName = path
                 .Filter = filter.ToString
-                .SizeLimit = 101
+                .SizeLimit = DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT
             End With
 
             Dim response As SearchResponse = Nothing

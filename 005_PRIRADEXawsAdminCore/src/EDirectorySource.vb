@@ -427,7 +427,7 @@ Public Class EDirectorySource
                rq.Scope = System.DirectoryServices.Protocols.SearchScope.Subtree
                rq.DistinguishedName = path
                rq.Filter = filter.ToString()
-               rq.SizeLimit = 101
+               rq.SizeLimit = DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT
 
                Dim rp As SearchResponse = Nothing
                Try
@@ -528,7 +528,7 @@ Public Class EDirectorySource
                rq.Scope = System.DirectoryServices.Protocols.SearchScope.Subtree
                rq.DistinguishedName = path
                rq.Filter = filter.ToString()
-               rq.SizeLimit = 101
+               rq.SizeLimit = DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT
                Dim rp As SearchResponse = Nothing
                Try
                    rp = CType(GetConnection.SendRequest(rq), SearchResponse)
