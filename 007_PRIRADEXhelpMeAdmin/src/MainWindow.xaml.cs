@@ -236,15 +236,15 @@ namespace PRIRADEX.helpMe.Admin
                 null,
                 null,
                 30,
-                "WIN + SHIFT + 0x48",
+                DefaultValues.CREATE_SUPPORT_CASE_HOTKEY,
                 new WindowSetting
                 {
                     Id = "SupportCase",
                     CanMaximize = true,
                     IsMaximized = false,
                     CanResize = true,
-                    Height = 645,
-                    Width = 900
+                    Height = DefaultValues.WINDOW_SETTING_HEIGHT_SUPPORT_CASE,
+                    Width = DefaultValues.WINDOW_SETTING_WIDTH_SUPPORT_CASE
                 },
                 new WindowSetting
                 {
@@ -252,8 +252,8 @@ namespace PRIRADEX.helpMe.Admin
                     CanMaximize = true,
                     IsMaximized = false,
                     CanResize = true,
-                    Height = 645,
-                    Width = 900
+                    Height = DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL,
+                    Width = DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL
                 },
                 new WindowSetting()
                 {
@@ -261,8 +261,8 @@ namespace PRIRADEX.helpMe.Admin
                     CanMaximize = true,
                     IsMaximized = false,
                     CanResize = true,
-                    Height = 600,
-                    Width = 800
+                    Height = DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL_INTEGRATED,
+                    Width = DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL_INTEGRATED
                 },
                 AutomaticScreenshotCreationBehaviour.Ask,
                 AutomaticScreenshotCreationBehaviour.Yes,

@@ -49,7 +49,7 @@ namespace PRIRADEX.helpMe.Admin.Azure
         private DateTime _settingsLastChangeDate;                // Field to check if the settings has changed and the token needs to renew
         private DateTime _authorizationTokenExpirationTime;      // Field to check if the token must be renewed 
         private string _authorizationToken;                      // Field for a valid token to provide the access to Microsoft Graph endpoint
-        private readonly HashSet<string> _requiredAttributesParameter = new HashSet<string>(StringComparer.OrdinalIgnoreCase) { "id", "displayName" };   // Field for the attribtues required for the query
+        private readonly HashSet<string> _requiredAttributesParameter = new HashSet<string>(StringComparer.OrdinalIgnoreCase) { "id", AttributeDisplayName };   // Field for the attribtues required for the query
         private const int TokenExpirationBufferTime = 30;       // Buffer time in seconds for renewing the token, in case of slow network conditions
         #endregion <<<<<<<<<<<<<<<<<<<< Private fields >>>>>>>>>>>>>>>>>>>>
         #region <<<<<<<<<<<<<<<<<<<< Const fields >>>>>>>>>>>>>>>>>>>>

@@ -289,9 +289,12 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			var delivery = GetDeliveryFromXml(xmlDoc);
 			var showSupportMessageHotKey = GetHotKeyFromXml(xmlDoc, "generateSupportMessage");
 			var servicePortalReplacementsWindowSetting = GetWindowSettingFromXml(
-				xmlDoc, "ServicePortalIntegratedBrowser", 600, 800);
-			var servicePortalWindowSetting = GetWindowSettingFromXml(xmlDoc, "ServicePortal", 645, 900);
-			var supportCaseWindowSetting = GetWindowSettingFromXml(xmlDoc, "SupportCase", 645, 900);
+				xmlDoc, "ServicePortalIntegratedBrowser", DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL_INTEGRATED,
+				DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL_INTEGRATED);
+			var servicePortalWindowSetting = GetWindowSettingFromXml(xmlDoc, "ServicePortal",
+				DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL, DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL);
+			var supportCaseWindowSetting = GetWindowSettingFromXml(xmlDoc, "SupportCase",
+				DefaultValues.WINDOW_SETTING_HEIGHT_SUPPORT_CASE, DefaultValues.WINDOW_SETTING_WIDTH_SUPPORT_CASE);
 			var distributionProfiles = GetDistributionProfiles(xmlDoc);
 			var htmlSupportCase = GetHtmlSupportCaseFromXml(xmlDoc);
 			var lastRestart = GetLastRestartFromXml(xmlDoc);
@@ -1356,9 +1359,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			// These are the defaults for each field of the mapping that the file does not set.
 			var customerMapping = new CherwellCustomerMapping()
 			{
-				FieldValue = "{%Local.UserName%}",
-				FieldName = "DomainSamAccountName",
-				TemplateName = "CustomerInternal"
+				FieldValue = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_VALUE,
+				FieldName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_NAME,
+				TemplateName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_TEMPLATE_NAME
 			};
 
 			if (node == null)
@@ -1403,7 +1406,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			}
 
 			// When templateName is absent, "Incident" is used.
-			incident.TemplateName = node["templateName"]?.InnerText ?? "Incident";
+			incident.TemplateName = node["templateName"]?.InnerText ?? DefaultValues.STANDARD_CHERWELL_INCIDENT_TEMPLATE_NAME;
 
 			return incident;
 		}

@@ -651,7 +651,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             var incidentCreationRequest = XmlHelper.CheckAndCreateNode(xmlDoc, node, "incidentCreationRequest");
             // A blank template name is written as "Incident".
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "templateName").InnerText =
-                string.IsNullOrWhiteSpace(incidentCreationSettings.TemplateName) ? "Incident" : incidentCreationSettings.TemplateName;
+                string.IsNullOrWhiteSpace(incidentCreationSettings.TemplateName) ? DefaultValues.STANDARD_CHERWELL_INCIDENT_TEMPLATE_NAME : incidentCreationSettings.TemplateName;
 
             if (string.IsNullOrWhiteSpace(incidentCreationSettings.Body))
             {
@@ -680,13 +680,13 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             // Blank customer mapping fields are written with defaults, so the element always holds
             // all three values.
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "templateName").InnerText =
-                string.IsNullOrWhiteSpace(customerMapping.TemplateName) ? "CustomerInternal" : customerMapping.TemplateName;
+                string.IsNullOrWhiteSpace(customerMapping.TemplateName) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_TEMPLATE_NAME : customerMapping.TemplateName;
 
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "fieldName").InnerText =
-                string.IsNullOrWhiteSpace(customerMapping.FieldName) ? "DomainSamAccountName" : customerMapping.FieldName;
+                string.IsNullOrWhiteSpace(customerMapping.FieldName) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_NAME : customerMapping.FieldName;
 
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "fieldValue").InnerText =
-                string.IsNullOrWhiteSpace(customerMapping.FieldValue) ? "{%Local.UserName%}" : customerMapping.FieldValue;
+                string.IsNullOrWhiteSpace(customerMapping.FieldValue) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_VALUE : customerMapping.FieldValue;
         }
 
 

@@ -49,9 +49,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
             // Fallback: a Configuration.xml in a sibling Client folder, resolved against the
             // current working directory.
-            if (path == null && fileFinder.IsFileExisting(@"..\Client\Configuration.xml"))
+            if (path == null && fileFinder.IsFileExisting(DefaultValues.STANDARD_CONFIGURATION_PATH))
             {
-                path = System.IO.Path.GetFullPath(@"..\Client\Configuration.xml");
+                path = System.IO.Path.GetFullPath(DefaultValues.STANDARD_CONFIGURATION_PATH);
             }
             return path;
         }

@@ -176,8 +176,8 @@ namespace PRIRADEX.helpMe.Admin.Views
             {
                 AddExtension = true,
                 CheckPathExists = true,
-                DefaultExt = "p12",
-                Filter = string.Format(Properties.Resources.FileFilter_Certficate, "p12"),
+                DefaultExt = CertificateSecurity.CERTIFICATE_FILE_EXTENSION,
+                Filter = string.Format(Properties.Resources.FileFilter_Certficate, CertificateSecurity.CERTIFICATE_FILE_EXTENSION),
             };
 
             if (openFileDialog.ShowDialog() != DialogResult.OK)
@@ -229,7 +229,7 @@ namespace PRIRADEX.helpMe.Admin.Views
                     // handler; only this HResult is treated as an encrypted file that needs a
                     // password, so changing the value changes which files prompt instead of
                     // failing.
-                    if (e.HResult != -2147024810)
+                    if (e.HResult != CertificateSecurity.INCORRECT_PASSWORD_RESULT)
                     {
                         throw;
                     }
@@ -271,8 +271,8 @@ namespace PRIRADEX.helpMe.Admin.Views
             {
                 var saveFileDialog = new SaveFileDialog
                 {
-                    Filter = string.Format(Properties.Resources.FileFilter_CertficatePublicKey, "cer"),
-                    FileName = certificate.Certificate.Thumbprint + ".cer",
+                    Filter = string.Format(Properties.Resources.FileFilter_CertficatePublicKey, CertificateSecurity.CERTIFICATE_WITH_PUBLIC_KEY_ONLY_FILE_EXTENSION),
+                    FileName = certificate.Certificate.Thumbprint + "." + CertificateSecurity.CERTIFICATE_WITH_PUBLIC_KEY_ONLY_FILE_EXTENSION,
                     InitialDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location),
                     RestoreDirectory = true,
                 };
@@ -302,8 +302,8 @@ namespace PRIRADEX.helpMe.Admin.Views
             {
                 var saveFileDialog = new SaveFileDialog
                 {
-                    Filter = string.Format(Properties.Resources.FileFilter_Certficate, "p12"),
-                    FileName = certificate.Certificate.Thumbprint + ".p12",
+                    Filter = string.Format(Properties.Resources.FileFilter_Certficate, CertificateSecurity.CERTIFICATE_FILE_EXTENSION),
+                    FileName = certificate.Certificate.Thumbprint + "." + CertificateSecurity.CERTIFICATE_FILE_EXTENSION,
                     InitialDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location),
                     RestoreDirectory = true,
                 };

@@ -61,7 +61,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 IncidentCreationSettings = new CherwellIncidentCreationSetting
                 {
                     Body = "[]",
-                    TemplateName = "Incident"
+                    TemplateName = DefaultValues.STANDARD_CHERWELL_INCIDENT_TEMPLATE_NAME
                 },
                 LoginSettings = new CherwellLoginSetting
                 {
@@ -73,9 +73,9 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 },
                 CustomerMapping = new CherwellCustomerMapping
                 {
-                    TemplateName = "CustomerInternal",
-                    FieldName = "DomainSamAccountName",
-                    FieldValue = "{%Local.UserName%}"
+                    TemplateName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_TEMPLATE_NAME,
+                    FieldName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_NAME,
+                    FieldValue = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_VALUE
                 }
             };
 

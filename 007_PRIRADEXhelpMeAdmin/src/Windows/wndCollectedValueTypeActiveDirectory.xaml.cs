@@ -184,7 +184,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
             {
                 // The 100 has to match the SizeLimit of the preview search and the count checked
                 // in RefreshPreview.
-                txtMaximumPreviewItems.Text = string.Format(Properties.Resources.PreviewMaximumEntries, 100);
+                txtMaximumPreviewItems.Text = string.Format(Properties.Resources.PreviewMaximumEntries, Constants.ATTRIBUTE_SEARCH_SIZE_LIMIT);
 
                 ConnectionStatus = LdapConnectionStatus.NotConnected;
 
@@ -506,7 +506,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 Scope = SearchScope.Subtree,
                 DistinguishedName = QueryEntry(connection, "defaultNamingContext"),
                 Filter = builder.ToString(),
-                SizeLimit = 100
+                SizeLimit = Constants.ATTRIBUTE_SEARCH_SIZE_LIMIT
             };
             var response = (SearchResponse)connection.SendRequest(request);
 
@@ -659,7 +659,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
 
                 ((CollectionViewSource)FindResource("PreviewViewSource")).Source = values;
                 // Reaching 100 means the search hit its SizeLimit, and more entries may exist.
-                ViewModel.HasPreviewMaximumEntries = values.Count >= 100;
+                ViewModel.HasPreviewMaximumEntries = values.Count >= Constants.ATTRIBUTE_SEARCH_SIZE_LIMIT;
             }
             catch (Exception ex)
             {

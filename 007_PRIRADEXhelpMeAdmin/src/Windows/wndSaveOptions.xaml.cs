@@ -89,8 +89,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
             {
                 SaveFileDialog sd = new SaveFileDialog
                                     {
-                                        Filter = string.Format(Properties.Resources.FileFilter_ClientCertificate, "p12"),
-                                        FileName = $"PRIRADEX-helpMe-{certificateViewModel.Certificate.ID}.{"p12"}",
+                                        Filter = string.Format(Properties.Resources.FileFilter_ClientCertificate, CertificateSecurity.CERTIFICATE_FILE_EXTENSION),
+                                        FileName = $"PRIRADEX-helpMe-{certificateViewModel.Certificate.ID}.{CertificateSecurity.CERTIFICATE_FILE_EXTENSION}",
                                         InitialDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location),
                                         RestoreDirectory = true
                                     };
@@ -120,8 +120,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
             {
                 SaveFileDialog sd = new SaveFileDialog
                                     {
-                                        Filter = string.Format(Properties.Resources.FileFilter_AdminCertificate, "p12"),
-                                        FileName = $"PRIRADEX-helpMe-admin-{certificateViewModel.Certificate.ID}.{"p12"}",
+                                        Filter = string.Format(Properties.Resources.FileFilter_AdminCertificate, CertificateSecurity.CERTIFICATE_FILE_EXTENSION),
+                                        FileName = $"PRIRADEX-helpMe-admin-{certificateViewModel.Certificate.ID}.{CertificateSecurity.CERTIFICATE_FILE_EXTENSION}",
                                         // Make sure cert lands in the same dir as the Admin exe is in, so the Admin can read it easily again in the future.
                                         InitialDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location),
                                         RestoreDirectory = true
@@ -267,8 +267,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
             OpenFileDialog fd = new OpenFileDialog
                                 {
                                     AddExtension = true, CheckPathExists = true,
-                                    DefaultExt = "p12",
-                                    Filter = string.Format(Properties.Resources.FileFilter_AdminCertificate, "p12")
+                                    DefaultExt = CertificateSecurity.CERTIFICATE_FILE_EXTENSION,
+                                    Filter = string.Format(Properties.Resources.FileFilter_AdminCertificate, CertificateSecurity.CERTIFICATE_FILE_EXTENSION)
                                 };
 
             if (fd.ShowDialog() != System.Windows.Forms.DialogResult.OK)
