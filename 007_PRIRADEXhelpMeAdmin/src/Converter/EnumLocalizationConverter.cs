@@ -29,7 +29,7 @@ namespace PRIRADEX.helpMe.Admin.Converter
 
                 // Parameter "1" switches on the distribution-profile wording, where
                 // DeliveryTypes.None gets its own caption.
-                if(parameter != null && int.TryParse(parameter.ToString(), out int joptOption) && joptOption == 1) {
+                if(parameter != null && int.TryParse(parameter.ToString(), out int option) && option == 1) {
                     if (value is DeliveryTypes && (DeliveryTypes)value == DeliveryTypes.None)
                         return Resources.ResourceManager.GetString("WindowDistributionProfileDeliveryTypeNullOption");
 

@@ -967,10 +967,10 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 							break;
 
 						case DeliveryTypes.Cherwell:
-							var jmConnSetting = ParseToCherwellConnectionSetting(connectionNode);
-							if (jmConnSetting != null)
+							var cherwellConnSetting = ParseToCherwellConnectionSetting(connectionNode);
+							if (cherwellConnSetting != null)
 							{
-								connectionSettingCollection.Add(jmConnSetting);
+								connectionSettingCollection.Add(cherwellConnSetting);
 							}
 							else
 							{

@@ -163,29 +163,29 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             }
 
             var rootNode = xmlDoc.SelectSingleNode("configuration");
-            var azureADySettingsNode = XmlHelper.CheckAndCreateNode(xmlDoc, rootNode, "azureActiveDirectorySettings");
+            var azureActiveDirectorySettingsNode = XmlHelper.CheckAndCreateNode(xmlDoc, rootNode, "azureActiveDirectorySettings");
 
             // The tenant and application ids are encrypted with PasswordEncryption. The client
             // secret below is written as it is given.
-            XmlHelper.CheckAndCreateNode(xmlDoc, azureADySettingsNode, "tenantId").InnerText = PasswordEncryption.Encrypt(azureActiveDirectorySettings.TenantId);
+            XmlHelper.CheckAndCreateNode(xmlDoc, azureActiveDirectorySettingsNode, "tenantId").InnerText = PasswordEncryption.Encrypt(azureActiveDirectorySettings.TenantId);
 
-            XmlHelper.CheckAndCreateNode(xmlDoc, azureADySettingsNode, "applicationId").InnerText = PasswordEncryption.Encrypt(azureActiveDirectorySettings.ApplicationId);
+            XmlHelper.CheckAndCreateNode(xmlDoc, azureActiveDirectorySettingsNode, "applicationId").InnerText = PasswordEncryption.Encrypt(azureActiveDirectorySettings.ApplicationId);
 
             // Only the element for the chosen authentication type is kept, and the element for the
             // other type is deleted.
             if (azureActiveDirectorySettings.AuthenticationType == AzureActiveDirectoryAuthenticationType.ClientSecret)
             {
-                XmlHelper.CheckAndDeleteXmlNode(azureADySettingsNode, "certificate");
+                XmlHelper.CheckAndDeleteXmlNode(azureActiveDirectorySettingsNode, "certificate");
 
-                XmlHelper.CheckAndCreateNode(xmlDoc, azureADySettingsNode, "clientSecret").InnerText = azureActiveDirectorySettings.ClientSecret;
+                XmlHelper.CheckAndCreateNode(xmlDoc, azureActiveDirectorySettingsNode, "clientSecret").InnerText = azureActiveDirectorySettings.ClientSecret;
             }
             else if (azureActiveDirectorySettings.AuthenticationType == AzureActiveDirectoryAuthenticationType.Certificate)
             {
-                XmlHelper.CheckAndDeleteXmlNode(azureADySettingsNode, "clientSecret");
+                XmlHelper.CheckAndDeleteXmlNode(azureActiveDirectorySettingsNode, "clientSecret");
 
                 // The certificate stored is the one whose thumbprint equals
                 // SelectedCertificateThumbprint, written through ToEncryptedBase64String(true).
-                XmlHelper.CheckAndCreateNode(xmlDoc, azureADySettingsNode, "certificate").InnerText = azureActiveDirectorySettings.Certificates
+                XmlHelper.CheckAndCreateNode(xmlDoc, azureActiveDirectorySettingsNode, "certificate").InnerText = azureActiveDirectorySettings.Certificates
                     .FirstOrDefault(certificate => certificate.Value.Thumbprint == azureActiveDirectorySettings.SelectedCertificateThumbprint).Value.ToEncryptedBase64String(true);
             }
         }

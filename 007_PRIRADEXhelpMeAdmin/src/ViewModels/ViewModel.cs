@@ -28,7 +28,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         private CreateSupportCaseGeneralViewModel _createSupportCaseGeneralViewModel;
         private DistributionGeneralViewModel _distributionGeneralViewModel;
         private DistributionProfilesViewModel _distributionProfilesViewModel;
-        private WindowSettingsGeneralViewModel _windowSettingsGeneralViewModelViewModel;
+        private WindowSettingsGeneralViewModel _windowSettingsGeneralViewModel;
         private ConnectionSettingsViewModel _connectionSettingsViewModel;
         private AzureActiveDirectorySettingsViewModel _azureActiveDirectorySettingsViewModel;
         private wndSaveOptionsViewModel _saveOptionsViewModel;
@@ -200,12 +200,12 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         
         public WindowSettingsGeneralViewModel WindowSettingsGeneralViewModel
         {
-            get => _windowSettingsGeneralViewModelViewModel;
-            set => NotifyIf(!ReferenceEquals(_windowSettingsGeneralViewModelViewModel, value), () =>
+            get => _windowSettingsGeneralViewModel;
+            set => NotifyIf(!ReferenceEquals(_windowSettingsGeneralViewModel, value), () =>
             {
-                _windowSettingsGeneralViewModelViewModel.PropertyChanged -= OnPropertyChanged;
-                _windowSettingsGeneralViewModelViewModel = value;
-                _windowSettingsGeneralViewModelViewModel.PropertyChanged += OnPropertyChanged;
+                _windowSettingsGeneralViewModel.PropertyChanged -= OnPropertyChanged;
+                _windowSettingsGeneralViewModel = value;
+                _windowSettingsGeneralViewModel.PropertyChanged += OnPropertyChanged;
             });
         }
 
@@ -292,7 +292,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _connectionSettingsViewModel = new ConnectionSettingsViewModel((NotifyPropertyChangedObservableCollection<BaseConnectionSetting>)configuration.ConnectionSettings.Clone());
             _distributionProfilesViewModel = new DistributionProfilesViewModel(configuration.DistributionProfiles, _connectionSettingsViewModel);
             _htmlSupportCaseViewModel = new HtmlSupportCaseViewModel((NotifySpecificPropertyChangedObservableCollection<BaseHtmlItem>)configuration.HtmlSupportCase.HtmlItems.Clone(), _distributionProfilesViewModel);
-            _windowSettingsGeneralViewModelViewModel = new WindowSettingsGeneralViewModel(configuration.ApplicationIntegratedBrowserEngineGeneralSetting);
+            _windowSettingsGeneralViewModel = new WindowSettingsGeneralViewModel(configuration.ApplicationIntegratedBrowserEngineGeneralSetting);
             // The delivery connection is stored in the configuration by name and resolved here to
             // the connection page's object.
             _distributionGeneralViewModel = new DistributionGeneralViewModel(configuration.Delivery.Type, _connectionSettingsViewModel.GetConnectionFromName(configuration.Delivery.Connection), configuration.EmailRecipient, configuration.EmailSubjectTemplate, configuration.EmailContentTemplatePath, configuration.SendCopyToSender, _connectionSettingsViewModel, configuration.AlternativeSenderAddress, configuration.SenderAddressTemplate);
@@ -332,7 +332,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _htmlSupportCaseViewModel.PropertyChanged += OnPropertyChanged;
             _distributionProfilesViewModel.PropertyChanged += OnPropertyChanged;
             _distributionGeneralViewModel.PropertyChanged += OnPropertyChanged;
-            _windowSettingsGeneralViewModelViewModel.PropertyChanged += OnPropertyChanged;
+            _windowSettingsGeneralViewModel.PropertyChanged += OnPropertyChanged;
             _connectionSettingsViewModel.PropertyChanged += OnPropertyChanged;
             _azureActiveDirectorySettingsViewModel.PropertyChanged += OnPropertyChanged;
             _saveOptionsViewModel.PropertyChanged += OnPropertyChanged;

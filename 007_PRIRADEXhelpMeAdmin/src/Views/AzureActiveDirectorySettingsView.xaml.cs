@@ -33,12 +33,12 @@ namespace PRIRADEX.helpMe.Admin.Views
         /// The registered name must match the binding path on the root grid, which reads this
         /// property by name through ElementName=root.
         /// </summary>
-        public static readonly DependencyProperty ViewModelnProperty = DependencyProperty.Register("AzureActiveDirectorySettingsViewModel", typeof(AzureActiveDirectorySettingsViewModel), typeof(AzureActiveDirectorySettingsView), new PropertyMetadata());
+        public static readonly DependencyProperty AzureActiveDirectorySettingsViewModelProperty = DependencyProperty.Register("AzureActiveDirectorySettingsViewModel", typeof(AzureActiveDirectorySettingsViewModel), typeof(AzureActiveDirectorySettingsView), new PropertyMetadata());
 
         public AzureActiveDirectorySettingsViewModel AzureActiveDirectorySettingsViewModel
         {
-            get { return (AzureActiveDirectorySettingsViewModel)GetValue(ViewModelnProperty); }
-            set { SetValue(ViewModelnProperty, value); }
+            get { return (AzureActiveDirectorySettingsViewModel)GetValue(AzureActiveDirectorySettingsViewModelProperty); }
+            set { SetValue(AzureActiveDirectorySettingsViewModelProperty, value); }
         }
 
         public AzureActiveDirectorySettingsView()

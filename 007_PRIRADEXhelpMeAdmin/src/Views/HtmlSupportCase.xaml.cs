@@ -210,9 +210,9 @@ namespace PRIRADEX.helpMe.Admin.Views
             
             // Dropdown items can only move between dropdowns, so they take their own path.
             // Everything else that passes the check is a field: a textbox, textarea or dropdown.
-            if (sourceContainer is HtmlDropdownItemViewModel ddiTargetD)
+            if (sourceContainer is HtmlDropdownItemViewModel sourceDropDownItem)
             {
-                ChangeDropDownItemPosition(ddiTargetD, (IParentService)targetContainer);
+                ChangeDropDownItemPosition(sourceDropDownItem, (IParentService)targetContainer);
             }
             else
             {
