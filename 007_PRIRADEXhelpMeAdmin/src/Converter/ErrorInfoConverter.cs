@@ -27,10 +27,10 @@ namespace PRIRADEX.helpMe.Admin.Converter {
 
             if(value.Parameters is not null)
                 foreach (string errorMessageParameter in value.Parameters) {
-                    string errorMessageParamater = Resources.ResourceManager.GetString(errorMessageParameter);
+                    string localizedParameter = Resources.ResourceManager.GetString(errorMessageParameter);
                     // Each pass formats the result of the previous one, so every parameter fills
                     // {0} in turn; a message without {0} is left unchanged by its pass.
-                    message = string.Format(message, errorMessageParamater ?? errorMessageParameter);
+                    message = string.Format(message, localizedParameter ?? errorMessageParameter);
                 }
 
             return message;
