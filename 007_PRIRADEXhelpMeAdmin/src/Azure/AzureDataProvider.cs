@@ -218,14 +218,9 @@ namespace PRIRADEX.helpMe.Admin.Azure
         /// <returns><see langword="string"/> of the encoded content</returns>
         private string Base64UrlEncode(byte[] arg)
         {
-            var baseCharacter = '=';
-            var oldCharacter = '+';
-            var oldCharacter2 = '/';
-            var newCharacter = '-';
-            var newCharacter2 = '_';
             // Base64url drops the trailing "=" padding and maps "+" to "-" and "/" to "_".
             // Example: "ab+/cd==" becomes "ab-_cd".
-            return Convert.ToBase64String(arg).Split(baseCharacter)[0].Replace(oldCharacter, newCharacter).Replace(oldCharacter2, newCharacter2);
+            return Convert.ToBase64String(arg).Split('=')[0].Replace('+', '-').Replace('/', '_');
         }
 
         /// <summary>

@@ -88,7 +88,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             string signedXmlString;
             if (configuration.EncryptionOption == EncryptionOption.Obfuscate)
             {
-                var encryptedBytes = XmlSecurity.EncryptXml(xdoc, (string)null);
+                var encryptedBytes = XmlSecurity.EncryptXml(xdoc, null);
                 signedXmlString = XmlSecurity.GenerateSignedXmlString(xdoc, encryptedBytes);
             }
             else if (configuration.EncryptionOption == EncryptionOption.Encrypt)
@@ -615,7 +615,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
         {
             var proxy = XmlHelper.CheckAndCreateNode(xmlDoc, serviceNowNode, "proxy");
             // The mode is written in lower case, for example "custom".
-            XmlHelper.CheckAndSetAttribute(xmlDoc, (XmlElement)proxy, "mode", proxySettings.Mode.ToString().ToLower());
+            XmlHelper.CheckAndSetAttribute(xmlDoc, proxy, "mode", proxySettings.Mode.ToString().ToLower());
 
             // The address and credentials are written only in Provided mode. Every other mode stores
             // just the mode attribute.
