@@ -599,21 +599,21 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
         private void WriteTopDeskConnectionSettingToXml(XmlDocument xmlDoc, XmlNode connectionsNode, TopDeskConnectionSetting topDeskConnectionSetting)
         {
-            var jira = XmlHelper.CheckAndCreateNode(xmlDoc, connectionsNode, "connection", "name", topDeskConnectionSetting.Name);
+            var topDesk = XmlHelper.CheckAndCreateNode(xmlDoc, connectionsNode, "connection", "name", topDeskConnectionSetting.Name);
 
-            XmlHelper.CheckAndSetAttribute(xmlDoc, jira, "type", topDeskConnectionSetting.Type.ToString());
+            XmlHelper.CheckAndSetAttribute(xmlDoc, topDesk, "type", topDeskConnectionSetting.Type.ToString());
 
-            XmlHelper.CheckAndCreateNode(xmlDoc, jira, "baseUrl").InnerText = topDeskConnectionSetting.BaseUrl;
-            XmlHelper.CheckAndCreateNode(xmlDoc, jira, "authenticationMethod").InnerText = topDeskConnectionSetting.AuthenticationMethod.ToString();
+            XmlHelper.CheckAndCreateNode(xmlDoc, topDesk, "baseUrl").InnerText = topDeskConnectionSetting.BaseUrl;
+            XmlHelper.CheckAndCreateNode(xmlDoc, topDesk, "authenticationMethod").InnerText = topDeskConnectionSetting.AuthenticationMethod.ToString();
 
-            WriteLoginToXml(xmlDoc, topDeskConnectionSetting.LoginSettings, jira);
-            WriteTopDeskIncidentCreationToXml(xmlDoc, topDeskConnectionSetting.IncidentCreationSettings, jira);
-            WriteProxyToXml(xmlDoc, topDeskConnectionSetting.ProxySettings, jira);
+            WriteLoginToXml(xmlDoc, topDeskConnectionSetting.LoginSettings, topDesk);
+            WriteTopDeskIncidentCreationToXml(xmlDoc, topDeskConnectionSetting.IncidentCreationSettings, topDesk);
+            WriteProxyToXml(xmlDoc, topDeskConnectionSetting.ProxySettings, topDesk);
         }
 
-        private void WriteProxyToXml(XmlDocument xmlDoc, ProxySetting proxySettings, XmlElement serviceNowNode)
+        private void WriteProxyToXml(XmlDocument xmlDoc, ProxySetting proxySettings, XmlElement connectionNode)
         {
-            var proxy = XmlHelper.CheckAndCreateNode(xmlDoc, serviceNowNode, "proxy");
+            var proxy = XmlHelper.CheckAndCreateNode(xmlDoc, connectionNode, "proxy");
             // The mode is written in lower case, for example "custom".
             XmlHelper.CheckAndSetAttribute(xmlDoc, proxy, "mode", proxySettings.Mode.ToString().ToLower());
 
@@ -639,9 +639,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             XmlHelper.CheckAndCreateNode(xmlDoc, credentials, "password").InnerText = proxySettings.Password ?? string.Empty;
         }
 
-        private void WriteIncidentCreationToXml(XmlDocument xmlDoc, IncidentCreationSetting incidentCreationSettings, XmlElement serviceNowNode)
+        private void WriteIncidentCreationToXml(XmlDocument xmlDoc, IncidentCreationSetting incidentCreationSettings, XmlElement connectionNode)
         {
-            var incidentCreationRequest = XmlHelper.CheckAndCreateNode(xmlDoc, serviceNowNode, "incidentCreationRequest");
+            var incidentCreationRequest = XmlHelper.CheckAndCreateNode(xmlDoc, connectionNode, "incidentCreationRequest");
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "url").InnerText = incidentCreationSettings.Url;
             XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "body").InnerText = incidentCreationSettings.Body;
         }
@@ -676,29 +676,29 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
         private void WriteCherwellCustomerMappingToXml(XmlDocument xmlDoc, CherwellCustomerMapping customerMapping, XmlNode node)
         {
-            var incidentCreationRequest = XmlHelper.CheckAndCreateNode(xmlDoc, node, "customerMapping");
+            var customerMappingNode = XmlHelper.CheckAndCreateNode(xmlDoc, node, "customerMapping");
             // Blank customer mapping fields are written with defaults, so the element always holds
             // all three values.
-            XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "templateName").InnerText =
+            XmlHelper.CheckAndCreateNode(xmlDoc, customerMappingNode, "templateName").InnerText =
                 string.IsNullOrWhiteSpace(customerMapping.TemplateName) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_TEMPLATE_NAME : customerMapping.TemplateName;
 
-            XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "fieldName").InnerText =
+            XmlHelper.CheckAndCreateNode(xmlDoc, customerMappingNode, "fieldName").InnerText =
                 string.IsNullOrWhiteSpace(customerMapping.FieldName) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_NAME : customerMapping.FieldName;
 
-            XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "fieldValue").InnerText =
+            XmlHelper.CheckAndCreateNode(xmlDoc, customerMappingNode, "fieldValue").InnerText =
                 string.IsNullOrWhiteSpace(customerMapping.FieldValue) ? DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_VALUE : customerMapping.FieldValue;
         }
 
 
-        private void WriteAttachmentUploadToXml(XmlDocument xmlDoc, string url, string tableName, XmlElement serviceNowNode)
+        private void WriteAttachmentUploadToXml(XmlDocument xmlDoc, string url, string tableName, XmlElement connectionNode)
         {
-            var incidentCreationRequest = XmlHelper.CheckAndCreateNode(xmlDoc, serviceNowNode, "attachmentUploadRequest");
-            XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "url").InnerText = url;
+            var attachmentUploadRequest = XmlHelper.CheckAndCreateNode(xmlDoc, connectionNode, "attachmentUploadRequest");
+            XmlHelper.CheckAndCreateNode(xmlDoc, attachmentUploadRequest, "url").InnerText = url;
 
             // tableName is written only when one is given.
             if (!string.IsNullOrWhiteSpace(tableName))
             {
-                XmlHelper.CheckAndCreateNode(xmlDoc, incidentCreationRequest, "tableName").InnerText = tableName;
+                XmlHelper.CheckAndCreateNode(xmlDoc, attachmentUploadRequest, "tableName").InnerText = tableName;
             }
         }
 
