@@ -891,8 +891,8 @@ namespace PRIRADEX.helpMe.Admin
         }
         private void btnSaveOptions_Click(object sender, RoutedEventArgs e)
         {
-            var wndLanguage = new wndSaveOptions(ViewModel.SaveOptionsViewModel.Clone()) { Owner = GetWindow(this) };
-            var result = wndLanguage.ShowDialog();
+            var wndSaveOptions = new wndSaveOptions(ViewModel.SaveOptionsViewModel.Clone()) { Owner = GetWindow(this) };
+            var result = wndSaveOptions.ShowDialog();
 
             if (!result.HasValue || !result.Value)
             {
@@ -901,7 +901,7 @@ namespace PRIRADEX.helpMe.Admin
 
             // The dialog edits a clone, so cancelling leaves the current save options unchanged;
             // only an explicit true result replaces them.
-            ViewModel.SaveOptionsViewModel = wndLanguage.ViewModel;
+            ViewModel.SaveOptionsViewModel = wndSaveOptions.ViewModel;
 
             // Certificates are copied into a new collection, saved to the provider, and only then
             // replace the in-memory set used to verify and load files.
