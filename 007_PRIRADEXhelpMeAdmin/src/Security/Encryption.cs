@@ -46,10 +46,10 @@ namespace PRIRADEX.helpMe.Admin.Security
 
         internal static string CreateSha512Hash(string data)
         {
-            using (SHA512CryptoServiceProvider cryptoTransformSHA1 = new SHA512CryptoServiceProvider())
+            using (SHA512CryptoServiceProvider cryptoTransformSHA512 = new SHA512CryptoServiceProvider())
             {
                 byte[] originalBytes = Encoding.Unicode.GetBytes(data);
-                return Convert.ToBase64String(cryptoTransformSHA1.ComputeHash(originalBytes));
+                return Convert.ToBase64String(cryptoTransformSHA512.ComputeHash(originalBytes));
             }
         }
 
