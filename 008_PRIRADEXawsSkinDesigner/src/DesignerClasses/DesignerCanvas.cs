@@ -490,13 +490,13 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
             designerItem.SetBinding(DesignerItem.HeightProperty, heightBinding);
             designerItem.SetBinding(DesignerItem.IsSelectedProperty, isSelectedBinding);
 
-            if (skinElementViewModel is SkinElementLabelViewModel viewModel)
+            if (skinElementViewModel is SkinElementLabelViewModel labelViewModel)
             {
                 // The Path set in the initializer replaces the constructor path, so this binds to
                 // Style, not LabelStyle. The same applies to the other bindings below.
                 var styleBinding = new Binding("LabelStyle")
                 {
-                    Source = viewModel,
+                    Source = labelViewModel,
                     Path = new PropertyPath("Style")
                 };
                 designerItem.SetBinding(DesignerItem.LabelStyleProperty, styleBinding);
@@ -512,16 +512,16 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 
                 var labelBinding = new Binding("Text")
                 {
-                    Source = viewModel,
+                    Source = labelViewModel,
                     Path = new PropertyPath("LocalizedString")
                 };
                 designerItem.SetBinding(DesignerItem.TextProperty, labelBinding);
             }
-            else if (skinElementViewModel is SkinElementTextboxViewModel viewModel1)
+            else if (skinElementViewModel is SkinElementTextboxViewModel textboxViewModel)
             {
                 var styleBinding = new Binding("TextBoxStyle")
                 {
-                    Source = viewModel1,
+                    Source = textboxViewModel,
                     Path = new PropertyPath("Style")
                 };
                 designerItem.SetBinding(DesignerItem.TextBoxStyleProperty, styleBinding);
@@ -535,16 +535,16 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 
                 var labelBinding = new Binding("Text")
                 {
-                    Source = viewModel1,
+                    Source = textboxViewModel,
                     Path = new PropertyPath("LocalizedString")
                 };
                 designerItem.SetBinding(DesignerItem.TextProperty, labelBinding);
             }
-            else if (skinElementViewModel is SkinElementImageViewModel viewModel2)
+            else if (skinElementViewModel is SkinElementImageViewModel imageViewModel)
             {
                 var imageBinding = new Binding("Path")
                 {
-                    Source = viewModel2,
+                    Source = imageViewModel,
                     Path = new PropertyPath("Image.ImagePath")
                 };
                 designerItem.SetBinding(DesignerItem.PathProperty, imageBinding);

@@ -2534,7 +2534,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
 
                         // The image style is always the one with id "defaultImageStyle", or null
                         // if there is none, whatever style the XML names.
-                        return new Content.SkinElementImage(name, x, y, width, height, imageView, this.ImageStyles.FirstOrDefault(style1 => style1.Id.Equals("defaultImageStyle")), horizontalMove, verticalMove, horizontalResize, verticalResize);
+                        return new Content.SkinElementImage(name, x, y, width, height, imageView, this.ImageStyles.FirstOrDefault(style => style.Id.Equals("defaultImageStyle")), horizontalMove, verticalMove, horizontalResize, verticalResize);
                     }
                 case "label":
                     {

@@ -20,7 +20,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticSt
         /// This is the shared icon list owned by SkinIconsEditorViewModel. It is not copied.
         /// </summary>
         public ObservableCollection<ImageViewModel> Icons;
-        private ImageViewModel _imageViewModelViewModel;
+        private ImageViewModel _imageViewModel;
         private BitmapImage _image;
         private int _pixelHeight;
         private int _pixelWidth;
@@ -39,8 +39,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticSt
 
         public ImageViewModel ImageViewModel
         {
-            get => _imageViewModelViewModel;
-            set => FirePropertyChangedIfChanged(value != _imageViewModelViewModel, () => _imageViewModelViewModel = value);
+            get => _imageViewModel;
+            set => FirePropertyChangedIfChanged(value != _imageViewModel, () => _imageViewModel = value);
         }
 
         public double Zoom

@@ -290,8 +290,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
         /// </summary>
         private bool ExceedsMaxRecommendedSize(SkinElementImageViewModel skinElementImageViewModel)
         {
-            bool exccedsHeight = false;
-            bool exccedsWidth = false;
+            bool exceedsHeight = false;
+            bool exceedsWidth = false;
 
             if (SkinElementImageViewModel != null)
             {
@@ -299,15 +299,15 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
                 {
                     // Integer division rounds the threshold down, so an image 801 pixels high also
                     // warns above 400.
-                    exccedsHeight = height > skinElementImageViewModel.Image.BitmapImage.PixelHeight / 2;
+                    exceedsHeight = height > skinElementImageViewModel.Image.BitmapImage.PixelHeight / 2;
                 }
                 if (int.TryParse(Width, out var width))
                 {
-                    exccedsWidth = width > skinElementImageViewModel.Image.BitmapImage.PixelWidth / 2;
+                    exceedsWidth = width > skinElementImageViewModel.Image.BitmapImage.PixelWidth / 2;
                 }
             }
 
-            return exccedsHeight || exccedsWidth;
+            return exceedsHeight || exceedsWidth;
         }
 
         /// <summary>
