@@ -323,11 +323,11 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 				{
 					// First throws InvalidOperationException when no item has the LanguageId
 					// "default".
-					text = localizedString.Items.First(languageItem => languageItem.LanguageId.Equals("default")).Caption;
+					text = localizedString.Items.First(languageItem => languageItem.LanguageId.Equals(LanguageItem.LANGUAGE_ID_DEFAULT)).Caption;
 				}
 				else
 				{
-					text = "{" + localizedString.Items.First(languageItem => languageItem.LanguageId.Equals("default")).Caption + "}";
+					text = "{" + localizedString.Items.First(languageItem => languageItem.LanguageId.Equals(LanguageItem.LANGUAGE_ID_DEFAULT)).Caption + "}";
 				}
 			}
 

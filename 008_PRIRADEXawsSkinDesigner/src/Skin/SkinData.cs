@@ -138,7 +138,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
 
                 // Only "UI-" prefixed ids are taken from the default skin. An icon without an id
                 // attribute makes the cast yield null, and StartsWith then throws.
-                IEnumerable<XElement> iconElements = defaultXmlDoc.Elements("root").Elements("staticResources").Elements("icons").Elements("icon").Where(xElement => ((String)xElement.Attribute("id")).StartsWith("UI-"));
+                IEnumerable<XElement> iconElements = defaultXmlDoc.Elements("root").Elements("staticResources").Elements("icons").Elements("icon").Where(xElement => ((String)xElement.Attribute("id")).StartsWith(Helper.GlobalHelper.DEFAULT_CLIENT_RESOURCE_PREFIX));
                 foreach (XElement iconElement in iconElements)
                 {
                     String id = (String)iconElement.Attribute("id");
@@ -156,7 +156,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
 
                 // The filter runs on the parent string element's id, because the localization
                 // element carries no id of its own.
-                IEnumerable<XElement> stringElements = defaultXmlDoc.Elements("root").Elements("staticResources").Elements("strings").Elements("string").Elements("localization").Where(xElement => ((String)xElement.Parent?.Attribute("id")).StartsWith("UI-"));
+                IEnumerable<XElement> stringElements = defaultXmlDoc.Elements("root").Elements("staticResources").Elements("strings").Elements("string").Elements("localization").Where(xElement => ((String)xElement.Parent?.Attribute("id")).StartsWith(Helper.GlobalHelper.DEFAULT_CLIENT_RESOURCE_PREFIX));
                 // BeginInit and EndInit bracket the bulk add so the collection treats it as a
                 // single initialisation.
                 this.Strings.BeginInit();
@@ -564,14 +564,14 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
             {
                 // A file shorter than the signature cannot hold one, so it is rejected before any
                 // output file is created.
-                if (inputStream.Length < 128)
+                if (inputStream.Length < Signature.SIGNATURE_LENGTH)
                 {
                     throw new Exceptions.SkinDataException("47D2", "The specified skin file has an unexpected file size");
                 }
 
                 using (System.IO.FileStream outputStream = new System.IO.FileStream(outputPath, System.IO.FileMode.Create))
                 {
-                    long length = inputStream.Length - 128;
+                    long length = inputStream.Length - Signature.SIGNATURE_LENGTH;
                     // The data is copied in one array, whose length is limited to Int32.MaxValue
                     // bytes.
                     if (length > Int32.MaxValue)
@@ -871,7 +871,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
                 // converts them back when loading.
                 XElement languageElement = new XElement("language", new XAttribute("langId", languageItem.LanguageId), languageItem.Caption.Replace(Environment.NewLine, "\\n"));
                 // The default language entry is always placed first within localization.
-                if (languageItem.LanguageId.Equals("default"))
+                if (languageItem.LanguageId.Equals(CustomTypes.LanguageItem.LANGUAGE_ID_DEFAULT))
                 {
                     localizationElement.AddFirst(languageElement);
                 }
@@ -909,7 +909,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
 
             foreach (KeyValuePair<String, String> item in languageElements)
             {
-                if (item.Key.Equals("default"))
+                if (item.Key.Equals(CustomTypes.LanguageItem.LANGUAGE_ID_DEFAULT))
                 {
                     // The langId "default" becomes the item without a culture. Every other langId
                     // must be a culture name CultureInfo accepts, or it throws.

@@ -152,7 +152,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             foreach (var localizedStringItem in dgLanguages.SelectedItems.Cast<LanguageItem>().ToList())
             {
                 // Disable remove for default entries
-                if (localizedStringItem.LanguageId.Equals("default"))
+                if (localizedStringItem.LanguageId.Equals(LanguageItem.LANGUAGE_ID_DEFAULT))
                 {
                     LocalizedMessageBox.ShowInfoBox(Properties.Resources.InfoBoxDefaultStringDelete);
                     return;

@@ -42,7 +42,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
                 }
 
                 // Ids starting with "UI-" or listed in NonEditableStringIds open read-only.
-                bool isEditable = !staticString.Id.StartsWith("UI-") && !LocalizedStringHelper.NonEditableStringIds
+                bool isEditable = !staticString.Id.StartsWith(GlobalHelper.DEFAULT_CLIENT_RESOURCE_PREFIX) && !LocalizedStringHelper.NonEditableStringIds
                     .Any(i => i.Equals(staticString.Id));
                 AddStringEditorDataViewModel(new StringEditorDataViewModel(staticString, isEditable, staticStrings ));
             }
