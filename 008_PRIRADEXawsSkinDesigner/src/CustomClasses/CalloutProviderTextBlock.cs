@@ -62,19 +62,19 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
 
             // Each link tag found is removed from the text and its position replaced by a
             // hyperlink.
-            var lineTagCollection = Regex.Matches(CalloutProviderViewModel.CalloutText, _linkTagRegex, RegexOptions.Compiled);
+            var linkTagCollection = Regex.Matches(CalloutProviderViewModel.CalloutText, _linkTagRegex, RegexOptions.Compiled);
 
-            foreach (Match lineTag in lineTagCollection)
+            foreach (Match linkTag in linkTagCollection)
             {
-                Match href = Regex.Match(lineTag.Value, _hrefRegex, RegexOptions.IgnoreCase | RegexOptions.Compiled);
-                Match text = Regex.Match(lineTag.Value, _textRegex, RegexOptions.IgnoreCase | RegexOptions.Compiled);
+                Match href = Regex.Match(linkTag.Value, _hrefRegex, RegexOptions.IgnoreCase | RegexOptions.Compiled);
+                Match text = Regex.Match(linkTag.Value, _textRegex, RegexOptions.IgnoreCase | RegexOptions.Compiled);
 
                 // Takes the last capture group, i.e. the quoted value, which is empty if no quotes
                 // follow.
                 Group urlGroup = href.Groups[href.Groups.Count - 1];
                 Group textGroup = text.Groups[text.Groups.Count - 1];
 
-                splitThem.Add(lineTag.Value);
+                splitThem.Add(linkTag.Value);
 
                 // new Uri throws on a relative or malformed href.
                 var hyperlink = new Hyperlink { NavigateUri = new Uri(urlGroup.ToString()) };

@@ -19,17 +19,17 @@ namespace PRIRADEX.aws.SkinDesigner.UndoRedo.Commands
         
         public void Execute()
         {
-            foreach (var bitmapChangeItem in _labelStyleItems)
+            foreach (var labelStyleItem in _labelStyleItems)
             {
-                bitmapChangeItem.SkinElementLabelViewModel.Style = bitmapChangeItem.NewLabelStyle;
+                labelStyleItem.SkinElementLabelViewModel.Style = labelStyleItem.NewLabelStyle;
             }
         }
 
         public void UnExecute()
         {
-            foreach (var bitmapChangeItem in _labelStyleItems)
+            foreach (var labelStyleItem in _labelStyleItems)
             {
-                bitmapChangeItem.SkinElementLabelViewModel.Style = bitmapChangeItem.OldLabelStyle;
+                labelStyleItem.SkinElementLabelViewModel.Style = labelStyleItem.OldLabelStyle;
             }
         }
     }
