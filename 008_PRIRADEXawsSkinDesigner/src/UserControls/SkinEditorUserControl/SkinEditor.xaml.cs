@@ -161,7 +161,7 @@ public partial class SkinEditor
 
     private void AddStretchCommand()
     {
-        List<StretchItem> movedItems = new();
+        List<StretchItem> stretchedItems = new();
 
         foreach (var stretchItem in _itemsToStretch)
         {
@@ -177,14 +177,14 @@ public partial class SkinEditor
                 stretchItem.NewVerticalMove != stretchItem.OldVerticalMove ||
                 stretchItem.NewVerticalResize != stretchItem.OldVerticalResize)
             {
-                movedItems.Add(stretchItem);
+                stretchedItems.Add(stretchItem);
             }
         }
 
-        if (!movedItems.Any())
+        if (!stretchedItems.Any())
             return;
 
-        ViewModel.UndoRedoObject.AddStretchChangeCommand(movedItems);
+        ViewModel.UndoRedoObject.AddStretchChangeCommand(stretchedItems);
         ViewModel.SetUnsavedChanges();
         AddUndoRedoObjects();
     }
