@@ -78,18 +78,17 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.TransferSett
             // The open layout is shown but can never be a target, since copying onto itself would
             // change nothing.
             bool isCurrentSkinTemplate = Equals(skinTemplate, _skinEditorViewModel.SkinTemplate);
-            var model = new TransferContentTypeViewModel(skinTemplate)
+            return new TransferContentTypeViewModel(skinTemplate)
             {
                 Enabled = !_skinEditorPageViewModel.SkinTemplateViewModels[skinTemplate].Disabled && !isCurrentSkinTemplate,
                 IsCurrentSkinTemplate = isCurrentSkinTemplate
             };
-            return model;
         }
 
         private ObservableCollection<TransferRemarkViewModel> GenerateTransferSettingsViewModels(
             List<SkinTemplate> skinTemplates)
         {
-            var generalRemarkViewModels = new List<TransferRemarkViewModel>();
+            var remarkViewModels = new List<TransferRemarkViewModel>();
 
             foreach (var skinTemplate in skinTemplates)
             {
@@ -118,10 +117,10 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.TransferSett
                         break;
                 }
 
-                generalRemarkViewModels.Add(new TransferRemarkViewModel(skinTemplate.DesignType, transferContentTypeViewModels));
+                remarkViewModels.Add(new TransferRemarkViewModel(skinTemplate.DesignType, transferContentTypeViewModels));
             }
 
-            return new ObservableCollection<TransferRemarkViewModel>(generalRemarkViewModels);
+            return new ObservableCollection<TransferRemarkViewModel>(remarkViewModels);
         }
 
         /// <summary>
