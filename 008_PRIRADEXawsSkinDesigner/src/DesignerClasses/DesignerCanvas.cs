@@ -738,11 +738,10 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
         /// </summary>
         private SolidColorBrush GetHelpLineColorBrush()
         {
-            SolidColorBrush solidColorBrush = new SolidColorBrush(Colors.OrangeRed)
+            return new SolidColorBrush(Colors.OrangeRed)
             {
                 Opacity = .8
             };
-            return solidColorBrush;
         }
         #endregion
 

@@ -340,15 +340,12 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 		/// </summary>
 		private static Image GenerateImage(ImageViewModel imageViewModel)
 		{
-			var bitmapImage = imageViewModel.BitmapImage;
-			var image = new Image
+			return new Image
 			{
-					Source                        = bitmapImage,
+					Source                        = imageViewModel.BitmapImage,
 					IsHitTestVisible              = false,
 					Stretch                       = Stretch.Fill
 			};
-
-			return image;
 		}
 
 		/// <summary>
