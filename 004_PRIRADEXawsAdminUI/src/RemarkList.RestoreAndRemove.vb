@@ -203,7 +203,7 @@ Partial Friend Class RemarkList
     End Sub
 
     ' A second ArchiveRemarks of another design (names that exist nowhere); the one built is in
-    ' RemarkList.2.vb. Kept here out of the build.
+    ' RemarkList.Commands.vb. Kept here out of the build.
 #If False Then
     ''' <summary>
     ''' Moves the selected remarks into the group's ArchivedRemarks in one transaction once the user
