@@ -13,7 +13,7 @@ Partial Friend Class frmMobileRemark
 #Region "Fields"
     'Interaction between UI and Remark
 
-    ' _cp, _currentTimeSpecification, _clipboard and _currentTags are declared in frmMobileRemark.3.vb.
+    ' _cp, _currentTimeSpecification, _clipboard and _currentTags are declared in frmMobileRemark.EventHandlers.vb.
     Private _currentResolveMessageMessage As New MultilingualString
     Private _currentReason As New MultilingualString
     Private _currentMessage As New MultilingualString
