@@ -47,7 +47,7 @@ Public Class frmFileEndpoint
         cbxOutputFormat.Items.AddRange({OutputFormatType.Default, OutputFormatType.web})
         cbxEncryption.Items.Add(EncryptionOption.None)
         If _targetRemarkGroupType = RemarkGroupType.Default Then cbxEncryption.Items.Add(EncryptionOption.Obfuscate)
-        ' #311: encrypting for desktop clients needs an active certificate of the group.
+        ' Encrypting for desktop clients needs an active certificate of the group.
         If _targetRemarkGroupType = RemarkGroupType.Mobile OrElse _hasRemarkGroupActiveCertificate Then cbxEncryption.Items.Add(EncryptionOption.Encrypt)
 
         If _fileEndpoint IsNot Nothing Then

@@ -53,7 +53,6 @@ Public Class frmWebDavEndpoint
             Case RemarkGroupType.Default
                 lnkHelp.Target = Help.HelpLinkType.PublishWebDavEndpoint
 
-                '#311
                 rdbEncryptionEncrypt.Enabled = _hasRemarkGroupActiveCertificate
                 If Not _hasRemarkGroupActiveCertificate Then
                     pbxEncryptionEncryptInfo.Visible = True
