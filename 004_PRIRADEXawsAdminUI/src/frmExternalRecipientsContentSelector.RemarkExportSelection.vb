@@ -79,9 +79,9 @@ Partial Public Class frmExternalRecipientsContentSelector
                     ' Only Warning and StatusUpdate carry their own ID; for Message and
                     ' ResolveMessage the content ID stays Guid.Empty. Both branches need a row
                     ' selected in dgvSelection, or SelectedRows(0) throws.
-                    selectedContentId = DirectCast(DirectCast(dgvSelection.SelectedRows(0).Cells(clmObject.Index).Value, Warning).ID, Guid)
+                    selectedContentId = DirectCast(dgvSelection.SelectedRows(0).Cells(clmObject.Index).Value, Warning).ID
                 Case RemarkExportContent.StatusUpdate
-                    selectedContentId = DirectCast(DirectCast(dgvSelection.SelectedRows(0).Cells(clmObject.Index).Value, StatusUpdate).ID, Guid)
+                    selectedContentId = DirectCast(dgvSelection.SelectedRows(0).Cells(clmObject.Index).Value, StatusUpdate).ID
             End Select
         End If
 
