@@ -111,7 +111,7 @@ Partial Friend Class RemarkList
     Private ReadOnly Property stRestoreRemarksFromArchive As String = My.Resources.Common_Message_ProcessingData
     Private ReadOnly Property stDeleteRemarksFromArchive As String = My.Resources.Common_Message_ProcessingData
     Private ReadOnly Property stDeleteRemarksTotallyFromArchive As String = My.Resources.Common_Message_ProcessingData
-    Private ReadOnly Property stArchiveRemarksFromArchive As String = My.Resources.Common_Message_ProcessingData
+    Private ReadOnly Property stDeleteRemarksPermanently As String = My.Resources.Common_Message_ProcessingData
 
 #End Region
 

@@ -51,7 +51,7 @@ Partial Friend Class RemarkList
 
         If selectedRemarks Is Nothing OrElse selectedRemarks.Count = 0 Then Exit Sub
 
-        Using Old = ShowWarningDialog(stWarning, stRestoreRemarksFromArchive, stRemarkGroup)
+        Using warningDialog = ShowWarningDialog(stWarning, stRestoreRemarksFromArchive, stRemarkGroup)
 
         End Using
 
@@ -114,9 +114,9 @@ Partial Friend Class RemarkList
 
     ''' <summary>
     ''' Moves the selected remarks (confirmed in RemoveRemarks) to the removed remarks; with
-    ''' archive set (a permanent remove), and in the Removed category, they are deleted for good.
+    ''' isPermanentRemove set, and in the Removed category, they are deleted for good.
     ''' </summary>
-    Private Sub RemoveSelectedRemarks(archive As Boolean)
+    Private Sub RemoveSelectedRemarks(isPermanentRemove As Boolean)
 
         Dim selectedRemarks = GetSelectedItems(Of Remark)().ToDictionary(Function(remark) remark.Id)
 
@@ -124,17 +124,17 @@ Partial Friend Class RemarkList
 
         If _listCategory <> ListCategory.Removed Then
 
-            If archive Then
-                Using Old = ShowWarningDialog(stWarning, stArchiveRemarksFromArchive, stRemarkGroup)
+            If isPermanentRemove Then
+                Using warningDialog = ShowWarningDialog(stWarning, stDeleteRemarksPermanently, stRemarkGroup)
                 End Using
 
             Else
-                Using Old = ShowWarningDialog(stWarning, stDeleteRemarksFromArchive)
+                Using warningDialog = ShowWarningDialog(stWarning, stDeleteRemarksFromArchive)
                 End Using
                     End If
         Else
 
-            Using Old = ShowWarningDialog(stWarning, stDeleteRemarksTotallyFromArchive)
+            Using warningDialog = ShowWarningDialog(stWarning, stDeleteRemarksTotallyFromArchive)
             End Using
 
                 End If
@@ -169,7 +169,7 @@ Partial Friend Class RemarkList
                                                 If _listCategory = ListCategory.Removed Then
                                                     CurrentRemarkList.Remove(remarkId)
                                                 Else
-                                                    If Not archive Then
+                                                    If Not isPermanentRemove Then
                                                         _remarkGroup.RemovedRemarks.Add(CurrentRemarkList.Item(remarkId))
                                                     End If
                                                     CurrentRemarkList.Remove(remarkId)
@@ -181,7 +181,7 @@ Partial Friend Class RemarkList
                                             ' This uses the same condition as the loop, so
                                             ' RemovedRemarks is stored only when remarks were
                                             ' added to it.
-                                            If _listCategory <> ListCategory.Removed AndAlso Not archive Then _remarkGroup.RemovedRemarks.Store()
+                                            If _listCategory <> ListCategory.Removed AndAlso Not isPermanentRemove Then _remarkGroup.RemovedRemarks.Store()
 
                                             DataSource.Current.CommitTransaction()
 
