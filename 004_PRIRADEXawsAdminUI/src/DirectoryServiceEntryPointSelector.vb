@@ -166,7 +166,7 @@ Partial Public Class DirectoryServiceEntryPointSelector
                 Catch ex As DirectoryServices.Protocols.LdapException
                     ' Only error code 49 leads to a credentials prompt. Any other LdapException
                     ' from the first attempt is swallowed and that source is left out of the list.
-                    If ex.ErrorCode = 49 Then
+                    If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS Then
                         Dim queryCredentials As New Func(Of IDirectoryServiceSource, Boolean)(AddressOf QueryDirectoryServiceCredentials)
                         ' The worker is not on the UI thread, so the credentials dialog is shown
                         ' through Invoke. This thread blocks until the dialog closes.
@@ -178,7 +178,7 @@ Partial Public Class DirectoryServiceEntryPointSelector
                             Catch ex2 As DirectoryServices.Protocols.LdapException
                                 ' A second code 49 after new credentials skips the source. Any
                                 ' other code aborts the whole load and ends up as an error node.
-                                If ex2.ErrorCode <> 49 Then
+                                If ex2.ErrorCode <> NativeMethods.LDAP_INVALID_CREDENTIALS Then
                                     Throw
                                 End If
                             End Try

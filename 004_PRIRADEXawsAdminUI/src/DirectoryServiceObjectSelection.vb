@@ -290,7 +290,7 @@ Public Class DirectoryServiceObjectSelection
         Catch ex As LdapException
             If Me.IsHandleCreated Then
                 'check if exception is caused by a invalid authentication attempt
-                If ex.ErrorCode = 49 Then
+                If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS Then
                     Me.Invoke(New Action(AddressOf AskForOtherCredentials))
                     Return
                 Else

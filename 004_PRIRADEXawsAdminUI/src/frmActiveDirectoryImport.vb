@@ -485,11 +485,11 @@ Public Class frmActiveDirectoryImport
                     ' thread, so the credential dialog is marshalled to the UI thread with Invoke.
                     ' After one retry, a second 49 drops this service from the list; any other
                     ' error propagates.
-                    If ex.ErrorCode = 49 AndAlso DirectCast(Me.Invoke(New Func(Of Core.DirectoryServiceSource, Boolean)(AddressOf Me.QueryDirectoryServiceCredentials), ds), Boolean) Then
+                    If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS AndAlso DirectCast(Me.Invoke(New Func(Of Core.DirectoryServiceSource, Boolean)(AddressOf Me.QueryDirectoryServiceCredentials), ds), Boolean) Then
                         Try
                             result.Add(ds.GetEntryPoint)
                         Catch ex2 As System.DirectoryServices.Protocols.LdapException
-                            If ex2.ErrorCode <> 49 Then Throw
+                            If ex2.ErrorCode <> NativeMethods.LDAP_INVALID_CREDENTIALS Then Throw
                             'user entered invalid credentials - give up
                         End Try
                     End If

@@ -200,7 +200,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                             ' LDAP result code 49 is invalidCredentials. It is rethrown so that
                             ' the callback can ask for other credentials. Any other failure for
                             ' this saved entry only drops the entry.
-                            If ex.ErrorCode = 49 Then
+                            If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS Then
                                 Throw
                             End If
                         Catch ex As Exception
@@ -222,7 +222,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                         directoryServiceSettings(entryPoint.Source.ID) = New MobileDeviceCleanupDirectoryServiceSettings(entryPoint, ProxyAddressesFieldName)
                     End If
                 Catch ex As LdapException
-                    If ex.ErrorCode = 49 Then
+                    If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS Then
                         Throw
                     End If
                 End Try
@@ -261,13 +261,13 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
         Catch ex As LdapException
             ' Credential failures are expected and lead to a prompt, so only other LDAP errors are
             ' logged.
-            If ex.ErrorCode <> 49 Then
+            If ex.ErrorCode <> NativeMethods.LDAP_INVALID_CREDENTIALS Then
                 Logger.Instance.Log(ex, "BD1D")
             End If
             ' The form may already be closed when the worker ends. Without a handle, Invoke would
             ' throw.
             If Me.IsHandleCreated Then
-                If ex.ErrorCode = 49 Then
+                If ex.ErrorCode = NativeMethods.LDAP_INVALID_CREDENTIALS Then
                     ' The credential path returns here. AskForOtherCredentials either restarts the
                     ' restore or fills the list with the current settings.
                     Invoke(New Action(AddressOf AskForOtherCredentials))
