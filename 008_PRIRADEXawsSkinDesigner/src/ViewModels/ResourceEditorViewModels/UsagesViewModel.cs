@@ -143,7 +143,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
 
             // This property is given a new collection instance rather than refilled, so the change
             // is announced for bindings to read the new list.
-            FirePropertyChangedIfChanged(true, () => { GeneralSkinUsages = new ObservableCollection<SkinUsageViewModel>(CreateSkinUsageViewModels(generalSkinEditorViewModels)); }, nameof(GeneralSkinUsages));
+            GeneralSkinUsages = new ObservableCollection<SkinUsageViewModel>(CreateSkinUsageViewModels(generalSkinEditorViewModels));
+            FirePropertyChanged(nameof(GeneralSkinUsages));
 
             // The split uses the general list, so each active skin lands in exactly one of the two
             // groups.
@@ -151,9 +152,10 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
                 activeSkinEditorViewModels.Where(skinEditorViewModel =>
                                                     !generalSkinEditorViewModels.Contains(skinEditorViewModel));
 
-            FirePropertyChangedIfChanged(true, () => { ApplicationSpecificSkinUsages =
+            ApplicationSpecificSkinUsages =
                 new ObservableCollection<SkinUsageViewModel>(
-                    CreateSkinUsageViewModels(applicationSpecificSkinEditorViewModels)); }, nameof(ApplicationSpecificSkinUsages));
+                    CreateSkinUsageViewModels(applicationSpecificSkinEditorViewModels));
+            FirePropertyChanged(nameof(ApplicationSpecificSkinUsages));
 
             // This is true when any active skin exists, whichever group it falls in.
             AnySkinUsages = activeSkinEditorViewModels.Any();
