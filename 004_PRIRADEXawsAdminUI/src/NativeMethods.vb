@@ -35,6 +35,23 @@ Friend Class NativeMethods
     Private Shared Function GetWindowTextLength(hWnd As IntPtr) As Integer
     End Function
 
+    <DllImport("user32.dll", SetLastError:=True)>
+    Private Shared Function DestroyIcon(hIcon As IntPtr) As <MarshalAs(UnmanagedType.Bool)> Boolean
+    End Function
+
+    ''' <summary>
+    ''' Returns an icon of its own made from bitmap. Icon.FromHandle does not own the handle
+    ''' that GetHicon makes, so the handle is destroyed once the icon is copied (on Windows,
+    ''' whose user32 made it).
+    ''' </summary>
+    Public Shared Function IconFromBitmap(bitmap As Bitmap) As Icon
+        Dim handle As IntPtr = bitmap.GetHicon()
+        Using handleIcon As Icon = Icon.FromHandle(handle)
+            IconFromBitmap = DirectCast(handleIcon.Clone(), Icon)
+        End Using
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(handle)
+    End Function
+
     ' this class finds the main window of a process given the process ID.
     Public Class MainWindowFinder
         Private bestHandle As IntPtr
