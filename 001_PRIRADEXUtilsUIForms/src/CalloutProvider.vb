@@ -76,6 +76,12 @@ Public Partial Class CalloutProvider
         UpdateLinkColor()
     End Sub
 
+    Private Sub OnCalloutDisposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        ' Disposing a timer also stops it, so no tick runs on the disposed control.
+        _animationTimer.Dispose()
+        _timerAutoClose?.Dispose()
+    End Sub
+
     Public ReadOnly Property OverlapParentContent As Boolean
         Get
             Return _overlapParentContent
@@ -184,6 +190,10 @@ Public Partial Class CalloutProvider
                 _timerAutoClose.Stop()
                 _timerAutoClose.Start()
             End If
+        ElseIf _timerAutoClose IsNot Nothing Then
+            _timerAutoClose.Stop()
+            RemoveHandler _timerAutoClose.Tick, AddressOf AutoCloseWindow
+            _timerAutoClose = Nothing
         End If
 
         _doForwardAnimation = True
@@ -223,7 +233,7 @@ Public Partial Class CalloutProvider
             _animationTimer.Stop()
 
             ' The auto-close countdown only starts once the slide-in has finished. It is Nothing
-            ' when no auto-close was requested since the last Hide.
+            ' when the last Show requested no auto-close.
             _timerAutoClose?.Start()
 
             Return
