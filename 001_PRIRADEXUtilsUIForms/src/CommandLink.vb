@@ -76,13 +76,17 @@ Public Class CommandLink
             Return _note
         End Get
         Set(value As String)
+            ' Without the native note, the caption is the shown text minus the previous note.
+            Dim caption As String = Text
+            Dim oldSuffix As String = Environment.NewLine & Environment.NewLine & _note
+            If Not _themeMode AndAlso caption IsNot Nothing AndAlso caption.EndsWith(oldSuffix, StringComparison.Ordinal) Then caption = caption.Substring(0, caption.Length - oldSuffix.Length)
             _note = value
             If _themeMode Then
                 ' Reading Handle creates the window if it does not exist yet. The native control
                 ' shows the note below the caption.
                 NativeMethods.SendMessageWString(New HandleRef(Me, Handle), BCM_SETNOTE, Note)
             Else
-                Text = Text
+                Text = caption
             End If
         End Set
     End Property
