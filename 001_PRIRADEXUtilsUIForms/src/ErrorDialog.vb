@@ -214,6 +214,8 @@ Public Class ErrorDialog
                 dialog.ShowDialog(owner)
             End If
         End If
+        ' A form shown with ShowDialog is not disposed when it closes.
+        dialog.Dispose()
     End Sub
 
     ''' <summary>
