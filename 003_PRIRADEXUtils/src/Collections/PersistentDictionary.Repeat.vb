@@ -12,9 +12,9 @@ Namespace Collections
 #Region " Collection and status managers "
 
     'private variable for managing the object's status
-    Private _statusDict As New Dictionary(Of X, CollectionItemStatus)
+    Private _statusDict As New Dictionary(Of X, CollectionItemStatus)(Comparer)
     ' Reference list
-    Private _removedItems As New Dictionary(Of X, Y)
+    Private _removedItems As New Dictionary(Of X, Y)(Comparer)
     ''' <summary>
     ''' A new collection starts as New until MarkAsStored sets it to Loaded.
     ''' </summary>
@@ -256,7 +256,7 @@ Namespace Collections
 
       ' An item still marked Added was never stored, so it is forgotten entirely; a loaded item is
       ' kept as Dropped so that it can be deleted on the next save.
-      If _statusDict.Item(key) = CollectionItemStatus.Added Then
+      If Not _statusDict.ContainsKey(key) OrElse _statusDict.Item(key) = CollectionItemStatus.Added Then
         _statusDict.Remove(key)
       Else
         _statusDict.Item(key) = CollectionItemStatus.Dropped
@@ -334,7 +334,7 @@ Namespace Collections
       _removedItems.Clear()
 
       ' We change all the statuses to Stored
-      Dim newStatusList As New Dictionary(Of X, CollectionItemStatus)
+      Dim newStatusList As New Dictionary(Of X, CollectionItemStatus)(Comparer)
       Dim stat As CollectionItemStatus
 
       ' The statuses are copied into a new dictionary because setting values on _statusDict while

@@ -477,7 +477,7 @@ Namespace Collections.ThreadSafe
                 RemoveHandler tItem.Modified, AddressOf HandlesModified
                 ' An added item never reached storage, so it is simply forgotten. A loaded one is
                 ' kept in _removedItems for deletion.
-                If _statusDict(key) = CollectionItemStatus.Added Then
+                If Not _statusDict.ContainsKey(key) OrElse _statusDict(key) = CollectionItemStatus.Added Then
                     _statusDict.Remove(key)
                 Else
                     _statusDict(key) = CollectionItemStatus.RemovedLoaded
