@@ -538,6 +538,12 @@ Namespace Collections.ThreadSafe
         ''' it.
         ''' </summary>
         Private Sub HandlesModified(ByVal sender As Object)
+            ' A thread holding only the read lock cannot take the write lock. Writers are
+            ' already excluded, so the status is set under the read lock.
+            If _readWriteLock.IsReadLockHeld AndAlso Not _readWriteLock.IsWriteLockHeld Then
+                MarkAsModified()
+                Return
+            End If
             _readWriteLock.EnterWriteLock()
             Try
                 MarkAsModified()
@@ -557,7 +563,7 @@ Namespace Collections.ThreadSafe
 
                 ' A new dictionary is built because writing to _statusDict while enumerating its
                 ' keys throws. Added entries become Loaded.
-                Dim tStatusList As New Dictionary(Of X, CollectionItemStatus)
+                Dim tStatusList As New Dictionary(Of X, CollectionItemStatus)(_statusDict.Comparer)
                 Dim tStatus As CollectionItemStatus
                 For Each key As X In _statusDict.Keys
                     tStatus = _statusDict(key)
@@ -585,7 +591,7 @@ Namespace Collections.ThreadSafe
         Dim _persAct As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
         ''' <summary>
         ''' Raises Modified on every call, not just the first. Every call here is made under the
-        ''' write lock, so handlers run inside it.
+        ''' lock, so handlers run inside it.
         ''' </summary>
         Protected Sub MarkAsModified()
             _persAct = Persistency.PersistenceStatus.Modified
@@ -608,8 +614,8 @@ Namespace Collections.ThreadSafe
 
         Public Sub New(ByVal name As String, ByVal comparer As IEqualityComparer(Of X))
             MyBase.New(name, comparer)
-            _statusDict = New Dictionary(Of X, CollectionItemStatus)
-            _removedItems = New Dictionary(Of X, Y)
+            _statusDict = New Dictionary(Of X, CollectionItemStatus)(comparer)
+            _removedItems = New Dictionary(Of X, Y)(comparer)
         End Sub
 
         Public Sub New(ByVal name As String)
