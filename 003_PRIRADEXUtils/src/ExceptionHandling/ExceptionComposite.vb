@@ -73,12 +73,12 @@ Public Class ExceptionComposite
         ' Replace the ≡id with #index for the infoObjects array.
         If infoObjectDictionary.Count Then
 
-            ' The temporary markers ≡hash become #0, #1, ... in dictionary order, matching the
+            ' The temporary markers ≡hash≡ become #0, #1, ... in dictionary order, matching the
             ' positions in InfoObjects. Example: the outer info [a] and the inner info [b] both
             ' wrote "#0", and they end as "#0" and "#1".
             Dim i As Integer = 0
             For Each pair As KeyValuePair(Of Integer, Object) In infoObjectDictionary
-                messageBuilder.Replace("≡" & pair.Key.ToString(), "#" & i.ToString())
+                messageBuilder.Replace("≡" & pair.Key.ToString() & "≡", "#" & i.ToString())
                 i += 1
             Next
 
@@ -113,19 +113,24 @@ Public Class ExceptionComposite
     Private Function GetProcessedMessage(ByVal ex As Exception, ByRef infoObjects As Dictionary(Of Integer, Object)) As String
         Dim msg As String = ex.Message
         If TypeOf ex Is PRIRADEXException Then ' processMessage using the PRIRADEXException
-            ' Replace #0 with ≡0 to avoid name clashes with the stacktrace numerations
+            ' Replace #0 with ≡hash≡ to avoid name clashes with the stacktrace numerations
             If Not DirectCast(ex, PRIRADEXException).InfoObjects Is Nothing Then
                 Dim exInfoObjects As Object() = DirectCast(ex, PRIRADEXException).InfoObjects
+                Dim hashes(exInfoObjects.Length - 1) As Integer
                 For index As Integer = 0 To exInfoObjects.Length - 1
                     Dim o As Object = exInfoObjects(index)
                     ' Objects are keyed by hash code, so one object listed by several exceptions
                     ' gets a single entry.
-                    Dim hash As Integer = o.GetHashCode()
+                    Dim hash As Integer = If(o Is Nothing, 0, o.GetHashCode())
+                    hashes(index) = hash
 
-                    msg = msg.Replace("#" & index.ToString(), "≡" & hash.ToString())
                     If Not infoObjects.ContainsKey(hash) Then
                         infoObjects.Add(hash, o)
                     End If
+                Next
+                ' Highest index first, so that #1 does not rewrite the start of #10.
+                For index As Integer = exInfoObjects.Length - 1 To 0 Step -1
+                    msg = msg.Replace("#" & index.ToString(), "≡" & hashes(index).ToString() & "≡")
                 Next
             End If
 
