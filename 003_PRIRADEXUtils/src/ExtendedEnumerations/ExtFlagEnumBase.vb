@@ -121,10 +121,12 @@ Public MustInherit Class ExtFlagEnumBase(Of EnumType As {System.IComparable, Sys
     <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Advanced)> _
     Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
 
-        ' Only ExtEnumBase instances of the same enum are accepted. Anything else, including
-        ' Nothing, throws.
+        ' Only ExtFlagEnumBase or ExtEnumBase instances of the same enum are accepted. Anything
+        ' else, including Nothing, throws.
         If TypeOf obj Is ExtEnumBase(Of EnumType) Then
             Return Me.CompareTo(CType(obj, ExtEnumBase(Of EnumType)))
+        ElseIf TypeOf obj Is ExtFlagEnumBase(Of EnumType) Then
+            Return _id.CompareTo(CType(obj, ExtFlagEnumBase(Of EnumType)).ID)
         Else
             Throw New ArgumentException("Value is not a TypeBase object!", "obj")
         End If
