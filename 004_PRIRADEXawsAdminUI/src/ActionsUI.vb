@@ -30,6 +30,9 @@ Public Class ActionLink
 			Return pbxImage.Image
 		End Get
 		Set(ByVal value As Image)
+			If value IsNot pbxImage.Image Then
+				DisposeGrayscaleCopy()
+			End If
 			_image = value
 			pbxImage.Image = value
 		End Set
@@ -53,6 +56,9 @@ Public Class ActionLink
 		Set(ByVal value As OptionBase)
 			' The option's values are not copied here; they first arrive with its next
 			' OptionChanged.
+			If _optionBehind IsNot Nothing Then
+				RemoveHandler _optionBehind.OptionChanged, AddressOf OptionChanged
+			End If
 			_optionBehind = value
 			If value IsNot Nothing Then
 				AddHandler value.OptionChanged, AddressOf OptionChanged
@@ -98,6 +104,7 @@ Public Class ActionLink
 	Private Sub OptionEnableChanged()
 		pbxImage.Enabled = Enabled
 		lnkCaption.Enabled = Enabled
+		DisposeGrayscaleCopy()
 		If Not Enabled Then
 			' The cast requires _image to be a Bitmap or Nothing.
 			pbxImage.Image = Drawing.Bitmap.ConvertToGrayscale(CType(_image, System.Drawing.Bitmap))
@@ -105,6 +112,14 @@ Public Class ActionLink
 			pbxImage.Image = _image
 		End If
 
+	End Sub
+
+	Private Sub DisposeGrayscaleCopy()
+		Dim shown As Image = pbxImage.Image
+		If shown IsNot Nothing AndAlso shown IsNot _image Then
+			pbxImage.Image = Nothing
+			shown.Dispose()
+		End If
 	End Sub
 
 	Private Sub LinkLabel2_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkCaption.LinkClicked
@@ -128,7 +143,9 @@ Public Class ActionSplitter
 
 	<DebuggerStepThrough()>
 	Private Sub ActionSplitter_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
-		e.Graphics.FillRectangle(New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, Width, Height), SystemColors.Control, SystemColors.ActiveBorder, Drawing2D.LinearGradientMode.Horizontal), New Rectangle(0, 0, Width, Height))
+		Using brush As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, Width, Height), SystemColors.Control, SystemColors.ActiveBorder, Drawing2D.LinearGradientMode.Horizontal)
+			e.Graphics.FillRectangle(brush, New Rectangle(0, 0, Width, Height))
+		End Using
 	End Sub
 
 	Public Sub New()
