@@ -136,11 +136,13 @@ Public Class ApplicationSelection
         ' entry in the dictionary.
         Dim item = _applicationPoolEntities(dgvApplication.GetRowIdentifier(e.Row))
         If TypeOf item Is Application Then
-            Dim frm As New frmApplicationDetails() With {.Application = CType(item, Application)}
-            frm.ShowDialog()
+            Using frm As New frmApplicationDetails() With {.Application = CType(item, Application)}
+                frm.ShowDialog()
+            End Using
         ElseIf TypeOf item Is ApplicationGroup Then
-            Dim frm As New frmApplicationGroupDetails() With {.ApplicationGroup = CType(item, ApplicationGroup)}
-            frm.ShowDialog()
+            Using frm As New frmApplicationGroupDetails() With {.ApplicationGroup = CType(item, ApplicationGroup)}
+                frm.ShowDialog()
+            End Using
         End If
     End Sub
 
@@ -231,6 +233,7 @@ Public Class ApplicationSelection
             ' listed.
             RaiseApplicationsChangedEvent()
         End If
+        PoolBrowser.Dispose()
     End Sub
 
     ''' <summary>
