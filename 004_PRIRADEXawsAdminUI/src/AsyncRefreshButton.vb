@@ -52,7 +52,7 @@ Public Class AsyncRefreshButton
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
         ' Handle Enter and Space key
         If keyData = Keys.Enter OrElse keyData = Keys.Space Then
-            PerformAction()
+            If Not _isLoading Then PerformAction()
             Return True
         End If
         Return MyBase.ProcessCmdKey(msg, keyData)
