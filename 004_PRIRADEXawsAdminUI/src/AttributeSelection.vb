@@ -97,6 +97,7 @@ Public Class AttributeSelection
     Public Sub FillList(attributes As AttributeCollection, attributeGroups As AttributeGroupCollection)
 
         dgvAttributes.ClearRows()
+        _attributePoolEntities.Clear()
 
         If Not attributes Is Nothing Then
 
