@@ -39,7 +39,7 @@ Public Class Clipboard(Of T)
   End Sub
 
   Public Function ContainsItem(ByVal context As T, ByVal item As Item) As Boolean
-    If Not _Context.Equals(context) Then Return False
+    If Not Object.Equals(_Context, context) Then Return False
     Return Items.Contains(item)
   End Function
   Public Sub RemoveItem(ByVal item As Item)
