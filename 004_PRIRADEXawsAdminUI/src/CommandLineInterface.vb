@@ -2023,7 +2023,7 @@ Public Class CommandLineInterface
                 _dataSource.Close()
             End If
         Catch ex As Exception
-            If _exitCode <> 0 Then
+            If _exitCode = 0 Then
                 _exitCode = 1
             End If
             LogError(ex, "5816")
