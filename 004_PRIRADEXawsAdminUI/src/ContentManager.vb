@@ -71,6 +71,7 @@ Friend Class ContentManager
     End If
     RemoveFromHistory(content)
     RemoveHandler content.PropertyChanged, AddressOf OnPropertyChanged
+    RemoveHandler content.ContentObsolete, AddressOf OnContentObsolete
     _contentList.Remove(content.ID)
 
     ' Removing entries can leave neighbours showing the same content name, for example A,B,A
@@ -192,7 +193,7 @@ Friend Class ContentManager
   Private Sub OnContentObsolete(ByVal content As IContent)
     ' Only the content currently shown raises ContentObsolete. Obsolete notices from other content
     ' are dropped.
-    If content.ID.Equals(_currentContent.ID) Then
+    If Not _currentContent Is Nothing AndAlso content.ID.Equals(_currentContent.ID) Then
       RaiseEvent ContentObsolete(content)
     End If
   End Sub
@@ -201,6 +202,20 @@ Friend Class ContentManager
     For Each subContent In content.SubContent.Values
       RemoveFromHistory(subContent)
     Next
+    ' A current position on this content moves to the nearest other entry, earlier ones first.
+    If Not _currentHistoryNode Is Nothing AndAlso _currentHistoryNode.Value.ID = content.ID Then
+      Dim candidate As LinkedListNode(Of IContent) = _currentHistoryNode.Previous
+      Do While Not candidate Is Nothing AndAlso candidate.Value.ID = content.ID
+        candidate = candidate.Previous
+      Loop
+      If candidate Is Nothing Then
+        candidate = _currentHistoryNode.Next
+        Do While Not candidate Is Nothing AndAlso candidate.Value.ID = content.ID
+          candidate = candidate.Next
+        Loop
+      End If
+      _currentHistoryNode = candidate
+    End If
     ' Matching is by ID, and each Remove call drops one occurrence, so every history entry of this
     ' content goes.
     Dim nodes As IContent() = (From x In _contentHistory Where x.ID = content.ID).ToArray
