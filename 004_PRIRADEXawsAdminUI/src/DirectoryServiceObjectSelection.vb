@@ -459,6 +459,7 @@ Public Class DirectoryServiceObjectSelection
                     'no credentials were successfully provided - current entry point is unaccessible
                     UpdateCurrentEntryPoint(Nothing)
                 End If
+                frmCredentials.Dispose()
             Else
                 'source is not specified - current entry point is unaccessible
                 UpdateCurrentEntryPoint(Nothing)
@@ -493,7 +494,7 @@ Public Class DirectoryServiceObjectSelection
             Dim user As User = CType(entity, User)
             clmDirectoryServiceObjectUserName.Visible = True
             row.Cells(clmDirectoryServiceObjectUserName.Index).Value = user.UserName
-        Else
+        ElseIf dgvDirectoryServiceObjects.Rows.Count = 0 Then
             clmDirectoryServiceObjectUserName.Visible = False
         End If
 
@@ -629,9 +630,10 @@ Public Class DirectoryServiceObjectSelection
     End Sub
 
     Private Sub ShowEntityDetails(ByVal entity As Entity)
-        Dim frmEntity As New frmEntityDetails
-        ' The attribute column header is empty until a search has completed.
-        frmEntity.ShowDialog(Me, entity, Me.clmAttribute.HeaderText, frmEntityDetails.ActionType.View)
+        Using frmEntity As New frmEntityDetails
+            ' The attribute column header is empty until a search has completed.
+            frmEntity.ShowDialog(Me, entity, Me.clmAttribute.HeaderText, frmEntityDetails.ActionType.View)
+        End Using
     End Sub
 
 #End Region
