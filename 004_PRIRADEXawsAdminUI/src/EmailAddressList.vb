@@ -312,8 +312,8 @@ Friend Class EmailAddressList
 
     ''' <summary>
     ''' Merges by id instead of rebuilding. With rows {A,B,C} and loaded {B,C,D}, A is removed and D
-    ''' is added. Existing address rows are kept as they are, while existing group rows are
-    ''' rewritten from the reloaded object.
+    ''' is added. Existing address rows and existing group rows are rewritten from the reloaded
+    ''' object.
     ''' </summary>
     Private Sub InitializeGrid()
         'Start Grid Modification
@@ -328,10 +328,12 @@ Friend Class EmailAddressList
                 For Each id As Guid In Me.dgvAddressList.RowIdentifier.Except(_emailAddresses.Keys).ToList
                     Me.dgvAddressList.RemoveRow(id)
                 Next
-                ' Add new rows
+                ' Replace rows
                 For Each address As Core.EmailAddress In _emailAddresses.Values
                     If Not Me.dgvAddressList.ContainsRowIdentifier(address.ID) Then
                         Me.dgvAddressList.AddRow(address.ID, CreateAddressRow(address))
+                    Else
+                        EditAddressRow(dgvAddressList.GetRow(address.ID), address)
                     End If
                 Next
 
