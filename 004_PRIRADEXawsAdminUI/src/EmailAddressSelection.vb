@@ -67,9 +67,11 @@ Public Class EmailAddressSelection
         If TypeOf curEmailPoolEntity Is EmailAddress Then
             Dim curEmailAddressDetails As New frmEmailAddressDetails With {.EmailAddress = DirectCast(curEmailPoolEntity, EmailAddress)}
             curEmailAddressDetails.ShowDialog()
+            curEmailAddressDetails.Dispose()
         ElseIf TypeOf curEmailPoolEntity Is EmailAddressGroup Then
             Dim curAddressGroupDetails As New frmEmailAddressGroupDetails With {.EmailAddressGroup = DirectCast(curEmailPoolEntity, EmailAddressGroup)}
             curAddressGroupDetails.ShowDialog()
+            curAddressGroupDetails.Dispose()
         End If
     End Sub
 
@@ -81,6 +83,7 @@ Public Class EmailAddressSelection
 #Region " Methods "
     Public Sub FillList(emailAddresses As EmailAddressCollection, emailAddressGroups As EmailAddressGroupCollection)
         Me.dgvEmailAddress.ClearRows()
+        _emailPoolEntities.Clear()
         If emailAddresses IsNot Nothing Then
             For Each curAddress As EmailAddress In emailAddresses.Values
                 Me.dgvEmailAddress.AddRow(curAddress.ID, CreateEmailAddressRow(curAddress))
