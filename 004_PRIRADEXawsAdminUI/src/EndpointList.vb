@@ -195,10 +195,11 @@ Public Class EndpointList
         End If
 
         ' The confirmation is given the number of rows that will be removed.
-        Dim frm As New frmEntryConfirmation(dgvEndpoints.SelectedRows.Count)
-        If frm.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
-            Return
-        End If
+        Using frm As New frmEntryConfirmation(dgvEndpoints.SelectedRows.Count)
+            If frm.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+                Return
+            End If
+        End Using
 
         For Each r As DataGridViewRow In dgvEndpoints.SelectedRows
             Dim endpoint As Core.Endpoints.PublishEndpoint = CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.PublishEndpoint)
@@ -219,66 +220,72 @@ Public Class EndpointList
         Select Case True
             Case TypeOf endpoint Is Core.Endpoints.FileEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.FileEndpoint)
-                    Dim frm As New frmFileEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.FileEndpoint) _
+                    Using frm As New frmFileEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.FileEndpoint) _
                                                  , HasRemarkGroupActiveCertificate)
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        ' The endpoint returned by the dialog replaces the cell value. The grid is
-                        ' re-sorted because the edited content can change the row's position.
-                        EditEndpointRow(r, frm.FileEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            ' The endpoint returned by the dialog replaces the cell value. The grid is
+                            ' re-sorted because the edited content can change the row's position.
+                            EditEndpointRow(r, frm.FileEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case TypeOf endpoint Is Core.Endpoints.FtpEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.FtpEndpoint)
-                    Dim frm As New frmFtpEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.FtpEndpoint) _
+                    Using frm As New frmFtpEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.FtpEndpoint) _
                                                  , HasRemarkGroupActiveCertificate)
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        EditEndpointRow(r, frm.FtpEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            EditEndpointRow(r, frm.FtpEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case TypeOf endpoint Is Core.Endpoints.WebDavEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.WebDavEndpoint)
-                    Dim frm As New frmWebDavEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.WebDavEndpoint) _
+                    Using frm As New frmWebDavEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.WebDavEndpoint) _
                                                     , HasRemarkGroupActiveCertificate)
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        EditEndpointRow(r, frm.WebDavEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            EditEndpointRow(r, frm.WebDavEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case TypeOf endpoint Is Core.FirebaseRealtimeDatabaseEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.FirebaseRealtimeDatabaseEndpoint)
-                    Dim frm As New frmFirebaseRealtimeDatabaseEndpoint(RemarkGroupType, RemarkGroupId, CType(endpoint, Core.FirebaseRealtimeDatabaseEndpoint) _
+                    Using frm As New frmFirebaseRealtimeDatabaseEndpoint(RemarkGroupType, RemarkGroupId, CType(endpoint, Core.FirebaseRealtimeDatabaseEndpoint) _
                                                                        , HasRemarkGroupActiveCertificate)
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        EditEndpointRow(r, frm.FirebaseRealtimeDatabaseEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            EditEndpointRow(r, frm.FirebaseRealtimeDatabaseEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case TypeOf endpoint Is Core.Endpoints.AzureBlobStorageEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.AzureBlobStorageEndpoint)
-                    Dim frm As New frmAzureBlobStorageEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.AzureBlobStorageEndpoint) _
+                    Using frm As New frmAzureBlobStorageEndpoint(RemarkGroupType, CType(endpoint, Core.Endpoints.AzureBlobStorageEndpoint) _
                                                     , HasRemarkGroupActiveCertificate)
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        EditEndpointRow(r, frm.AzureBlobStorageEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            EditEndpointRow(r, frm.AzureBlobStorageEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case TypeOf endpoint Is Core.Endpoints.MongoDbAtlasEndpoint
                 With CType(r.Cells(clmEndpoint.Index).Value, Core.Endpoints.MongoDbAtlasEndpoint)
-                    Dim frm As New frmMongoDbAtlasEndpoint(RemarkGroupType, RemarkGroupId, CType(endpoint, Core.Endpoints.MongoDbAtlasEndpoint) _
+                    Using frm As New frmMongoDbAtlasEndpoint(RemarkGroupType, RemarkGroupId, CType(endpoint, Core.Endpoints.MongoDbAtlasEndpoint) _
                                                     , HasRemarkGroupActiveCertificate _
                                                     , New List(Of Core.Endpoints.MongoDbAtlasEndpoint)(Endpoints.OfType(Of Core.Endpoints.MongoDbAtlasEndpoint)()))
-                    frm.ShowDialog()
-                    If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                        EditEndpointRow(r, frm.MongoDbAtlasEndpoint)
-                        dgvEndpoints.RestoreGridSort()
-                    End If
+                        frm.ShowDialog()
+                        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                            EditEndpointRow(r, frm.MongoDbAtlasEndpoint)
+                            dgvEndpoints.RestoreGridSort()
+                        End If
+                    End Using
                 End With
             Case Else
                 Throw New System.NotImplementedException
@@ -309,82 +316,88 @@ Public Class EndpointList
     End Sub
 
     Private Sub tsmAddFileEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddFileEndpoint.Click
-        Dim frm As New frmFileEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            ' Clearing first leaves only the added row selected.
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.FileEndpoint)
-            dgvEndpoints.AddRow(frm.FileEndpoint.ID, row)
-            ' Selecting the new row raises SelectionChanged, which rechecks MaxCount against the
-            ' new row count and updates Edit and Remove.
-            row.Selected = True
-            ' Re-sorts so the new row moves to its place in the current sort order.
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmFileEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                ' Clearing first leaves only the added row selected.
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.FileEndpoint)
+                dgvEndpoints.AddRow(frm.FileEndpoint.ID, row)
+                ' Selecting the new row raises SelectionChanged, which rechecks MaxCount against the
+                ' new row count and updates Edit and Remove.
+                row.Selected = True
+                ' Re-sorts so the new row moves to its place in the current sort order.
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tsmAddFtpEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddFtpEndpoint.Click
-        Dim frm As New frmFtpEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.FtpEndpoint)
-            dgvEndpoints.AddRow(frm.FtpEndpoint.ID, row)
-            row.Selected = True
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmFtpEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.FtpEndpoint)
+                dgvEndpoints.AddRow(frm.FtpEndpoint.ID, row)
+                row.Selected = True
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tsmAddWebDavEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddWebDavEndpoint.Click
-        Dim frm As New frmWebDavEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.WebDavEndpoint)
-            dgvEndpoints.AddRow(frm.WebDavEndpoint.ID, row)
-            row.Selected = True
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmWebDavEndpoint(RemarkGroupType, HasRemarkGroupActiveCertificate)
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.WebDavEndpoint)
+                dgvEndpoints.AddRow(frm.WebDavEndpoint.ID, row)
+                row.Selected = True
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tsmAddFirebaseRealtimeDatabaseEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddFirebaseRealtimeDatabaseEndpoint.Click
         ' Nothing as the endpoint argument opens the dialog for a new entry.
-        Dim frm As New frmFirebaseRealtimeDatabaseEndpoint(RemarkGroupType, RemarkGroupId, Nothing, HasRemarkGroupActiveCertificate)
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.FirebaseRealtimeDatabaseEndpoint)
-            dgvEndpoints.AddRow(frm.FirebaseRealtimeDatabaseEndpoint.ID, row)
-            row.Selected = True
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmFirebaseRealtimeDatabaseEndpoint(RemarkGroupType, RemarkGroupId, Nothing, HasRemarkGroupActiveCertificate)
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.FirebaseRealtimeDatabaseEndpoint)
+                dgvEndpoints.AddRow(frm.FirebaseRealtimeDatabaseEndpoint.ID, row)
+                row.Selected = True
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tsmAddAzureBlobStorageEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddAzureBlobStorageEndpoint.Click
-        Dim frm As New frmAzureBlobStorageEndpoint(RemarkGroupType, Nothing, HasRemarkGroupActiveCertificate)
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.AzureBlobStorageEndpoint)
-            dgvEndpoints.AddRow(frm.AzureBlobStorageEndpoint.ID, row)
-            row.Selected = True
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmAzureBlobStorageEndpoint(RemarkGroupType, Nothing, HasRemarkGroupActiveCertificate)
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.AzureBlobStorageEndpoint)
+                dgvEndpoints.AddRow(frm.AzureBlobStorageEndpoint.ID, row)
+                row.Selected = True
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tsmAddMongoDbAtlasEndpoint_Click(sender As Object, e As EventArgs) Handles tsmAddMongoDbAtlasEndpoint.Click
         ' Passes the MongoDB Atlas endpoints already in the grid; the new one is not yet among
         ' them.
-        Dim frm As New frmMongoDbAtlasEndpoint(RemarkGroupType, RemarkGroupId, Nothing, HasRemarkGroupActiveCertificate, New List(Of Core.Endpoints.MongoDbAtlasEndpoint)(Endpoints.OfType(Of Core.Endpoints.MongoDbAtlasEndpoint)()))
-        frm.ShowDialog()
-        If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            dgvEndpoints.ClearSelection()
-            Dim row As DataGridViewRow = CreateEndpointRow(frm.MongoDbAtlasEndpoint)
-            dgvEndpoints.AddRow(frm.MongoDbAtlasEndpoint.ID, row)
-            row.Selected = True
-            dgvEndpoints.RestoreGridSort()
-        End If
+        Using frm As New frmMongoDbAtlasEndpoint(RemarkGroupType, RemarkGroupId, Nothing, HasRemarkGroupActiveCertificate, New List(Of Core.Endpoints.MongoDbAtlasEndpoint)(Endpoints.OfType(Of Core.Endpoints.MongoDbAtlasEndpoint)()))
+            frm.ShowDialog()
+            If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                dgvEndpoints.ClearSelection()
+                Dim row As DataGridViewRow = CreateEndpointRow(frm.MongoDbAtlasEndpoint)
+                dgvEndpoints.AddRow(frm.MongoDbAtlasEndpoint.ID, row)
+                row.Selected = True
+                dgvEndpoints.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub tmiEditEndpoint_Click(sender As Object, e As EventArgs) Handles tmiEditEndpoint.Click
