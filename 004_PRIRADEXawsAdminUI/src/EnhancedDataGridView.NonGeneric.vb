@@ -101,9 +101,9 @@ Public Class EnhancedDataGridView
 
     Public Sub ToggleSortEx(dataGridViewColumn As DataGridViewColumn, Optional direction As ListSortDirection? = Nothing)
         For Each column As DataGridViewColumn In Me.Columns
-            ' Only one programmatic column keeps a glyph. GetProgrammaticSortedColumn relies
+            ' Only one sortable column keeps a glyph. GetProgrammaticSortedColumn relies
             ' on this to find the sorted column again.
-            If column.SortMode = DataGridViewColumnSortMode.Programmatic AndAlso Not column Is dataGridViewColumn Then
+            If column.SortMode <> DataGridViewColumnSortMode.NotSortable AndAlso Not column Is dataGridViewColumn Then
                 column.HeaderCell.SortGlyphDirection = SortOrder.None
             End If
         Next
@@ -402,7 +402,7 @@ Public Class EnhancedDataGridView
 
     Private Function GetProgrammaticSortedColumn() As DataGridViewColumn
         For Each column As DataGridViewColumn In Me.Columns
-            If column.SortMode = DataGridViewColumnSortMode.Programmatic AndAlso column.HeaderCell.SortGlyphDirection <> SortOrder.None Then
+            If column.SortMode <> DataGridViewColumnSortMode.NotSortable AndAlso column.HeaderCell.SortGlyphDirection <> SortOrder.None Then
                 Return column
             End If
         Next
@@ -519,11 +519,16 @@ Public Class EnhancedDataGridView
     End Sub
 
     Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
+        Dim previousGlyph As SortOrder = Me.Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection
         MyBase.OnColumnHeaderMouseClick(e)
 
         ' This runs after the base handling. For an automatic column without a group column,
-        ' it only clears the glyphs on programmatic columns.
+        ' it only clears the glyphs on the other columns.
         If Me.Columns(e.ColumnIndex).SortMode <> DataGridViewColumnSortMode.NotSortable Then
+            ' With a group column, the glyph from before the click decides the toggle direction.
+            If _groupByColumn IsNot Nothing Then
+                Me.Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection = previousGlyph
+            End If
             ToggleSortEx(Me.Columns(e.ColumnIndex))
         End If
     End Sub
