@@ -149,9 +149,9 @@ Public MustInherit Class EnhancedDataGridView(Of T)
     ''' columns need that companion.
     ''' </summary>
     Public Overloads Sub ToggleSortEx(ByVal dataGridViewColumn As DataGridViewColumn, Optional ByVal direction As ListSortDirection? = Nothing)
-        '' remove sort indicator from other programmatic sortable columns
+        '' remove sort indicator from other programmatic sortable columns, and in group mode from all other columns
         For Each column As DataGridViewColumn In Columns
-            If column.SortMode = DataGridViewColumnSortMode.Programmatic AndAlso column IsNot dataGridViewColumn Then
+            If (column.SortMode = DataGridViewColumnSortMode.Programmatic OrElse _groupByColumn IsNot Nothing) AndAlso column IsNot dataGridViewColumn Then
                 column.HeaderCell.SortGlyphDirection = SortOrder.None
             End If
         Next
@@ -446,7 +446,7 @@ Public MustInherit Class EnhancedDataGridView(Of T)
 
     Private Function GetProgrammaticSortedColumn() As DataGridViewColumn
         For Each column As DataGridViewColumn In Columns
-            If column.SortMode = DataGridViewColumnSortMode.Programmatic AndAlso column.HeaderCell.SortGlyphDirection <> SortOrder.None Then
+            If column.SortMode <> DataGridViewColumnSortMode.NotSortable AndAlso column.HeaderCell.SortGlyphDirection <> SortOrder.None Then
                 Return column
             End If
         Next
@@ -532,8 +532,13 @@ Public MustInherit Class EnhancedDataGridView(Of T)
     End Sub
 
     Protected Overrides Sub OnColumnHeaderMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
+        Dim previousGlyph As SortOrder = Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection
         MyBase.OnColumnHeaderMouseClick(e)
         If Columns(e.ColumnIndex).SortMode <> DataGridViewColumnSortMode.NotSortable Then
+            ' In group mode the glyph from before the click decides the toggle direction.
+            If _groupByColumn IsNot Nothing Then
+                Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection = previousGlyph
+            End If
             ' Automatic columns were already sorted by the base handler. Without grouping this
             ' call changes nothing for them; with grouping it re-sorts them within groups.
             ToggleSortEx(Columns(e.ColumnIndex))
