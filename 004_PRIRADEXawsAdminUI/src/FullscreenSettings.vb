@@ -4,6 +4,7 @@
 Public Class FullscreenSettings
     Public Sub New()
         InitializeComponent()
+        flpCountdownSpecificSetting.Enabled = rdbCountdownSpecificSetting.Checked
     End Sub
 
 
@@ -15,7 +16,7 @@ Public Class FullscreenSettings
     ''' </param>
     Public Overloads Sub Show(relativeControl As Control)
         ' Berechnung der Position
-        Dim position As Point = relativeControl.PointToScreen(New Point(0, 0))
+        Dim position As Point = relativeControl.PointToScreen(New Point(relativeControl.Width, 0))
 
         ' Holen der Arbeitsfläche des Monitors des Controls
         Dim workingArea As Rectangle = Screen.FromControl(relativeControl).WorkingArea
