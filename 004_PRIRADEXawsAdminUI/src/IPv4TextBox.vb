@@ -658,7 +658,7 @@ Public Class IPv4TextBox
         Protected Overrides Sub OnEnter(e As EventArgs)
             ' Entering a field selects its text so typing replaces the whole octet.
             Me.SelectAll()
-            MyBase.OnGotFocus(e)
+            MyBase.OnEnter(e)
         End Sub
 
         Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
