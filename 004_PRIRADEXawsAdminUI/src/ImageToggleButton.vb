@@ -131,9 +131,14 @@ Public Class ImageToggleButton
       Return _checkedImage
     End Get
     Set(value As Image)
+      Dim previousUncheckedImage As Image = _uncheckedImage
       _checkedImage = value
       _uncheckedImage = Nothing
       RefreshImage()
+      ' The old greyscale copy is released unless the picture box still shows it.
+      If (Not (previousUncheckedImage Is Nothing)) AndAlso Not (Me.pbxImage.Image Is previousUncheckedImage) Then
+        previousUncheckedImage.Dispose()
+      End If
     End Set
   End Property
 
@@ -207,6 +212,13 @@ Public Class ImageToggleButton
     MyBase.OnLostFocus(e)
 
     Me.pbxImage.Invalidate()
+  End Sub
+
+  Private Sub ImageToggleButton_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+    If (Not (_uncheckedImage Is Nothing)) Then
+      _uncheckedImage.Dispose()
+      _uncheckedImage = Nothing
+    End If
   End Sub
 #End Region
 
