@@ -280,10 +280,12 @@ Friend Class IpList
                 'add adresses
                 '
                 For Each address In _addresses.Values
-                    ' Rows already in the grid keep their cell values, and only IDs not yet shown
+                    ' Rows already in the grid are rewritten in place, and only IDs not yet shown
                     ' get a new row.
                     If Not dgvAddressList.ContainsRowIdentifier(address.ID) Then
                         dgvAddressList.AddRow(address.ID, CreateAddressRow(address))
+                    Else
+                        EditAddressRow(dgvAddressList.GetRow(address.ID), address)
                     End If
                 Next
 
@@ -746,6 +748,9 @@ Friend Class IpList
                 '
                 _addressGroups.Remove(addressGroup.ID)
                 dgvAddressList.RemoveRow(addressGroup.ID)
+                For Each referencingGroup In referencingAddressGroups
+                    rowsToUpdate.Add(referencingGroup.ID)
+                Next
             End If
         Next
 
