@@ -69,9 +69,11 @@ Public Class MicrosoftTeamsSelection
         If TypeOf (entity) Is MicrosoftTeamsChannel Then
             Dim frm As New frmMicrosoftTeamsChannelDetails(DirectCast(entity, MicrosoftTeamsChannel))
             frm.ShowDialog()
+            frm.Dispose()
         ElseIf TypeOf (entity) Is MicrosoftTeamsGroup Then
             Dim frm As New frmMicrosoftTeamsGroupDetails(DirectCast(entity, MicrosoftTeamsGroup))
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -81,12 +83,13 @@ Public Class MicrosoftTeamsSelection
 
     Public Sub FillList(teamsChannels As MicrosoftTeamsChannelCollection, teamsGroups As MicrosoftTeamsGroupCollection)
         dgvTeamsEntries.ClearRows()
+        _microsoftTeamsPoolEntities.Clear()
 
         'Teams Channels einfügen
         If teamsChannels IsNot Nothing Then
             For Each teamsChannel In teamsChannels.Values
                 dgvTeamsEntries.AddRow(teamsChannel.ID, CreateTeamsChannelRow(teamsChannel))
-                ' Only the grid rows are cleared above, not the dictionary; Dictionary.Add throws
+                ' The grid rows and the dictionary are cleared above; Dictionary.Add throws
                 ' on an ID it already holds, including one shared by a channel and a group.
                 _microsoftTeamsPoolEntities.Add(teamsChannel.ID, teamsChannel)
             Next
@@ -153,6 +156,7 @@ Public Class MicrosoftTeamsSelection
             ' Re-sorted so the new rows move to their sorted position.
             dgvTeamsEntries.RestoreGridSort()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub RemoveTeamsEntry()
@@ -166,6 +170,7 @@ Public Class MicrosoftTeamsSelection
                     dgvTeamsEntries.RemoveRow(id)
                 Next
             End If
+            confirmation.Dispose()
         End If
     End Sub
 
