@@ -128,20 +128,22 @@ Partial Friend Class MobileDeviceList
                 End If
 
                 ' Sicherheitsabfrage 
-                Dim frm As New frmEntryConfirmation(sQuestion, Nothing, Nothing, Nothing, Nothing)
+                Using frm As New frmEntryConfirmation(sQuestion, Nothing, Nothing, Nothing, Nothing)
 
-                ' Any result other than Cancel counts as confirmation.
-                If frm.ShowDialog() <> Windows.Forms.DialogResult.Cancel Then
-                    Dim frmLocked As New frmDeviceDeregistration(Me._remarkGroup, selectedDevices)
-                    frmLocked.ShowDialog()
+                    ' Any result other than Cancel counts as confirmation.
+                    If frm.ShowDialog() <> Windows.Forms.DialogResult.Cancel Then
+                        Using frmLocked As New frmDeviceDeregistration(Me._remarkGroup, selectedDevices)
+                            frmLocked.ShowDialog()
+                        End Using
 
-                    ' The rows are dropped from the list locally after the dialog closes, without
-                    ' reloading the devices.
-                    Me.mdsDevices.RemoveRows(selectedDevices.Select(Function(device) device.Id).ToList())
-                    ' Raised by hand so that Delete and Subscriptions are re-checked against the
-                    ' now changed selection.
-                    Me.mdsDevices_MobileDeviceSelectionChanged(Me.mdsDevices, EventArgs.Empty)
-                End If
+                        ' The rows are dropped from the list locally after the dialog closes, without
+                        ' reloading the devices.
+                        Me.mdsDevices.RemoveRows(selectedDevices.Select(Function(device) device.Id).ToList())
+                        ' Raised by hand so that Delete and Subscriptions are re-checked against the
+                        ' now changed selection.
+                        Me.mdsDevices_MobileDeviceSelectionChanged(Me.mdsDevices, EventArgs.Empty)
+                    End If
+                End Using
             End If
         End If
     End Sub
@@ -153,20 +155,22 @@ Partial Friend Class MobileDeviceList
             Dim selectedDevice As MobileDevice = Me.mdsDevices.SelectedDevices.FirstOrDefault
 
             If selectedDevice IsNot Nothing Then
-                Dim frm As New frmMobileDeviceSubscriptions(Me._remarkGroup, selectedDevice)
-                frm.ShowDialog(Me)
+                Using frm As New frmMobileDeviceSubscriptions(Me._remarkGroup, selectedDevice)
+                    frm.ShowDialog(Me)
+                End Using
             End If
         End If
     End Sub
 
     Private Sub OpenCleanUpDevicesRegisteredByMail()
         If ApplicationSettings.IsAdminModeEnabled Then
-            Dim frmCleanUp As New frmCleanUpMobileDevicesRegisterdByMail(Me._remarkGroup)
+            Using frmCleanUp As New frmCleanUpMobileDevicesRegisterdByMail(Me._remarkGroup)
 
-            ' The list is reloaded only when the cleanup dialog ends with OK.
-            If frmCleanUp.ShowDialog(Me) = DialogResult.OK Then
-                Me.mdsDevices.ReloadDevices(False)
-            End If
+                ' The list is reloaded only when the cleanup dialog ends with OK.
+                If frmCleanUp.ShowDialog(Me) = DialogResult.OK Then
+                    Me.mdsDevices.ReloadDevices(False)
+                End If
+            End Using
         End If
     End Sub
 
