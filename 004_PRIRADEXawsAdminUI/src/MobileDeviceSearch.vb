@@ -169,6 +169,7 @@ Public Class MobileDeviceSearch
         BeginGridUpdate()
         For Each mobileDeviceId In mobileDeviceIds
             dgvMobileDeviceList.RemoveRow(mobileDeviceId)
+            _devices.Remove(mobileDeviceId)
         Next
         ' Both counts drop by the list size. For example, 40 of 57 with 3 removed gives 37 of 54.
         SubtractFromDeviceCount(mobileDeviceIds.Count)
