@@ -139,9 +139,9 @@ Friend Class MobileRemarkGroupView
         Else
             SetTitle(String.Format(My.Resources.RemarkGroupView_FormTitle, _remarkGroup.Name))
 
+            dgvPublicationLocations.ClearRows()
             If _remarkGroup.Endpoints.Count > 0 Then
 
-                dgvPublicationLocations.ClearRows()
                 For Each endpoint In _remarkGroup.Endpoints.Values
                     dgvPublicationLocations.AddRow(endpoint.ID, CreatePublicationLocationRow(endpoint))
                 Next
@@ -266,6 +266,7 @@ Friend Class MobileRemarkGroupView
                 ContentRefreshing()
             End If
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub RemoveRemarkGroup()
@@ -280,7 +281,9 @@ Friend Class MobileRemarkGroupView
                 Dim indicator As New frmRemarkGroupsDeletion(ContentContainer, _remarkGroup, _
                                                              dialog.RemoveLocally)
                 indicator.ShowDialog()
+                indicator.Dispose()
             End If
+            dialog.Dispose()
 
             'In case refresh was initiated via sub content (e.g. registration options)
             'and the refresh should happen after focus was reactivated (e.g. user confirmation dialog)
@@ -385,6 +388,8 @@ Friend Class MobileRemarkGroupView
 
     Private Sub Me_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
 
+        If pnlPicture Is Nothing Then Return
+
         ' Below 450 pixels of width the picture panel is hidden.
         If Me.Width < 450 Then
             pnlPicture.Visible = False
@@ -419,6 +424,7 @@ Friend Class MobileRemarkGroupView
     ''' </summary>
     Private Sub MobileRemarkGroupView_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         InitializeComponent()
+        Me_SizeChanged(Me, EventArgs.Empty)
 
         ShowReadOnlyInfo = Not ApplicationSettings.IsAdminModeEnabled
         SetupUI()
