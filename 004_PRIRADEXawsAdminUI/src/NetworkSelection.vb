@@ -71,12 +71,14 @@ Public Class NetworkSelection
                 .Address = DirectCast(Entity, Address)
             }
                 .ShowDialog()
+                .Dispose()
             End With
         ElseIf TypeOf Entity Is AddressGroup Then
             With New frmAddressGroupDetails() With {
                 .AddressGroup = DirectCast(Entity, AddressGroup)
             }
                 .ShowDialog()
+                .Dispose()
             End With
 
         End If
@@ -92,6 +94,7 @@ Public Class NetworkSelection
     Public Sub FillNetworkList(ByVal addresses As AddressCollection, ByVal addressGroups As AddressGroupCollection)
 
         dgvAddress.ClearRows()
+        _NetworkPoolEntities.Clear()
 
         If addresses IsNot Nothing Then
             ' Addresses and groups share one dictionary keyed by ID, and Add throws on a repeated
@@ -177,6 +180,7 @@ Public Class NetworkSelection
                 ' Appended rows take their sorted place only after this call.
                 dgvAddress.RestoreGridSort()
             End If
+            .Dispose()
         End With
     End Sub
 
@@ -195,6 +199,7 @@ Public Class NetworkSelection
                     dgvAddress.RemoveRow(ID)
                 Next
             End If
+            ConfirmDialog.Dispose()
         End If
     End Sub
 #End Region
