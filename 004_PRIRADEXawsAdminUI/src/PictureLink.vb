@@ -5,6 +5,7 @@ Public Class PictureLink
     Inherits PictureBox
 
     Private _enabledImage As Image
+    Private _grayscaleImage As Image
 
     Public Sub New()
 
@@ -18,11 +19,15 @@ Public Class PictureLink
                 ' Keep the current picture so that enabling the control again can put it back in
                 ' place of the grayscale one.
                 _enabledImage = Me.Image
-                Me.Image = PRIRADEX.Utils.UI.Drawing.Bitmap.ConvertToGrayscale(Me.Image)
+                _grayscaleImage = PRIRADEX.Utils.UI.Drawing.Bitmap.ConvertToGrayscale(Me.Image)
+                Me.Image = _grayscaleImage
             End If
         Else
             If (_enabledImage IsNot Nothing) Then
-                Me.Image = _enabledImage
+                If (Me.Image Is _grayscaleImage) Then Me.Image = _enabledImage
+                _grayscaleImage.Dispose()
+                _grayscaleImage = Nothing
+                _enabledImage = Nothing
             End If
         End If
     End Sub
