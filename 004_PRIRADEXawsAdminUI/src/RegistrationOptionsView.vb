@@ -50,6 +50,7 @@ Friend Class RegistrationOptionsView
     End Sub
 
     Private Sub Me_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        If Me.pbxImage Is Nothing OrElse Me.flpContent Is Nothing Then Exit Sub
         ' Below 450 wide the image is hidden and the left inset drops back to the right padding.
         If Me.Width < 450 Then
             Me.pbxImage.Visible = False
@@ -78,6 +79,7 @@ Friend Class RegistrationOptionsView
         Me.InitializeComponent()
         Me.SetupUI()
         Me.RegisterOptions()
+        Me.Me_SizeChanged(Me, System.EventArgs.Empty)
     End Sub
 #End Region
 End Class
