@@ -180,63 +180,67 @@ Friend Class RegistryList
     ''' </summary>
     Private Sub AddRegistryEntry()
         If Not ApplicationSettings.IsAdminModeEnabled Then Exit Sub
-        Dim dlg As New frmRegistryEntry
-        If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            ' Stored before the grid changes. ClearSelection makes the new row the only selected
-            ' one.
-            _registryEntries.Add(dlg.RegistryEntry)
-            _registryEntries.Store()
-            dgvRegistryList.ClearSelection()
-            Dim row As DataGridViewRow = CreateRegistryEntryRow(dlg.RegistryEntry)
-            dgvRegistryList.AddRow(dlg.RegistryEntry.ID, row)
-            row.Selected = True
-            ' Reapplies the current sort so the new or edited row moves to its sorted position.
-            dgvRegistryList.RestoreGridSort()
-        End If
+        Using dlg As New frmRegistryEntry
+            If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                ' Stored before the grid changes. ClearSelection makes the new row the only selected
+                ' one.
+                _registryEntries.Add(dlg.RegistryEntry)
+                _registryEntries.Store()
+                dgvRegistryList.ClearSelection()
+                Dim row As DataGridViewRow = CreateRegistryEntryRow(dlg.RegistryEntry)
+                dgvRegistryList.AddRow(dlg.RegistryEntry.ID, row)
+                row.Selected = True
+                ' Reapplies the current sort so the new or edited row moves to its sorted position.
+                dgvRegistryList.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub AddRegistryGroup()
         If Not ApplicationSettings.IsAdminModeEnabled Then Exit Sub
-        Dim dlg As New frmRegistryGroup
-        If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            _registryGroups.Add(dlg.RegistryGroup)
-            _registryGroups.Store()
-            dgvRegistryList.ClearSelection()
-            Dim row As DataGridViewRow = CreateRegistryGroupRow(dlg.RegistryGroup)
-            dgvRegistryList.AddRow(dlg.RegistryGroup.ID, row)
-            row.Selected = True
-            dgvRegistryList.RestoreGridSort()
-        End If
+        Using dlg As New frmRegistryGroup
+            If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                _registryGroups.Add(dlg.RegistryGroup)
+                _registryGroups.Store()
+                dgvRegistryList.ClearSelection()
+                Dim row As DataGridViewRow = CreateRegistryGroupRow(dlg.RegistryGroup)
+                dgvRegistryList.AddRow(dlg.RegistryGroup.ID, row)
+                row.Selected = True
+                dgvRegistryList.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub EditRegistryEntry()
         If Not ApplicationSettings.IsAdminModeEnabled Then Exit Sub
         If dgvRegistryList.SelectedRows.Count <> 1 Then Exit Sub
         Dim id As Guid = CType(dgvRegistryList.SelectedRows.Item(0).Cells(clmID.Name).Value, Guid)
-        Dim dlg As New frmRegistryEntry(_registryEntries(id))
-        If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            ' The dialog's object replaces the stored one under the same ID, and the row is
-            ' refilled from the collection.
-            _registryEntries(id) = dlg.RegistryEntry
-            _registryEntries.Store()
-            ' Rereads the selected row after the modal dialog and relies on the selection being
-            ' unchanged.
-            EditRegistryEntryRow(dgvRegistryList.SelectedRows.Item(0), _registryEntries(id))
-            dgvRegistryList.RestoreGridSort()
-        End If
+        Using dlg As New frmRegistryEntry(_registryEntries(id))
+            If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                ' The dialog's object replaces the stored one under the same ID, and the row is
+                ' refilled from the collection.
+                _registryEntries(id) = dlg.RegistryEntry
+                _registryEntries.Store()
+                ' Rereads the selected row after the modal dialog and relies on the selection being
+                ' unchanged.
+                EditRegistryEntryRow(dgvRegistryList.SelectedRows.Item(0), _registryEntries(id))
+                dgvRegistryList.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub EditRegistryGroup()
         If Not ApplicationSettings.IsAdminModeEnabled Then Exit Sub
         If dgvRegistryList.SelectedRows.Count <> 1 Then Exit Sub
         Dim id As Guid = CType(dgvRegistryList.SelectedRows.Item(0).Cells(clmID.Name).Value, Guid)
-        Dim dlg As New frmRegistryGroup(_registryGroups(id))
-        If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
-            _registryGroups(id) = dlg.RegistryGroup
-            _registryGroups.Store()
-            EditRegistryGroupRow(dgvRegistryList.SelectedRows.Item(0), _registryGroups(id))
-            dgvRegistryList.RestoreGridSort()
-        End If
+        Using dlg As New frmRegistryGroup(_registryGroups(id))
+            If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                _registryGroups(id) = dlg.RegistryGroup
+                _registryGroups.Store()
+                EditRegistryGroupRow(dgvRegistryList.SelectedRows.Item(0), _registryGroups(id))
+                dgvRegistryList.RestoreGridSort()
+            End If
+        End Using
     End Sub
 
     Private Sub RemoveRegistryEntry()
@@ -270,10 +274,10 @@ Friend Class RegistryList
                 If (usingValidRemarks.Count > 0) OrElse (usingRemarksRemoved.Count > 0) OrElse _
                         (usingArchivedRemarks.Count > 0) OrElse (usingRegistryGroups.Count > 0) OrElse _
                         (usingRemarksGroups.Count > 0) OrElse (usingRemarksTemplates.Count > 0) Then
-                    If New frmPoolEntryReferenceEditor(registryEntry, usingValidRemarks, usingArchivedRemarks, _
-                                  usingRemarksRemoved, usingRemarksGroups, usingRemarksTemplates, usingRegistryGroups).ShowDialog(Me) <> DialogResult.OK Then
-                        Continue For
-                    End If
+                    Using editor As New frmPoolEntryReferenceEditor(registryEntry, usingValidRemarks, usingArchivedRemarks, _
+                                  usingRemarksRemoved, usingRemarksGroups, usingRemarksTemplates, usingRegistryGroups)
+                        If editor.ShowDialog(Me) <> DialogResult.OK Then Continue For
+                    End Using
                 End If
 
                 _registryEntries.Remove(registryEntry.ID)
@@ -282,6 +286,7 @@ Friend Class RegistryList
             ' Stored once after the loop, including when every selected item was skipped.
             _registryEntries.Store()
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub RemoveRegistryGroup()
@@ -308,10 +313,10 @@ Friend Class RegistryList
                 If (usingValidRemarks.Count > 0) OrElse (usingRemarksRemoved.Count > 0) OrElse _
                         (usingArchivedRemarks.Count > 0) OrElse (usingRemarksGroups.Count > 0) OrElse _
                         (usingRemarksTemplates.Count > 0) Then
-                    If New frmPoolEntryReferenceEditor(registryGroup, usingValidRemarks, usingArchivedRemarks, _
-                                  usingRemarksRemoved, usingRemarksGroups, usingRemarksTemplates, Nothing).ShowDialog(Me) <> DialogResult.OK Then
-                        Continue For
-                    End If
+                    Using editor As New frmPoolEntryReferenceEditor(registryGroup, usingValidRemarks, usingArchivedRemarks, _
+                                  usingRemarksRemoved, usingRemarksGroups, usingRemarksTemplates, Nothing)
+                        If editor.ShowDialog(Me) <> DialogResult.OK Then Continue For
+                    End Using
                 End If
 
                 _registryGroups.Remove(registryGroup.ID)
@@ -319,20 +324,23 @@ Friend Class RegistryList
             Next
             _registryGroups.Store()
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub ShowRegistryEntryDetails()
         If dgvRegistryList.SelectedRows.Count <> 1 Then Exit Sub
         Dim id As Guid = CType(dgvRegistryList.SelectedRows.Item(0).Cells(clmID.Name).Value, Guid)
-        Dim dlg As New frmRegistryEntryDetails With {.RegistryEntry = _registryEntries(id)}
-        dlg.ShowDialog(Me.ParentForm)
+        Using dlg As New frmRegistryEntryDetails With {.RegistryEntry = _registryEntries(id)}
+            dlg.ShowDialog(Me.ParentForm)
+        End Using
     End Sub
 
     Private Sub ShowRegistryGroupDetails()
         If dgvRegistryList.SelectedRows.Count <> 1 Then Exit Sub
         Dim id As Guid = CType(dgvRegistryList.SelectedRows.Item(0).Cells(clmID.Name).Value, Guid)
-        Dim dlg As New frmRegistryGroupDetails With {.RegistryGroup = _registryGroups(id)}
-        dlg.ShowDialog(Me.ParentForm)
+        Using dlg As New frmRegistryGroupDetails With {.RegistryGroup = _registryGroups(id)}
+            dlg.ShowDialog(Me.ParentForm)
+        End Using
     End Sub
 
     Private Sub CopyIdToClipboard()
