@@ -80,9 +80,11 @@ Public Class RegistrySelection
         If TypeOf poolEntity Is RegistryEntry Then
             Dim frm As New frmRegistryEntryDetails With {.RegistryEntry = DirectCast(poolEntity, RegistryEntry)}
             frm.ShowDialog()
+            frm.Dispose()
         ElseIf TypeOf poolEntity Is RegistryGroup Then
             Dim frm As New frmRegistryGroupDetails With {.RegistryGroup = DirectCast(poolEntity, RegistryGroup)}
             frm.ShowDialog()
+            frm.Dispose()
         End If
 
     End Sub
@@ -93,6 +95,7 @@ Public Class RegistrySelection
 
     Public Sub FillList(registryEntries As RegistryEntryCollection, registryGroups As RegistryGroupCollection)
         dgvRegistryEntries.ClearRows()
+        _registryPoolEntities.Clear()
 
         If registryEntries IsNot Nothing Then
             For Each registryEntry As RegistryEntry In registryEntries.Values
@@ -170,6 +173,7 @@ Public Class RegistrySelection
             ' New rows are appended at the end, so the current sort is applied again.
             dgvRegistryEntries.RestoreGridSort()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub RemoveRegistryEntry()
@@ -190,6 +194,7 @@ Public Class RegistrySelection
                     dgvRegistryEntries.RemoveRow(id)
                 Next row
             End If
+            frm.Dispose()
         End If
     End Sub
 
