@@ -17,10 +17,10 @@ Public Class RegistryValueInputString
 
     Private Const MultiLineMinimumLineCount As Integer = 5
     ''' <summary>
-    ''' Needs at least two hex pairs, each followed by exactly one space except the last, which may
+    ''' Needs at least one hex pair, each followed by exactly one space except the last, which may
     ''' take one trailing space: "0A 1B" matches, "0A1B" and "0A  1B" do not.
     ''' </summary>
-    Private Shared ReadOnly RegexHexString As New Regex("^(([a-fA-F0-9]{2} {1})+[a-fA-F0-9]{2} ?)$", RegexOptions.IgnoreCase Or RegexOptions.Compiled)
+    Private Shared ReadOnly RegexHexString As New Regex("^(([a-fA-F0-9]{2} {1})*[a-fA-F0-9]{2} ?)$", RegexOptions.IgnoreCase Or RegexOptions.Compiled)
     Private _isBinary As Boolean = False
 
 #Disable Warning BC42301 ' XML comment block is not well-formed.
