@@ -43,6 +43,7 @@ Partial Friend Class RegistryView
     End Sub
 
     Private Sub Me_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+        If pnlPicture Is Nothing Then Return
         ' Below 450 pixels the picture panel is hidden, so 449 hides it and 450 shows it; this
         ' runs on every resize, so widening restores it.
         If Me.Width < 450 Then
@@ -59,6 +60,7 @@ Partial Friend Class RegistryView
     Private Sub RegistryView_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Do actions in the right order
         InitializeComponent()
+        Me_SizeChanged(Me, EventArgs.Empty)
         SetupUI()
         RegisterOptions()
     End Sub
