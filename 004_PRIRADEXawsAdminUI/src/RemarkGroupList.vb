@@ -118,6 +118,7 @@ Friend Class RemarkGroupList
                         Throw New NotImplementedException
                 End Select
             End If
+            typeSelector.Dispose()
         End If
     End Sub
 
@@ -134,6 +135,7 @@ Friend Class RemarkGroupList
                 row.Selected = True
                 dgvRemarkGroupsList.RestoreGridSort()
             End If
+            frm.Dispose()
         End If
     End Sub
 
@@ -148,6 +150,7 @@ Friend Class RemarkGroupList
                 row.Selected = True
                 dgvRemarkGroupsList.RestoreGridSort()
             End If
+            frm.Dispose()
         End If
     End Sub
 
@@ -183,6 +186,7 @@ Friend Class RemarkGroupList
             EditRemarkGroupRow(dgvRemarkGroupsList.SelectedRows(0), frm.RemarkGroup)
             dgvRemarkGroupsList.RestoreGridSort()
         End If
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -197,6 +201,7 @@ Friend Class RemarkGroupList
             EditRemarkGroupRow(dgvRemarkGroupsList.SelectedRows(0), frm.RemarkGroup)
             dgvRemarkGroupsList.RestoreGridSort()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub RemoveRemarkGroups()
@@ -215,7 +220,9 @@ Friend Class RemarkGroupList
                             If removeDialogResult = DialogResult.OK Then
                                 Dim deletion As New frmRemarkGroupsDeletion(ContentContainer, mobileGroup, removeDialog.RemoveLocally)
                                 deletion.ShowDialog()
+                                deletion.Dispose()
                             End If
+                            removeDialog.Dispose()
                         Else
                             ' Query whether to delete a single entry.
                             Dim messageTextBuilder As New System.Text.StringBuilder
@@ -226,7 +233,9 @@ Friend Class RemarkGroupList
                                 ' Open delete progress.
                                 Dim deletion As New frmRemarkGroupsDeletion(ContentContainer, CType(dgvRemarkGroupsList.SelectedRows(0).Tag, Global.PRIRADEX.aws.Admin.Core.RemarkGroup))
                                 deletion.ShowDialog()
+                                deletion.Dispose()
                             End If
+                            frm.Dispose()
                         End If
                     Else
                         ' Query whether to delete multiple entries.
@@ -251,7 +260,9 @@ Friend Class RemarkGroupList
                             Next
                             Dim deletion As New frmRemarkGroupsDeletion(ContentContainer, selectedGroups)
                             deletion.ShowDialog()
+                            deletion.Dispose()
                         End If
+                        frm.Dispose()
                     End If
                 End If
             Catch ex As Exception
@@ -671,10 +682,10 @@ Friend Class RemarkGroupList
     ''' </summary>
     Private Sub dgvRemarkGroupsList_SelectionChanged(sender As Object, e As EventArgs)
         If dgvRemarkGroupsList.SelectedRows.Count > 1 Then
-            ' Only the first two selected rows are inspected. If either is a mobile group, the
+            ' All selected rows are inspected. If any is a mobile group, the
             ' selection collapses to SelectedRows(0). The ClearSelection and Selected calls
             ' re-enter this handler, but by then the count is at most one.
-            If TypeOf dgvRemarkGroupsList.SelectedRows(0).Tag Is MobileRemarkGroup OrElse TypeOf dgvRemarkGroupsList.SelectedRows(1).Tag Is MobileRemarkGroup Then
+            If dgvRemarkGroupsList.SelectedRows.Cast(Of DataGridViewRow)().Any(Function(r) TypeOf r.Tag Is MobileRemarkGroup) Then
                 Dim firstSelectedRow = dgvRemarkGroupsList.SelectedRows(0)
                 dgvRemarkGroupsList.ClearSelection()
                 firstSelectedRow.Selected = True
