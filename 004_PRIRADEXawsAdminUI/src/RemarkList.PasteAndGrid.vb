@@ -135,15 +135,16 @@ Partial Friend Class RemarkList
       ' worker thread.
       Return DirectCast(Invoke(New Func(Of IEnumerable(Of RemarkBase), IEnumerable(Of RemarkBase))(AddressOf ShowRemarkEditor), convertedRemarks), IEnumerable(Of RemarkBase))
     Else
-      Dim remarkEditor = New frmPastedRemarksEditor(frmPastedRemarksEditor.EditMode.ConvertMessages, convertedRemarks)
+      Using remarkEditor = New frmPastedRemarksEditor(frmPastedRemarksEditor.EditMode.ConvertMessages, convertedRemarks)
 
-      remarkEditor.ShowDialog(ParentForm)
+        remarkEditor.ShowDialog(ParentForm)
 
-      If remarkEditor.DialogResult = DialogResult.OK Then
-        Return remarkEditor.Remarks
-      Else
-        Return Nothing
-      End If
+        If remarkEditor.DialogResult = DialogResult.OK Then
+          Return remarkEditor.Remarks
+        Else
+          Return Nothing
+        End If
+      End Using
     End If
   End Function
 
@@ -505,8 +506,9 @@ Partial Friend Class RemarkList
     remark.ResolveMessage = Nothing
 
     'Show preview
-    Dim previewForm As New frmPreview(remark, remark.RemarkGroup, Nothing)
-    previewForm.ShowDialog(Me)
+    Using previewForm As New frmPreview(remark, remark.RemarkGroup, Nothing)
+      previewForm.ShowDialog(Me)
+    End Using
 
     'Select previewed remark after closing
     _remarksToSelect.Add(remarkId)
