@@ -273,10 +273,11 @@ Partial Friend Class StaticRemarkList
     End Sub
 
     Private Sub AddRemark()
-        Dim remark = New frmStaticRemark()
-        If remark.ShowDialog(ParentForm) = DialogResult.OK Then
-            _remarksToSelect.Add(remark.Remark.Id)
-        End If
+        Using remark = New frmStaticRemark()
+            If remark.ShowDialog(ParentForm) = DialogResult.OK Then
+                _remarksToSelect.Add(remark.Remark.Id)
+            End If
+        End Using
 
         ' When the container already has a refresh queued, that refresh will rebuild the grid, so
         ' a second one is skipped.
@@ -295,10 +296,11 @@ Partial Friend Class StaticRemarkList
 
         Dim id As Guid = CType(dgvRemarks.SelectedRows(0).Cells(clmID.Name).Value, Guid)
 
-        Dim remark = New frmStaticRemark(_staticRemarks(id))
-        If remark.ShowDialog(ParentForm) = DialogResult.OK Then
-            _remarksToSelect.Add(remark.Remark.Id)
-        End If
+        Using remark = New frmStaticRemark(_staticRemarks(id))
+            If remark.ShowDialog(ParentForm) = DialogResult.OK Then
+                _remarksToSelect.Add(remark.Remark.Id)
+            End If
+        End Using
 
         If ContentContainer.IsRefreshPending Then
             Return
@@ -330,6 +332,7 @@ Partial Friend Class StaticRemarkList
             ' Stored once after all removals. Nothing is stored if the user cancels.
             _staticRemarks.Store()
         End If
+        remarkConfirmDlg.Dispose()
 
         If ContentContainer.IsRefreshPending Then
             Return
@@ -464,8 +467,9 @@ Partial Friend Class StaticRemarkList
         ' exactly one row is selected.
         Dim id As Guid = CType(dgvRemarks.SelectedRows(0).Cells(clmID.Name).Value, Guid)
 
-        Dim preview As frmPreview = New frmPreview(_staticRemarks(id), Nothing, Nothing)
-        preview.ShowDialog(Me)
+        Using preview As frmPreview = New frmPreview(_staticRemarks(id), Nothing, Nothing)
+            preview.ShowDialog(Me)
+        End Using
 
         ' The previewed remark is selected again after the refresh.
         _remarksToSelect.Add(id)
