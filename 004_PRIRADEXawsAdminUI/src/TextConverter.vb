@@ -160,7 +160,7 @@ Public Class TextConverter
 		If Not xml.StartsWith("<") Then
 			Return xml
 		End If
-		Dim doc As XDocument = XDocument.Parse(xml)
+		Dim doc As XDocument = XDocument.Parse(xml, LoadOptions.PreserveWhitespace)
 		Dim sb = New StringBuilder()
 		GetPlainText(doc.Elements("Text").First(), sb, ignoreLineBreaks)
 		Return sb.ToString()
