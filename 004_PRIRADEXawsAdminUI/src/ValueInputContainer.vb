@@ -135,7 +135,7 @@ Public Class ValueInputContainer
                 End If
 
 
-            Case AttributeType.OctetString
+            Case AttributeType.OctetString, AttributeType.Binary
                 HideComparisonInputFields(Me.inputAttributeValueString)
                 Me.inputAttributeValueString.Visible = True
                 Me.inputAttributeValueString.IsBinary = True
