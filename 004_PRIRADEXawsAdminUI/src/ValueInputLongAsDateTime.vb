@@ -49,7 +49,7 @@ Public Class ValueInputLongAsDateTime
     Public Event ValueChanged As IValueInput(Of Long).ValueChangedEventHandler Implements IValueInput(Of Long).ValueChanged
 
     Private Sub rdbDate_CheckedChanged(sender As Object, e As EventArgs) Handles rdbDate.CheckedChanged
-        If Me.dtpDate.Checked Then
+        If Me.rdbDate.Checked Then
             RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End If
     End Sub
