@@ -29,9 +29,10 @@ Partial Public Class WatermarkTextBox
     Public Shadows Property Text As String
         ' Prüfen, ob die Passwortmaskierung aktiv ist, um ggf. zu verschlüsseln.
         Get
-            ' While masked, the field only holds placeholder characters, so the real value comes
-            ' from the stored password.
+            ' While masked and nothing new was typed, the field only holds placeholder characters,
+            ' so the real value comes from the stored password.
             If txtContent.UseSystemPasswordChar Then
+                If _encryptionRequired Then Return txtContent.Text
                 Return _passwordEncrypted.Value
             Else
                 Return txtContent.Text
@@ -41,6 +42,7 @@ Partial Public Class WatermarkTextBox
             If txtContent.UseSystemPasswordChar Then
                 _passwordEncrypted.Value = value
                 txtContent.Text = GeneratePasswordPlaceholder(value)
+                _encryptionRequired = False
             Else
                 txtContent.Text = value
             End If
@@ -95,9 +97,11 @@ Partial Public Class WatermarkTextBox
                     If _passwordEncrypted Is Nothing Then _passwordEncrypted = New Core.Security.SecureString
                     ' Runs the leave logic at once so the current text is stored and replaced by
                     ' placeholders.
+                    _encryptionRequired = Not String.IsNullOrEmpty(txtContent.Text)
                     txtContent_Leave(Me, EventArgs.Empty)
                 Else
                     ' The Text getter now returns the visible text.
+                    If Not _encryptionRequired Then txtContent.Text = _passwordEncrypted.Value
                     _passwordEncrypted = Nothing
                 End If
             End If
@@ -114,6 +118,7 @@ Partial Public Class WatermarkTextBox
 
     Public Sub Clear()
         txtContent.Clear()
+        If txtContent.UseSystemPasswordChar Then _passwordEncrypted = New Core.Security.SecureString
     End Sub
 
 #End Region
