@@ -66,7 +66,7 @@ Public Class WpfRichTextBox
         MyBase.OnInitialized(e)
 
         ' setup mutli-line editing
-        AcceptsReturn = True
+        AcceptsReturn = Not _textMode
         FontSize = 11.75
         VerticalScrollBarVisibility = ScrollBarVisibility.Visible
 
@@ -125,7 +125,7 @@ Public Class WpfRichTextBox
             ' Enter inserts a LineBreak inside the current paragraph instead of starting a new
             ' one, which keeps the document one paragraph, the same shape the paste clean-up
             ' produces.
-            If e.Key = Key.Enter Then
+            If e.Key = Key.Enter AndAlso Not _textMode Then
                 ' Clearing the selection first makes Enter replace selected text, as typing
                 ' would.
                 Selection.Text = String.Empty
@@ -185,18 +185,19 @@ Public Class WpfRichTextBox
 
 
     Private Sub AddHyperlinkExecuted(ByVal sender As Object, ByVal e As ExecutedRoutedEventArgs)
-        Dim frm As New frmHyperlink(Selection.Text)
-        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ' The constructor wraps the selected text; with an empty selection the link has no
-            ' text, hence the run from the dialog.
-            Dim link As New Hyperlink(Selection.Start, Selection.End)
-            If String.IsNullOrEmpty(Selection.Text) Then
-                link.Inlines.Add(New Run(frm.LinkText))
+        Using frm As New frmHyperlink(Selection.Text)
+            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                ' The constructor wraps the selected text; with an empty selection the link has no
+                ' text, hence the run from the dialog.
+                Dim link As New Hyperlink(Selection.Start, Selection.End)
+                If String.IsNullOrEmpty(Selection.Text) Then
+                    link.Inlines.Add(New Run(frm.LinkText))
+                End If
+                link.NavigateUri = frm.LinkUri
+                link.ToolTip = String.Format(My.Resources.WpfRichTextBox_ToolTip, link.NavigateUri.ToString())
+                CaretPosition = link.ElementEnd
             End If
-            link.NavigateUri = frm.LinkUri
-            link.ToolTip = String.Format(My.Resources.WpfRichTextBox_ToolTip, link.NavigateUri.ToString())
-            CaretPosition = link.ElementEnd
-        End If
+        End Using
     End Sub
 
 
@@ -216,12 +217,13 @@ Public Class WpfRichTextBox
         If Not link Is Nothing Then
             Dim text As New StringBuilder()
             TextConverter.GetStrippedText(link, text)
-            Dim frm As New frmHyperlink(text.ToString(), link.NavigateUri)
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                ' Only the address is written back; the link's visible text stays as it is.
-                link.NavigateUri = frm.LinkUri
-                link.ToolTip = String.Format(My.Resources.WpfRichTextBox_ToolTip, link.NavigateUri.ToString())
-            End If
+            Using frm As New frmHyperlink(text.ToString(), link.NavigateUri)
+                If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    ' Only the address is written back; the link's visible text stays as it is.
+                    link.NavigateUri = frm.LinkUri
+                    link.ToolTip = String.Format(My.Resources.WpfRichTextBox_ToolTip, link.NavigateUri.ToString())
+                End If
+            End Using
         End If
     End Sub
 
@@ -353,6 +355,7 @@ Public Class WpfRichTextBox
             If TypeOf blocks.ElementAtOrDefault(b) Is Table OrElse TypeOf blocks.ElementAtOrDefault(b) Is BlockUIContainer Then
                 ' remove tables and UIContainers
                 blocks.Remove(blocks.ElementAtOrDefault(b))
+                Continue Do
             ElseIf TypeOf (blocks.ElementAtOrDefault(b)) Is List Then
                 ' enumerate list items
                 Dim listBlock = CType(blocks.ElementAtOrDefault(b), List)
@@ -388,8 +391,9 @@ Public Class WpfRichTextBox
             Dim i = 0
             Dim inlines = CType(element, Paragraph).Inlines
             Do While i < inlines.Count
-                EnumerateContent(inlines.ElementAtOrDefault(i))
-                i += 1
+                Dim current = inlines.ElementAtOrDefault(i)
+                EnumerateContent(current)
+                If current.Parent Is element Then i += 1
             Loop
         ElseIf TypeOf element Is Span Then
             If TypeOf element Is Hyperlink Then
@@ -417,10 +421,14 @@ Public Class WpfRichTextBox
                         inlines = CType(element.Parent, Span).Inlines
                     End If
                     If Not inlines Is Nothing Then
-                        inlines.Remove(link)
+                        ' InsertBefore takes only an inline without a parent, so each one leaves the
+                        ' link first; they keep their order and place in the text.
                         Do While link.Inlines.Count > 0
-                            inlines.Add(link.Inlines.ElementAtOrDefault(0))
+                            Dim child = link.Inlines.FirstInline
+                            link.Inlines.Remove(child)
+                            inlines.InsertBefore(link, child)
                         Loop
+                        inlines.Remove(link)
                     End If
                 End If
 
@@ -428,8 +436,9 @@ Public Class WpfRichTextBox
                 Dim i = 0
                 Dim inlines = CType(element, Span).Inlines
                 Do While i < inlines.Count
-                    EnumerateContent(inlines.ElementAtOrDefault(i))
-                    i += 1
+                    Dim current = inlines.ElementAtOrDefault(i)
+                    EnumerateContent(current)
+                    If current.Parent Is element Then i += 1
                 Loop
             End If
         End If
