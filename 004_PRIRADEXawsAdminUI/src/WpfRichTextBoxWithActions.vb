@@ -268,15 +268,16 @@ Public Class WpfRichTextBoxWithActions
     End Sub
 
     Private Sub AddHyperlink(ByVal selectedText As String)
-        Dim frm As New frmHyperlink(selectedText)
-        ' Nothing is inserted unless the dialog returns OK. The tooltip is built from the resource
-        ' format with the link URI.
-        If frm.ShowDialog() = DialogResult.OK Then
-            _ucRichTextBoxWithActions.AddHyperlink( _
-                frm.LinkUri, frm.LinkText, _
-                String.Format(Resources.WpfRichTextBox_ToolTip, frm.LinkUri.ToString()) _
-            )
-        End If
+        Using frm As New frmHyperlink(selectedText)
+            ' Nothing is inserted unless the dialog returns OK. The tooltip is built from the resource
+            ' format with the link URI.
+            If frm.ShowDialog() = DialogResult.OK Then
+                _ucRichTextBoxWithActions.AddHyperlink( _
+                    frm.LinkUri, frm.LinkText, _
+                    String.Format(Resources.WpfRichTextBox_ToolTip, frm.LinkUri.ToString()) _
+                )
+            End If
+        End Using
     End Sub
 
     Private Sub EditHyperlink(ByVal hyperlink As Hyperlink)
@@ -286,15 +287,16 @@ Public Class WpfRichTextBoxWithActions
             ' Collects the visible text of the hyperlink's inlines to prefill the dialog.
             TextConverter.GetStrippedText(hyperlink, sb)
 
-            Dim form As New frmHyperlink(sb.ToString(), hyperlink.NavigateUri)
+            Using form As New frmHyperlink(sb.ToString(), hyperlink.NavigateUri)
 
-            If form.ShowDialog() = DialogResult.OK Then
-                _ucRichTextBoxWithActions.EditHyperlink( _
-                    hyperlink, _
-                    form.LinkUri, _
-                    String.Format(Resources.WpfRichTextBox_ToolTip, form.LinkUri.ToString()) _
-                )
-            End If
+                If form.ShowDialog() = DialogResult.OK Then
+                    _ucRichTextBoxWithActions.EditHyperlink( _
+                        hyperlink, _
+                        form.LinkUri, _
+                        String.Format(Resources.WpfRichTextBox_ToolTip, form.LinkUri.ToString()) _
+                    )
+                End If
+            End Using
 
         End If
 
