@@ -132,9 +132,11 @@ Public Class frmActiveDirectoryImport
             Me._directorySearch.CancelSearch()
             Me.btnCancel.Enabled = False
 
-            Me._timer = New Timer
-            Me._timer.Interval = 80
-            AddHandler Me._timer.Tick, AddressOf TryClose
+            If Me._timer Is Nothing Then
+                Me._timer = New Timer
+                Me._timer.Interval = 80
+                AddHandler Me._timer.Tick, AddressOf TryClose
+            End If
             e.Cancel = True
             Me._timer.Start()
             Return
@@ -253,9 +255,9 @@ Public Class frmActiveDirectoryImport
         Select Case Me._scope
             Case Core.RestrictionScope.Include
                 ' Include uses its own icon; every other scope shows the exclude icon.
-                Me.Icon = Icon.FromHandle(My.Resources.Include.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Include)
             Case Else
-                Me.Icon = Icon.FromHandle(My.Resources.Exclude.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Exclude)
         End Select
        
         'Load start step
@@ -544,8 +546,17 @@ Public Class frmActiveDirectoryImport
             End If
         Catch ex As Exception
             Core.Logger.Instance.Log(ex, "0B54")
-            ErrorDialog.ShowError(Me, ex, My.Resources.frmActiveDirectoryImport_Domains_ExceptionDialogMessage)
+            If Me.IsHandleCreated Then
+                Me.Invoke(New Action(Of Exception)(AddressOf Me.ShowDomainsError), ex)
+            End If
         End Try
+    End Sub
+
+    Private Sub ShowDomainsError(ex As Exception)
+        Me.cmbDomains.Enabled = True
+        Me.Cursor = Cursors.Default
+        Me.UnlockNavigation()
+        ErrorDialog.ShowError(Me, ex, My.Resources.frmActiveDirectoryImport_Domains_ExceptionDialogMessage)
     End Sub
 
     Private Sub FillDomains(domains As List(Of Core.DirectoryService.EntryPoint))
@@ -710,9 +721,11 @@ Public Class frmActiveDirectoryImport
         If dlg.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         Dim item = dlg.SelectedEntities.First
+        Dim oldItem = TryCast(Me.dgvDirectoryItems.SelectedRows(0).Cells(Me.clmDirectoryObject.Index).Value, Core.DirectoryService.Entity)
         Me.EditItemRow(Me.dgvDirectoryItems.SelectedRows(0), item)
-        ' The entry is removed first, so the newly chosen entity is stored under its distinguished
-        ' name.
+        ' The previous entity's entry and any entry under the new name are removed first, so the
+        ' newly chosen entity is stored under its distinguished name.
+        If oldItem IsNot Nothing Then Me._imported.Remove(oldItem.DistinguishedName)
         Me._imported.Remove(item.DistinguishedName)
         If Not Me._imported.ContainsKey(item.DistinguishedName) Then
             Me._imported.Add(item.DistinguishedName, item)
@@ -754,6 +767,9 @@ Public Class frmActiveDirectoryImport
             Me.cbxShowAll.Visible = True
             Me.Cursor = Cursors.Default
             Me.UnlockNavigation()
+            If e.Error IsNot Nothing Then
+                ErrorDialog.ShowError(Me, e.Error)
+            End If
             Me.GoToWizardStep(WizardStep.ValueSummary)
         End If
 
