@@ -49,10 +49,10 @@ Friend Class frmAddress
         Select Case _editMode
             Case EditMode.Create
                 Text = My.Resources.Resources.frmIp_Title_CreateIp
-                Icon = Icon.FromHandle(My.Resources.IpAdd.GetHicon)
+                Icon = NativeMethods.IconFromBitmap(My.Resources.IpAdd)
             Case EditMode.Modify
                 Text = String.Format(My.Resources.Resources.frmIp_Title_EditIp, _address.Name)
-                Icon = Icon.FromHandle(My.Resources.IpEdit.GetHicon)
+                Icon = NativeMethods.IconFromBitmap(My.Resources.IpEdit)
         End Select
     End Sub
 
@@ -280,8 +280,9 @@ Friend Class frmAddress
         If e.CloseReason <> CloseReason.ApplicationExitCall AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
             Dim DialogResult As DialogResult = Windows.Forms.DialogResult.OK
             If CheckModifications() Then
-                Dim frm As PRIRADEX.aws.Admin.UI.frmUnsavedChanges = New PRIRADEX.aws.Admin.UI.frmUnsavedChanges()
-                DialogResult = frm.ShowDialog()
+                Using frm As PRIRADEX.aws.Admin.UI.frmUnsavedChanges = New PRIRADEX.aws.Admin.UI.frmUnsavedChanges()
+                    DialogResult = frm.ShowDialog()
+                End Using
             End If
 
             If DialogResult = Windows.Forms.DialogResult.OK Then
