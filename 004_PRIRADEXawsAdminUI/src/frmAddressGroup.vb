@@ -42,12 +42,12 @@ Friend Class frmAddressGroup
         Select Case Me._editMode
             Case EditMode.Create
                 Me.Text = My.Resources.Resources.frmIpGroup_Title_CreateIpGroup
-                Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Resources.IpPackageAdd.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Resources.IpPackageAdd)
                 Exit Select
 
             Case EditMode.Modify
                 Me.Text = String.Format(My.Resources.Resources.frmIpGroup_Title_EditIpGroup, Me.AddressGroup.Name)
-                Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Resources.IpPackageEdit.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Resources.IpPackageEdit)
                 Exit Select
         End Select
 
@@ -188,8 +188,9 @@ Friend Class frmAddressGroup
         Dim result As DialogResult = System.Windows.Forms.DialogResult.OK
 
         If CheckModifications() Then
-            Dim unsavedChangesWindow As New frmUnsavedChanges
-            result = unsavedChangesWindow.ShowDialog()
+            Using unsavedChangesWindow As New frmUnsavedChanges
+                result = unsavedChangesWindow.ShowDialog()
+            End Using
         End If
 
         If result = System.Windows.Forms.DialogResult.OK Then
