@@ -4,7 +4,7 @@ Public Class frmApplicationDetails
     Public Property Application As Core.Application
 
     Private Sub frmAddressDetails_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Me.Icon = Icon.FromHandle(My.Resources.Application.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Application)
 
         dgvExecutables.RestoreColumnSettings(My.Settings.ApplicationDetailsProcessColumnSettings.OrderBy(Function(c) c.Order))
 
