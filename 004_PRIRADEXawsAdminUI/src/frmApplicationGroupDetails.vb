@@ -14,7 +14,7 @@ Public Class frmApplicationGroupDetails
 
     'Private sub Form Load 
     Private Sub frmAddressGroupDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.ApplicationPackage.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.ApplicationPackage)
 
         ' Load reads ApplicationGroup only once, so set it before showing or the fields stay
         ' empty.
