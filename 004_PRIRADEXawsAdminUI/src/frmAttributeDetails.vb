@@ -33,9 +33,9 @@ Public Class frmAttributeDetails
 
         ' Without an attribute, the computer icon is used.
         If _Attribute IsNot Nothing AndAlso _Attribute.ObjectType = DirectoryService.ObjectType.User Then
-            Me.Icon = Icon.FromHandle(My.Resources.AttributeUser.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.AttributeUser)
         Else
-            Me.Icon = Icon.FromHandle(My.Resources.AttributeComputer.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.AttributeComputer)
         End If
 
         If Not _Attribute Is Nothing Then
