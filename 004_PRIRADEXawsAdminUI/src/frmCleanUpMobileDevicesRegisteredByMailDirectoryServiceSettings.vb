@@ -30,8 +30,9 @@ Public Class frmCleanUpMobileDevicesRegisteredByMailDirectoryServiceSettings
                 ' Starts as OK so an unchanged dialog closes without asking.
                 Dim dr As DialogResult = DialogResult.OK
                 If CheckModifications() Then
-                    Dim fUnsavedChanges As New frmUnsavedChanges()
-                    dr = fUnsavedChanges.ShowDialog()
+                    Using fUnsavedChanges As New frmUnsavedChanges()
+                        dr = fUnsavedChanges.ShowDialog()
+                    End Using
                 End If
                 If dr <> DialogResult.OK Then
                     e.Cancel = True
