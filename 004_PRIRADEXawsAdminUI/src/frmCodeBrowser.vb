@@ -40,7 +40,7 @@ Public Class frmCodeBrowser
     Private Sub SetupUI()
 
         '' Set Icon image
-        Icon = Icon.FromHandle(My.Resources.Resources.Code.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.Resources.Code)
 
         '' Apply clumn settings
         dgvCodes.RestoreColumnSettings(
@@ -206,9 +206,10 @@ Public Class frmCodeBrowser
 
         row.Cells(clmLabel.Index).Value = code.Label
 
-        ' The count is stored as culture-formatted text, for example 12345 becomes "12,345" under
-        ' en-US.
-        row.Cells(clmDeviceRegistrationsCount.Index).Value = code.DeviceRegistrationsCount.ToString("N0", Globalization.CultureInfo.CurrentCulture)
+        ' The count is stored as a number and shown culture-formatted, for example 12345 is shown as
+        ' "12,345" under en-US.
+        row.Cells(clmDeviceRegistrationsCount.Index).Value = code.DeviceRegistrationsCount
+        row.Cells(clmDeviceRegistrationsCount.Index).Style.Format = "N0"
 
         row.Cells(clmRemarkGroup.Index).Value = mobileRemarkGroup.Name
         ' The group is stored even when its column is hidden, because btnSelect_Click needs its
