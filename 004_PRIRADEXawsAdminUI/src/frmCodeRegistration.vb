@@ -46,8 +46,8 @@ Public Class frmCodeRegistration
     End Sub
 
     ''' <summary>
-    ''' The view model keeps the loaded values so CheckForModifications can compare the controls
-    ''' against them.
+    ''' The view model starts with the loaded values, which InitDialogValues shows in the
+    ''' controls.
     ''' </summary>
     Public Sub New(remarkGroup As MobileRemarkGroup, codeRegistration As CodeRegistration)
         _remarkGroup = remarkGroup
@@ -70,10 +70,10 @@ Public Class frmCodeRegistration
     Private Sub SetupUI()
         If _codeRegistration Is Nothing Then
             Me.Text = My.Resources.frmCodeRegistration_Title_CreateCode
-            Me.Icon = Drawing.Icon.FromHandle(My.Resources.Add.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Add)
         Else
             Me.Text = String.Format(My.Resources.frmCodeRegistration_Title_EditCode, _codeRegistration.Code)
-            Me.Icon = Drawing.Icon.FromHandle(My.Resources.Edit.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Edit)
         End If
 
         dtpValidTo.ApplyFormat(True, False)
@@ -130,9 +130,10 @@ Public Class frmCodeRegistration
     Private Function CheckForModifications() As Boolean
         ' User aborted action --> Check for modified data
         If _codeRegistration IsNot Nothing Then
-            If _viewModel.Label <> txtLabel.Text Then Return True
-            If (_viewModel.ValidTo.HasValue <> cbxDefineValidTo.Checked) OrElse
-                (_viewModel.ValidTo.HasValue AndAlso _viewModel.ValidTo.Value <> dtpValidTo.Value.ToUniversalTime) Then Return True
+            If _codeRegistration.Label <> txtLabel.Text Then Return True
+            If _codeRegistration.Notice <> txtNotice.Text Then Return True
+            If (_codeRegistration.ValidTo.HasValue <> cbxDefineValidTo.Checked) OrElse
+                (_codeRegistration.ValidTo.HasValue AndAlso _codeRegistration.ValidTo.Value <> dtpValidTo.Value.ToUniversalTime) Then Return True
         Else
             ' In create mode only a checked expiry or a non-blank label counts as a change.
             If cbxDefineValidTo.Checked Then Return True
@@ -289,8 +290,9 @@ Public Class frmCodeRegistration
             Dim dr As DialogResult = DialogResult.OK
 
             If CheckForModifications() Then
-                Dim form As New frmUnsavedChanges()
-                dr = form.ShowDialog
+                Using form As New frmUnsavedChanges()
+                    dr = form.ShowDialog
+                End Using
             End If
 
             ' OK from frmUnsavedChanges means discard, and any other result keeps the dialog open.
