@@ -12,7 +12,7 @@ Public Class frmContentLanguages
     Public Sub New()
 
         InitializeComponent()
-        Me.Icon = Icon.FromHandle(My.Resources.World.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.World)
     End Sub
 
     Private Sub frmContentLanguages_Load(sender As Object, e As EventArgs) Handles MyBase.Load
