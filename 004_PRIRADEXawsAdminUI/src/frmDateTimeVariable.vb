@@ -227,7 +227,7 @@ Public Class frmDateTimeVariable
     Private Sub SetupUI()
 
         ' Set Icon
-        Me.Icon = Icon.FromHandle(My.Resources.Variable.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Variable)
 
         ' Set texts
         If _initialVariable Is Nothing Then
@@ -641,6 +641,7 @@ Public Class frmDateTimeVariable
                     ToolTip.SetToolTip(lblDayManipulation, endOfMonthManipulation.Value.GetCaption)
                 Else
                     lblDayManipulation.Text = caption
+                    ToolTip.SetToolTip(lblDayManipulation, Nothing)
                 End If
                 _currentDayManipulation = manipulation
 
@@ -782,8 +783,9 @@ Public Class frmDateTimeVariable
             Dim result = DialogResult.OK
 
             If CheckModifications() Then
-                Dim uc As New frmUnsavedChanges
-                result = uc.ShowDialog()
+                Using uc As New frmUnsavedChanges
+                    result = uc.ShowDialog()
+                End Using
             End If
 
             ' The form is closed as cancelled when frmUnsavedChanges returns OK, or when nothing
@@ -814,10 +816,8 @@ Public Class frmDateTimeVariable
         ' "d" and "t" are the short date and short time patterns of the current culture.
         lblCurrentSourceValue.Text = String.Format(My.Resources.frmDateTimeVariable_CurrentValue, String.Format("{0} {1}", GetCurrentSourceValue.ToString("d"), GetCurrentSourceValue.ToString("t")))
 
-        ' Update preview
-        If rdbPreviewValueSource.Checked Then
-            UpdatePreview()
-        End If
+        ' Update preview, also for the custom time, as the source decides whether the input is valid
+        UpdatePreview()
     End Sub
 
     Private Sub cmbFormat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbFormat.SelectedIndexChanged
