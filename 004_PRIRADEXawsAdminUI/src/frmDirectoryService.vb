@@ -427,6 +427,7 @@ Public Class frmDirectoryService
 
         If Not Me.CheckModifications() Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Ignore
+            Exit Sub
         End If
 
         If _source Is Nothing Then
@@ -443,13 +444,15 @@ Public Class frmDirectoryService
     ''' Validations before form will be closed
     ''' </summary>
     Private Sub frmEmailAddress_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Saving sets DialogResult to OK, which closes the dialog without a prompt. Cancel, the
-        ' close box and other reasons still run the check for unsaved changes.
-        If e.CloseReason <> CloseReason.ApplicationExitCall AndAlso Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+        ' Saving sets DialogResult to OK, or to Ignore without changes, which closes the dialog
+        ' without a prompt. Cancel, the close box and other reasons still run the check for unsaved
+        ' changes.
+        If e.CloseReason <> CloseReason.ApplicationExitCall AndAlso Me.DialogResult <> System.Windows.Forms.DialogResult.OK AndAlso Me.DialogResult <> System.Windows.Forms.DialogResult.Ignore Then
             Dim result As DialogResult = DialogResult.OK
             If CheckModifications() Then
-                Dim unsavedChangesDialog As New frmUnsavedChanges()
-                result = unsavedChangesDialog.ShowDialog()
+                Using unsavedChangesDialog As New frmUnsavedChanges()
+                    result = unsavedChangesDialog.ShowDialog()
+                End Using
             End If
 
             ' Without modifications result stays OK and the dialog closes as cancelled.
