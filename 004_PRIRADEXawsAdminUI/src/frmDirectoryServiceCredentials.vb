@@ -27,6 +27,8 @@ Public Class frmDirectoryServiceCredentials
     End Sub
 
     Private Function IsValidUserInput() As Boolean
+        errProvider.SetError(lblUsername, String.Empty)
+        errProvider.SetError(lblPassword, String.Empty)
         If rdbCredentials.Checked Then
             ' making sure username and password were entered
             If String.IsNullOrEmpty(txtUsername.Text.Trim()) Then
