@@ -25,7 +25,7 @@ Public Class frmDomainBrowser
     End Sub
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.Domain.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Domain)
 
         ' Columns can be reordered by the user, so the settings are applied in their saved
         ' order.
