@@ -18,7 +18,7 @@ Public Class frmEmailAddressDetails
 
 
     Private Sub frmAddressDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.Email.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Email)
 
         ' Set the property before showing the form; with Nothing, every label keeps its designer
         ' text.
