@@ -17,7 +17,7 @@ Public Class frmEmailAddressGroupDetails
 
 
     Private Sub frmAddressGroupDetails_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = Icon.FromHandle(My.Resources.IpPackage.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.IpPackage)
 
         ' Set the property before showing the form; Load reads it once, and later changes are not
         ' shown.
