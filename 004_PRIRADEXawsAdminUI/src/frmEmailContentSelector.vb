@@ -407,7 +407,7 @@ Public Class frmEmailContentSelector
     ''' </summary>
     Private Sub SetupUI()
         ' Setup icons
-        Icon = Icon.FromHandle(My.Resources.EmailExport.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EmailExport)
         imlRemarks.Images.Clear()
         imlRemarks.Images.Add(RemarkType.General.ToString, My.Resources.RemarkTypeGeneralSmall)
         imlRemarks.Images.Add(RemarkType.ApplicationSpecific.ToString, My.Resources.RemarkTypeApplicationSpecificSmall)
@@ -1009,13 +1009,13 @@ Public Class frmEmailContentSelector
             Dim warningTimeDescending = warningStartTimes.OrderByDescending(Function(warningStartTime) warningStartTime.Value).FirstOrDefault(Function(warningStartTime) startDateTime >= warningStartTime.Value)
 
             ' The warning is skipped once a fragment record for it covers every remark recipient.
-            ' A group counts as covered when any one of its addresses is recorded.
+            ' A group counts as covered when all of its addresses are recorded.
             If Not warningTimeDescending.Key = Guid.Empty AndAlso Not remark.ExportedEmailFragments.Any(Function(exportedFragment) exportedFragment.Value.ContentType = RemarkExportContent.Warning AndAlso
                                                                                                                                    exportedFragment.Value.ContentId = warningTimeDescending.Key AndAlso
                                                                                                                                    remark.EmailRecipients.All(Function(emailRecipient)
                                                                                                                                                                   Dim addressGroup As EmailAddressGroup = TryCast(emailRecipient.Value, EmailAddressGroup)
                                                                                                                                                                   If addressGroup IsNot Nothing Then
-                                                                                                                                                                      Return addressGroup.Addresses.Any(Function(groupRecipient) exportedFragment.Value.Recipients.ContainsKey(groupRecipient.Value.ID))
+                                                                                                                                                                      Return addressGroup.Addresses.All(Function(groupRecipient) exportedFragment.Value.Recipients.ContainsKey(groupRecipient.Value.ID))
                                                                                                                                                                   Else
                                                                                                                                                                       Return exportedFragment.Value.Recipients.ContainsKey(emailRecipient.Value.ID)
                                                                                                                                                                   End If
