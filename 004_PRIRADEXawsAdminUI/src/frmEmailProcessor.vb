@@ -138,8 +138,11 @@ Public Class frmEmailProcessor
         If e.CloseReason = CloseReason.ApplicationExitCall Then
             'The mainform closes the application hence wait for threads ending
             If _emailSendingThread IsNot Nothing AndAlso _emailSendingThread.IsAlive Then
-                ' Join blocks the UI thread until sending has finished.
-                _emailSendingThread.Join()
+                ' Waits until sending has finished, pumping messages so calls that the sending
+                ' thread makes through Invoke can complete.
+                While Not _emailSendingThread.Join(100)
+                    System.Windows.Forms.Application.DoEvents()
+                End While
                 Exit Sub
             End If
         Else
@@ -162,7 +165,7 @@ Public Class frmEmailProcessor
 #Region "Private methods"
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.EmailExport.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.EmailExport)
 
         imlStatus.Images.Clear()
         imlStatus.Images.Add(ProcessingState.Pending.ToString, My.Resources.Email)
@@ -366,12 +369,12 @@ Public Class frmEmailProcessor
     End Sub
 
     Private Sub OnProcessingExceptionOccurred(exception As Exception)
-        Logger.Instance.Log(exception, "41A4")
-
         If InvokeRequired Then
             BeginInvoke(New EmailProcessor.ProcessingExceptionOccurredDelegate(AddressOf OnProcessingExceptionOccurred), exception)
             Exit Sub
         End If
+
+        Logger.Instance.Log(exception, "41A4")
 
         _processingErrorsExisting = True
 
