@@ -161,7 +161,7 @@ Friend Class frmExecutable
             Next
 
             ' process name: The ".exe" suffix is redundant
-            If processName.EndsWith(".exe") Then
+            If processName.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then
                 txtProcessPattern.Select()
                 Dim errMessage = My.Resources.frmExecutable_IsValidUserInput_ErrorProcessNameHasExeExtension
                 errProvider.SetError(lblProcessPattern, errMessage)
@@ -308,8 +308,9 @@ Friend Class frmExecutable
             Dim answer As DialogResult = action_continue
             If CheckModifications() Then
                 ' yes, there's any modification
-                Dim frm As New frmUnsavedChanges()
-                answer = frm.ShowDialog()
+                Using frm As New frmUnsavedChanges()
+                    answer = frm.ShowDialog()
+                End Using
             End If
 
             ' Yes, exit anyway!
