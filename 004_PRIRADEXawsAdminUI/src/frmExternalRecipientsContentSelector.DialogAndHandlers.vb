@@ -176,7 +176,7 @@ Partial Public Class frmExternalRecipientsContentSelector
 
             Task.Run(
                 Sub()
-                    ShowRecipientNotifier(exportContent)
+                    SendExportProcessor(remarkFragmentIdsPerRemarkGroup, exportContent)
                 End Sub)
             _loadingForm.ShowDialog()
             _loadingForm = Nothing
@@ -438,7 +438,7 @@ Partial Public Class frmExternalRecipientsContentSelector
 #Region "Methods - SetupUI"
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.EmailExport.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.EmailExport)
 
         imlRemarks.Images.Clear()
         ' Image keys are enum names. GeneralMobile reuses the General image.
