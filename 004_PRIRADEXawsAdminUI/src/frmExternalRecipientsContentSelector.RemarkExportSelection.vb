@@ -161,45 +161,46 @@ Partial Public Class frmExternalRecipientsContentSelector
                 poolType = frmPoolBrowser.PoolType.MicrosoftTeams
         End Select
 
-        Dim poolBrowser As New frmPoolBrowser(poolType)
+        Using poolBrowser As New frmPoolBrowser(poolType)
 
-        If poolBrowser.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Dim selectedRecipients As IEnumerable(Of IObjectIdentity)
-            Select Case recipientType
-                Case ExternalRecipientType.Email
-                    selectedRecipients = poolBrowser.SelectedEmailEntities
-                Case ExternalRecipientType.MicrosoftTeams
-                    selectedRecipients = poolBrowser.SelectedMicrosoftTeamsEntities
-                Case Else
-                    Throw New NotImplementedException()
-            End Select
+            If poolBrowser.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                Dim selectedRecipients As IEnumerable(Of IObjectIdentity)
+                Select Case recipientType
+                    Case ExternalRecipientType.Email
+                        selectedRecipients = poolBrowser.SelectedEmailEntities
+                    Case ExternalRecipientType.MicrosoftTeams
+                        selectedRecipients = poolBrowser.SelectedMicrosoftTeamsEntities
+                    Case Else
+                        Throw New NotImplementedException()
+                End Select
 
-            For Each recipient As IObjectIdentity In selectedRecipients
+                For Each recipient As IObjectIdentity In selectedRecipients
 
-                'Actually it occurs, that multiple notifications for the same entity is created. This shall only prevent the table content from being damaged.
-                If lvwRecipients.Items(recipient.ID.ToString()) Is Nothing Then
-                    Dim newRow As ListViewItem = CreateRecipientRow(recipient)
-                    lvwRecipients.Items.Add(newRow)
-                    newRow.Selected = True
-                Else
-                    lvwRecipients.Items(recipient.ID.ToString()).Selected = True
+                    'Actually it occurs, that multiple notifications for the same entity is created. This shall only prevent the table content from being damaged.
+                    If lvwRecipients.Items(recipient.ID.ToString()) Is Nothing Then
+                        Dim newRow As ListViewItem = CreateRecipientRow(recipient)
+                        lvwRecipients.Items.Add(newRow)
+                        newRow.Selected = True
+                    Else
+                        lvwRecipients.Items(recipient.ID.ToString()).Selected = True
+                    End If
+
+                    ' Recipients already in the mapping keep their current IsSelected state; only
+                    ' new ones are added, as selected. Needs an entry for _selectedRemark, or the
+                    ' indexer throws.
+                    If Not _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.ContainsKey(recipient.ID) Then
+                        _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients(recipient.ID) = New SelectableExternalRecipient With {.Recipient = recipient, .RecipientType = recipientType, .IsSelected = True}
+                    End If
+
+                Next
+                If recipientType = ExternalRecipientType.Email Then
+                    UpdateIncompleteEmailSettingsBannerVisibility()
                 End If
 
-                ' Recipients already in the mapping keep their current IsSelected state; only
-                ' new ones are added, as selected. Needs an entry for _selectedRemark, or the
-                ' indexer throws.
-                If Not _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.ContainsKey(recipient.ID) Then
-                    _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients(recipient.ID) = New SelectableExternalRecipient With {.Recipient = recipient, .RecipientType = recipientType, .IsSelected = True}
-                End If
-
-            Next
-            If recipientType = ExternalRecipientType.Email Then
-                UpdateIncompleteEmailSettingsBannerVisibility()
+                ' Needs a selected remark row, or SelectedItems(0) throws.
+                UpdateRemarkRow(lvwRemarks.SelectedItems(0), _selectedRemarkExportContentPerRemark(_selectedRemark.Id))
             End If
-
-            ' Needs a selected remark row, or SelectedItems(0) throws.
-            UpdateRemarkRow(lvwRemarks.SelectedItems(0), _selectedRemarkExportContentPerRemark(_selectedRemark.Id))
-        End If
+        End Using
     End Sub
 
     Private Sub RemoveRecipients()
@@ -218,28 +219,29 @@ Partial Public Class frmExternalRecipientsContentSelector
             End If
 
 
-            Dim _frmConfirmation As New frmEntryConfirmation(lvwRecipients.SelectedItems.Count, recipientName, Nothing)
-            If _frmConfirmation.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Using _frmConfirmation As New frmEntryConfirmation(lvwRecipients.SelectedItems.Count, recipientName, Nothing)
+                If _frmConfirmation.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-                Dim hadEmailRecipientsBeforeRecipientRemoval As Boolean = False
-                For Each currentRow As ListViewItem In lvwRecipients.SelectedItems
-                    ' A row's Name is the recipient ID as a string, the same key used when
-                    ' rows are added.
-                    Dim currentRecipientId As Guid = New Guid(currentRow.Name)
-                    If _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.ContainsKey(currentRecipientId) Then
-                        ' The banner is recomputed only if at least one removed recipient was
-                        ' an email recipient.
-                        hadEmailRecipientsBeforeRecipientRemoval = hadEmailRecipientsBeforeRecipientRemoval OrElse _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients(currentRecipientId).RecipientType = ExternalRecipientType.Email
-                        _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.Remove(currentRecipientId)
+                    Dim hadEmailRecipientsBeforeRecipientRemoval As Boolean = False
+                    For Each currentRow As ListViewItem In lvwRecipients.SelectedItems
+                        ' A row's Name is the recipient ID as a string, the same key used when
+                        ' rows are added.
+                        Dim currentRecipientId As Guid = New Guid(currentRow.Name)
+                        If _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.ContainsKey(currentRecipientId) Then
+                            ' The banner is recomputed only if at least one removed recipient was
+                            ' an email recipient.
+                            hadEmailRecipientsBeforeRecipientRemoval = hadEmailRecipientsBeforeRecipientRemoval OrElse _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients(currentRecipientId).RecipientType = ExternalRecipientType.Email
+                            _selectedRemarkExportContentPerRemark(_selectedRemark.Id).SelectableRecipients.Remove(currentRecipientId)
+                        End If
+                        lvwRecipients.Items(currentRecipientId.ToString()).Remove()
+                    Next
+
+                    If hadEmailRecipientsBeforeRecipientRemoval Then
+                        UpdateIncompleteEmailSettingsBannerVisibility()
                     End If
-                    lvwRecipients.Items(currentRecipientId.ToString()).Remove()
-                Next
 
-                If hadEmailRecipientsBeforeRecipientRemoval Then
-                    UpdateIncompleteEmailSettingsBannerVisibility()
                 End If
-
-            End If
+            End Using
         End If
 
         ' Runs even when nothing was selected or the dialog was cancelled, so a remark row
@@ -357,12 +359,12 @@ Partial Public Class frmExternalRecipientsContentSelector
 
     ''' <summary>
     ''' Passing no value recomputes visibility. The banner shows only when email settings are
-    ''' incomplete and some remark has email recipients of its own; recipients added in this
-    ''' form are not part of that check.
+    ''' incomplete and some remark has email recipients, either of its own or added in this
+    ''' form.
     ''' </summary>
     Private Sub UpdateIncompleteEmailSettingsBannerVisibility(Optional isVisible As Boolean? = Nothing)
         If Not isVisible.HasValue Then
-            isVisible = Not Settings.Instance.EmailSettings.IsComplete AndAlso _remarks.Any(Function(currentRemark As KeyValuePair(Of Guid, Remark)) currentRemark.Value.EmailRecipients.Any())
+            isVisible = Not Settings.Instance.EmailSettings.IsComplete AndAlso (_remarks.Any(Function(currentRemark As KeyValuePair(Of Guid, Remark)) currentRemark.Value.EmailRecipients.Any()) OrElse _selectedRemarkExportContentPerRemark.Values.Any(Function(currentFragment As SelectedRemarkFragmentExport) currentFragment.SelectableRecipients.Values.Any(Function(currentRecipient As SelectableExternalRecipient) currentRecipient.RecipientType = ExternalRecipientType.Email)))
         End If
         frpIncompleteEmailSettings.Visible = isVisible.Value
     End Sub
