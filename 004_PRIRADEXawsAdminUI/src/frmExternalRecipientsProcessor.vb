@@ -239,11 +239,11 @@ Public Class frmExternalRecipientsProcessor
         SyncLock processCompletitionLockObject
             ' The results are stored and the UI is finalized only after both the email and the
             ' Teams sides have reported completion. The first report returns here.
+            ' Errors are sticky: once set, a later successful completion does not clear the flag.
+            _processingErrorsExisting = If(_processingErrorsExisting, True, completedWithErrors)
             If Not _emailRecipientsProcessingCompleted OrElse Not _microsoftTeamsRecipientsProcessingCompleted Then
                 Return
             End If
-            ' Errors are sticky: once set, a later successful completion does not clear the flag.
-            _processingErrorsExisting = If(_processingErrorsExisting, True, completedWithErrors)
         End SyncLock
         ' This runs on the thread that reported completion last. The UI update after it marshals
         ' itself.
@@ -417,7 +417,7 @@ Public Class frmExternalRecipientsProcessor
 #Region "Private Methods"
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.EmailExport.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.EmailExport)
 
         imlStatus.Images.Clear()
         ' The image keys are the ProcessingState names, because UpdateRecipientRow sets ImageKey
