@@ -43,7 +43,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
     End Sub
 
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.EndpointDatabase.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointDatabase)
 
         Select Case _targetRemarkGroupType
             Case RemarkGroupType.Default
@@ -166,7 +166,9 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                 existingEndpoints.AddRange(rg.Endpoints.Values.OfType(Of FirebaseRealtimeDatabaseEndpoint).Where(Function(e) _firebaseRealtimeDatabaseEndpoint Is Nothing OrElse _firebaseRealtimeDatabaseEndpoint.ID <> e.ID))
             Next
 
-            If existingEndpoints.Any(Function(e) targetUrl.Equals(e.Target.ToString)) Then
+            Dim normalizedTargetUri As New Uri(targetUrl.TrimEnd("/"c))
+
+            If existingEndpoints.Any(Function(e) normalizedTargetUri.Equals(e.Target)) Then
                 tbcContentTabs.SelectedTab = tabGeneral
 
                 Dim errorMessage As String = My.Resources.Common_InvalidInput_EndpointInUse
@@ -190,7 +192,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                 OrElse Not String.IsNullOrEmpty(txtServiceAccountMail.Text.Trim) _
                 OrElse Not String.IsNullOrEmpty(txtServiceAccountPrivateKey.Text.Trim) _
                 OrElse Not CInt(numExpiredRemarkPublicationOffset.Value) = 0 _
-                OrElse cbxEncryptData.Checked OrElse rdbEncryptionNone.Checked OrElse rdbEncryptionEncryptWithCertificate.Checked _
+                OrElse GetSelectedEncryptionOption() <> EncryptionOption.EncryptWithSharedKey _
                 OrElse Not String.IsNullOrEmpty(txtPrePublishScript.Text.Trim) OrElse Not String.IsNullOrEmpty(txtPostPublishScript.Text.Trim)
         Else
             If txtDatabaseUrl.Text.Trim <> _firebaseRealtimeDatabaseEndpoint.Target.ToString Then Return True
@@ -353,8 +355,9 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
             Dim dlgResult As DialogResult = DialogResult.OK
 
             If CheckForModifications() Then
-                Dim displayUnsavedChangesDialog As New frmUnsavedChanges()
-                dlgResult = displayUnsavedChangesDialog.ShowDialog()
+                Using displayUnsavedChangesDialog As New frmUnsavedChanges()
+                    dlgResult = displayUnsavedChangesDialog.ShowDialog()
+                End Using
             End If
 
             If dlgResult = DialogResult.OK Then
