@@ -44,7 +44,7 @@ Public Class frmFtpEndpoint
 #Region " Helper "
 
     Private Sub SetupUI()
-        Me.Icon = Drawing.Icon.FromHandle(My.Resources.EndpointFtp.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointFtp)
 
         Select Case _targetRemarkGroupType
             Case RemarkGroupType.Default
@@ -219,9 +219,10 @@ Public Class frmFtpEndpoint
             For Each r As RemarkGroup In RemarkGroups.List.Values
                 activeFtpEndpointsInApp.AddRange(r.Endpoints.Values.OfType(Of FtpEndpoint).Where(Function(e) ((Me._ftpEndpoint Is Nothing) OrElse (Me._ftpEndpoint.ID <> e.ID))))
             Next
-            ' This is an exact, case-sensitive text comparison of the trimmed input against each
-            ' stored Uri's string form.
-            If (activeFtpEndpointsInApp.Any(Function(e) (targetPath.Equals(e.Target.ToString())))) Then
+            ' The trimmed input is normalized the same way as on save and compared as a Uri
+            ' against each stored target.
+            Dim normalizedTarget As New Uri(targetPath.TrimEnd("/"c))
+            If (activeFtpEndpointsInApp.Any(Function(e) (normalizedTarget.Equals(e.Target)))) Then
                 ' Blockierende Eingabe: Ungültiger URL; Konflikt mit anderem Endpoint
 
                 Me.tbcContentTabs.SelectedTab = Me.tabGeneral
@@ -636,8 +637,9 @@ Public Class frmFtpEndpoint
         Dim result As Windows.Forms.DialogResult = Windows.Forms.DialogResult.OK
 
         If (Me.CheckForModifications()) Then
-            Dim dlgUnsavedChanges As New frmUnsavedChanges
-            result = dlgUnsavedChanges.ShowDialog
+            Using dlgUnsavedChanges As New frmUnsavedChanges
+                result = dlgUnsavedChanges.ShowDialog
+            End Using
         End If
 
         ' OK from the prompt discards the edits and closes; any other answer cancels the close and
