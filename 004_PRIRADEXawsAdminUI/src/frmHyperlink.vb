@@ -113,7 +113,7 @@ Public Class frmHyperlink
 
     Private Sub SetupUI()
         'Setup dialog icon
-        Me.Icon = Icon.FromHandle(My.Resources.Hyperlink.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Hyperlink)
 
         'Setup depending on different edit mode
         If Me._editMode = EditMode.Create Then
