@@ -5,16 +5,16 @@ Public Class frmLoading
 
     ' Changes an attribute of the window
     Private Declare Function SetWindowLong Lib "user32.dll" Alias "SetWindowLongA" _
-    (ByVal hWnd As Long, ByVal nIndex As Integer, ByVal dwNewLong As Long) As Long
+    (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As Integer) As Integer
 
     ' Retrieves an attribute of the window
     Private Declare Function GetWindowLong Lib "user32.dll" Alias "GetWindowLongA" _
-        (ByVal prmlngWindowHandle As Long, ByVal prmlngIndex As Integer) As Long
+        (ByVal prmlngWindowHandle As IntPtr, ByVal prmlngIndex As Integer) As Integer
 
     ' Changes the size, position and Z order of the window
     Private Declare Function SetWindowPos Lib "user32.dll" Alias "SetWindowPos" _
-        (ByVal hWnd As Long, ByVal hWndInsertAfter As Long, ByVal X As Long, _
-        ByVal Y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long) As Long
+        (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, _
+        ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
     Private Const GWL_STYLE = (-16)
     Private Const GWL_EXSTYLE = (-20)
@@ -144,22 +144,22 @@ Public Class frmLoading
         Dim WindowStyle As WindowStyles
 
         ' Get the Window Style
-        WindowStyle = GetWindowLong(Me.Handle.ToInt64, GWL_STYLE)
+        WindowStyle = GetWindowLong(Me.Handle, GWL_STYLE)
         ' Remove the Border, Caption and Thick Frame
         WindowStyle = WindowStyle And Not WindowStyles.WS_BORDER And Not WindowStyles.WS_CAPTION And Not WindowStyles.WS_THICKFRAME
         ' Set the new Window Style
-        SetWindowLong(Me.Handle.ToInt64, GWL_STYLE, WindowStyle)
+        SetWindowLong(Me.Handle, GWL_STYLE, WindowStyle)
 
         ' Get the Window Style
-        WindowStyle = GetWindowLong(Me.Handle.ToInt64, GWL_EXSTYLE)
+        WindowStyle = GetWindowLong(Me.Handle, GWL_EXSTYLE)
         ' This strips the dialog frame that FixedDialog adds. The SetWindowPos call with
         ' SWP_FRAMECHANGED then makes Windows recalculate the non-client area.
         WindowStyle = WindowStyle And Not WindowStyles.WS_EX_STATICEDGE And Not WindowStyles.WS_EX_DLGMODALFRAME
         ' Set the new Window Style
-        SetWindowLong(Me.Handle.ToInt64, GWL_EXSTYLE, WindowStyle)
+        SetWindowLong(Me.Handle, GWL_EXSTYLE, WindowStyle)
 
         ' Reset the non-client area of our form
-        SetWindowPos(Me.Handle.ToInt64, 0, Me.Location.X, Me.Location.Y, Me.Width, Me.Height, SWPFlags.SWP_FRAMECHANGED)
+        SetWindowPos(Me.Handle, IntPtr.Zero, Me.Location.X, Me.Location.Y, Me.Width, Me.Height, SWPFlags.SWP_FRAMECHANGED)
     End Sub
 
     ''' <summary>
