@@ -96,10 +96,10 @@ Public Class frmMicrosoftTeamsChannel
 
         If _teamsChannel Is Nothing Then
             Me.Text = My.Resources.frmMicrosoftTeamsChannel_Title_Create
-            Me.Icon = Icon.FromHandle(My.Resources.MicrosoftTeamsAdd.GetHicon())
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MicrosoftTeamsAdd)
         Else
             Me.Text = String.Format(My.Resources.frmMicrosoftTeamsChannel_Title_Edit, _teamsChannel.Name)
-            Me.Icon = Icon.FromHandle(My.Resources.MicrosoftTeamsEdit.GetHicon())
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MicrosoftTeamsEdit)
         End If
 
         LoadLanguages()
@@ -448,6 +448,7 @@ Public Class frmMicrosoftTeamsChannel
             ' Check if user wants to save unmodified items
             If Not CheckModifications() Then
                 DialogResult = DialogResult.Ignore
+                Return
             End If
 
             If _teamsChannel Is Nothing Then
@@ -472,8 +473,9 @@ Public Class frmMicrosoftTeamsChannel
             Dim result = System.Windows.Forms.DialogResult.OK
 
             If CheckModifications() Then
-                Dim frmUnsavedChanges As New frmUnsavedChanges()
-                result = frmUnsavedChanges.ShowDialog()
+                Using frmUnsavedChanges As New frmUnsavedChanges()
+                    result = frmUnsavedChanges.ShowDialog()
+                End Using
             End If
 
             ' Either nothing changed or the user agreed to discard. Any other answer keeps the
