@@ -14,7 +14,7 @@ Public Class frmMicrosoftTeamsChannelDetails
 
     Private Sub frmMicrosoftTeamsChannelDetails_Load(sender As Object, e As EventArgs) Handles Me.Load
 
-        Me.Icon = Icon.FromHandle(My.Resources.MicrosoftTeams.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MicrosoftTeams)
         ' Pinning the maximum width to the current width lets the window grow only vertically, up
         ' to the primary screen's height.
         Me.MaximumSize = New Size(Me.Width, Screen.PrimaryScreen.Bounds.Height)
