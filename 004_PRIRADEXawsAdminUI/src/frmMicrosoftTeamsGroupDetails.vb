@@ -22,7 +22,7 @@ Public Class frmMicrosoftTeamsGroupDetails
 #Region "Form Events"
 
 	Private Sub frmMicrosoftTeamsGroupDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-		Me.Icon = Drawing.Icon.FromHandle(My.Resources.MicrosoftTeamsPackage.GetHicon())
+		Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MicrosoftTeamsPackage)
 		' Without a group, the fields keep their designer defaults.
 		If Me.TeamsGroup IsNot Nothing Then
 			Me.lblName.Text = If(String.IsNullOrEmpty(Me.TeamsGroup.Name), "-", Me.TeamsGroup.Name)
