@@ -24,7 +24,7 @@ Public Class frmMicrosoftTeamsPreview
     End Sub
 
     Private Sub frmMicrosoftTeamsChannelDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Icon = Drawing.Icon.FromHandle(My.Resources.MicrosoftTeams.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.MicrosoftTeams)
 
         ' Width stays fixed at its current value, and height can grow only up to the primary
         ' screen's height.
@@ -124,6 +124,10 @@ Public Class frmMicrosoftTeamsPreview
     End Function
 
     Private Sub OnProcessingCompletedChanged(completedWithErrors As Boolean)
+        If IsDisposed OrElse Not IsHandleCreated Then
+            Exit Sub
+        End If
+
         If InvokeRequired Then
             ' BeginInvoke does not wait, so the worker thread isn't held up by the UI update.
             BeginInvoke(New ExternalRecipientProcessor.ProcessingCompletedDelegate(AddressOf OnProcessingCompletedChanged), completedWithErrors)
@@ -146,10 +150,15 @@ Public Class frmMicrosoftTeamsPreview
     End Sub
 
     Private Sub OnProcessingExceptionOccurred(exception As Exception)
-        Logger.Instance.Log(exception, "D754")
-
         If InvokeRequired Then
             BeginInvoke(New ExternalRecipientProcessor.ProcessingExceptionOccurredDelegate(AddressOf OnProcessingExceptionOccurred), exception)
+            Exit Sub
+        End If
+
+        Logger.Instance.Log(exception, "D754")
+
+        ' A closed dialog has no handle, so InvokeRequired is False and this runs on the worker.
+        If IsDisposed OrElse Not IsHandleCreated Then
             Exit Sub
         End If
 
