@@ -23,7 +23,7 @@ Public Class frmMobileDeviceBrowser
     End Sub
 
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.MobileRemarkGroup.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.MobileRemarkGroup)
     End Sub
 
     Private Sub frmMobileDeviceBrowser_Shown(sender As Object, e As EventArgs) Handles Me.Shown
