@@ -54,7 +54,7 @@ Public Class frmMobileDeviceSubscriptions
 
     Private Sub SetupUI()
         Me.Text = String.Format(My.Resources.frmMobileDeviceSubscriptions_Title, _mobileDevice.ShortId)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.MobileDeviceSubscriptions.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MobileDeviceSubscriptions)
 
         ' These tags map grid columns to server sort fields. A column without a tag never triggers
         ' a server-side sort.
@@ -412,6 +412,8 @@ Public Class frmMobileDeviceSubscriptions
             ' server but changes no rows.
             If subscriptions.Any Then
                 For Each subscription In subscriptions.Values
+                    ' The cache is updated too, because InitializeGrid rebuilds the grid from it.
+                    _subscribedCategories(subscription.Category.Id) = subscription.Clone
                     If Not Me.dgvSubscribedCategories.ContainsRowIdentifier(subscription.Category.Id) Then
                         Dim newRow As DataGridViewRow = Me.CreateSubscribedCategoryRow(subscription)
 
@@ -494,6 +496,7 @@ Public Class frmMobileDeviceSubscriptions
                     ' have a row.
                     Dim row As DataGridViewRow = Me.dgvSubscribedCategories.GetRow(subscription.Category.Id)
                     EditSubscribedCategoryRow(row, subscription)
+                    _subscribedCategories(subscription.Category.Id) = subscription.Clone
                 Next
             End If
         End If
