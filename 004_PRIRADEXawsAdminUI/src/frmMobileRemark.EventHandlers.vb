@@ -115,9 +115,10 @@ Partial Friend Class frmMobileRemark
 
     Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
         ' Every key the form previews refreshes the save button action after base processing.
-        MyBase.ProcessKeyPreview(m)
+        Dim handled = MyBase.ProcessKeyPreview(m)
         ' always update save button actions
         UpdateSaveButtonAction()
+        Return handled
     End Function
 
 #End Region
@@ -236,7 +237,8 @@ Partial Friend Class frmMobileRemark
                  Keys.Control Or Keys.Subtract
                 Dim index = tbcSettingsTabs.SelectedIndex
                 If tbcSettingsTabs.CanTabBeClosed(index) Then tbcSettingsTabs.CloseTab(index)
-            Case Keys.Control Or Keys.S
+            Case Keys.Control Or Keys.S,
+                 Keys.Control Or Keys.Shift Or Keys.S
                 Dim b = btnSaveRemark
                 If SWF.Control.ModifierKeys.HasFlag(Keys.Shift) Then b = btnSaveAndPublish
                 If b.Enabled AndAlso b.Visible Then b.PerformClick()
