@@ -170,15 +170,15 @@ Partial Friend Class frmMobileRemark
             ' other edit mode leaves title and icon unchanged.
             Case EditMode.Create
                 Text = Res.frmRemark_Title_CreateRemark
-                Icon = Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+                Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
 
             Case EditMode.Modify
                 If _editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) Then
                     Text = Res.frmRemark_Title_CreateRemark
-                    Icon = Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+                    Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
                 Else
                     Text = String.Format(Res.frmRemark_Title_EditRemark, Remark.Reason.Default)
-                    Icon = Icon.FromHandle(My.Resources.NoteEdit.GetHicon)
+                    Icon = NativeMethods.IconFromBitmap(My.Resources.NoteEdit)
                 End If
         End Select
 
