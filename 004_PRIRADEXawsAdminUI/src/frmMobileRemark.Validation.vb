@@ -71,9 +71,9 @@ Partial Friend Class frmMobileRemark
     ''' <summary>Updates languages used in the grids.</summary>
     Private Sub UpdateAvailableCultures(ByVal cultures As IEnumerable(Of CultureInfo))
         For Each culture In cultures
-            ' Cultures are compared by reference (Is), not by name. Another CultureInfo instance
-            ' for the same culture counts as new and is added.
-            If Not AvailableCultures.Any(Function(c) c Is culture) Then
+            ' Cultures are compared by value (Equals), not by reference. Another CultureInfo
+            ' instance for the same culture counts as already present.
+            If Not AvailableCultures.Any(Function(c) Object.Equals(c, culture)) Then
                 AddLanguage(culture)
                 UpdateCurrentTranslations(culture, True)
             End If
@@ -421,9 +421,10 @@ Partial Friend Class frmMobileRemark
                 Case MobileRemarkValidationErrorType.ResolveMessageMessageMissingDefaultLocalization
 
                     tbcSettingsTabs.SelectedTab = Me.tabResolveMessage
-                    ' This case focuses the editor at once, where the other resolve message cases
-                    ' use _actionAfterLoading.
-                    rtbResolveMessage.Focus()
+                    Me._actionAfterLoading =
+                    Sub()
+                        rtbResolveMessage.Select()
+                    End Sub
                     Dim errorMessage As String = String.Format(My.Resources.Common_RequiredField, Me.lblResolveMessageMessage.Text.TrimEnd(":"c))
                     errProvider.SetError(lblResolveMessageMessage, errorMessage)
 
@@ -501,7 +502,7 @@ Partial Friend Class frmMobileRemark
         ' Set a new Name property so that current AccessibleName.set is invoked and message is reported to Narrator.
         Me.AccessibleName = message
         ' Notify the change so that the Name property changes are actually reported to Narrator.
-        Me.AccessibilityNotifyClients(System.Windows.Forms.AccessibleEvents.NameChange, -1, 0)
+        Me.AccessibilityNotifyClients(System.Windows.Forms.AccessibleEvents.NameChange, -1)
     End Sub
 
     ''' <summary>
