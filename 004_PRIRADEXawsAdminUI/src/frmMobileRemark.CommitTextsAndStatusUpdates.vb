@@ -323,12 +323,12 @@ Partial Friend Class frmMobileRemark
                 'Add/update translation only if the culture isn't the current culture or
                 'the selected text has no localization for the target culture or it is
                 'only whitespace yet
-                If textSelector.OverwriteExistingTranslations OrElse
+                If (textSelector.OverwriteExistingTranslations AndAlso Not kv.Key.Equals(_currentCulture)) OrElse
                    Not targetText.Localizations.ContainsKey(kv.Key) OrElse
                    String.IsNullOrWhiteSpace(targetText.Localizations(kv.Key).Value) Then
                     ' Translations that are missing or only whitespace are always filled in.
                     ' Non-blank translations are only replaced when the user asks to
-                    ' overwrite.
+                    ' overwrite and the culture is not the current one.
                     targetText.Localizations(kv.Key) = kv.Value
                 End If
             Next
