@@ -140,7 +140,11 @@ Partial Friend Class frmMobileRemark
 		' modally. Every helper it calls that reads controls or shows a dialog marshals itself
 		' back with Invoke.
 		Task.Run(Sub()
-			SaveRemarkAsyncCompleted(SaveRemark(hasPublishRequested), Nothing)
+			Try
+				SaveRemarkAsyncCompleted(SaveRemark(hasPublishRequested), Nothing)
+			Catch ex As Exception
+				SaveRemarkAsyncCompleted(Nothing, ex)
+			End Try
 		End Sub)
 
 		_loadingForm.ShowDialog()
@@ -167,7 +171,7 @@ Partial Friend Class frmMobileRemark
 		If Not _remark.RemarkGroup.Remarks.Any(Function(p) p.Key <> _remark.Id _
 				AndAlso p.Value.Enabled _
 				AndAlso p.Value.IsActive(startTime) _
-				AndAlso ((checkCliId AndAlso p.Value.ExternalId IsNot Nothing AndAlso String.Equals(p.Value.ExternalId, _remark.ExternalId)) _
+				AndAlso ((checkCliId AndAlso p.Value.ExternalId IsNot Nothing AndAlso String.Equals(p.Value.ExternalId, txtExternalId.Text.Trim())) _
 					OrElse (checkOrigin AndAlso p.Value.Origin IsNot Nothing AndAlso String.Equals(p.Value.Origin, _remark.Origin, StringComparison.OrdinalIgnoreCase)))) Then Return Nothing
 
 		Dim options As New List(Of String)
@@ -187,6 +191,11 @@ Partial Friend Class frmMobileRemark
 	End Function
 
 	Private Sub SaveRemarkAsyncCompleted(result As DialogResult?, ex As Exception)
+		If InvokeRequired Then
+			Invoke(New Action(Of DialogResult?, Exception)(AddressOf SaveRemarkAsyncCompleted), result, ex)
+			Return
+		End If
+
 		_loadingForm.Close()
 		ApplicationSettings.IsShutdownBlocked = False
 
@@ -363,6 +372,7 @@ Partial Friend Class frmMobileRemark
 			result.PropertiesToMerge = comparer.PropertiesToMerge
 		End If
 
+		comparer.Dispose()
 		Return result
 	End Function
 
@@ -382,6 +392,7 @@ Partial Friend Class frmMobileRemark
 		If result.Confirmed Then
 			result.SaveMode = saveRemovedRemarkDialog.SaveMode
 		End If
+		saveRemovedRemarkDialog.Dispose()
 		Return result
 	End Function
 
@@ -398,8 +409,9 @@ Partial Friend Class frmMobileRemark
 														  My.Resources.WarningRemark,
 														  Nothing)
 
-		frmWarningDialog.ShowDialog(Me)
-		Return frmWarningDialog.DialogResult
+		Dim warningResult As DialogResult = frmWarningDialog.ShowDialog(Me)
+		frmWarningDialog.Dispose()
+		Return warningResult
 	End Function
 
 #End Region
