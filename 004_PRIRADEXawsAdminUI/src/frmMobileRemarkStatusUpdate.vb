@@ -82,8 +82,9 @@ Public Class frmMobileRemarkStatusUpdate
             ' culture would not count as changes.
             UpdateCurrentTranslations()
             If (CheckModifications()) Then
-                Dim uc As frmUnsavedChanges = New frmUnsavedChanges()
-                result = uc.ShowDialog()
+                Using uc As frmUnsavedChanges = New frmUnsavedChanges()
+                    result = uc.ShowDialog()
+                End Using
             End If
 
             If (result = DialogResult.OK) Then
@@ -130,6 +131,7 @@ Public Class frmMobileRemarkStatusUpdate
 
             rtbMessage.SetContent(_currentMessage.GetLocalization(_currentCulture))
         End If
+        dlg.Dispose()
     End Sub
 #End Region
 
@@ -159,7 +161,7 @@ Public Class frmMobileRemarkStatusUpdate
 
 #Region "Setup/View Update"
     Private Sub SetupUI()
-        Icon = Drawing.Icon.FromHandle(My.Resources.RemarkTypeUpdateSmall.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTypeUpdateSmall)
 
         Select Case _editMode
             Case EditMode.Create : Text = My.Resources.frmRemarkStatusUpdate_Title_CreateStatusUpdate
