@@ -50,7 +50,7 @@ Public Class frmMobileRemarkWarning
 
 #Region "Setup of UI"
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.RemarkTypeWarningSmall.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTypeWarningSmall)
         Select Case _editMode
             Case EditMode.Create
                 Me.Text = My.Resources.frmRemarkWarning_Title_CreateWarning
@@ -98,8 +98,9 @@ Public Class frmMobileRemarkWarning
             ' editor would not count as changes.
             UpdateCurrentTranslations()
             If CheckModifications() Then
-                Dim uc As New frmUnsavedChanges()
-                dr = uc.ShowDialog()
+                Using uc As New frmUnsavedChanges()
+                    dr = uc.ShowDialog()
+                End Using
             End If
 
             ' dr starts as OK, so a close with no changes goes ahead without a prompt. Declining
@@ -175,6 +176,7 @@ Public Class frmMobileRemarkWarning
             ' dialog.
             rtbWarningMessage.SetContent(_currentMessage.GetLocalization(_currentCulture))
         End If
+        dlg.Dispose()
     End Sub
 #End Region
 
