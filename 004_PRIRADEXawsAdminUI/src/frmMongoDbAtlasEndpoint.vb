@@ -81,7 +81,7 @@ Public Class frmMongoDbAtlasEndpoint
     End Sub
 
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.EndpointMongoDbAtlas.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointMongoDbAtlas)
 
         toolTipEncryptionNoActiveCertificate.SetToolTip(pbxEncryptionEncryptInfo, My.Resources.Endpoint_EncryptionOption_Encrypt_NoActiveCertificate)
 
@@ -310,7 +310,7 @@ Public Class frmMongoDbAtlasEndpoint
                         Dim proxyCredentialsSpecific = DirectCast(proxySpecific.Credentials, ProxyCredentialsSpecific)
 
                         txtProxySpecificUsername.Text = proxyCredentialsSpecific.Username.Trim()
-                        txtProxySpecificPassword.Text = proxyCredentialsSpecific.Password.Trim()
+                        txtProxySpecificPassword.Text = proxyCredentialsSpecific.Password
                     Case ProxyCredentialsSource.None
                     Case Else
                         Throw New NotImplementedException("392E")
@@ -672,6 +672,7 @@ Public Class frmMongoDbAtlasEndpoint
                 ' Cancelling the close event keeps the dialog open with the user's input intact.
                 e.Cancel = True
             End If
+            dialogUnsavedChanges.Dispose()
         End If
     End Sub
 
@@ -750,28 +751,33 @@ Public Class frmMongoDbAtlasEndpoint
         ' Validation runs on the UI thread before any background work starts.
         If Not IsValidUserInput() Then Return
 
-        Await Task.Run(Async Sub()
-                           ' The background thread must not touch controls directly, so UI updates
-                           ' go through Invoke.
-                           Invoke(Sub() ShowConnectionTestProgress())
+        ' Controls are only touched on the UI thread. Only the test itself runs in the background.
+        ShowConnectionTestProgress()
 
-                           'sometimes, even for a valid datasource url, this returns immediately
-                           'in such case, slow things down a bit to give the user a chance to see that something is actually happening...
-                           Await Task.Delay(TimeSpan.FromMilliseconds(100.0))
+        Try
+            'sometimes, even for a valid datasource url, this returns immediately
+            'in such case, slow things down a bit to give the user a chance to see that something is actually happening...
+            Await Task.Delay(TimeSpan.FromMilliseconds(100.0))
 
-                           ' The test runs against a throwaway endpoint with a new ID built from
-                           ' the current input. The edited endpoint is never changed by a test.
-                           Dim configurationTestResult = UpdateEndpointByUIData(MongoDbAtlasEndpoint.CreateMongoDbAtlasEndpoint(Guid.NewGuid, _sharedKey)).ExecuteEndpointConfigurationTest(_remarkGroupId)
+            ' The test runs against a throwaway endpoint with a new ID built from
+            ' the current input. The edited endpoint is never changed by a test.
+            Dim testEndpoint = UpdateEndpointByUIData(MongoDbAtlasEndpoint.CreateMongoDbAtlasEndpoint(Guid.NewGuid, _sharedKey))
+            Dim configurationTestResult = Await Task.Run(Function() testEndpoint.ExecuteEndpointConfigurationTest(_remarkGroupId))
 
-                           If configurationTestResult.Success Then
-                               Invoke(Sub() ShowConnectionTestResult(My.Resources.Common_ConnectionSuccessful, Nothing))
-                           Else
-                               ' A failed result is expected to carry the exception that is logged
-                               ' and shown behind the status link.
-                               Logger.Instance.Log(configurationTestResult.Exception, configurationTestResult.Exception.Source)
-                               Invoke(Sub() ShowConnectionTestResult(GetErrorMessageByMongoDbAtlasTestResult(configurationTestResult.Data), configurationTestResult.Exception))
-                           End If
-                       End Sub)
+            If IsDisposed Then Return
+
+            If configurationTestResult.Success Then
+                ShowConnectionTestResult(My.Resources.Common_ConnectionSuccessful, Nothing)
+            Else
+                ' A failed result is expected to carry the exception that is logged
+                ' and shown behind the status link.
+                Logger.Instance.Log(configurationTestResult.Exception, configurationTestResult.Exception.Source)
+                ShowConnectionTestResult(GetErrorMessageByMongoDbAtlasTestResult(configurationTestResult.Data), configurationTestResult.Exception)
+            End If
+        Catch ex As Exception
+            Logger.Instance.Log(ex, ex.Source)
+            If Not IsDisposed Then ShowConnectionTestResult(ex.Message, ex)
+        End Try
     End Sub
 
 End Class
