@@ -43,10 +43,11 @@ Public Class frmPassword
 
             If CheckModifications() Then
                 '- Prompt the user about the unsaved changes
-                Dim frm As New frmUnsavedChanges()
+                Using frm As New frmUnsavedChanges()
 
-                ' Any result other than OK keeps the dialog open.
-                result = frm.ShowDialog()
+                    ' Any result other than OK keeps the dialog open.
+                    result = frm.ShowDialog()
+                End Using
             End If
 
             If result = DialogResult.OK Then
