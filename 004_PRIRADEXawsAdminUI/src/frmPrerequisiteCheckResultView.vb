@@ -24,7 +24,7 @@ Public Class frmPrerequisiteCheckResultView
     Private Sub SetupUI()
 
         'Setup icon
-        Me.Icon = Icon.FromHandle(My.Resources.NoteExport.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteExport)
 
         'Restore column size settings
         Me.dgvRegistrationOptions.RestoreColumnSettings(My.Settings.PublicationPrerequisiteCheckerRegistrationOptionColumnSettings.OrderBy(Function(c) c.Order))
