@@ -33,7 +33,7 @@ Public Class frmPrerequisiteChecker
 #End Region
 
   Private Sub SetupUI()
-    Icon = Icon.FromHandle(My.Resources.NoteExport.GetHicon)
+    Icon = NativeMethods.IconFromBitmap(My.Resources.NoteExport)
   End Sub
 
 #Region " Prerequisites Check "
