@@ -129,7 +129,6 @@ Public Class frmPreview
                 RemoveHandler _clientMonitor.ClientExited, AddressOf OnClientExited
             End If
 
-            ClearClientPath()
             RemovePreviewFile()
 
             ErrorDialog.ShowError(Me.ParentForm, ex, frmPreview_Load_ErrorPreviewFailed)
