@@ -53,7 +53,7 @@ Public Class frmPublish
 
 #Region "Methods (management)"
 	Private Sub SetupUI()
-		Icon = Drawing.Icon.FromHandle(My.Resources.NoteExport.GetHicon)
+		Icon = NativeMethods.IconFromBitmap(My.Resources.NoteExport)
 		' The mobile help topic is used only when there are mobile groups and no desktop groups.
 		' Mixed or empty input falls back to the desktop topic.
 		If Not _remarkGroups.Any AndAlso _mobileRemarkGroups.Any Then
@@ -460,8 +460,9 @@ Public Class frmPublish
 			copyRemark.Warnings.Clear()
 
 			' preview
-			Dim previewForm As New frmPreview(copyRemark, copyRemark.RemarkGroup, Nothing)
-			previewForm.ShowDialog(Me)
+			Using previewForm As New frmPreview(copyRemark, copyRemark.RemarkGroup, Nothing)
+				previewForm.ShowDialog(Me)
+			End Using
 		End If
 	End Sub
 
