@@ -168,10 +168,10 @@ Public Class frmPublishProcessor
 
         Select Case _runMode
             Case RunMode.PublishRemarks
-                Icon = Drawing.Icon.FromHandle(My.Resources.NoteExport.GetHicon)
+                Icon = NativeMethods.IconFromBitmap(My.Resources.NoteExport)
 
             Case RunMode.RestartClients
-                Icon = Drawing.Icon.FromHandle(My.Resources.LocationRestart.GetHicon)
+                Icon = NativeMethods.IconFromBitmap(My.Resources.LocationRestart)
 
                 Text = My.Resources.frmPublishProcessor_Title_ClientRestart
 
