@@ -8,7 +8,7 @@ Public Class frmRegistryEntryDetails
 
     Private Sub frmRegistryEntryDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Registry.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Registry)
         ' Width is capped at its size on load, so the window can only grow taller, up to the
         ' primary screen's height.
         Me.MaximumSize = New System.Drawing.Size(Me.Width, Screen.PrimaryScreen.Bounds.Height)
