@@ -8,7 +8,7 @@ Public Class frmRegistryGroupDetails
 
     Private Sub frmRegistryEntryDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.RegistryPackage.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.RegistryPackage)
 
         ' Without a group, the fields keep their designer defaults.
         If Me.RegistryGroup IsNot Nothing Then
