@@ -34,18 +34,18 @@ Partial Friend Class frmRemark
       Select Case _editMode
          Case EditMode.Create
             Text = My.Resources.frmRemark_Title_CreateRemark
-            Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+            Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
 
          Case EditMode.Modify
             ' When creating from a template, the dialog still runs in modify mode, but it should look like in the frmRemark_Title_CreateRemark mode
             If _editOptions.HasFlag(RemarkEditOptions.IsCreatingFromTemplate) Then
                Text = My.Resources.frmRemark_Title_CreateRemark
-               Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+               Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
             Else
                ' The title contains the default-language text of the reason, not the text of the
                ' current culture.
                Text = String.Format(My.Resources.frmRemark_Title_EditRemark, Remark.Reason.Default)
-               Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteEdit.GetHicon)
+               Icon = NativeMethods.IconFromBitmap(My.Resources.NoteEdit)
             End If
       End Select
 
@@ -547,9 +547,6 @@ Partial Friend Class frmRemark
          If item.Value = contentType Then
             cmbRemarkContentType.SelectedItem = item
          End If
-
-         lblRemarkModifiedDate.Text = $"{_remark.ModificationDate.ToShortDateString} {_remark.ModificationDate.ToShortTimeString}"
-
       Next
 
 
