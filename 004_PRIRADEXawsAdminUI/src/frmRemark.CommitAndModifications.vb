@@ -12,7 +12,7 @@ Partial Friend Class frmRemark
 
         ' Raises NameChange so clients that already read the form's name are told it changed.
         ' Setting AccessibleName alone does not notify them.
-        Me.AccessibilityNotifyClients(AccessibleEvents.NameChange, -1, 0)
+        Me.AccessibilityNotifyClients(AccessibleEvents.NameChange, -1)
     End Sub
 
     Private Sub ResetAccessibilityControlError()
