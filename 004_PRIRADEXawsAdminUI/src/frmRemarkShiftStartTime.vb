@@ -103,7 +103,7 @@ Partial Public Class frmRemarkShiftStartTime
 #Region " Helper methods "
 
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.Resources.DateShift.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.Resources.DateShift)
         dtpStartTime.ApplyFormat(True, False)
     End Sub
 
