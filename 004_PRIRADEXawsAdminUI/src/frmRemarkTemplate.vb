@@ -45,10 +45,10 @@ Public Class frmRemarkTemplate
     Private Sub SetupUI()
         If rteTemplateEditor.Template Is Nothing Then
             Me.Text = My.Resources.frmRemarkTemplate_Title_CreateTemplate
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
         Else
             Me.Text = String.Format(My.Resources.frmRemarkTemplate_Title_EditTemplate, rteTemplateEditor.Template.Name)
-            Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteEdit.GetHicon)
+            Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteEdit)
         End If
 
         rteTemplateEditor.txtName.Select()
@@ -89,6 +89,7 @@ Public Class frmRemarkTemplate
             If CheckForModifications() Then
 
                 'if any desktop remark field was removed from the template
+                Dim removeDesktopReferences As Boolean = False
                 If rteTemplateEditor.IsDesktopRemarkRemoved Then
                     'Make sure you do not remove any references in the Remark Groups
                     Dim remarkGroups As List(Of RemarkGroup) = Template.GetReferencingDesktopRemarkGroups
@@ -116,13 +117,14 @@ Public Class frmRemarkTemplate
                         If MessageBox.Show(Me, sb.ToString, My.Resources.Common_ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.No Then
                             Exit Sub
                         Else
-                            'when the template is saved to the backend, these references will be removed automatically
-                            'however, we need to update the on screen remark groups too
-                            Template.RemoveDesktopRemarkGroupReferences()
+                            ' Removed below, once the mobile question cannot abort the save any more.
+                            removeDesktopReferences = True
                         End If
                     End If
 
-                ElseIf rteTemplateEditor.IsMobileRemarkRemoved Then
+                End If
+
+                If rteTemplateEditor.IsMobileRemarkRemoved Then
                     'Make sure you do not remove any references in the Remark Groups
                     Dim remarkGroups As List(Of MobileRemarkGroup) = Template.GetReferencingMobileRemarkGroups
 
@@ -152,6 +154,10 @@ Public Class frmRemarkTemplate
                     End If
                 End If
 
+                'when the template is saved to the backend, these references will be removed automatically
+                'however, we need to update the on screen remark groups too
+                If removeDesktopReferences Then Template.RemoveDesktopRemarkGroupReferences()
+
 
                 'update Template object with changes
                 rteTemplateEditor.UpdateTemplateChanges()
@@ -177,8 +183,9 @@ Public Class frmRemarkTemplate
                 Dim unsavedSelection As DialogResult = DialogResult.OK
 
                 If CheckForModifications() Then
-                    Dim ufrm As New frmUnsavedChanges()
-                    unsavedSelection = ufrm.ShowDialog()
+                    Using ufrm As New frmUnsavedChanges()
+                        unsavedSelection = ufrm.ShowDialog()
+                    End Using
                 End If
 
                 ' Any answer other than OK from the unsaved-changes dialog keeps this form open
