@@ -64,13 +64,13 @@ Public Class frmRemarkTemplateFolder
         Select Case _editMode
             Case EditMode.Create
                 Me.Text = My.Resources.frmRemarkTemplateFolder_Title_CreateTemplateFolder
-                Me.Icon = Drawing.Icon.FromHandle(My.Resources.FolderAdd.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.FolderAdd)
             Case EditMode.Modify
                 Me.Text = String.Format( _
                     My.Resources.frmRemarkTemplateFolder_Title_EditTemplateFolder, _
                     _remarkTemplateFolder.Name)
 
-                Me.Icon = Drawing.Icon.FromHandle(My.Resources.FolderEdit.GetHicon)
+                Me.Icon = NativeMethods.IconFromBitmap(My.Resources.FolderEdit)
         End Select
     End Sub
 
@@ -172,8 +172,9 @@ Public Class frmRemarkTemplateFolder
                 Dim intResult As DialogResult = DialogResult.OK
 
                 If Me.CheckForModifications Then
-                    Dim dlg As New frmUnsavedChanges
-                    intResult = dlg.ShowDialog
+                    Using dlg As New frmUnsavedChanges
+                        intResult = dlg.ShowDialog
+                    End Using
                 End If
 
                 If intResult = Windows.Forms.DialogResult.OK Then
