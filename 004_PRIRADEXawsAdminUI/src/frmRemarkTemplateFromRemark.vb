@@ -47,7 +47,7 @@ Public Class frmRemarkTemplateFromRemark
 #End Region
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.RemarkTemplatesExport.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTemplatesExport)
         Me.Text = My.Resources.frmRemarkTemplateFromRemark_Title_CreateTemplateFromRemark
         wzcWizard.SelectTab(tabTemplateDetails)
         rteTemplaetEditor.txtName.Select()
@@ -177,16 +177,17 @@ Public Class frmRemarkTemplateFromRemark
         Dim selectedTemplateFolder As RemarkTemplateFolder = _rootTemplateFolder
         If (tvwTemplateFolders.SelectedNode IsNot Nothing) Then selectedTemplateFolder = DirectCast(tvwTemplateFolders.SelectedNode.Tag, RemarkTemplateFolder)
 
-        Dim folderDialog As New frmRemarkTemplateFolder
-        folderDialog.ShowDialog()
-        If (folderDialog.DialogResult = DialogResult.OK) Then
-            selectedTemplateFolder.TemplateFolders.Add(folderDialog.TemplateFolder.ID, folderDialog.TemplateFolder)
-            selectedTemplateFolder.Store()
+        Using folderDialog As New frmRemarkTemplateFolder
+            folderDialog.ShowDialog()
+            If (folderDialog.DialogResult = DialogResult.OK) Then
+                selectedTemplateFolder.TemplateFolders.Add(folderDialog.TemplateFolder.ID, folderDialog.TemplateFolder)
+                selectedTemplateFolder.Store()
 
-            Dim newNode As TreeNode = CreateRemarkTemplateFolderNode(folderDialog.TemplateFolder, tvwTemplateFolders.SelectedNode)
-            tvwTemplateFolders.SelectedNode = newNode
-            tvwTemplateFolders.Select()
-        End If
+                Dim newNode As TreeNode = CreateRemarkTemplateFolderNode(folderDialog.TemplateFolder, If(tvwTemplateFolders.SelectedNode, tvwTemplateFolders.Nodes(0)))
+                tvwTemplateFolders.SelectedNode = newNode
+                tvwTemplateFolders.Select()
+            End If
+        End Using
     End Sub
 
     Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
@@ -238,8 +239,9 @@ Public Class frmRemarkTemplateFromRemark
 
             ' Has user modified anything? If so confirm close by user
             If (CheckForModifications() = True) Then
-                Dim unsavedChangesDialog As New frmUnsavedChanges
-                confirmCancelResult = unsavedChangesDialog.ShowDialog()
+                Using unsavedChangesDialog As New frmUnsavedChanges
+                    confirmCancelResult = unsavedChangesDialog.ShowDialog()
+                End Using
             End If
 
             If (confirmCancelResult = Windows.Forms.DialogResult.OK) Then
