@@ -19,7 +19,7 @@ Public Class frmRemarkTemplateSelector
     End Sub
 
     Private Sub SetupUI()
-        Me.Icon = Drawing.Icon.FromHandle(My.Resources.RemarkTemplates.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTemplates)
         Me.uclRemarkTemplateSelector.RootTemplateFolder = Core.RemarkTemplates.List.RootTemplateFolder
         Me.uclRemarkTemplateSelector.TemplateTargetType = Me._targetTemplateTypes
     End Sub
