@@ -54,7 +54,7 @@ Public Class frmRemarkTemplateToRemark
 
 #Region " SetupUI "
     Private Sub SetupUI()
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
         uclRemarkTemplateSelector.RootTemplateFolder = RemarkTemplates.List.RootTemplateFolder
         Me.dtpStartTime.ApplyFormat(True)
     End Sub
