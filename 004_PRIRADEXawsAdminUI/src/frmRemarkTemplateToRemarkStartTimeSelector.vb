@@ -34,7 +34,7 @@ Public Class frmRemarkTemplateToRemarkStartTimeSelector
 
 #Region " SetupUI "
     Private Sub SetupUI()
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
         Me.dtpStartTime.ApplyFormat(True)
         ' Gives the picker the initial focus; Enter then triggers OK through AcceptButton.
         Me.dtpStartTime.Select()
