@@ -17,7 +17,7 @@ Friend Class frmRemarkTypeSelector
     End Sub
 
     Private Sub SetupUI()
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.NoteAdd.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.NoteAdd)
     End Sub
 
     Private Sub btnSelectTypeRemarkLink_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectTypeRemarkLink.Click
