@@ -186,6 +186,7 @@ Public Class frmSettings
             If CheckForModifications() Then
                 Dim frmUnsavedChanges As New frmUnsavedChanges()
                 result = frmUnsavedChanges.ShowDialog()
+                frmUnsavedChanges.Dispose()
             End If
 
             ' OK from frmUnsavedChanges means discard and close. Any other result keeps the
@@ -225,7 +226,7 @@ Public Class frmSettings
 
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.Cog.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Cog)
         ' None and ExternalRecipients both fall through to the first tab.
         Select Case _preselectedTab
             Case SettingsTab.Email
@@ -339,6 +340,7 @@ Public Class frmSettings
         If frm.DialogResult = DialogResult.OK Then
             UpdateMicrosoftTeamsPreviewChannelInformation(CType(frm.SelectedMicrosoftTeamsEntities(0), MicrosoftTeamsChannel))
         End If
+        frm.Dispose()
     End Sub
 
 
@@ -410,6 +412,12 @@ Public Class frmSettings
         ' The server and usernames compare case-insensitively and trimmed. Passwords compare
         ' case-sensitively and untrimmed, as StoreSettings writes them.
         If String.Compare(_settings.EmailSettings.Server, txtEmailSmtpServer.Text.Trim(), True) <> 0 Then 'SMTP Server is different
+            Return True
+        End If
+        If If(_settings.EmailSettings.Port.HasValue, _settings.EmailSettings.Port.Value.ToString, String.Empty) <> txtEmailSmtpServerPort.Text.Trim() Then 'SMTP Port is different
+            Return True
+        End If
+        If _settings.EmailSettings.UseSSL <> cbxSSL.Checked Then 'SSL setting is different
             Return True
         End If
         If String.Compare(If(_settings.EmailSettings.Credentials IsNot Nothing, _settings.EmailSettings.Credentials.Username, String.Empty), txtEmailUsername.Text.Trim(), True) <> 0 Then 'SMTP Username is different
@@ -660,6 +668,7 @@ Public Class frmSettings
 
             lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
         End If
+        frmDirectoryEntry.Dispose()
     End Sub
 
     Private Sub AddAzureActiveDirectorySource()
@@ -676,6 +685,7 @@ Public Class frmSettings
 
             lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
         End If
+        frmDirectoryEntry.Dispose()
     End Sub
 
     Private Sub AddEDirectorySource()
@@ -692,6 +702,7 @@ Public Class frmSettings
 
             lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
         End If
+        frmDirectoryEntry.Dispose()
     End Sub
 
     Private Sub EditDirectoryService()
@@ -715,6 +726,7 @@ Public Class frmSettings
 
                     lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
                 End If
+                frmDirectoryEntry.Dispose()
 
             Case DirectoryServiceType.AzureActiveDirectory
                 Dim frmDirectoryEntry As New frmAzureActiveDirectorySource(CType(ds, AzureActiveDirectorySource))
@@ -725,6 +737,7 @@ Public Class frmSettings
 
                     lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
                 End If
+                frmDirectoryEntry.Dispose()
 
             Case DirectoryServiceType.eDirectory
                 Dim frmDirectoryEntry As New frmEDirectorySource(CType(ds, EDirectorySource))
@@ -735,6 +748,7 @@ Public Class frmSettings
 
                     lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
                 End If
+                frmDirectoryEntry.Dispose()
 
         End Select
     End Sub
@@ -768,6 +782,7 @@ Public Class frmSettings
 
             lblDefaultDirectoryService.Visible = dgvDirectoryServices.Rows.Count = 0
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub SetDefaultDirectoryService()
@@ -828,7 +843,7 @@ Public Class frmSettings
     End Function
 
     Private Sub StoreSettings()
-        _settings.EmailSettings.Server = txtEmailSmtpServer.Text
+        _settings.EmailSettings.Server = txtEmailSmtpServer.Text.Trim
         If txtEmailSmtpServerPort.Text.Trim.Length > 0 Then
             ' Safe to parse only because IsValidUserInput ran first in btnSave_Click.
             _settings.EmailSettings.Port = Integer.Parse(txtEmailSmtpServerPort.Text.Trim)
