@@ -344,11 +344,12 @@ Public Class frmTextSelector
 
     Private Sub tvwFragments_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles tvwFragments.AfterSelect
         dgvTextSelection.ClearRows()
-        btnApply.Enabled = True
+        btnApply.Enabled = False
 
         If tvwFragments.SelectedNode IsNot Nothing Then
             Dim selectedString As MultilingualString = TryCast(tvwFragments.SelectedNode.Tag, MultilingualString)
             If selectedString IsNot Nothing Then
+                btnApply.Enabled = True
                 ' The Default row always starts checked and is tagged with a plain String, so
                 ' Apply puts it into Default. A translation starts checked only when its culture
                 ' is one of the preselected languages. Rows get fresh Guids because they have no
@@ -446,7 +447,7 @@ Public Class frmTextSelector
             tvwSourceContainers.ItemHeight = 18
         End If
 
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.Paste.GetHicon())
+        Icon = NativeMethods.IconFromBitmap(My.Resources.Paste)
 
         ' Without a Nothing NullValue, image cells with no image would show the default
         ' missing-image icon. Template rows have no status image.
@@ -1021,8 +1022,11 @@ Public Class frmTextSelector
             Return VariableResolver.Resolve(localization, DirectCast(dgvTextSources.SelectedRows(0).Tag, MobileRemark), AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
         ElseIf TypeOf dgvTextSources.SelectedRows(0).Tag Is RemarkTemplate Then
             Dim parentNode As TreeNode = tvwFragments.SelectedNode.Parent
+            While parentNode.Parent IsNot Nothing
+                parentNode = parentNode.Parent
+            End While
             Dim remarkTemplate As RemarkTemplate = DirectCast(dgvTextSources.SelectedRows(0).Tag, RemarkTemplate)
-            ' For templates, the parent node's caption decides whether the mobile or the desktop
+            ' For templates, the top-level node's caption decides whether the mobile or the desktop
             ' part of the template supplies the variable values.
             If parentNode.Text = My.Resources.frmApplyText_MobileRemark Then
                 Return VariableResolver.Resolve(localization, remarkTemplate.MobileRemark, AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
