@@ -89,12 +89,12 @@ Public Class frmUpdateDetected
                 columnStyle.Width = widthForEachTable
                 columnStyle.SizeType = SizeType.Percent
             Else
-                widthOfInvisibleElements = element.Width
+                widthOfInvisibleElements += element.Width
                 columnStyle.Width = 0
                 columnStyle.SizeType = SizeType.Percent
             End If
         Next
-        ' Half the hidden panel's width is taken off the form, so a 400 px panel removes 200 px.
+        ' Half the hidden panels' combined width is taken off the form, so a 400 px panel removes 200 px.
         Dim newMinimumSize As New Size(Size.Width - CInt(widthOfInvisibleElements * 0.5), Size.Height)
         ' MinimumSize is lowered before Size is set, since a Size below the old minimum would be
         ' clamped back up.
