@@ -127,8 +127,9 @@ Public Class frmUserspecificSettings
             If DialogResult = DialogResult.Cancel Then
                 Dim result As DialogResult = DialogResult.OK
                 If CheckForModifications() Then
-                    Dim form As New frmUnsavedChanges
-                    result = form.ShowDialog()
+                    Using form As New frmUnsavedChanges
+                        result = form.ShowDialog()
+                    End Using
                 End If
 
                 ' Only OK from the prompt lets the form close. Any other answer keeps it open with
@@ -161,7 +162,7 @@ Public Class frmUserspecificSettings
     End Function
 
     Private Sub SetupUI()
-        Me.Icon = Icon.FromHandle(My.Resources.Cog.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Cog)
 
         ' None and General both open the General tab.
         Select Case _preselectedTab
@@ -190,7 +191,7 @@ Public Class frmUserspecificSettings
         ' so the restart hint is shown. Selecting a new CultureInfo works because CultureInfo
         ' equality compares names. If that culture is not in the list, the selection is left
         ' unchanged.
-        If My.Settings.Language <> defaultCulture.TwoLetterISOLanguageName Then
+        If Not String.IsNullOrEmpty(My.Settings.Language) AndAlso My.Settings.Language <> defaultCulture.TwoLetterISOLanguageName Then
             lblLanguageAfterRestart.Visible = True
             cbxLanguages.SelectedItem = New CultureInfo(My.Settings.Language)
         Else
