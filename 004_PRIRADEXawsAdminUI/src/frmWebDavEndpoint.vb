@@ -47,7 +47,7 @@ Public Class frmWebDavEndpoint
     End Sub
 
     Private Sub SetupUI()
-        Icon = Icon.FromHandle(My.Resources.EndpointWebDav.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointWebDav)
 
         Select Case _targetRemarkGroupType
             Case RemarkGroupType.Default
@@ -221,8 +221,10 @@ Public Class frmWebDavEndpoint
                                Where(Function(e) _webDavEndpoint Is Nothing OrElse _webDavEndpoint.ID <> e.ID))
         Next
 
-        ' This is exact string equality between the trimmed text and each stored Target.ToString.
-        If endpoints.Any(Function(e) targetPath.Equals(e.Target.ToString)) Then
+        ' This is exact string equality between the target as it would be saved and each stored
+        ' Target.ToString.
+        Dim savedTargetText As String = New Uri(targetPath.TrimEnd("/"c)).ToString
+        If endpoints.Any(Function(e) savedTargetText.Equals(e.Target.ToString)) Then
             tbcContentTabs.SelectedTab = tabGeneral
 
             Dim errText As String = My.Resources.Common_InvalidInput_EndpointInUse
@@ -497,8 +499,9 @@ Public Class frmWebDavEndpoint
             ' Prompt the usr in case of unsaved changes when the form closes
             Dim userChoice = DialogResult.OK
             If CheckForModifications() Then
-                Dim dlgUnsavedChanges As New frmUnsavedChanges
-                userChoice = dlgUnsavedChanges.ShowDialog()
+                Using dlgUnsavedChanges As New frmUnsavedChanges
+                    userChoice = dlgUnsavedChanges.ShowDialog()
+                End Using
             End If
 
             If userChoice = DialogResult.OK Then
