@@ -162,8 +162,9 @@ Public Class frmWindowTitle
 
             If (CheckModifications()) Then
                 'Only ask for confirm popup if values have been modified
-                Dim modificationConfirm As frmUnsavedChanges = New frmUnsavedChanges()
-                result = modificationConfirm.ShowDialog()
+                Using modificationConfirm As frmUnsavedChanges = New frmUnsavedChanges()
+                    result = modificationConfirm.ShowDialog()
+                End Using
             End If
 
 			If result = DialogResult.OK Then
