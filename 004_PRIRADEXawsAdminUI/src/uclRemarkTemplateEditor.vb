@@ -277,35 +277,37 @@ Public Class uclRemarkTemplateEditor
     End Sub
 
     Private Function EditRemark() As Boolean
-        Dim form As New frmRemark(_remark, RemarkEditOptions.IsTemplateEdit)
-        form.CurrentTemplate = GetCurrentTemplate()
-        form.ShowDialog(Me)
+        Using form As New frmRemark(_remark, RemarkEditOptions.IsTemplateEdit)
+            form.CurrentTemplate = GetCurrentTemplate()
+            form.ShowDialog(Me)
 
-        ' Both OK and Ignore count as accepted. Either result replaces the working remark with the
-        ' one the dialog returns.
-        If form.DialogResult = System.Windows.Forms.DialogResult.OK OrElse form.DialogResult = System.Windows.Forms.DialogResult.Ignore Then
-            _remark = form.Remark
-            UpdateRemarkValues()
+            ' Both OK and Ignore count as accepted. Either result replaces the working remark with the
+            ' one the dialog returns.
+            If form.DialogResult = System.Windows.Forms.DialogResult.OK OrElse form.DialogResult = System.Windows.Forms.DialogResult.Ignore Then
+                _remark = form.Remark
+                UpdateRemarkValues()
 
-            Return True
-        End If
+                Return True
+            End If
+        End Using
 
         Return False
     End Function
 
     Private Function EditMobileRemark() As Boolean
-        Dim form As New frmMobileRemark(_mobileRemark, RemarkEditOptions.IsTemplateEdit)
-        form.CurrentTemplate = GetCurrentTemplate()
-        form.ShowDialog(Me)
+        Using form As New frmMobileRemark(_mobileRemark, RemarkEditOptions.IsTemplateEdit)
+            form.CurrentTemplate = GetCurrentTemplate()
+            form.ShowDialog(Me)
 
-        ' Both OK and Ignore count as accepted. Either result replaces the working remark with the
-        ' one the dialog returns.
-        If form.DialogResult = System.Windows.Forms.DialogResult.OK OrElse form.DialogResult = System.Windows.Forms.DialogResult.Ignore Then
-            _mobileRemark = form.Remark
-            UpdateMobileRemarkValues()
+            ' Both OK and Ignore count as accepted. Either result replaces the working remark with the
+            ' one the dialog returns.
+            If form.DialogResult = System.Windows.Forms.DialogResult.OK OrElse form.DialogResult = System.Windows.Forms.DialogResult.Ignore Then
+                _mobileRemark = form.Remark
+                UpdateMobileRemarkValues()
 
-            Return True
-        End If
+                Return True
+            End If
+        End Using
 
         Return False
     End Function
@@ -338,49 +340,53 @@ Public Class uclRemarkTemplateEditor
     End Sub
 
     Private Sub lnkAddRemark_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddRemark.LinkClicked
-        Dim typeForm As New frmRemarkTypeSelector
-        typeForm.ShowDialog(Me)
+        Using typeForm As New frmRemarkTypeSelector
+            typeForm.ShowDialog(Me)
 
-        If typeForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            Dim form As New frmRemark(CType(Nothing, Core.RemarkGroup), typeForm.RemarkType, RemarkEditOptions.IsTemplateEdit)
-            ' The dialog gets a template snapshot only when a mobile remark already exists.
-            If _mobileRemark IsNot Nothing Then
+            If typeForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                Using form As New frmRemark(CType(Nothing, Core.RemarkGroup), typeForm.RemarkType, RemarkEditOptions.IsTemplateEdit)
+                    ' The dialog gets a template snapshot only when a mobile remark already exists.
+                    If _mobileRemark IsNot Nothing Then
+                        form.CurrentTemplate = GetCurrentTemplate()
+                    End If
+
+                    form.ShowDialog(Me)
+
+                    ' A new remark is taken only on OK, unlike EditRemark, which also accepts Ignore.
+                    If form.DialogResult = System.Windows.Forms.DialogResult.OK Then
+                        _remark = form.Remark
+                        UpdateRemarkValues()
+                    End If
+                End Using
+            End If
+        End Using
+    End Sub
+
+    Private Sub lnkRemoveDesktopRemark_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkRemoveDesktopRemark.LinkClicked
+        Using form As New frmEntryConfirmation(My.Resources.uclRemarkTemplateEditor_RemoveDesktopRemarkTemplate, Nothing, Nothing, Nothing, Nothing)
+            ' Removal needs confirmation. Only the working copy is cleared, and the template changes
+            ' only when UpdateTemplateChanges runs.
+            If form.ShowDialog() = DialogResult.OK Then
+                _remark = Nothing
+                UpdateRemarkValues()
+            End If
+        End Using
+    End Sub
+
+    Private Sub lnkAddMobileRemark_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddMobileRemark.LinkClicked
+        Using form As New frmMobileRemark(CType(Nothing, Core.MobileRemarkGroup), RemarkEditOptions.IsTemplateEdit)
+            ' The dialog gets a template snapshot only when a desktop remark already exists.
+            If _remark IsNot Nothing Then
                 form.CurrentTemplate = GetCurrentTemplate()
             End If
 
             form.ShowDialog(Me)
 
-            ' A new remark is taken only on OK, unlike EditRemark, which also accepts Ignore.
             If form.DialogResult = System.Windows.Forms.DialogResult.OK Then
-                _remark = form.Remark
-                UpdateRemarkValues()
+                _mobileRemark = form.Remark
+                UpdateMobileRemarkValues()
             End If
-        End If
-    End Sub
-
-    Private Sub lnkRemoveDesktopRemark_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkRemoveDesktopRemark.LinkClicked
-        Dim form As New frmEntryConfirmation(My.Resources.uclRemarkTemplateEditor_RemoveDesktopRemarkTemplate, Nothing, Nothing, Nothing, Nothing)
-        ' Removal needs confirmation. Only the working copy is cleared, and the template changes
-        ' only when UpdateTemplateChanges runs.
-        If form.ShowDialog() = DialogResult.OK Then
-            _remark = Nothing
-            UpdateRemarkValues()
-        End If
-    End Sub
-
-    Private Sub lnkAddMobileRemark_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddMobileRemark.LinkClicked
-        Dim form As New frmMobileRemark(CType(Nothing, Core.MobileRemarkGroup), RemarkEditOptions.IsTemplateEdit)
-        ' The dialog gets a template snapshot only when a desktop remark already exists.
-        If _remark IsNot Nothing Then
-            form.CurrentTemplate = GetCurrentTemplate()
-        End If
-
-        form.ShowDialog(Me)
-
-        If form.DialogResult = System.Windows.Forms.DialogResult.OK Then
-            _mobileRemark = form.Remark
-            UpdateMobileRemarkValues()
-        End If
+        End Using
     End Sub
 
     Private Sub lnkEditMobileRemark_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkEditMobileRemark.LinkClicked
@@ -388,13 +394,14 @@ Public Class uclRemarkTemplateEditor
     End Sub
 
     Private Sub lnkRemoveMobileRemark_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkRemoveMobileRemark.LinkClicked
-        Dim form As New frmEntryConfirmation(My.Resources.uclRemarkTemplateEditor_RemoveMobileRemarkTemplate, Nothing, Nothing, Nothing, Nothing)
-        ' Removal needs confirmation. Only the working copy is cleared, and the template changes
-        ' only when UpdateTemplateChanges runs.
-        If form.ShowDialog() = DialogResult.OK Then
-            _mobileRemark = Nothing
-            UpdateMobileRemarkValues()
-        End If
+        Using form As New frmEntryConfirmation(My.Resources.uclRemarkTemplateEditor_RemoveMobileRemarkTemplate, Nothing, Nothing, Nothing, Nothing)
+            ' Removal needs confirmation. Only the working copy is cleared, and the template changes
+            ' only when UpdateTemplateChanges runs.
+            If form.ShowDialog() = DialogResult.OK Then
+                _mobileRemark = Nothing
+                UpdateMobileRemarkValues()
+            End If
+        End Using
     End Sub
 
     Private Sub lnkCopyMobileRemark_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkCopyMobileRemark.LinkClicked
