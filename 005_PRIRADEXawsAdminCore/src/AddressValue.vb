@@ -16,7 +16,7 @@ Public MustInherit Class AddressValue
     ''' one-address range never equals an IpAddress.
     ''' </summary>
     Public Shared Operator =(a As AddressValue, b As AddressValue) As Boolean
-        If b Is Nothing Then Return False
+        If a Is Nothing OrElse b Is Nothing Then Return False
         If Not a.[GetType]() Is b.[GetType]() Then Return False
 
         ' Any subclass other than IpAddress is cast to IpAddressRange here.
@@ -63,7 +63,7 @@ Public Class IpAddress
     End Function
 
     Public Shared Operator =(a As IpAddress, b As IpAddress) As Boolean
-        If b Is Nothing Then Return False
+        If a Is Nothing OrElse b Is Nothing Then Return False
         ' IPAddress.Equals compares address family and bytes, so an IPv4 address and its
         ' IPv4-mapped IPv6 form are not equal.
         Return (a.Value.Equals(b.Value))
@@ -115,7 +115,7 @@ Public Class IpAddressRange
     End Function
 
     Public Shared Operator =(a As IpAddressRange, b As IpAddressRange) As Boolean
-        If b Is Nothing Then Return False
+        If a Is Nothing OrElse b Is Nothing Then Return False
         ' Bounds are compared pairwise, so a range with swapped bounds is not equal.
         Return (a.LowerAddress.Equals(b.LowerAddress) AndAlso a.UpperAddress.Equals(b.UpperAddress))
     End Operator
