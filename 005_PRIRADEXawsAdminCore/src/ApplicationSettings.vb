@@ -287,7 +287,7 @@ Public Class ApplicationSettings
     Public Shared ReadOnly Property TenantName As String
         Get
             ' Takes the last path segment, e.g. TenantPath "C:\Data\TenantA" gives "TenantA".
-            Return Path.GetFileName(TenantPath).TrimEnd(Path.DirectorySeparatorChar)
+            Return Path.GetFileName(TenantPath.TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar))
         End Get
     End Property
 
