@@ -332,7 +332,7 @@ Public Class Attribute
 	End Function
 
 	Public Function Clone() As Object Implements ICloneable.Clone
-		Return New Attribute(_id, _source, _name, _objectType, _description, _attributeName, DirectCast(_value.Clone, AttributeComparisonValue), _comparisonType, _type)
+		Return New Attribute(_id, _source, _name, _objectType, _description, _attributeName, If(_value Is Nothing, Nothing, DirectCast(_value.Clone, AttributeComparisonValue)), _comparisonType, _type)
 	End Function
 
 	Public Overloads Overrides Function MatchesSearch(ByVal pattern As String) As Boolean
