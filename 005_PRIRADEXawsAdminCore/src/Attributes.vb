@@ -12,17 +12,21 @@ Public Class Attributes
   ' The current data provider
   Private _provider As Data.IDataProvider
   Private Shared _list As Attributes
+  Private Shared ReadOnly _listLock As New Object
 #End Region
 
 #Region " Properties "
 
   Public Shared ReadOnly Property List() As Attributes
     Get
-      If _list Is Nothing Then
-        _list = New Attributes
-        _list.LoadAttributes()
-      End If
+      SyncLock _listLock
+        If _list Is Nothing Then
+          Dim loaded As New Attributes
+          loaded.LoadAttributes()
+          _list = loaded
+        End If
         Return _list
+      End SyncLock
     End Get
   End Property
 
