@@ -387,7 +387,7 @@ Public Class AzureActiveDirectorySource
                     Case AttributeComparisonType.Contains
                         attributeFilter = $"contains({attribute.Name}, {attributeFilterValue})"
                     Case AttributeComparisonType.EndsWith
-                        attributeFilter = $"contains({attribute.Name}, {attributeFilterValue})"
+                        attributeFilter = $"endsWith({attribute.Name}, {attributeFilterValue})"
                     Case AttributeComparisonType.GreaterThan
                         attributeFilter = $"{attribute.Name} gt {attributeFilterValue}"
                     Case AttributeComparisonType.LessThan
@@ -481,10 +481,10 @@ Public Class AzureActiveDirectorySource
                 result.AddRange(pageResult)
                 ' With $top = 101 and no server-side filter, pages are collected until one
                 ' page has fewer than 101 entries, meaning no more data. Collection also stops
-                ' when exactly 101 matches have been gathered. Entries without a value for the
+                ' when at least 101 matches have been gathered. Entries without a value for the
                 ' attribute are not counted in result.Count, so that total can pass 101
                 ' between checks.
-                If entryCount < 101 OrElse result.Count = 101 Then
+                If entryCount < 101 OrElse result.Count >= 101 Then
                     Return result
                 End If
                 Dim nextLinkValue = contentObject.Item("@odata.nextLink")
@@ -1077,6 +1077,7 @@ Public Class AzureActiveDirectorySource
 
         ' Install proxy change watcher if required
         If DataSource.IsOpen Then
+            RemoveHandler Settings.Instance.ProxySettings.Modified, AddressOf ProxyModified
             AddHandler Settings.Instance.ProxySettings.Modified, AddressOf ProxyModified
         End If
         Return _client
