@@ -135,6 +135,9 @@ Friend Class CategorizationHierarchyJsonParser
   ''' </summary>
   Private Shared Function ParseLocalizations(localizationsToken As JArray) As Dictionary(Of String, LocalizationItem)
     Dim localizations As New Dictionary(Of String, LocalizationItem)
+    If localizationsToken Is Nothing Then
+      Return localizations
+    End If
 
     For Each localizationToken In localizationsToken
       Dim localizationObject As JObject = DirectCast(localizationToken, JObject)
