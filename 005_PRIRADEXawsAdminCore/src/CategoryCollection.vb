@@ -39,6 +39,7 @@ Public Class CategoryCollection
 
         Dim control As Category = MyBase.Item(category.ID)
         If Not category.Caption.Equals(control.Caption) OrElse Not category.Description.Equals(control.Description) Then
+          category.ParentGroup = _owningGroup
           MyBase.Item(category.ID) = category
           MarkAsModified()
         End If
