@@ -36,6 +36,7 @@ Public Class CategoryGroupCollection
 				Dim group As CategoryGroup = Me.Item(value.ID)
 				If value.Caption.Equals(group.Caption) = False OrElse _
 						value.Description.Equals(group.Description) = False Then
+					value.ParentGroup = _owningGroup
 					Me.Item(value.ID) = value
 					MyBase.MarkAsModified()
 				End If
