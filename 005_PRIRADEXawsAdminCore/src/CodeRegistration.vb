@@ -114,7 +114,7 @@ Public Class CodeRegistration
         If Me.Notice <> other.Notice Then
             Return False
         End If
-        If Me.ValidTo <> other.ValidTo Then
+        If Not Nullable.Equals(Me.ValidTo, other.ValidTo) Then
             Return False
         End If
 
