@@ -65,7 +65,7 @@ Namespace Data
         ''' </summary>
         Public Function Open(ByVal isAdminMode As Boolean, ByVal unavailable As UnavailableDataSourceDelegate, ByVal locked As LockedDataSourceDelegate, ByVal restore As CorruptDataSourceDelegate, ByVal update As ObsoleteDataSourceDelegate, ByVal inaccessible As InaccessibleDataSourceDelegate, ByVal unlockRequest As UnlockRequestReceivedDelegate) As Boolean
             ' Once open, the store is not initialized again and none of the handlers run. Close
-            ' does not reset this flag.
+            ' resets this flag.
             If IsOpen Then Return True
 
             Select Case _provider.Type
@@ -83,6 +83,7 @@ Namespace Data
         End Sub
         Public Sub Close()
             If _provider IsNot Nothing Then _provider.ReleaseResources()
+            _isOpen = False
         End Sub
 
         Public Sub Create()
