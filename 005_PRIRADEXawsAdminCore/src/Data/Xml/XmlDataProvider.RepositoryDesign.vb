@@ -441,11 +441,11 @@ Namespace Data.Xml
         ''' <returns>An enumerable of remarks.</returns>
         Private Function RetrieveRemarks() As IEnumerable(Of Remark)
 
-            ' Descendants matches remark elements at any depth below a remark group, and
-            ' r.Parent.Parent assumes the remark sits exactly two levels under its group node,
+            ' Only remark elements exactly two levels under a remark group node are matched, and
+            ' r.Parent.Parent is the group node, since each remark sits
             ' inside a list element such as removedRemarks or archivedRemarks. The group is looked
             ' up again for every remark.
-            Return RemarkGroupDocument.<remarkGroup>.Descendants("remark").Where(Function(e) e.@id IsNot Nothing).Select(
+            Return RemarkGroupDocument.<remarkGroup>.<remark>.Elements().<remark>.Where(Function(e) e.@id IsNot Nothing).Select(
                 Function(r)
                     Dim remarkGroup = GetRemarkGroup(r.Parent.Parent)
                     Return RetrieveRemark(r, remarkGroup)
@@ -511,7 +511,7 @@ Namespace Data.Xml
             ' or malformed one while the filter runs.
             Return From f In RemarkGroupDocument.<remarkGroup>.<remark>
                    Where New Guid(f.@id).Equals(remarkGroup.ID)
-                   From remark In f.<remarks>.<remark>
+                   From remark In f.<activeRemarks>.<remark>
                    Select RetrieveRemark(remark, remarkGroup)
 
         End Function
