@@ -232,13 +232,13 @@ Namespace Data.Xml
 				If templateNode IsNot Nothing Then
 					UpdateRemarkTemplateProperties(remarkTemplate, templateNode, modifiedProperties)
 				Else
-					Dim parentFolderNode As XElement = _xmlDoc.Elements(XName.Get("root")).Elements(XName.Get("remarkTemplates")).Descendants("templateFolder").FirstOrDefault(Function(tf) New Guid(tf.@id) = remarkTemplate.ParentFolderID)
+					Dim parentFolderNode As XElement = If(remarkTemplate.ParentFolderID = RemarkTemplates.RemarkTemplatesRootId, remarkTemplatesNode, _xmlDoc.Elements(XName.Get("root")).Elements(XName.Get("remarkTemplates")).Descendants("templateFolder").FirstOrDefault(Function(tf) New Guid(tf.@id) = remarkTemplate.ParentFolderID))
 					If parentFolderNode Is Nothing Then
 						Throw New DataSourceException(DataSourceException.ExMsg.DataItemNotExisting, "DC29", ErrorSeverity.Normal, New Object() {remarkTemplate.ParentFolderID}, Nothing)
 					End If
 
 					templateNode = CreateRemarkTemplate(remarkTemplate)
-					parentFolderNode.Add(templateNode)
+					parentFolderNode.Elements(XName.Get("templates")).First().Add(templateNode)
 					' Copies the freshly generated stamp back so the object matches the file.
 					remarkTemplate.LastUpdate = templateNode.@lastUpdate
 				End If
