@@ -113,7 +113,7 @@ Public Class DirectorySearchNovellEDirectory
         Dim attrList As String() = {"name"}
         ' Direct children only. An entry without a "name" value is still added, with a name of
         ' Nothing.
-        Dim request As SearchRequest = New SearchRequest(entry.Path, "(&(objectClass=*)(!objectClass=person))", SearchScope.OneLevel, attrList)
+        Dim request As SearchRequest = New SearchRequest(entry.Path, "(&(objectClass=*)(!(objectClass=person)))", SearchScope.OneLevel, attrList)
         Dim response As SearchResponse = CType(entry.Source.GetConnection.SendRequest(request), SearchResponse)
 
         For Each sre As SearchResultEntry In response.Entries
@@ -529,12 +529,12 @@ Public Class DirectorySearchNovellEDirectory
 
             attribute = Statics.Description.Name
             If sre.Attributes.Contains(attribute) AndAlso sre.Attributes(attribute).Count > 0 Then
-                description = System.Text.Encoding.UTF8.GetString(CType(sre.Attributes(attribute)(0), Byte()))
+                description = System.Text.Encoding.UTF8.GetString(CType(sre.Attributes(attribute).GetValues(GetType(Byte()))(0), Byte()))
             End If
 
             attribute = Statics.FullName.Name
             If (sre.Attributes.Contains(attribute)) AndAlso sre.Attributes(attribute).Count > 0 Then
-                displayName = System.Text.Encoding.UTF8.GetString(CType(sre.Attributes(attribute)(0), Byte()))
+                displayName = System.Text.Encoding.UTF8.GetString(CType(sre.Attributes(attribute).GetValues(GetType(Byte()))(0), Byte()))
             End If
         End If
 
@@ -645,6 +645,7 @@ Public Class DirectorySearchNovellEDirectory
         For Each kvp As KeyValuePair(Of Integer, String) In values
             ' The builder is reused for every value and must be emptied first.
             builder.Length = 0
+            builder.Append("(|")
 
             Dim value As String = DirectorySearch.EscapeSearchTerm(kvp.Value)
 
@@ -663,6 +664,7 @@ Public Class DirectorySearchNovellEDirectory
             If ((filters And DirectorySearch.CategoryTypes.OrganisationalUnits) = DirectorySearch.CategoryTypes.OrganisationalUnits) Then
                 builder.AppendFormat("(&(objectClass=organizationalUnit)(ou={0}))", value)
             End If
+            builder.Append(")")
 
             request.Filter = builder.ToString()
 
