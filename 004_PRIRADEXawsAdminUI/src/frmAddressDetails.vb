@@ -11,7 +11,7 @@ Public Class frmAddressDetails
     Public Property Address As Address
 
     Private Sub frmAddressDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Ip.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Ip)
 
         If Me.Address IsNot Nothing Then
             Me.Text = String.Format(My.Resources.frmIp_Title_EditIp, Me.Address.Name)

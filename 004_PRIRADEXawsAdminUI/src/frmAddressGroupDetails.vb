@@ -11,7 +11,7 @@ Public Class frmAddressGroupDetails
     Public Property AddressGroup As AddressGroup
 
     Private Sub frmAddressGroupDetails_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.IpPackage.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.IpPackage)
         Me.txtDescription.ReadOnly = True
         Me.selNetwork.AllowNewItems = False
         Me.selNetwork.ShowMenu = False

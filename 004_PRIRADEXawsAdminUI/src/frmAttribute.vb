@@ -35,7 +35,7 @@ Public Class frmAttribute
 
     Private Sub SetupUI()
         Me.Text = If(_editMode = EditMode.Create, My.Resources.frmAttribute_Title_CreateAttribute, My.Resources.frmAttribute_Title_EditAttribute)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Attribute.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Attribute)
 
         cbxSource.DisplayMember = "Name"
         For Each source In DirectoryServiceSources.List.Values

@@ -35,7 +35,7 @@ Public Class frmAzureBlobStorageEndpoint
     End Sub
 
     Private Sub SetupUI()
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.EndpointAzureBlobStorage.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointAzureBlobStorage)
         Text = My.Resources.EndpointCaptionAzureBlobStorage
 
         cbxOutputFormat.Items.AddRange({OutputFormatType.Default, OutputFormatType.web})

@@ -96,7 +96,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
     End Sub
 
     Private Sub SetupUI()
-        Me.Icon = Drawing.Icon.FromHandle(My.Resources.MobileRemarkGroup.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.MobileRemarkGroup)
         Me.dgvDomains.RestoreColumnSettings(My.Settings.CleanUpMobileDevicesRegisteredByMailDomainSelectionColumnSettings.OrderBy(Function(c) c.Order))
         Me.dgvDirectoryServicesSelection.RestoreColumnSettings(My.Settings.CleanUpMobileDevicesRegisteredByMailDirectoryServiceSelectionColumnSettings.OrderBy(Function(c) c.Order))
 

@@ -42,7 +42,7 @@ Public Class frmEmailAddress
 
     Private Sub SetupUI()
         Me.Text = If(_editMode = EditMode.Create, My.Resources.frmEmailAddress_Title_CreateAddress, My.Resources.frmEmailAddress_Title_EditAddress)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Email.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Email)
 
         cbxLanguages.Items.Add(DEFAULT_ENTRY)
         For Each language In Helper.GetAvailableSystemLanguages(Nothing)

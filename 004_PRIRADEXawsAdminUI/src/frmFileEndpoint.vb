@@ -37,7 +37,7 @@ Public Class frmFileEndpoint
     End Sub
 
     Private Sub SetupUI()
-        Icon = System.Drawing.Icon.FromHandle(My.Resources.EndpointFile.GetHicon)
+        Icon = NativeMethods.IconFromBitmap(My.Resources.EndpointFile)
         Text = My.Resources.EndpointCaptionFile
         numPublishTimeout.Maximum = 3600
 

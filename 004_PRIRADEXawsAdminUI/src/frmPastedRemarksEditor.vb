@@ -50,7 +50,7 @@ Public Class frmPastedRemarksEditor
 
     Private Sub SetupUI()
         ' Set the icon to the topbar and to the taskbar.
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.RemarkTypeGeneral.GetHicon())
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTypeGeneral)
 
         ' General textsetup
         Select Case Me._editMode

@@ -20,7 +20,7 @@ Public MustInherit Class frmPoolGroup
     ''' </summary>
     Protected Sub SetupUI(selection As Control, createTitle As String, editTitle As String, icon As System.Drawing.Bitmap)
         Me.Text = If(_editMode = EditMode.Create, createTitle, editTitle)
-        Me.Icon = System.Drawing.Icon.FromHandle(icon.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(icon)
         ' The designer layout is scaled to the font by now: the control goes between lblCaption and the buttons.
         selection.SetBounds(lblName.Left, lblCaption.Bottom + 3, txtName.Right - lblName.Left, btnSave.Top - lblCaption.Bottom - 15)
         selection.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right

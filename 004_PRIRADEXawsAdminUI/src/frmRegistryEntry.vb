@@ -37,7 +37,7 @@ Public Class frmRegistryEntry
 
     Private Sub SetupUI()
         Me.Text = If(_editMode = EditMode.Create, My.Resources.frmRegistryEntry_Title_Create, My.Resources.frmRegistryEntry_Title_Edit)
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.Registry.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.Registry)
 
         cbxHive.Items.AddRange(HIVES)
         For Each t As RegistryComparisonType In [Enum].GetValues(GetType(RegistryComparisonType))

@@ -215,7 +215,7 @@ Public Class frmRemarkStatusUpdate
 #Region "Instance methods"
 
     Private Sub SetupUI()
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.RemarkTypeUpdateSmall.GetHicon)
+        Me.Icon = NativeMethods.IconFromBitmap(My.Resources.RemarkTypeUpdateSmall)
 
         Select Case _editMode
             Case EditMode.Create
