@@ -160,4 +160,15 @@ Public Class PersistentDictionaryTests
       Assert.Equal({"echo"}, pages(2).Select(Function(i) i.Name))
    End Sub
 
+   <Fact>
+   Public Sub A_case_insensitive_collection_removes_a_key_spelled_otherwise()
+      Dim groups As New PersistentDictionary(Of String, TestItem)("Groups", StringComparer.OrdinalIgnoreCase)
+      Dim item As New TestItem("l", loaded:=True)
+      groups.Add("Key", item, ObjectSource.Loaded)
+
+      groups.Remove("KEY")
+
+      Assert.Equal({item}, groups.RemovedItems)
+   End Sub
+
 End Class

@@ -50,4 +50,19 @@ Public Class ThreadSafePersistentDictionaryTests
       Assert.Equal(500, groups.AddedItems.Count)
    End Sub
 
+   <Fact>
+   Public Sub A_case_insensitive_collection_tracks_edits_under_the_read_lock_and_removals()
+      Dim groups As New ThreadSafeDictionary("Shared", StringComparer.OrdinalIgnoreCase)
+      Dim item As New TestItem("l", loaded:=True)
+      groups.Add("Key", item, ObjectSource.Loaded)
+
+      groups.ReadWriteLock.EnterReadLock()
+      item.Edit("b")
+      groups.ReadWriteLock.ExitReadLock()
+      Assert.Equal(PersistenceStatus.Modified, groups.PersistenceStatus)
+
+      groups.Remove("KEY")
+      Assert.Equal({item}, groups.RemovedItems)
+   End Sub
+
 End Class

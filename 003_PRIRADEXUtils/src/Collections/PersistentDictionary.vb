@@ -322,7 +322,7 @@ Namespace Collections
 
          ' A new dictionary is built because writing to _statusDict while enumerating its keys
          ' throws. Added entries become Loaded.
-         Dim newDict As New Dictionary(Of TKey, CollectionItemStatus)
+         Dim newDict As New Dictionary(Of TKey, CollectionItemStatus)(_statusDict.Comparer)
          Dim status As CollectionItemStatus
          For Each key As TKey In _statusDict.Keys
             status = _statusDict(key)
@@ -359,8 +359,8 @@ Namespace Collections
       ''' Stays New until the first change or the first MarkAsStored.
       ''' </summary>
       Private _persAct As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
-      Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus)
-      Private _removedItems As New Dictionary(Of TKey, TValue)
+      Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus)(Comparer)
+      Private _removedItems As New Dictionary(Of TKey, TValue)(Comparer)
 #End Region
 
 #End Region

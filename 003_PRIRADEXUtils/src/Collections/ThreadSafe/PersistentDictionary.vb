@@ -23,9 +23,9 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     ''' </summary>
     Private _persAct As PersistenceStatus = PersistenceStatus.New 'The current persistence status
 
-    Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus) 'Holds status information about the different items in the collection
+    Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus)(Comparer) 'Holds status information about the different items in the collection
 
-    Private _removedItems As New Dictionary(Of TKey, TValue) 'Holds removed items in case the collection needs to be stored
+    Private _removedItems As New Dictionary(Of TKey, TValue)(Comparer) 'Holds removed items in case the collection needs to be stored
 #End Region
 
     Public Sub New(ByVal name As String, ByVal comparer As IEqualityComparer(Of TKey))
@@ -442,6 +442,12 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     ''' collection's own Modified event.
     ''' </summary>
     Private Overloads Sub HandlesModified(ByVal sender As Object)
+        ' A thread holding only the read lock cannot take the write lock. Writers are already
+        ' excluded, so the status is set under the read lock.
+        If _readWriteLock.IsReadLockHeld AndAlso Not _readWriteLock.IsWriteLockHeld Then
+            Me.MarkAsModified()
+            Return
+        End If
         _readWriteLock.EnterWriteLock()
         Try
             Me.MarkAsModified()
@@ -468,7 +474,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
             _removedItems.Clear()
             ' The status map is rebuilt rather than updated in place, because on this framework
             ' assigning to an entry while enumerating Keys invalidates the enumerator.
-            Dim newStatDict As New Dictionary(Of TKey, CollectionItemStatus)
+            Dim newStatDict As New Dictionary(Of TKey, CollectionItemStatus)(_statusDict.Comparer)
             Dim collStat As CollectionItemStatus
             For Each key As TKey In _statusDict.Keys
                 collStat = _statusDict(key)
@@ -485,7 +491,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
 
 #Region " Implementing IPersistenceStatus "
     ''' <summary>
-    ''' Called with the write lock held, so Modified handlers run inside that lock. It raises the
+    ''' Called with the lock held, so Modified handlers run inside that lock. It raises the
     ''' event each time, even when the status is already Modified.
     ''' </summary>
     Protected Sub MarkAsModified()
