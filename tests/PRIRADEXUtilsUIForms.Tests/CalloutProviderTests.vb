@@ -63,4 +63,20 @@ Public Class CalloutProviderTests
                          End Using
                      End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Show_WithoutAutoClose_AfterAutoCloseShow_StaysOpen()
+        UiThread.Run(Sub()
+                         Using host = NewHost(), callout As New CalloutProvider(False) With {.DisplayDuration = 200}
+                             callout.Show(host, "Published", "Closes itself.", True)
+                             Assert.True(UiThread.PumpUntil(Function() callout.Top = 0))
+
+                             callout.Show(host, "Failed", "Stays open.")
+                             Assert.True(UiThread.PumpUntil(Function() callout.Top = 0))
+
+                             Assert.False(UiThread.PumpUntil(Function() Not host.Controls.Contains(callout), 600), "The second callout closed itself.")
+                             Assert.True(callout.Visible)
+                         End Using
+                     End Sub)
+    End Sub
 End Class
