@@ -62,4 +62,21 @@ Public Class ExceptionAndPersistencyTests
       Assert.Equal("may write | Delete", ExtFlagEnumBase(Of Rights).GetText(Rights.Write Or Rights.Delete, New TextResources()))
    End Sub
 
+   Private Class RightsValue
+      Inherits ExtFlagEnumBase(Of Rights)
+      Public Sub New(ByVal id As Rights)
+         Me.ID = id
+      End Sub
+      Protected Overrides Function GetResourceManager() As ResourceManager
+         Return New TextResources()
+      End Function
+   End Class
+
+   <Fact>
+   Public Sub Flag_enum_values_sort_by_their_value()
+      Dim values As New List(Of RightsValue) From {New RightsValue(Rights.Delete), New RightsValue(Rights.Read Or Rights.Write), New RightsValue(Rights.Read)}
+      values.Sort()
+      Assert.Equal({"Read", "Read, Write", "Delete"}, values.Select(Function(v) v.ID.ToString()))
+   End Sub
+
 End Class
