@@ -62,6 +62,17 @@ Public Class DataSourceTests
     End Sub
 
     <Fact>
+    Public Sub DataSourceClosedAndOpenedAgainTakesTheLockAgain()
+        Dim holder = _program.Start(Of DataSourceSession)()
+        holder.Open(createIfMissing:=True, restoreIfCorrupt:=False)
+        holder.Close()
+        holder.Open(createIfMissing:=False, restoreIfCorrupt:=False)
+
+        Dim second = _program.Start(Of DataSourceSession)()
+        Assert.Equal("locked by admin: " & Environment.UserName & "@" & Environment.MachineName, second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
+    End Sub
+
+    <Fact>
     Public Sub CorruptDataFileIsReportedAndRestoredFromItsBackup()
         Dim first = _program.Start(Of DataSourceSession)()
         first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
