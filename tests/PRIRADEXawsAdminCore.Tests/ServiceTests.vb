@@ -92,7 +92,7 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub AzureActiveDirectorySource_SignsInWithItsCertificateAndFindsUsers()
+    Public Sub AzureActiveDirectorySource_SignsInWithItsCertificateAndFindsUsersAndDevicesApart()
         Dim directoryFile = Path.Combine(_program.Folder, "directory.json")
         Dim service = StartStandIn("graph.py", "--data", directoryFile)
         Dim program = _program.Start(Of ServiceSession)(New Dictionary(Of String, String) From {
@@ -111,9 +111,11 @@ Public Class ServiceTests
             {"users", New JArray(
                 New JObject From {{"id", Guid.NewGuid().ToString()}, {"displayName", "Anna Berg"}, {"userPrincipalName", "anna.berg@contoso.example"}, {"accountEnabled", True}},
                 New JObject From {{"id", Guid.NewGuid().ToString()}, {"displayName", "Annika Holm"}, {"userPrincipalName", "a.holm@contoso.example"}, {"accountEnabled", True}},
-                New JObject From {{"id", Guid.NewGuid().ToString()}, {"displayName", "Bob Stone"}, {"userPrincipalName", "bob.stone@contoso.example"}, {"accountEnabled", True}})}}.ToString())
+                New JObject From {{"id", Guid.NewGuid().ToString()}, {"displayName", "Bob Stone"}, {"userPrincipalName", "bob.stone@contoso.example"}, {"accountEnabled", True}})},
+            {"devices", New JArray(New JObject From {{"id", Guid.NewGuid().ToString()}, {"displayName", "Anna-Laptop"}, {"accountEnabled", True}})}}.ToString())
 
-        Assert.Equal({"Anna Berg", "Annika Holm"}, program.FindAzureUsers("Ann"))
+        Assert.Equal({"Anna Berg", "Annika Holm"}, program.FindAzure("Ann", ObjectType.User))
+        Assert.Equal({"Anna-Laptop"}, program.FindAzure("Ann", ObjectType.Computer))
     End Sub
 
     <Fact>
@@ -220,8 +222,8 @@ Public Class ServiceSession
         Return {Convert.ToBase64String(key.Modulus), Convert.ToBase64String(key.Exponent)}
     End Function
 
-    Public Function FindAzureUsers(term As String) As String()
-        Return _azureSource.Find(String.Empty, term, ObjectType.User).Select(Function(e) e.DisplayName).OrderBy(Function(n) n).ToArray()
+    Public Function FindAzure(term As String, objectTypes As ObjectType) As String()
+        Return _azureSource.Find(String.Empty, term, objectTypes).Select(Function(e) e.DisplayName).OrderBy(Function(n) n).ToArray()
     End Function
 
     Private Shared Function CreateRemark(reason As String) As Remark
