@@ -331,7 +331,7 @@ Public Class ActiveDirectorySource
             Dim list As New List(Of EntryPoint)
             Dim attr() As String = {"name", "objectClass"}
             Dim request As _
-                New SearchRequest(entry.Path, "(&(objectClass=*)(!objectClass=person))", SearchScope.OneLevel, attr)
+                New SearchRequest(entry.Path, "(&(objectClass=*)(!(objectClass=person)))", SearchScope.OneLevel, attr)
             Dim response As SearchResponse = DirectCast(GetConnection().SendRequest(request), SearchResponse)
             For Each result As SearchResultEntry In response.Entries
                 Dim ouName As String = Nothing

@@ -231,7 +231,7 @@ Public Class EDirectorySource
            Dim attributeNames() As String = {
                "name"
            }
-           Dim rq As New SearchRequest(entry.Path, "(&(objectClass=*)(!objectClass=person))", System.DirectoryServices.Protocols.SearchScope.OneLevel, attributeNames)
+           Dim rq As New SearchRequest(entry.Path, "(&(objectClass=*)(!(objectClass=person)))", System.DirectoryServices.Protocols.SearchScope.OneLevel, attributeNames)
            Dim rp As SearchResponse = CType(GetConnection().SendRequest(rq), SearchResponse)
            For Each entity As SearchResultEntry In rp.Entries
                Dim entryName As String = Nothing
@@ -580,10 +580,12 @@ Public Class EDirectorySource
 
                searchFilter.Length = 0
                Dim escapedValue As String = DirectoryService.Helper.EscapeSearchTerm(kvp.Value)
+               searchFilter.Append("(|")
                If (objectTypes And ObjectType.User) = ObjectType.User Then searchFilter.AppendFormat("(&(objectClass=person)(|(cn={0})(fullname={0})))", escapedValue)
                If (objectTypes And ObjectType.Group) = ObjectType.Group Then searchFilter.AppendFormat("(&(objectClass=group)(cn={0}))", escapedValue)
                If (objectTypes And ObjectType.Computer) = ObjectType.Computer Then searchFilter.AppendFormat("(&(objectClass=computer)(cn={0}))", escapedValue)
                If (objectTypes And ObjectType.OrganisationalUnit) = ObjectType.OrganisationalUnit Then searchFilter.AppendFormat("(&(objectClass=organizationalUnit)(ou={0}))", escapedValue)
+               searchFilter.Append(")")
                rq.Filter = searchFilter.ToString()
 
                Try
@@ -743,14 +745,14 @@ Public Class EDirectorySource
                Dim attrName As String = Statics.Description.Name
                If de.Attributes.Contains(attrName) AndAlso de.Attributes(attrName).Count > 0 Then
                    entity.Attributes.Add(attrName, New List(Of AttributeValue) From {
-                       New AttributeValueString(Encoding.UTF8.GetString(CType(de.Attributes(attrName)(0), Byte())))
+                       New AttributeValueString(Encoding.UTF8.GetString(CType(de.Attributes(attrName).GetValues(GetType(Byte()))(0), Byte())))
                    })
                End If
 
                attrName = Statics.FullName.Name
                If de.Attributes.Contains(attrName) AndAlso de.Attributes(attrName).Count > 0 Then
                    entity.Attributes.Add(attrName, New List(Of AttributeValue) From {
-                       New AttributeValueString(Encoding.UTF8.GetString(CType(de.Attributes(attrName)(0), Byte())))
+                       New AttributeValueString(Encoding.UTF8.GetString(CType(de.Attributes(attrName).GetValues(GetType(Byte()))(0), Byte())))
                    })
                End If
 

@@ -66,10 +66,7 @@ Public Class MobileJavaScriptFile
         args.AddExtensionObject("urn:priradex.aws.helper", helper)
 
         Dim xslTransform As New XslCompiledTransform()
-        Try
-            xslTransform.Load(xsltDoc)
-        Catch ex As Exception
-        End Try
+        xslTransform.Load(xsltDoc)
 
         'Transform the xml to a javascript file
         xslTransform.Transform(dxf.Document.CreateNavigator(), args, sw)

@@ -66,7 +66,7 @@ Public Class DirectorySearchMicrosoftActiveDirectory
 
         Dim attributes As String() = {"name", "objectClass"}
         ' Lists direct children only and skips person objects.
-        Dim request As New SearchRequest(entry.Path, "(&(objectClass=*)(!objectClass=person))", SearchScope.OneLevel, attributes)
+        Dim request As New SearchRequest(entry.Path, "(&(objectClass=*)(!(objectClass=person)))", SearchScope.OneLevel, attributes)
         Dim response = CType(entry.Source.GetConnection.SendRequest(request), SearchResponse)
         For Each item As SearchResultEntry In response.Entries
             Dim itemName As String = Nothing
