@@ -42,6 +42,13 @@ Public Class MobileRemarkListTests
     End Sub
 
     <Fact>
+    Public Sub MobileGroupViewSizedBeforeItLoadsOpens()
+        Dim session = _program.Start(Of MobileRemarkListSession)()
+
+        Assert.Equal("picture follows the width True", session.SizedBeforeLoad())
+    End Sub
+
+    <Fact>
     Public Sub DeletedGroupIsReportedToTheMainWindowAndLeavesWithItsViews()
         Dim session = _program.Start(Of MobileRemarkListSession)()
 
@@ -164,6 +171,19 @@ Public Class MobileRemarkListSession
                                             End Sub))
         container.Close()
         Return "stored " & DataFileContains("Technicians on the road")
+    End Function
+
+    ''' <summary>
+    ''' A host may size the view before its Load has created the controls.
+    ''' </summary>
+    Public Function SizedBeforeLoad() As String
+        Dim view As New MobileRemarkGroupView(NewGroup("Field staff", New Dictionary(Of String, Guid)))
+        view.Size = New Drawing.Size(400, 300)
+        Dim container As New TestContainer
+        container.Show(view)
+        Dim result = "picture follows the width " & (view.pnlPicture.Visible = (view.Width >= 450))
+        container.Close()
+        Return result
     End Function
 
     ''' <summary>
