@@ -35,6 +35,13 @@ Public Class RemarkListTests
     End Sub
 
     <Fact>
+    Public Sub MessageColumnKeepsTheSpaceBetweenTwoLinks()
+        Dim session = _program.Start(Of RemarkListSession)()
+
+        Assert.Equal("Mail server", session.MessageColumn())
+    End Sub
+
+    <Fact>
     Public Sub CommandLineCreateKeepsTheActionParameterWhileTheEditorIsCreated()
         Dim session = _program.Start(Of RemarkListSession)()
 
@@ -112,6 +119,13 @@ Public Class RemarkListSession
         Dim archived = ShowList(UI.RemarkList.ListCategory.Archived)
         Dim cell = archived.dgvRemarks.GetRow(id).Cells(archived.clmArchivalDate.Index)
         Return $"archival date shown {CStr(cell.FormattedValue) <> Texts.Common_NotAvailable}"
+    End Function
+
+    Public Function MessageColumn() As String
+        Dim id = CreateGroup()
+        _group.Remarks(id).Message.Default = "<Text><Hyperlink NavigateUri=""http://a"">Mail</Hyperlink> <Hyperlink NavigateUri=""http://b"">server</Hyperlink></Text>"
+        Dim list = ShowList(UI.RemarkList.ListCategory.All)
+        Return CStr(list.dgvRemarks.GetRow(id).Cells(list.clmMessage.Index).Value)
     End Function
 
     ''' <summary>
