@@ -2,8 +2,8 @@ Imports PRIRADEX.aws.Admin.UI
 Imports Xunit
 
 ''' <summary>
-''' The search box that filters every list, and the tab control of the message editors whose
-''' optional tabs are hidden and shown again.
+''' The search box that filters every list, the tab control of the message editors whose
+''' optional tabs are hidden and shown again, and the text box that masks a password.
 ''' </summary>
 Public Class ControlTests
 
@@ -81,6 +81,22 @@ Public Class ControlTests
             cancel = False
             tabs.CloseTab(1)
             Assert.False(tabs.IsTabVisible(warning))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WatermarkTextBoxReturnsTheTypedPasswordAndKeepsItWhenMaskingIsSwitched()
+        Using box As New WatermarkTextBox With {.UseSystemPasswordChar = True}
+            ' Typed, and read before the field is left (as a submit with Enter does).
+            box.txtContent.Text = "typed"
+            Assert.Equal("typed", box.Text)
+        End Using
+
+        Using box As New WatermarkTextBox With {.Text = "secret"}
+            box.UseSystemPasswordChar = True
+            Assert.Equal("secret", box.Text)
+            box.UseSystemPasswordChar = False
+            Assert.Equal("secret", box.Text)
         End Using
     End Sub
 End Class
