@@ -67,6 +67,13 @@ Public Class MobileDialogTests
     End Sub
 
     <Fact>
+    Public Sub CodeWhoseNoticeAloneWasEditedAsksBeforeCancelDiscardsIt()
+        Dim session = Start()
+
+        Assert.Equal("asked, Cancel, notice Ask at the gate", session.CancelCodeNoticeEdit())
+    End Sub
+
+    <Fact>
     Public Sub DeviceDeregistrationRemovesTheDevicesAtTheService()
         Dim session = Start()
         For Each owner In {"anna.berg", "tom.meyer"}
@@ -224,6 +231,23 @@ Public Class MobileDialogSession
             result.Add($"deregistered: service has {If(_group.DomainRegistrations.Any(), "some", "none")}, group has {If(local = 0, "none", "some")}")
         End Using
         Return String.Join(";", result)
+    End Function
+
+    Public Function CancelCodeNoticeEdit() As String
+        Dim code = MobileService.Instance.GenerateCode(_group.PermissionToken, _group.ID, "Visitors", "Ask at the gate", Nothing)
+        Dim asked = False
+        Using dialog As New frmCodeRegistration(_group, code) With {.ShowInTaskbar = False}
+            Drive(Sub() dialog.ShowDialog(),
+                  [On](Of frmCodeRegistration)(Sub(shown)
+                                                  shown.txtNotice.Text = "Ask the porter"
+                                                  Click(shown.btnCancel)
+                                              End Sub),
+                  [On](Of frmUnsavedChanges)(Sub(prompt)
+                                                asked = True
+                                                prompt.DialogResult = DialogResult.OK
+                                            End Sub))
+            Return $"{If(asked, "asked", "not asked")}, {dialog.DialogResult}, notice {code.Notice}"
+        End Using
     End Function
 
     Public Function DeregisterDevice(owner As String) As String
