@@ -25,6 +25,13 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub MongoDbAtlasEndpointShowsTheProxyPasswordAsStored()
+        Dim session = _program.Start(Of DialogSession)()
+
+        Assert.Equal("OK|proxy.example.org:3128|proxyuser|[ pass word ];reopened: [ pass word ]", session.MongoDbAtlasEndpointProxy())
+    End Sub
+
+    <Fact>
     Public Sub PoolEntryDialogsReturnEmailAddressAndRegistryValueRule()
         Dim session = _program.Start(Of DialogSession)()
 
@@ -85,6 +92,33 @@ Public Class DialogSession
             Dim endpoint = dialog.AzureBlobStorageEndpoint
             Return $"{dialog.DialogResult}|{endpoint.AzureStorageContainerUrl.ToString.TrimEnd("/"c)}|{endpoint.RemarksFileName}|{endpoint.AdminSasToken.Value}|{endpoint.ClientSasToken.Value}|" &
                    $"{endpoint.OutputFormat.OfType(Of OutputFormatDefault)().EncryptionOption}|{If(endpoint.PendingPublication, "pending", "published")}"
+        End Using
+    End Function
+
+    Public Function MongoDbAtlasEndpointProxy() As String
+        Using dialog = Shown(New frmMongoDbAtlasEndpoint(RemarkGroupType.Default, Guid.NewGuid()))
+            dialog.txtDataApiUrl.Text = "http://127.0.0.1/app/data-abcde/endpoint/data/v1"
+            dialog.txtApplicationId.Text = "data-abcde"
+            dialog.txtDataSource.Text = "Cluster0"
+            dialog.txtDatabaseName.Text = "remarks"
+            dialog.txtAdminApiKey.Text = "admin-key"
+            dialog.txtClientApiKey.Text = "client-key"
+            dialog.rdbProxySourceSpecific.Checked = True
+            dialog.txtProxySpecificAddress.Text = "proxy.example.org"
+            dialog.numProxyPort.Value = 3128
+            dialog.rdbProxySpecificCredentialsSpecific.Checked = True
+            dialog.txtProxySpecificUsername.Text = "proxyuser"
+            ' Spaces at both ends belong to the password.
+            dialog.txtProxySpecificPassword.Text = " pass word "
+            Click(dialog.btnSave)
+            Dim endpoint = dialog.MongoDbAtlasEndpoint
+            Dim proxy = DirectCast(endpoint.ClientProxySettings.Proxy, ProxySpecific)
+            Dim credentials = DirectCast(proxy.Credentials, ProxyCredentialsSpecific)
+            Dim result = $"{dialog.DialogResult}|{proxy.Address}:{proxy.Port}|{credentials.Username}|[{credentials.Password}]"
+
+            Using edit = Shown(New frmMongoDbAtlasEndpoint(RemarkGroupType.Default, Guid.NewGuid(), endpoint))
+                Return result & ";reopened: [" & edit.txtProxySpecificPassword.Text & "]"
+            End Using
         End Using
     End Function
 
