@@ -18,6 +18,13 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub WebDavEndpointRefusesATargetInUseWrittenWithATrailingSlash()
+        Dim session = _program.Start(Of DialogSession)()
+
+        Assert.Equal("in use: refused", session.WebDavEndpointInUse())
+    End Sub
+
+    <Fact>
     Public Sub AzureBlobEndpointTakesContainerFileAndTokens()
         Dim session = _program.Start(Of DialogSession)()
 
@@ -80,6 +87,21 @@ Public Class DialogSession
             End Using
         End Using
         Return String.Join(";", result)
+    End Function
+
+    Public Function WebDavEndpointInUse() As String
+        Dim endpoint = Endpoints.WebDavEndpoint.CreateWebDavEndpoint(Guid.NewGuid())
+        endpoint.Target = New Uri("https://dav.example.org/aws/remarks.priradex")
+        Dim group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
+        group.Name = "Service desk"
+        group.Endpoints.Add(endpoint.ID, endpoint)
+        RemarkGroups.List.Add(group.ID, group)
+        ' The same target; the slash at its end is dropped when the endpoint is saved.
+        Using dialog = Shown(New frmWebDavEndpoint(RemarkGroupType.Default))
+            dialog.txtTargetPath.Text = "https://dav.example.org/aws/remarks.priradex/"
+            Click(dialog.btnSave)
+            Return "in use: " & If(dialog.DialogResult = DialogResult.None AndAlso dialog.WebDavEndpoint Is Nothing, "refused", dialog.DialogResult.ToString)
+        End Using
     End Function
 
     Public Function AzureBlobEndpoint() As String
