@@ -5,7 +5,8 @@ Imports PRIRADEX.aws.Admin.UI
 
 ''' <summary>
 ''' The endpoint, pool and directory-source dialogs: filled as the user fills them and accepted,
-''' they hand back the Core object with the entered values.
+''' they hand back the Core object with the entered values. The settings dialog asks before it
+''' drops a change.
 ''' </summary>
 Public Class DialogTests
     Inherits ProgramTests
@@ -50,6 +51,13 @@ Public Class DialogTests
         Dim session = _program.Start(Of DialogSession)()
 
         Assert.Equal("OK|ldap.example.org|636|SSL|cn=admin,o=example|secret|Head office tree;default authentication: no credentials", session.EDirectorySource())
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAskBeforeDroppingAChangedSmtpPortOrSsl()
+        Dim session = _program.Start(Of DialogSession)()
+
+        Assert.Equal("port: asked;SSL: asked", session.SettingsCancelledAfterSmtpChange())
     End Sub
 End Class
 
@@ -196,6 +204,25 @@ Public Class DialogSession
                 result.Add("default authentication: " & If(edit.DirectoryService.Credentials Is Nothing, "no credentials", edit.DirectoryService.Credentials.Username))
             End Using
         End Using
+        Return String.Join(";", result)
+    End Function
+
+    Public Function SettingsCancelledAfterSmtpChange() As String
+        Dim result As New List(Of String)
+        ' A server as a save stores it, so that only the change below differs.
+        Settings.Instance.EmailSettings.Server = "smtp.example.org"
+        For Each change In {"port", "SSL"}
+            ' Drive fails when the unsaved-changes prompt does not come.
+            Using dialog As New frmSettings()
+                Drive(Sub() dialog.ShowDialog(),
+                      [On](Of frmSettings)(Sub(d)
+                                               If change = "port" Then d.txtEmailSmtpServerPort.Text = "2525" Else d.cbxSSL.Checked = Not d.cbxSSL.Checked
+                                               Click(d.btnCancel)
+                                           End Sub),
+                      [On](Of frmUnsavedChanges)(Sub(prompt) prompt.DialogResult = DialogResult.OK))
+            End Using
+            result.Add(change & ": asked")
+        Next
         Return String.Join(";", result)
     End Function
 End Class
