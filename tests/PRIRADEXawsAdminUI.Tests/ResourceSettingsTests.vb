@@ -6,7 +6,7 @@ Imports AdminSettings = PRIRADEX.aws.Admin.UI.My.MySettings
 
 ''' <summary>
 ''' A list's sorting, kept between two starts in the user settings, which MySettingsProvider keeps
-''' in user.config below the roaming application data.
+''' in user.config below the roaming application data; and the language stored there.
 ''' </summary>
 Public Class ResourceSettingsTests
     Implements IDisposable
@@ -50,6 +50,23 @@ Public Class ResourceSettingsTests
 
             Assert.Equal({"c", "b", "a"}, restored.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UserSettingsOpenOnAFirstStartWithNoLanguageStoredAndStoreTheShownOne()
+        ' No language stored yet, on a computer in Swiss German.
+        AdminSettings.Default.Language = String.Empty
+        Dim testCulture = Threading.Thread.CurrentThread.CurrentUICulture
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("de-CH")
+        Try
+            Using dialog As New frmUserspecificSettings With {.ShowInTaskbar = False}
+                dialog.Show()
+
+                Assert.Equal("de", AdminSettings.Default.Language)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentUICulture = testCulture
+        End Try
     End Sub
 
     ''' <summary>
