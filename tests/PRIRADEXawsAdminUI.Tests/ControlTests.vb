@@ -99,4 +99,35 @@ Public Class ControlTests
             Assert.Equal("secret", box.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub GroupedGridHeaderClicksToggleTheDirectionAndRestoringKeepsIt()
+        Using form As New Windows.Forms.Form, grid As New HeaderClickGrid With {.AllowUserToAddRows = False}
+            For Each name In {"clmGroup", "clmName", "clmNote"}
+                grid.Columns.Add(New Windows.Forms.DataGridViewTextBoxColumn With {.Name = name})
+            Next
+            grid.Rows.Add("A", "b", "2")
+            grid.Rows.Add("B", "c", "1")
+            grid.Rows.Add("A", "a", "3")
+            grid.GroupByColumn = grid.Columns(0)
+            form.Controls.Add(grid)
+            form.Show()
+            Dim names = Function() String.Join(",", grid.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+
+            grid.ClickHeader(1)
+            Assert.Equal("a,b,c", names())
+            grid.ClickHeader(1)
+            Assert.Equal("b,a,c", names())
+            grid.RestoreGridSort()
+            Assert.Equal("b,a,c", names())
+        End Using
+    End Sub
+
+    Private Class HeaderClickGrid
+        Inherits GuidKeyDataGridView
+
+        Public Sub ClickHeader(column As Integer)
+            OnColumnHeaderMouseClick(New Windows.Forms.DataGridViewCellMouseEventArgs(column, -1, 1, 1, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 1, 1, 0)))
+        End Sub
+    End Class
 End Class
