@@ -61,6 +61,13 @@ Public Class MobileRemarkListTests
 
         Assert.Equal("back RemarkGroups;forward StaticRemarks", session.History())
     End Sub
+
+    <Fact>
+    Public Sub BackStaysAvailableWhenTheCurrentContentIsUnregistered()
+        Dim session = _program.Start(Of MobileRemarkListSession)()
+
+        Assert.Equal("back True;now RemarkGroups", session.HistoryAfterUnregistering())
+    End Sub
 End Class
 
 Public Class MobileRemarkListSession
@@ -222,6 +229,20 @@ Public Class MobileRemarkListSession
         Dim back = manager.CurrentContent.ContentName
         manager.NextContent()
         Return $"back {back};forward {manager.CurrentContent.ContentName}"
+    End Function
+
+    Public Function HistoryAfterUnregistering() As String
+        Dim manager As New ContentManager(New TestContainer)
+        Dim first = manager.RegisterContent("RemarkGroups", New RemarkGroupList(RemarkGroups.List, MobileRemarkGroups.List), Nothing)
+        Dim second = manager.RegisterContent("StaticRemarks", New StaticRemarkList, Nothing)
+        Dim third = manager.RegisterContent("ArchivedRemarks", New StaticRemarkList, Nothing)
+        manager.GetContent(first.ID)
+        manager.GetContent(second.ID)
+        manager.GetContent(third.ID)
+        manager.UnregisterContent(third.ID)
+        Dim back = manager.IsPreviousContentAvailable()
+        manager.PreviousContent()
+        Return $"back {back};now {manager.CurrentContent.ContentName}"
     End Function
 
     Private Shared Function NewGroup(name As String, ids As Dictionary(Of String, Guid), ParamArray reasons As String()) As MobileRemarkGroup
