@@ -26,6 +26,13 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub FtpEndpointRefusesATargetInUseWrittenWithOtherHostCaseOrATrailingSlash()
+        Dim session = _program.Start(Of DialogSession)()
+
+        Assert.Equal("ftp://FTP.example.org/aws/remarks.priradex: refused;ftp://ftp.example.org/aws/remarks.priradex/: refused", session.FtpEndpointInUse())
+    End Sub
+
+    <Fact>
     Public Sub AzureBlobEndpointTakesContainerFileAndTokens()
         Dim session = _program.Start(Of DialogSession)()
 
@@ -110,6 +117,24 @@ Public Class DialogSession
             Click(dialog.btnSave)
             Return "in use: " & If(dialog.DialogResult = DialogResult.None AndAlso dialog.WebDavEndpoint Is Nothing, "refused", dialog.DialogResult.ToString)
         End Using
+    End Function
+
+    Public Function FtpEndpointInUse() As String
+        Dim endpoint = Endpoints.FtpEndpoint.CreateFtpEndpoint(Guid.NewGuid())
+        endpoint.Target = New Uri("ftp://ftp.example.org/aws/remarks.priradex")
+        Dim group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
+        group.Name = "Service desk"
+        group.Endpoints.Add(endpoint.ID, endpoint)
+        RemarkGroups.List.Add(group.ID, group)
+        Dim result As New List(Of String)
+        For Each target In {"ftp://FTP.example.org/aws/remarks.priradex", "ftp://ftp.example.org/aws/remarks.priradex/"}
+            Using dialog = Shown(New frmFtpEndpoint(RemarkGroupType.Default))
+                dialog.txtTargetPath.Text = target
+                Click(dialog.btnSave)
+                result.Add(target & ": " & If(dialog.DialogResult = DialogResult.None AndAlso dialog.FtpEndpoint Is Nothing, "refused", dialog.DialogResult.ToString))
+            End Using
+        Next
+        Return String.Join(";", result)
     End Function
 
     Public Function AzureBlobEndpoint() As String
