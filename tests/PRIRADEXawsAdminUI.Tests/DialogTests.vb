@@ -47,6 +47,13 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TeamsChannelSavedUnchangedIsIgnored()
+        Dim session = _program.Start(Of DialogSession)()
+
+        Assert.Equal("unchanged: Ignore", session.TeamsChannelUnchanged())
+    End Sub
+
+    <Fact>
     Public Sub PoolEntryDialogsReturnEmailAddressAndRegistryValueRule()
         Dim session = _program.Start(Of DialogSession)()
 
@@ -174,6 +181,23 @@ Public Class DialogSession
             Using edit = Shown(New frmMongoDbAtlasEndpoint(RemarkGroupType.Default, Guid.NewGuid(), endpoint))
                 Return result & ";reopened: [" & edit.txtProxySpecificPassword.Text & "]"
             End Using
+        End Using
+    End Function
+
+    Public Function TeamsChannelUnchanged() As String
+        Dim channel As MicrosoftTeamsChannel
+        Using dialog = Shown(New frmMicrosoftTeamsChannel())
+            dialog.txtName.Text = "Operations"
+            dialog.txtUri.Text = "https://example.org/hook"
+            For Each box In {dialog.cmbChannelType, dialog.cbxLanguages, dialog.cbxTimezones}
+                If box.SelectedItem Is Nothing Then box.SelectedIndex = 0
+            Next
+            Click(dialog.btnSave)
+            channel = dialog.TeamsChannel
+        End Using
+        Using unchanged = Shown(New frmMicrosoftTeamsChannel(channel))
+            Click(unchanged.btnSave)
+            Return "unchanged: " & unchanged.DialogResult.ToString
         End Using
     End Function
 
