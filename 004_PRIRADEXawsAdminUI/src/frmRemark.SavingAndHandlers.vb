@@ -225,7 +225,7 @@ Partial Friend Class frmRemark
         Dim startTime As Date = dtpStartTime.Value
         If Not _remark.RemarkGroup.Remarks.Any(Function(p) p.Key <> _remark.Id AndAlso p.Value.Enabled AndAlso
                                                    p.Value.StartTime <= startTime AndAlso startTime < p.Value.CurrentEndTime AndAlso
-                                                   ((checkCliId AndAlso p.Value.ExternalId IsNot Nothing AndAlso String.Equals(p.Value.ExternalId, _remark.ExternalId)) OrElse
+                                                   ((checkCliId AndAlso p.Value.ExternalId IsNot Nothing AndAlso String.Equals(p.Value.ExternalId, txtExternalId.Text.Trim())) OrElse
                                                     (checkOrigin AndAlso p.Value.Origin IsNot Nothing AndAlso String.Equals(p.Value.Origin, _remark.Origin, StringComparison.OrdinalIgnoreCase)))) Then Return Nothing
 
         Dim options As New List(Of String)
