@@ -179,10 +179,7 @@ Public Class MobileDialogSession
         System.Windows.Forms.Application.DoEvents()
         Drive(Sub() TestContainer.RunOption(list, PRIRADEX.aws.Admin.UI.My.Resources.Common_Option_Delete),
               [On](Of frmEntryConfirmation)(Sub(dialog) Click(dialog.btnConfirm)),
-              [On](Of frmCategorizationEntityDeletion)(Sub(dialog)
-                                                           PumpUntil(Function() dialog.btnClose.Enabled, 10000)
-                                                           Click(dialog.btnClose)
-                                                       End Sub))
+              [On](Of frmCategorizationEntityDeletion)(AddressOf RemarkGroupSession.CloseWhenDone))
         result.Add($"removed: rows {rows()}")
 
         Dim loaded = MobileService.Instance.LoadCategorizationHierarchy(_group.PermissionToken, _group.ID).RootGroup

@@ -238,7 +238,7 @@ Public Class RemarkGroupSession
     ''' The deletion runs in the dialog's Shown handler, which pumps messages itself; Close is
     ''' clicked from a timer once it has ended, not from a nested wait inside it.
     ''' </summary>
-    Private Shared Sub CloseWhenDone(dialog As frmRemarkGroupsDeletion)
+    Friend Shared Sub CloseWhenDone(dialog As frmProgress)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    If Not dialog.btnClose.Enabled OrElse dialog.lvwItems.Items.Count = 0 Then Return
