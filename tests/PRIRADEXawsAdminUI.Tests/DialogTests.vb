@@ -97,10 +97,7 @@ Public Class DialogSession
             End Using
 
             ' A second endpoint may not write the file another group's endpoint writes.
-            Dim group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
-            group.Name = "Service desk"
-            group.Endpoints.Add(endpoint.ID, endpoint)
-            RemarkGroups.List.Add(group.ID, group)
+            AddToAnotherGroup(endpoint)
             Using second = Shown(New frmFileEndpoint(RemarkGroupType.Default))
                 second.txtTargetPath.Text = "/srv/aws/remarks.js"
                 second.cbxOutputFormat.SelectedItem = OutputFormatType.web
@@ -111,13 +108,20 @@ Public Class DialogSession
         Return String.Join(";", result)
     End Function
 
-    Public Function WebDavEndpointInUse() As String
-        Dim endpoint = Endpoints.WebDavEndpoint.CreateWebDavEndpoint(Guid.NewGuid())
-        endpoint.Target = New Uri("https://dav.example.org/aws/remarks.priradex")
+    ''' <summary>
+    ''' Puts the endpoint in another remark group, so its target is in use.
+    ''' </summary>
+    Private Shared Sub AddToAnotherGroup(endpoint As Endpoints.PublishEndpoint)
         Dim group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
         group.Name = "Service desk"
         group.Endpoints.Add(endpoint.ID, endpoint)
         RemarkGroups.List.Add(group.ID, group)
+    End Sub
+
+    Public Function WebDavEndpointInUse() As String
+        Dim endpoint = Endpoints.WebDavEndpoint.CreateWebDavEndpoint(Guid.NewGuid())
+        endpoint.Target = New Uri("https://dav.example.org/aws/remarks.priradex")
+        AddToAnotherGroup(endpoint)
         ' The same target; the slash at its end is dropped when the endpoint is saved.
         Using dialog = Shown(New frmWebDavEndpoint(RemarkGroupType.Default))
             dialog.txtTargetPath.Text = "https://dav.example.org/aws/remarks.priradex/"
@@ -129,10 +133,7 @@ Public Class DialogSession
     Public Function FtpEndpointInUse() As String
         Dim endpoint = Endpoints.FtpEndpoint.CreateFtpEndpoint(Guid.NewGuid())
         endpoint.Target = New Uri("ftp://ftp.example.org/aws/remarks.priradex")
-        Dim group = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
-        group.Name = "Service desk"
-        group.Endpoints.Add(endpoint.ID, endpoint)
-        RemarkGroups.List.Add(group.ID, group)
+        AddToAnotherGroup(endpoint)
         Dim result As New List(Of String)
         For Each target In {"ftp://FTP.example.org/aws/remarks.priradex", "ftp://ftp.example.org/aws/remarks.priradex/"}
             Using dialog = Shown(New frmFtpEndpoint(RemarkGroupType.Default))
