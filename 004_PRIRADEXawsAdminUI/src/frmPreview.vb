@@ -168,15 +168,6 @@ Public Class frmPreview
         End If
     End Sub
 
-    Private Sub ClearClientPath()
-        My.Settings.ClientPath = String.Empty
-        Try
-            My.Settings.Save()
-        Catch exSave As Exception
-            Logger.Instance.Log(exSave, "2BDC")
-        End Try
-    End Sub
-
     ''' <summary>
     ''' Returns True whenever a file was chosen, even if saving the settings failed. The loop
     ''' validates the choice again.
