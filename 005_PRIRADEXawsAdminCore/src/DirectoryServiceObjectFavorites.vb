@@ -87,8 +87,9 @@ Public Class DirectoryServiceObjectFavorites
 
       SyncLock SyncObject
         If _list Is Nothing Then
-          _list = New DirectoryServiceObjectFavorites
-          _list.LoadDirectoryServiceObjectFavorites()
+          Dim favorites = New DirectoryServiceObjectFavorites
+          favorites.LoadDirectoryServiceObjectFavorites()
+          _list = favorites
         End If
       End SyncLock
 
