@@ -60,7 +60,7 @@ Public Class DirectoryServiceSource
             Return _port
         End Get
         Set(value As Integer?)
-            If Not (_port = value).GetValueOrDefault() Then
+            If Not Nullable.Equals(_port, value) Then
                 _port = value
                 MarkAsModified()
                 SetPublicationNeed()
@@ -275,7 +275,12 @@ Public Class DirectoryServiceSource
             connection.SessionOptions.VerifyServerCertificate = New VerifyServerCertificateCallback(AddressOf OnAcceptAllCertificatesCallback)
         End If
 
-        connection.Bind()
+        Try
+            connection.Bind()
+        Catch
+            connection.Dispose()
+            Throw
+        End Try
 
         Return connection
     End Function
@@ -345,6 +350,8 @@ Public Class DirectoryServiceSource
     End Sub
 
     Public Overloads Function Equals(ByVal otherSource As DirectoryServiceSource) As Boolean
+        If otherSource Is Nothing Then Return False
+
         If ID = otherSource.ID Then
             Return True
         End If
@@ -352,7 +359,7 @@ Public Class DirectoryServiceSource
         If Type <> otherSource.Type Then Return False
         If Server <> otherSource.Server Then Return False
 
-        If Port <> otherSource.Port Then Return False
+        If Not Nullable.Equals(Port, otherSource.Port) Then Return False
 
         If UseSSL <> otherSource.UseSSL Then Return False
         If IgnoreCertificateErrors <> otherSource.IgnoreCertificateErrors Then Return False
