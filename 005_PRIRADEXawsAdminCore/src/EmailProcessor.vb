@@ -130,9 +130,9 @@ Public Class EmailProcessor
     ''' next recipient is started in either case.
     ''' </summary>
     Private Sub OnHTMLStringGenerationCompleted(htmlContent As String)
+        Dim mail As New System.Net.Mail.MailMessage
+        Dim newImages As New List(Of Net.Mail.LinkedResource)
         Try
-            Dim mail As New System.Net.Mail.MailMessage
-
             mail.IsBodyHtml = True
             mail.BodyEncoding = System.Text.Encoding.UTF8
 
@@ -152,7 +152,6 @@ Public Class EmailProcessor
 
             ' SelectNodes returns Nothing rather than an empty collection when no image matches.
             Dim imageNodes As HtmlAgilityPack.HtmlNodeCollection = htmlDocument.DocumentNode.SelectNodes(".//img[@src]")
-            Dim newImages As New List(Of Net.Mail.LinkedResource)
             If imageNodes IsNot Nothing Then
                 For Each imageNode In imageNodes
                     Dim srcAttribute As HtmlAgilityPack.HtmlAttribute = imageNode.Attributes("src")
@@ -206,6 +205,11 @@ Public Class EmailProcessor
         Catch ex As Exception
             _processingErrorsExisting = True
             ItemProcessingCompletedChanged.Invoke(_currentProcessingItemKey, ex)
+        Finally
+            mail.Dispose()
+            For Each newImage In newImages
+                newImage.Dispose()
+            Next
         End Try
 
         'Die naechste Email-Adresse bearbeiten
