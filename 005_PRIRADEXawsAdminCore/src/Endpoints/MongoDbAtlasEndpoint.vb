@@ -444,8 +444,8 @@ Namespace Endpoints
         End Function
 
         Private Function GetSearchableValues() As IEnumerable(Of String)
-            ' DataApiUrl must be set, since ToString is called on it unconditionally.
-            Dim values = New String() {DataApiUrl.ToString(), ApplicationId, DataSource, DatabaseName}
+            ' An unset DataApiUrl gives Nothing here and is filtered out below.
+            Dim values = New String() {DataApiUrl?.ToString(), ApplicationId, DataSource, DatabaseName}
 
             Return values.Where(Function(s) Not String.IsNullOrWhiteSpace(s)).ToList()
         End Function
