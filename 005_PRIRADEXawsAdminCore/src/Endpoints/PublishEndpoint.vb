@@ -211,7 +211,7 @@ Namespace Endpoints
                 Return False
             ElseIf endpoint.PendingPublication <> PendingPublication Then
                 Return False
-            ElseIf endpoint.PublishingDate <> PublishingDate Then
+            ElseIf Not Nullable.Equals(endpoint.PublishingDate, PublishingDate) Then
                 Return False
             ElseIf endpoint.PublishedBy <> PublishedBy Then
                 Return False
