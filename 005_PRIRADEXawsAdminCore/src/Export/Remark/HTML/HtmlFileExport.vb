@@ -34,7 +34,7 @@ Public Class HtmlFileExport
                                                                             ' writing throws.
                                                                             _exportCompletedCallback.Invoke()
                                                                         End Sub, False)
-        htmlStringExport.Export(remark, contentToRemarkExport, contentId, culture, timezone, Nothing)
+        htmlStringExport.Export(remark, contentToRemarkExport, contentId, culture, timezone, customTemplateType)
     End Sub
 End Class
 End Namespace
