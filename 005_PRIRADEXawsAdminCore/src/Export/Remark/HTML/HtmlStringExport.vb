@@ -80,9 +80,10 @@ Namespace Export.Remark.HTML
 			' exists.
 			Dim key As CacheKey = New CacheKey
 			If _cache IsNot Nothing Then
-				' The key holds the content kind, content ID, culture and time zone. A Nothing
+				' The key holds the remark, content kind, content ID, culture and time zone. A Nothing
 				' culture is a separate entry from any explicit culture.
 				key = New CacheKey With {
+										.Remark = remark,
 										.ContentToRemarkExport = contentToRemarkExport,
 										.ContentId = contentId,
 										.Culture = culture,
@@ -391,9 +392,10 @@ Namespace Export.Remark.HTML
 		#Region "[  Privates  ]"
 
 		''' <summary>
-		''' Relies on default structure equality, which compares all four fields.
+		''' Relies on default structure equality, which compares all fields.
 		''' </summary>
 		Private Structure CacheKey
+			Public Remark As Core.Remark
 			Public ContentToRemarkExport As RemarkExportContent
 			Public ContentId As Guid?
 			Public Culture As CultureInfo
