@@ -255,19 +255,30 @@ Public Class ExcelFileExport
             objListObject = objWorksheet.ListObjects
             ' The table covers the header plus one row per written remark. For 3 remarks this is
             ' "$A$1:$T$4", and with none it covers only the header. Row 1 becomes the table
-            ' header. The table takes the full group name, even when the sheet name was cut.
-            objListObject.AddEx(MsExcel.XlListObjectSourceType.xlSrcRange, objWorksheet.Range(String.Format("$A$1:${0}${1}", Chr(spalte), zeile), Type.Missing), Nothing, MsExcel.XlYesNoGuess.xlYes).Name = remarkGroup.Name
-            objListObject(remarkGroup.Name).TableStyle = "TableStyleMedium9"
+            ' header. The table takes the full group name, even when the sheet name was cut; a
+            ' name that Excel does not accept for tables leaves the table with its default name.
+            Dim objTable As MsExcel.ListObject = objListObject.AddEx(MsExcel.XlListObjectSourceType.xlSrcRange, objWorksheet.Range(String.Format("$A$1:${0}${1}", Chr(spalte), zeile), Type.Missing), Nothing, MsExcel.XlYesNoGuess.xlYes)
+            Try
+                objTable.Name = remarkGroup.Name
+            Catch ex As COMException
+            End Try
+            objTable.TableStyle = "TableStyleMedium9"
+            Marshal.FinalReleaseComObject(objTable)
 
             ' tagSpalte - 1 gives "A:G", the columns before Message.
             Dim bereich As String = String.Format("A:{0}", Chr(tagSpalte - 1))
             Dim objColumns As MsExcel.Range = objWorksheet.Columns(bereich)
-            objColumns.EntireColumn.AutoFit()
+            Dim objEntireColumn As MsExcel.Range = objColumns.EntireColumn
+            objEntireColumn.AutoFit()
+            ReleaseMsExcelRange(objEntireColumn)
+            ReleaseMsExcelRange(objColumns)
 
             ' tagSpalte + 1 up to spalte gives "I:T", the columns after Message.
             Dim bereichMedium As String = String.Format("{0}:{1}", Chr(tagSpalte + 1), Chr(spalte))
             objColumns = objWorksheet.Columns(bereichMedium)
-            objColumns.EntireColumn.AutoFit()
+            objEntireColumn = objColumns.EntireColumn
+            objEntireColumn.AutoFit()
+            ReleaseMsExcelRange(objEntireColumn)
             ReleaseMsExcelRange(objColumns, False)
             If Not objListObject Is Nothing Then
                 Runtime.InteropServices.Marshal.ReleaseComObject(objListObject)
@@ -322,6 +333,7 @@ Public Class ExcelFileExport
             If Not objExcel Is Nothing Then
                 ' Quit comes before the final release so that no hidden Excel process stays
                 ' behind.
+                objExcel.DisplayAlerts = False
                 objExcel.Quit()
                 Runtime.InteropServices.Marshal.FinalReleaseComObject(objExcel)
             End If
