@@ -36,7 +36,7 @@ Public Class FirebaseRealtimeDatabase
 		Dim response As IRestResponse = client.Execute(request)
 		CheckResponse(response, "F178")
 
-		Return JsonConvert.DeserializeObject(response.Content).ToString()
+		Return JsonConvert.DeserializeObject(response.Content)?.ToString()
 	End Function
 
 	Public Shared Sub Write(databaseUri As Uri, fieldName As String, data As String, serviceAccount As FirebaseServiceAccount)
@@ -96,10 +96,13 @@ Public Class FirebaseRealtimeDatabase
 
 		' PrivateKey must be base64 PKCS#8 without PEM header lines, or
 		' Convert.FromBase64String throws.
-		Dim key As CngKey = CngKey.Import(Convert.FromBase64String(serviceAccount.PrivateKey), CngKeyBlobFormat.Pkcs8PrivateBlob)
-		Dim rsa = New RSACng(key)
-		' RS256 in the header means a PKCS#1 v1.5 RSA signature over SHA-256, as used here.
-		Dim rsa64 As String = Base64Url.Encode(rsa.SignData(jwtHeaderBody64ByteArray, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1))
+		Dim rsa64 As String
+		Using key As CngKey = CngKey.Import(Convert.FromBase64String(serviceAccount.PrivateKey), CngKeyBlobFormat.Pkcs8PrivateBlob)
+			Using rsa = New RSACng(key)
+				' RS256 in the header means a PKCS#1 v1.5 RSA signature over SHA-256, as used here.
+				rsa64 = Base64Url.Encode(rsa.SignData(jwtHeaderBody64ByteArray, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1))
+			End Using
+		End Using
 		' Create the final JWT
 		Dim jwt As String = jwtHeaderBody64 & "." & rsa64
 
