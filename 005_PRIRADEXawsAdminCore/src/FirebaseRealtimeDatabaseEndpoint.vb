@@ -141,7 +141,7 @@ Public Class FirebaseRealtimeDatabaseEndpoint
             Return False
         ElseIf firebaseEndpoint.AppId <> AppId Then
             Return False
-        ElseIf firebaseEndpoint.ApiKey IsNot Nothing AndAlso ApiKey Is Nothing Then
+        ElseIf firebaseEndpoint.ApiKey <> ApiKey Then
             Return False
         ElseIf Not FirebaseServiceAccount.Equals(firebaseEndpoint.ServiceAccount, ServiceAccount) Then
             Return False
