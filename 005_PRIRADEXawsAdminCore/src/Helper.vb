@@ -37,26 +37,29 @@ Public Class Helper
     ''' </summary>
     Public Shared Function CheckDotNetVersion() As Boolean
         If IsWindowsVistaOrNewer() Then
-            Dim dotNetFxKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False)
-            If dotNetFxKey Is Nothing Then
+            Using dotNetFxKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False)
+                If dotNetFxKey Is Nothing Then
+                    Return False
+                End If
+
+                'Release: 378389 .NET 4.5
+                Dim release = dotNetFxKey.GetValue("Release")
+                If release Is Nothing Then
+                    Return False
+                End If
+
+                ' The Release value must be at least 378389, the value this code takes as .NET
+                ' 4.5; on older systems only the presence of the v4 key is checked.
+                If CInt(release) >= 378389 Then
+                    Return True
+                End If
+
                 Return False
-            End If
-
-            'Release: 378389 .NET 4.5
-            Dim release = dotNetFxKey.GetValue("Release")
-            If release Is Nothing Then
-                Return False
-            End If
-
-            ' The Release value must be at least 378389, the value this code takes as .NET
-            ' 4.5; on older systems only the presence of the v4 key is checked.
-            If CInt(release) >= 378389 Then
-                Return True
-            End If
-
-            Return False
+            End Using
         Else
-            Return Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False) IsNot Nothing
+            Using fullKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", False)
+                Return fullKey IsNot Nothing
+            End Using
         End If
     End Function
 
@@ -103,16 +106,19 @@ Public Class Helper
             ' here, so other threads resolving relative paths at the same time see the
             ' application directory.
             Dim tmpCurrentDirectory = Directory.GetCurrentDirectory
-            If String.IsNullOrEmpty(rootSubDirectory) Then
-                Directory.SetCurrentDirectory(My.Application.Info.DirectoryPath)
-            Else
-                Directory.SetCurrentDirectory(My.Application.Info.DirectoryPath + "\" + rootSubDirectory)
-            End If
-            ' Example: "..\data" with the application in a folder App resolves to data next to
-            ' App.
-            Dim fullPath As String = Path.GetFullPath(tmpPath)
-            Directory.SetCurrentDirectory(tmpCurrentDirectory)
-            Return fullPath
+            Try
+                If String.IsNullOrEmpty(rootSubDirectory) Then
+                    Directory.SetCurrentDirectory(My.Application.Info.DirectoryPath)
+                Else
+                    Directory.SetCurrentDirectory(My.Application.Info.DirectoryPath + "\" + rootSubDirectory)
+                End If
+                ' Example: "..\data" with the application in a folder App resolves to data next to
+                ' App.
+                Dim fullPath As String = Path.GetFullPath(tmpPath)
+                Return fullPath
+            Finally
+                Directory.SetCurrentDirectory(tmpCurrentDirectory)
+            End Try
         Else
             Return tmpPath
         End If
@@ -123,32 +129,33 @@ Public Class Helper
             Return
         End If
 
-        Dim processInfo As New Process()
-        processInfo.StartInfo.FileName = "cmd"
-        ' cmd /C runs the script and exits. The quotes keep a script path with spaces in one
-        ' piece.
-        processInfo.StartInfo.Arguments = String.Format("/C ""{0}""", script)
-        processInfo.StartInfo.UseShellExecute = False
-        processInfo.StartInfo.RedirectStandardError = True
-        processInfo.StartInfo.CreateNoWindow = True
+        Using processInfo As New Process()
+            processInfo.StartInfo.FileName = "cmd"
+            ' cmd /C runs the script and exits. The quotes keep a script path with spaces in one
+            ' piece.
+            processInfo.StartInfo.Arguments = String.Format("/C ""{0}""", script)
+            processInfo.StartInfo.UseShellExecute = False
+            processInfo.StartInfo.RedirectStandardError = True
+            processInfo.StartInfo.CreateNoWindow = True
 
-        ' Redirect StdErr so we can provide detailed logging.
+            ' Redirect StdErr so we can provide detailed logging.
 
-        For Each environmentVariable In environmentVariables
-            ' The environment block already holds the current process variables, and Add
-            ' throws for a key that exists, including inherited ones such as PATH.
-            processInfo.StartInfo.EnvironmentVariables.Add(environmentVariable.Key, environmentVariable.Value)
-        Next
+            For Each environmentVariable In environmentVariables
+                ' The environment block already holds the current process variables, and the
+                ' indexer replaces a key that exists, including inherited ones such as PATH.
+                processInfo.StartInfo.EnvironmentVariables(environmentVariable.Key) = environmentVariable.Value
+            Next
 
-        processInfo.Start()
-        ' Standard error is read to the end before WaitForExit, so a full pipe buffer cannot
-        ' stall the child while this thread waits.
-        Dim output As String = processInfo.StandardError.ReadToEnd
-        processInfo.WaitForExit()
-        ' A nonzero exit code throws, with the captured standard error as the inner exception.
-        If processInfo.ExitCode <> 0 Then
-            Throw New Exception(String.Format("Unexpected exit code ({0})", processInfo.ExitCode), New Exception(output))
-        End If
+            processInfo.Start()
+            ' Standard error is read to the end before WaitForExit, so a full pipe buffer cannot
+            ' stall the child while this thread waits.
+            Dim output As String = processInfo.StandardError.ReadToEnd
+            processInfo.WaitForExit()
+            ' A nonzero exit code throws, with the captured standard error as the inner exception.
+            If processInfo.ExitCode <> 0 Then
+                Throw New Exception(String.Format("Unexpected exit code ({0})", processInfo.ExitCode), New Exception(output))
+            End If
+        End Using
     End Sub
 
     Public Shared Function MakePathAbsolute(currentPath As String) As String
