@@ -177,8 +177,8 @@ Public Class JsonStringExport
 				contentType = remark.ResolveMessage.ContentType.ToString()
 		End Select
 
-		' The template falls back to Workflow when no channel type is given.
-		Dim msChannelType As MicrosoftTeamsChannelType = MicrosoftTeamsChannelType.Workflow
+		' The template falls back to IncomingWebhook when no channel type is given.
+		Dim msChannelType As MicrosoftTeamsChannelType = MicrosoftTeamsChannelType.IncomingWebhook
 
 		If customTemplateType IsNot Nothing AndAlso TypeOf customTemplateType Is MicrosoftTeamsChannelType Then
 			msChannelType = CType(customTemplateType, MicrosoftTeamsChannelType)
