@@ -266,7 +266,7 @@ Public Class MicrosoftTeamsChannel
 	Public Function Clone() As Object Implements ICloneable.Clone
 		' The copy is always marked as loaded, whatever the state of the original. The Uri is
 		' rebuilt while the culture and time zone instances are shared.
-		Return New MicrosoftTeamsChannel(_id, _name, New Uri(_webhookUri.ToString()), _language, _timezone, _description, _channelType)
+		Return New MicrosoftTeamsChannel(_id, _name, If(_webhookUri Is Nothing, Nothing, New Uri(_webhookUri.ToString())), _language, _timezone, _description, _channelType)
 	End Function
 
 	Public Overrides Function MatchesSearch(pattern As String) As Boolean
@@ -274,7 +274,7 @@ Public Class MicrosoftTeamsChannel
 	End Function
 
 	Public Function GetContentString() As String
-		Return _webhookUri.ToString()
+		Return If(_webhookUri?.ToString(), String.Empty)
 	End Function
 
 	''' <summary>
