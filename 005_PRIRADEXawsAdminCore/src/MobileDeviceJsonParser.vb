@@ -39,9 +39,9 @@ Friend Class MobileDeviceJsonParser
         Dim parsedRegistrationDate As Date = itemObj.GetValue(Of Date)("VerifiedOn", Date.MinValue)
         Dim parsedMobileClientVersion As String = itemObj.GetValue(Of String)("MobileClientVersion", Nothing)
         Dim parsedDescription As String = itemObj.GetValue(Of String)("DeviceDescription", Nothing)
-        ' This is a non-nullable Date, so devices built here always have a LastActivity, never
-        ' Nothing.
-        Dim parsedLastActivity As Date = itemObj.GetValue(Of Date)("LastActivity", Date.MinValue)
+        ' This is a nullable Date, so devices built here have no LastActivity when the field is
+        ' missing.
+        Dim parsedLastActivity As Date? = itemObj.GetValue(Of Date?)("LastActivity", Nothing)
 
         Return New MobileDevice(id:=parsedId,
                                 shortId:=parsedShortId,
