@@ -263,7 +263,7 @@ Public Class MobileRemarkGroup
 	End Sub
 
 	Public Overloads Function MatchesSearch(pattern As String) As Boolean
-		Return MyBase.MatchesSearch(pattern) OrElse PublicClientAccessLocation.ToString.ContainsIgnoringCase(pattern)
+		Return MyBase.MatchesSearch(pattern) OrElse (PublicClientAccessLocation IsNot Nothing AndAlso PublicClientAccessLocation.ToString.ContainsIgnoringCase(pattern))
 	End Function
 
 	Public Function GetNotificationRestrictions(publishedRemarks As List(Of MobileRemark)) As MobileRemarkGroupNotificationRestrictions
