@@ -211,7 +211,7 @@ Public Class MobileRemarkTemplateXmlFile
 
         Dim RemarkNode As XElement
         Try
-            Using externalReader As XmlReader = XmlReader.Create(input:=templateFile.Open(mode:=FileMode.Open, access:=FileAccess.Read, share:=FileShare.Read))
+            Using externalReader As XmlReader = XmlReader.Create(input:=templateFile.Open(mode:=FileMode.Open, access:=FileAccess.Read, share:=FileShare.Read), settings:=New XmlReaderSettings With {.CloseInput = True})
                 RemarkNode = XDocument.Load(externalReader).Element(nodeName)
                 ' Element on an XDocument only looks at the root, so a matching element nested
                 ' deeper is not found.
