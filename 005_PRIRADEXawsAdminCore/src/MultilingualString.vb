@@ -142,7 +142,7 @@ Public Class MultilingualString
     Public Overrides Function Equals(obj As Object) As Boolean
         If TypeOf obj Is MultilingualString Then
             Dim otherString = DirectCast(obj, MultilingualString)
-            If Not [Default].Equals(otherString.Default) Then
+            If Not String.Equals([Default], otherString.Default) Then
                 Return False
             ElseIf Not Equals(Localizations, otherString.Localizations) Then
                 Return False
