@@ -15,8 +15,8 @@ Public Class ProxySettings
             Return _proxy
         End Get
         Set(value As Proxy)
-            ' Marks the settings modified only when Proxy.Equals reports a difference.
-            If (Not _proxy.Equals(value)) Then
+            ' Marks the settings modified only when Object.Equals reports a difference.
+            If (Not Object.Equals(_proxy, value)) Then
                 _proxy = value
                 MarkAsModified()
             End If
