@@ -89,11 +89,11 @@ Public Class ProxySpecific
         End If
 
         Dim obj2 As ProxySpecific = DirectCast(obj, ProxySpecific)
-        ' Port is Integer?, so the comparison is lifted and isEqual is a nullable Boolean; only a
-        ' definite True counts as equal. Address is compared ordinally and case-sensitively.
+        ' Port is Integer? and is compared with Equals, so two missing ports count as equal.
+        ' Address is compared ordinally and case-sensitively.
         ' Credentials use their own Equals, which requires the same credential type.
-        Dim isEqual = (Me.Source = obj2.Source AndAlso String.Equals(Me.Address, obj2.Address) AndAlso Me.Port = obj2.Port) AndAlso Me.Credentials.Equals(obj2.Credentials)
-        If isEqual.HasValue AndAlso isEqual Then
+        Dim isEqual = (Me.Source = obj2.Source AndAlso String.Equals(Me.Address, obj2.Address) AndAlso Me.Port.Equals(obj2.Port)) AndAlso Me.Credentials.Equals(obj2.Credentials)
+        If isEqual Then
             Return True
         End If
 
