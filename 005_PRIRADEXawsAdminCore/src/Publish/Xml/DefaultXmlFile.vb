@@ -438,8 +438,8 @@ Namespace Publish.Xml
                 ' The key and certificate attributes are added after byteData was produced, so
                 ' they are not part of the encrypted bytes. The certificate id tells the reader
                 ' which pair to use.
-                _xmlDoc.Root.Add(New XAttribute("key", Convert.ToBase64String(encryptedKey)))
-                _xmlDoc.Root.Add(New XAttribute("certificate", clientCertificate.Value.ID))
+                _xmlDoc.Root.SetAttributeValue("key", Convert.ToBase64String(encryptedKey))
+                _xmlDoc.Root.SetAttributeValue("certificate", clientCertificate.Value.ID)
 
                 xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData, clientCertificate.Value)
 
@@ -453,7 +453,7 @@ Namespace Publish.Xml
                 ' customKey must hold Base64 text. Convert.FromBase64String throws a
                 ' FormatException otherwise.
                 Dim encryptedKey As Byte() = Encryption.Encrypt(aesKey, sharedKey, byteData)
-                _xmlDoc.Root.Add(New XAttribute("key", Convert.ToBase64String(encryptedKey)))
+                _xmlDoc.Root.SetAttributeValue("key", Convert.ToBase64String(encryptedKey))
                 'Sign but don't encrypt the whole XML
                 xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData)
             Else
