@@ -29,7 +29,15 @@ Namespace Publish.Xml
         ''' </summary>
         Public Sub New(endpoint As FtpEndpoint)
             _endpoint = endpoint
-            StartupFtpClient()
+            Try
+                StartupFtpClient()
+            Catch
+                If _client IsNot Nothing Then
+                    _client.Dispose()
+                    _client = Nothing
+                End If
+                Throw
+            End Try
         End Sub
 
 #End Region
