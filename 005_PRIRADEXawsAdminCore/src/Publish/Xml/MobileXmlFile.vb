@@ -104,11 +104,12 @@ Namespace Publish.Xml
                 Throw New PublishException(PublishException.ExMsg.DecryptionFailed, "BE5B", Utils.ExceptionHandling.ErrorSeverity.Normal, ex)
             End Try
 
-            ' A missing root, version attribute, executionMode or lastUpdate element makes these
-            ' parses throw, so every file read here must carry all three. The version is taken as
-            ' written in the file and is not compared with CurrentVersion.
+            ' A missing root, version attribute or lastUpdate element makes these parses throw,
+            ' so every file read here must carry them. Save writes no executionMode, so a missing
+            ' one reads as Default. The version is taken as written in the file and is not
+            ' compared with CurrentVersion.
             _version = New Version(_xmlDoc.<root>.@version)
-            _executionMode = CType([Enum].Parse(GetType(ExecutionMode), _xmlDoc.<root>.<settings>.<executionMode>.Value), ExecutionMode)
+            _executionMode = CType([Enum].Parse(GetType(ExecutionMode), If(_xmlDoc.<root>.<settings>.<executionMode>.Value, ExecutionMode.Default.ToString)), ExecutionMode)
             ' lastUpdate must parse as an Integer, even though Save writes it with
             ' TIMESTAMP_FORMAT.
             _lastUpdateTimestamp = Integer.Parse(_xmlDoc.<root>.<settings>.<lastUpdate>.Value)
