@@ -147,11 +147,12 @@ Namespace Publish.Xml
                 Dim request As HttpWebRequest = Me.CreateRequest(Me._endpoint.Target, "GET")
                 Dim found As Boolean = True
                 Dim response As WebResponse = Nothing
-                ' Any WebException counts as "not found", not only a missing file. Authentication
-                ' or network errors also lead to a new file with no remarks.
+                ' Only a 404 reply counts as "not found" and leads to a new file with no remarks.
+                ' Other errors are passed on to the caller.
                 Try
                     response = CType(request.GetResponse(), HttpWebResponse)
-                Catch ex As WebException
+                Catch ex As WebException When TypeOf ex.Response Is HttpWebResponse AndAlso
+                        DirectCast(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
                     found = False
                 End Try
 
