@@ -881,6 +881,7 @@ Public Class Remark
     ''' </summary>
     Private Sub SetDefaultValues()
         _enabled = True
+        _enabledUserChoice = True
         _type = RemarkType.General
         _presentationType = PresentationType.Fullscreen
         _autoClose = True
@@ -1587,11 +1588,11 @@ Public Class Remark
             ' A specific date may lie anywhere from the first fragment up to the remark end,
             ' with both bounds included. The first fragment is the earliest warning, or the
             ' start when there are no warnings.
-            If resolveMessageStartTime.Value > endTime AndAlso resolveMessageStartTimeType = ResolveMessageTime.TimeType.SpecificDate Then
+            If resolveMessageStartTimeType = ResolveMessageTime.TimeType.SpecificDate AndAlso resolveMessageStartTime.Value > endTime Then
                 Return New ValidationError(Of RemarkValidationErrorType) With {.Error = RemarkValidationErrorType.ResolveMessageStartTimeAfterRemarkEndTime}
             End If
 
-            If resolveMessageStartTime.Value < GetEarliestFragmentStartTime(startTime, warnings) AndAlso resolveMessageStartTimeType = ResolveMessageTime.TimeType.SpecificDate Then
+            If resolveMessageStartTimeType = ResolveMessageTime.TimeType.SpecificDate AndAlso resolveMessageStartTime.Value < GetEarliestFragmentStartTime(startTime, warnings) Then
                 Return New ValidationError(Of RemarkValidationErrorType) With {.Error = RemarkValidationErrorType.ResolveMessageStartTimeBeforeFirstRemarkFragmentStartTime}
             End If
 
