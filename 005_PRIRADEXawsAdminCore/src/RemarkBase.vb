@@ -261,6 +261,7 @@ Public MustInherit Class RemarkBase
 		SetMessage(message)
 
 		_modifiedProperties.Clear()
+		ResetPublicationNeed()
 		MyBase.MarkAsLoaded()
 	End Sub
 
