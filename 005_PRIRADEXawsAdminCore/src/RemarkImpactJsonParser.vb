@@ -45,7 +45,7 @@ Friend Class RemarkImpactJsonParser
 
 			Dim jresolveMessageImpactNode As JObject = jconfirmation.GetValue(Of JObject)("resolve", Nothing)
 			If jresolveMessageImpactNode IsNot Nothing Then
-				If jresolveMessageImpactNode IsNot Nothing OrElse Not jresolveMessageImpactNode.HasValues Then
+				If jresolveMessageImpactNode IsNot Nothing AndAlso jresolveMessageImpactNode.HasValues Then
 					remarkImpacts(remarkId).ResolveMessageImpact = GetImpact(jresolveMessageImpactNode)
 				End If
 			End If
