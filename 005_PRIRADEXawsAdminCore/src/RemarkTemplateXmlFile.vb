@@ -239,7 +239,7 @@ Public Class RemarkTemplateXmlFile
         Try
             ' FileShare.Read lets other readers open the file at the same time but blocks writers
             ' while it is being parsed.
-            Using templateXmlReader As XmlReader = XmlReader.Create(templateFile.Open(FileMode.Open, FileAccess.Read, FileShare.Read))
+            Using templateStream As FileStream = templateFile.Open(FileMode.Open, FileAccess.Read, FileShare.Read), templateXmlReader As XmlReader = XmlReader.Create(templateStream)
                 Dim xTemplate As XDocument = XDocument.Load(templateXmlReader)
                 ' This matches only the document's root, exactly and case-sensitively, and without
                 ' a namespace.
