@@ -158,11 +158,19 @@ Public Class RemarkTemplates
   ''' Store runs even when the filter matches nothing, so the tree is written on every call.
   ''' </summary>
   Friend Sub ProcessRemarkTemplates(filter As Func(Of RemarkTemplate, Boolean), action As Action(Of RemarkTemplate))
-    For Each rt As RemarkTemplate In _rootTemplateFolder.Templates.Values.OfType(Of RemarkTemplate).Where(filter)
+    ProcessRemarkTemplates(filter, action, _rootTemplateFolder)
+
+    _rootTemplateFolder.Store()
+  End Sub
+
+  Private Sub ProcessRemarkTemplates(filter As Func(Of RemarkTemplate, Boolean), action As Action(Of RemarkTemplate), remarkTemplateFolder As RemarkTemplateFolder)
+    For Each rt As RemarkTemplate In remarkTemplateFolder.Templates.Values.OfType(Of RemarkTemplate).Where(filter)
       action.Invoke(rt)
     Next
 
-    _rootTemplateFolder.Store()
+    For Each subFolder As RemarkTemplateFolder In remarkTemplateFolder.TemplateFolders.Values.OfType(Of RemarkTemplateFolder)
+      ProcessRemarkTemplates(filter, action, subFolder)
+    Next
   End Sub
 
   Public Function Refresh() As Boolean
