@@ -131,8 +131,6 @@ Public Class Remarks
             End If
             i.Add(MyBase.Provider)
          Next
-         MarkAsStored()
-
          ' The event is raised before the commit, so handlers run while the transaction is
          ' still open, and an exception thrown by a handler rolls back the whole store.
          If publicationRequired Then
@@ -140,6 +138,7 @@ Public Class Remarks
          End If
 
          MyBase.Provider.CommitTransaction()
+         MarkAsStored()
       Catch ex As Exception
          MyBase.Provider.RollbackTransaction()
          Throw
