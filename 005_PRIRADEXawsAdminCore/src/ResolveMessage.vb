@@ -44,10 +44,10 @@ Public Class ResolveMessage
 
     Public Sub New(ByVal displayDuration As Integer, ByVal presentationType As PresentationType, ByVal content As MultilingualString, ByVal startTime As ResolveMessageTime, ByVal contentType As ResolveMessageContentType, ByVal creationDate As DateTime, ByVal modificationDate As DateTime)
         MyBase.New(displayDuration, content, startTime, creationDate, modificationDate)
-        ' Assigned through the setters, so UpdateModifier runs whenever a passed value differs
-        ' from the enum default. MobileResolveMessage sets its field directly instead.
-        Me.PresentationType = presentationType
-        Me.ContentType = contentType
+        ' Assigned to the fields directly, so the passed modification date is kept, as
+        ' MobileResolveMessage also does.
+        _presentationType = presentationType
+        _contentType = contentType
     End Sub
 
 #End Region
