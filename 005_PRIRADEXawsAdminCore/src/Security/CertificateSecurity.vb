@@ -69,7 +69,7 @@ Namespace Security
 				Dim skiWithoutCrict As ArraySegment(Of Byte) = New ArraySegment(Of Byte)(ski, 2, ski.Length - 2)
 				' The lengths 22 and 20 below hold only for a 20-byte key identifier. That is 22
 				' bytes of raw SKI data minus the 2-byte octet string header.
-				Dim ai As Byte() = New Byte(skiWithoutCrict.Count + 4) {}
+				Dim ai As Byte() = New Byte(skiWithoutCrict.Count + 3) {}
 				ai(0) = &H30 ' SEQUENCE
 				ai(1) = 22 ' (1 element|length (1+1+20))
 				ai(2) = &H80 ' [0]
