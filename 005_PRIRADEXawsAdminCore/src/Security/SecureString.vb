@@ -29,5 +29,9 @@ Namespace Security
 			Dim otherSecureString As SecureString = TryCast(obj, SecureString)
 			Return otherSecureString IsNot Nothing AndAlso String.Equals(_encryptedValue, otherSecureString._encryptedValue)
 		End Function
+
+		Public Overrides Function GetHashCode() As Integer
+			Return If(_encryptedValue Is Nothing, 0, _encryptedValue.GetHashCode())
+		End Function
 	End Class
 End Namespace
