@@ -43,12 +43,13 @@ Namespace Services.UpdateService
             Try
                 ' Both callbacks run on the worker thread, not on the caller's thread.
                 Dim asyncSearch As New Action(Sub()
+                                                  Dim updateService As IUpdateService = Nothing
                                                   Try
                                                       ' Every path resets this to False before a callback,
                                                       ' so IsSearching is already False inside any
                                                       ' callback.
                                                       _searching = True
-                                                      Dim updateService = GetChannel(username, password)
+                                                      updateService = GetChannel(username, password)
                                                       Dim currentLicence = Licence.GetLicence(Licence.ProductType.DesktopClients)
                                                       ' If the desktop licence is a demo licence, the
                                                       ' customer id is taken from the mobile-clients
@@ -78,6 +79,15 @@ Namespace Services.UpdateService
                                                   Catch ex As Exception
                                                       _searching = False
                                                       updateErrorCallback.Invoke(New UpdateErrorEventArgs(ex))
+                                                  Finally
+                                                      Dim channel = TryCast(updateService, ICommunicationObject)
+                                                      If channel IsNot Nothing Then
+                                                          Try
+                                                              If channel.State = CommunicationState.Faulted Then channel.Abort() Else channel.Close()
+                                                          Catch
+                                                              channel.Abort()
+                                                          End Try
+                                                      End If
                                                   End Try
                                               End Sub)
 
