@@ -181,6 +181,8 @@ Public Class StandaloneRemark
       copyingRemark.Timeout = Timeout
       copyingRemark.FullscreenCountdown = FullscreenCountdown
       copyingRemark.KillType = KillType
+      copyingRemark.ShowOnlyOncePerApplication = ShowOnlyOncePerApplication
+      copyingRemark.EncryptData = EncryptData
       copyingRemark.Notice = Notice
       ' A copy gets no LastUpdate and the current time as its ModificationDate. A clone keeps
       ' both from the source.
