@@ -265,7 +265,7 @@ Public Class TextConverter
                 If entity.Length <> 0 Then
                     entity.Append(ch)
                     If ch = ";"c Then
-                        formatTemplates(i) = entity.ToString()
+                        formatTemplates(i) = entity.ToString().Replace("{", "{{").Replace("}", "}}")
                         entity.Clear()
                         Continue For
                     End If
@@ -280,9 +280,15 @@ Public Class TextConverter
         ' back unchanged.
         Dim pendingLength As Integer = entity.Length
         If pendingLength > 0 Then
-            For j As Integer = 0 To pendingLength - 1
-                formatTemplates(lastIndex - j) = "{0}"
-            Next
+            Dim pos As Integer = lastIndex
+            Dim restored As Integer = 0
+            While restored < pendingLength
+                If Not htmlTagPositions(pos) Then
+                    formatTemplates(pos) = "{0}"
+                    restored += 1
+                End If
+                pos -= 1
+            End While
             entity.Clear()
         End If
 
