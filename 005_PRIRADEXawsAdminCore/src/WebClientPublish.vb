@@ -73,8 +73,8 @@ Friend Class WebClientPublish
 				End If
 
 				' Changes on every publish so browsers fetch the settings script again. The
-				' query has 14 digits in the form yyyyMMddhhmmss.
-				Dim cacheBusting As String = $"?{DateTime.UtcNow.ToString("yyyyMMddhhmmss")}"
+				' query has 14 digits in the form yyyyMMddHHmmss.
+				Dim cacheBusting As String = $"?{DateTime.UtcNow.ToString("yyyyMMddHHmmss")}"
 				Dim settingsJSFileNameWithCacheBusting As String = $"{Path.GetFileName(_target.AbsolutePath)}{cacheBusting}"
 
 				Dim body As HtmlNode = indexHtmlDoc.DocumentNode.SelectSingleNode("html/body")
