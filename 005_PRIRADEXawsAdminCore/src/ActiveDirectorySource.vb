@@ -145,7 +145,7 @@ Public Class ActiveDirectorySource
             Return _port
         End Get
         Set(ByVal Value As Integer?)
-            If Not (_port = Value).GetValueOrDefault() Then
+            If Not Nullable.Equals(_port, Value) Then
                 _port = Value
                 MarkAsModified()
                 SetPublicationNeed()
@@ -1276,7 +1276,12 @@ Public Class ActiveDirectorySource
             'Black code magic to accept all certificates
             result.SessionOptions.VerifyServerCertificate = AddressOf OnAcceptAllCertificatesCallback
         End If
-        result.Bind()
+        Try
+            result.Bind()
+        Catch
+            result.Dispose()
+            Throw
+        End Try
         Return result
     End Function
 

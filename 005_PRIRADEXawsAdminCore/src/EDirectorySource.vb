@@ -60,7 +60,7 @@ Public Class EDirectorySource
                Return _port
            End Get
            Set(value As Integer?)
-               If _port = value Then Return
+               If Nullable.Equals(_port, value) Then Return
 
                _port = value
                Me.MarkAsModified()
@@ -923,7 +923,12 @@ Public Class EDirectorySource
                ldc.SessionOptions.VerifyServerCertificate = New VerifyServerCertificateCallback(AddressOf OnAcceptAllCertificatesCallback)
            End If
 
-           ldc.Bind()
+           Try
+               ldc.Bind()
+           Catch
+               ldc.Dispose()
+               Throw
+           End Try
 
            Return ldc
        End Function
