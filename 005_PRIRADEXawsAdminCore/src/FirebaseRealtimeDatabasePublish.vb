@@ -110,9 +110,11 @@ Public Class FirebaseRealtimeDatabasePublish
         Dim defaultFileExists As Boolean = True
 
         Dim defaultFile As String = Nothing
-        ' Only a WebException means "no file yet". Any other failure propagates.
+        ' A WebException or a field not stored yet (read as Nothing) means "no file yet". Any
+        ' other failure propagates.
         Try
             defaultFile = GetDefaultFile()
+            defaultFileExists = defaultFile IsNot Nothing
         Catch ex As System.Net.WebException
             defaultFileExists = False
         End Try
