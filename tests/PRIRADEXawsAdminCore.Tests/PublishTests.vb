@@ -183,6 +183,14 @@ Public Class PublishTests
         End Using
     End Function
 
+    <Fact>
+    Public Sub FirebaseRealtimeDatabaseEndpoint_EditedApiKeyReplacesTheStoredOne()
+        Dim program = _program.Start(Of PublishSession)()
+        program.CreateFirebaseGroup("https://aws-project.firebaseio.example/", "publisher@project.iam.gserviceaccount.example", "key")
+
+        Assert.Equal("AIza-second", program.EditFirebaseApiKey("AIza-first", "AIza-second"))
+    End Sub
+
 End Class
 
 ''' <summary>
@@ -303,6 +311,18 @@ Public Class PublishSession
 
     Public Function AreRemarksPublished() As Boolean
         Return _group.Remarks.Values.All(Function(r) r.IsRemarkPublishedOnce)
+    End Function
+
+    ''' <summary>
+    ''' Gives the endpoint the first key, then edits it as the group dialog does (on a clone handed
+    ''' back through AddOrUpdate) and returns the group's key.
+    ''' </summary>
+    Public Function EditFirebaseApiKey(first As String, second As String) As String
+        DirectCast(_endpoint, FirebaseRealtimeDatabaseEndpoint).ApiKey = first
+        Dim edited = DirectCast(_endpoint.Clone(), FirebaseRealtimeDatabaseEndpoint)
+        edited.ApiKey = second
+        _group.Endpoints.AddOrUpdate(New List(Of PublishEndpoint) From {edited})
+        Return DirectCast(_group.Endpoints(_endpoint.ID), FirebaseRealtimeDatabaseEndpoint).ApiKey
     End Function
 
 End Class
