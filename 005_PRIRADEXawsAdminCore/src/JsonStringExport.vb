@@ -48,14 +48,14 @@ Public Class JsonStringExport
 		Dim exportCacheKey As New CacheKey()
 
 		If _cache IsNot Nothing Then
+			exportCacheKey.Remark = remark
 			exportCacheKey.ContentToRemarkExport = contentToRemarkExport
 			exportCacheKey.ContentId = contentId
 			exportCacheKey.Culture = culture
 			exportCacheKey.Timezone = timezone
 
-			' The key holds only content kind, id, culture and time zone. The remark and the
-			' channel type are not part of it, so any remark with matching values gets the
-			' stored text.
+			' The key holds the remark, content kind, id, culture and time zone. The channel
+			' type is not part of it.
 			If _cache.ContainsKey(exportCacheKey) Then
 				_exportCompleted(_cache(exportCacheKey))
 
@@ -550,6 +550,7 @@ Public Class JsonStringExport
 	End Sub
 
 	Private Structure CacheKey
+		Public Remark As Remark
 		Public ContentToRemarkExport As Export.Remark.RemarkExportContent
 		Public ContentId As Guid?
 		Public Culture As CultureInfo
