@@ -219,7 +219,7 @@ Public Class frmMicrosoftTeamsChannel
 
         If Not _teamsChannel Is Nothing Then
             txtName.Text = _teamsChannel.Name
-            txtUri.Text = _teamsChannel.WebhookUri.ToString()
+            txtUri.Text = _teamsChannel.WebhookUri?.ToString()
             txtNotice.Text = _teamsChannel.Description
         End If
 
@@ -347,7 +347,7 @@ Public Class frmMicrosoftTeamsChannel
                 Return True
             End If
 
-            If txtUri.Text.Trim() <> _teamsChannel.WebhookUri.ToString() Then
+            If txtUri.Text.Trim() <> _teamsChannel.WebhookUri?.ToString() Then
                 Return True
             End If
 

@@ -30,7 +30,7 @@ Public Class frmMicrosoftTeamsChannelDetails
 
             Me.txtDescription.Text = Me.TeamsChannel.Description
             Me.lblLanguage.Text = Me.TeamsChannel.GetLanguageString()
-            Me.lblUri.Text = Me.TeamsChannel.WebhookUri.ToString()
+            Me.lblUri.Text = Me.TeamsChannel.WebhookUri?.ToString()
             Me.lblTimezone.Text = Me.TeamsChannel.GetTimezoneString()
 
         End If
