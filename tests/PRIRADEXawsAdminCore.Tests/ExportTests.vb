@@ -75,4 +75,11 @@ Public Class ExportTests
         Assert.False(File.Exists(target))
     End Sub
 
+    <Theory>
+    <InlineData("R&D {lab}; closed")>
+    <InlineData("Q&A at <help@contoso.example> today")>
+    Public Sub MailSubject_KeepsTextAfterAnAmpersand(reason As String)
+        Assert.Equal(reason, TextConverter.RemoveFormatTagsInHtml(reason))
+    End Sub
+
 End Class
