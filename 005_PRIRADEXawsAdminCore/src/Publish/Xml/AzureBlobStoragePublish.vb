@@ -86,9 +86,10 @@ Namespace Publish.Xml
 
             ExecuteScript(_endpoint.PrePublishScript)
 
-            ' An existing blob is reloaded so its remarks survive the restart. If reading fails, a
-            ' file with no remarks is written instead.
+            ' An existing blob is reloaded so its remarks survive the restart. Only a missing blob
+            ' gives a file with no remarks; any other failure is thrown.
             Dim response As IRestResponse = _azureStorageClient.GetBlob(_endpoint.RemarksFileName)
+            If response.StatusCode <> Net.HttpStatusCode.NotFound Then AzureBlobStorageClient.ThrowIfUnsuccessfulResponse(response, "AA10")
             Dim xmlFile As DefaultXmlFile
 
             If ExtensionMethods.IsSuccessStatusCode(response.StatusCode) Then
