@@ -91,10 +91,11 @@ Namespace Publish.Xml
             Me.ExecuteScript(Me._endpoint.PrePublishScript)
 
             Dim remarksResponse As IRestResponse(Of GetMongoDbAtlasDocumentResponse(Of GetMongoDbAtlasRemarksReponse)) = Me._mongoDbAtlasClient.GetDocument(Of GetMongoDbAtlasRemarksReponse)(remarkGroup.ID.ToString())
+            ' A failed fetch is thrown, so it never replaces the stored remarks with none.
+            MongoDbAtlasClient.ThrowIfUnsuccessfulResponse(remarksResponse, "B5B6")
 
             Dim xmlFile As DefaultXmlFile
-            ' Any unsuccessful fetch or empty body starts from a file with no remarks, not only a
-            ' missing document.
+            ' An empty body starts from a file with no remarks.
             If remarksResponse.StatusCode.IsSuccessStatusCode() AndAlso remarksResponse.Data IsNot Nothing Then
                 xmlFile = New DefaultXmlFile(licence, remarkGroup)
 
