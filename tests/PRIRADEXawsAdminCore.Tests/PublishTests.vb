@@ -191,6 +191,21 @@ Public Class PublishTests
         Assert.Equal("AIza-second", program.EditFirebaseApiKey("AIza-first", "AIza-second"))
     End Sub
 
+    <Fact>
+    Public Sub WebDavEndpoint_RestartWhenTheFileCannotBeRead_KeepsItsRemarks()
+        Using server As New WebDavServer(Path.Combine(_program.Folder, "webdav"))
+            Dim program = _program.Start(Of PublishSession)()
+            program.CreateWebDavGroup(server.Url & "servicedesk.xml", {"Mail server maintenance"})
+            program.Publish()
+            Dim published = Path.Combine(server.Folder, "servicedesk.xml")
+            ' The server may write the file but not read it: its GET answers 403 Forbidden.
+            Process.Start("chmod", "200 """ & published & """").WaitForExit()
+
+            Assert.Throws(Of Net.WebException)(Sub() program.Restart())
+            Assert.Contains("Mail server maintenance", File.ReadAllText(published))
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>
@@ -324,6 +339,10 @@ Public Class PublishSession
         _group.Endpoints.AddOrUpdate(New List(Of PublishEndpoint) From {edited})
         Return DirectCast(_group.Endpoints(_endpoint.ID), FirebaseRealtimeDatabaseEndpoint).ApiKey
     End Function
+
+    Public Sub Restart()
+        PRIRADEX.aws.Admin.Core.Publish.Provider.GetProvider(_endpoint).PublishRestart(_group)
+    End Sub
 
 End Class
 
