@@ -128,15 +128,14 @@ Public Class MobileRemarks
                 End If
                 remark.Add(Provider)
             Next
-            ' Marking and the event happen before commit, so an exception from either also
-            ' rolls back the database writes. The original exception is rethrown.
-            MyBase.MarkAsStored()
-
+            ' The event happens before commit, so an exception from it also rolls back the
+            ' database writes. The original exception is rethrown.
             If publicationRequired Then
                 RaiseEvent PublicationRequired()
             End If
 
             Provider.CommitTransaction()
+            MyBase.MarkAsStored()
         Catch
             Provider.RollbackTransaction()
             Throw
