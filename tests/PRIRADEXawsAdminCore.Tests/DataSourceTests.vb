@@ -128,6 +128,13 @@ Public Class DataSourceTests
         Assert.Equal("obsolete 1.29", second.Open(createIfMissing:=False, restoreIfCorrupt:=False))
     End Sub
 
+    <Fact>
+    Public Sub NewMessageStaysEnabledWhenAnApplicationIsAdded()
+        Dim message As Remark = Remark.CreateRemark(Guid.NewGuid(), Nothing)
+        message.Applications.Add(Application.CreateApplication(Guid.NewGuid()))
+        Assert.True(message.Enabled)
+    End Sub
+
 End Class
 
 ''' <summary>
