@@ -135,6 +135,15 @@ Public Class DataSourceTests
         Assert.True(message.Enabled)
     End Sub
 
+    <Fact>
+    Public Sub CopiedStaticMessageKeepsShowOnlyOnceAndEncryption()
+        Dim message As StandaloneRemark = StandaloneRemark.CreateRemark(Guid.NewGuid())
+        message.ShowOnlyOncePerApplication = True
+        message.EncryptData = True
+        Dim copy As StandaloneRemark = message.Copy()
+        Assert.True(copy.ShowOnlyOncePerApplication AndAlso copy.EncryptData)
+    End Sub
+
 End Class
 
 ''' <summary>
