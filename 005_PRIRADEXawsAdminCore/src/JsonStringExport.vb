@@ -53,9 +53,9 @@ Public Class JsonStringExport
 			exportCacheKey.ContentId = contentId
 			exportCacheKey.Culture = culture
 			exportCacheKey.Timezone = timezone
+			exportCacheKey.ChannelType = customTemplateType
 
-			' The key holds the remark, content kind, id, culture and time zone. The channel
-			' type is not part of it.
+			' The key holds the remark, content kind, id, culture, time zone and channel type.
 			If _cache.ContainsKey(exportCacheKey) Then
 				_exportCompleted(_cache(exportCacheKey))
 
@@ -555,5 +555,6 @@ Public Class JsonStringExport
 		Public ContentId As Guid?
 		Public Culture As CultureInfo
 		Public Timezone As TimeZoneInfo
+		Public ChannelType As Object
 	End Structure
 End Class
