@@ -63,6 +63,19 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub TeamsExport_CachedForOneChannelTypeIsNotGivenToAnother()
+        Dim jsons As New List(Of String)
+        Dim export As New JsonStringExport(Sub(result) jsons.Add(result), True)
+        Dim remark As Remark = CreateRemark(RemarkType.General)
+
+        For Each channelType In {MicrosoftTeamsChannelType.IncomingWebhook, MicrosoftTeamsChannelType.Workflow}
+            export.Export(remark, RemarkExportContent.Message, Nothing, New CultureInfo("en-US"), TimeZoneInfo.Utc, channelType)
+        Next
+
+        Assert.NotEqual(jsons(0), jsons(1))
+    End Sub
+
+    <Fact>
     Public Sub ExcelExport_WithoutExcel_ThrowsExcelNotInstalled()
         Dim group As RemarkGroup = RemarkGroup.CreateRemarkGroup(Guid.NewGuid())
         group.Name = "Group"
