@@ -18,7 +18,7 @@ Namespace Collections
     ''' <summary>
     ''' A new collection starts as New until MarkAsStored sets it to Loaded.
     ''' </summary>
-    Private _persAct As PersistenceStatus = PersistenceStatus.New
+    Private _persistenceStatus As PersistenceStatus = PersistenceStatus.New
 
     Public Sub New(ByVal name As String, ByVal comparer As IEqualityComparer(Of X))
       MyBase.New(name, comparer)
@@ -75,7 +75,7 @@ Namespace Collections
 
     Public ReadOnly Property PersistenceStatus() As PRIRADEX.Utils.Persistency.PersistenceStatus Implements PRIRADEX.Utils.Persistency.IPersistenceStatus.PersistenceStatus
       Get
-        Return _persAct
+        Return _persistenceStatus
       End Get
     End Property
 
@@ -356,12 +356,12 @@ Namespace Collections
     End Sub
 
     Protected Sub MarkAsModified()
-      _persAct = PersistenceStatus.Modified
+      _persistenceStatus = PersistenceStatus.Modified
       RaiseEvent Modified(Me)
     End Sub
 
     Protected Sub MarkAsNotModified()
-      _persAct = PersistenceStatus.Loaded
+      _persistenceStatus = PersistenceStatus.Loaded
     End Sub
 
     Public Event Modified(ByVal sender As IPersistenceStatus) Implements IPersistenceStatus.Modified

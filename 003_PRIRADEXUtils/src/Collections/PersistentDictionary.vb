@@ -87,7 +87,7 @@ Namespace Collections
 
       Public ReadOnly Property PersistenceStatus() As Persistency.PersistenceStatus Implements IPersistenceStatus.PersistenceStatus
          Get
-            Return _persAct
+            Return _persistenceStatus
          End Get
       End Property
 
@@ -338,13 +338,13 @@ Namespace Collections
       End Sub
 
       Protected Sub MarkAsModified()
-         _persAct = Persistency.PersistenceStatus.Modified
+         _persistenceStatus = Persistency.PersistenceStatus.Modified
          ' Raised on every change, not only on the first change after loading.
          RaiseEvent Modified(Me)
       End Sub
 
       Protected Sub MarkAsNotModified()
-         _persAct = Persistency.PersistenceStatus.Loaded
+         _persistenceStatus = Persistency.PersistenceStatus.Loaded
       End Sub
 
       ''' <summary>
@@ -358,7 +358,7 @@ Namespace Collections
       ''' <summary>
       ''' Stays New until the first change or the first MarkAsStored.
       ''' </summary>
-      Private _persAct As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
+      Private _persistenceStatus As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
       Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus)(Comparer)
       Private _removedItems As New Dictionary(Of TKey, TValue)(Comparer)
 #End Region

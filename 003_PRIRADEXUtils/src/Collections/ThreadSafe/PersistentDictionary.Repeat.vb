@@ -153,7 +153,7 @@ Namespace Collections.ThreadSafe
 
         Public Overloads ReadOnly Property PersistenceStatus() As Persistency.PersistenceStatus Implements Persistency.IPersistenceStatus.PersistenceStatus
             Get
-                Return _persAct
+                Return _persistenceStatus
             End Get
         End Property
 
@@ -588,19 +588,19 @@ Namespace Collections.ThreadSafe
         ''' <summary>
         ''' New until the first change, Modified after any change, Loaded after MarkAsStored.
         ''' </summary>
-        Dim _persAct As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
+        Dim _persistenceStatus As Persistency.PersistenceStatus = Persistency.PersistenceStatus.[New]
         ''' <summary>
         ''' Raises Modified on every call, not just the first. Every call here is made under the
         ''' lock, so handlers run inside it.
         ''' </summary>
         Protected Sub MarkAsModified()
-            _persAct = Persistency.PersistenceStatus.Modified
+            _persistenceStatus = Persistency.PersistenceStatus.Modified
             RaiseEvent Modified(Me)
         End Sub
 
         Protected Sub MarkAsNotModified()
             ' Raises no event.
-            _persAct = Persistency.PersistenceStatus.Loaded
+            _persistenceStatus = Persistency.PersistenceStatus.Loaded
         End Sub
 
 #End Region 'Function

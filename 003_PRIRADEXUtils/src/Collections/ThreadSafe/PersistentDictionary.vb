@@ -21,7 +21,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     ''' <summary>
     ''' A new collection counts as New until MarkAsStored sets it to Loaded.
     ''' </summary>
-    Private _persAct As PersistenceStatus = PersistenceStatus.New 'The current persistence status
+    Private _persistenceStatus As PersistenceStatus = PersistenceStatus.New 'The current persistence status
 
     Private _statusDict As New Dictionary(Of TKey, CollectionItemStatus)(Comparer) 'Holds status information about the different items in the collection
 
@@ -152,7 +152,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
 #Region " Implement all methods from IPersistenceStatus "
     Public ReadOnly Property PersistenceStatus() As PersistenceStatus Implements IPersistenceStatus.PersistenceStatus
         Get
-            Return _persAct
+            Return _persistenceStatus
         End Get
     End Property
 #End Region
@@ -495,7 +495,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     ''' event each time, even when the status is already Modified.
     ''' </summary>
     Protected Sub MarkAsModified()
-        _persAct = PersistenceStatus.Modified
+        _persistenceStatus = PersistenceStatus.Modified
         RaiseEvent Modified(Me)
     End Sub
 
@@ -503,7 +503,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     ''' Raises no event.
     ''' </summary>
     Protected Sub MarkAsNotModified()
-        _persAct = PersistenceStatus.Loaded
+        _persistenceStatus = PersistenceStatus.Loaded
     End Sub
 
     Public Event Modified(ByVal sender As IPersistenceStatus) Implements IPersistenceStatus.Modified
