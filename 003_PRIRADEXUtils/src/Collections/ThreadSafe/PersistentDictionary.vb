@@ -119,25 +119,25 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
                         iterations += 1
                     End If
                     Dim valueBlocks(iterations - 1) As Dictionary(Of TKey, TValue).ValueCollection
-                    Dim result(valCount - 1) As TValue
+                    Dim valueArray(valCount - 1) As TValue
                     Dim keyArray(valCount - 1) As TKey
 
                     ' Both arrays are filled from the same unchanged dictionary under the read
                     ' lock, so index n in each belongs to the same entry.
-                    MyBase.Values.CopyTo(result, 0)
+                    MyBase.Values.CopyTo(valueArray, 0)
                     MyBase.Keys.CopyTo(keyArray, 0)
                     Dim number As Integer = 0
 
                     For i As Integer = 0 To valueBlocks.GetUpperBound(0)
-                        Dim tempD As New Dictionary(Of TKey, TValue)
+                        Dim block As New Dictionary(Of TKey, TValue)
                         For j As Integer = i * quantity To i * quantity + (quantity - 1)
-                            tempD.Add(keyArray(number), result(number))
+                            block.Add(keyArray(number), valueArray(number))
                             ' Stops on the last item, so number never passes valCount - 1 and the
                             ' last block may be short.
                             If number + 1 = valCount Then Exit For
                             number += 1
                         Next
-                        valueBlocks(i) = New Dictionary(Of TKey, TValue).ValueCollection(tempD)
+                        valueBlocks(i) = New Dictionary(Of TKey, TValue).ValueCollection(block)
                     Next
                     Return valueBlocks
                 End If
