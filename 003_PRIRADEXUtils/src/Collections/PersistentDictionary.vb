@@ -177,8 +177,7 @@ Namespace Collections
             ' A new list is built on each call, so sorting never reorders the dictionary.
             Dim list As New List(Of TValue)
             list.AddRange(MyBase.Values)
-            Dim objectComparer As New MemberComparer(Of TValue)(member, direction)
-            list.Sort(objectComparer)
+            list.Sort(New MemberComparer(Of TValue)(member, direction))
             Return list
          End Get
       End Property

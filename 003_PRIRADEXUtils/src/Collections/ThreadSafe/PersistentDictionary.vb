@@ -250,9 +250,8 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
                 Dim result As New List(Of TValue)
                 result.AddRange(MyBase.Values)
 
-                Dim memberComparer As New MemberComparer(Of TValue)(member, direction)
                 ' List.Sort is not stable, so values that compare equal may come out in any order.
-                result.Sort(memberComparer)
+                result.Sort(New MemberComparer(Of TValue)(member, direction))
 
                 Return result
             Finally
