@@ -65,24 +65,24 @@ Public Class FramePanel
 #Region "Methods"
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub FramePanel_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        Using px As New SolidBrush(_borderColor)
+        Using brush As New SolidBrush(_borderColor)
             If (_border And AnchorStyles.Left) = AnchorStyles.Left Then
                 ' Bars are painted inside the client area, and child controls are not offset, so
                 ' they may cover the border. With Width 100 and BorderWidth 2 the right bar covers
                 ' x 98 to 99.
-                e.Graphics.FillRectangle(px, 0, 0, _borderWidth, Me.Height)
+                e.Graphics.FillRectangle(brush, 0, 0, _borderWidth, Me.Height)
             End If
 
             If (_border And AnchorStyles.Top) = AnchorStyles.Top Then
-                e.Graphics.FillRectangle(px, 0, 0, Me.Width, _borderWidth)
+                e.Graphics.FillRectangle(brush, 0, 0, Me.Width, _borderWidth)
             End If
 
             If (_border And AnchorStyles.Right) = AnchorStyles.Right Then
-                e.Graphics.FillRectangle(px, Me.Width - _borderWidth, 0, _borderWidth, Me.Height)
+                e.Graphics.FillRectangle(brush, Me.Width - _borderWidth, 0, _borderWidth, Me.Height)
             End If
 
             If (_border And AnchorStyles.Bottom) = AnchorStyles.Bottom Then
-                e.Graphics.FillRectangle(px, 0, Me.Height - _borderWidth, Me.Width, _borderWidth)
+                e.Graphics.FillRectangle(brush, 0, Me.Height - _borderWidth, Me.Width, _borderWidth)
             End If
         End Using
     End Sub
