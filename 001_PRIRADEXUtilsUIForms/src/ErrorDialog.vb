@@ -28,7 +28,7 @@ Public Class ErrorDialog
     ''' <summary>
     ''' Executed when the form is created. Resizes the form to minimize it.
     ''' </summary>
-    Private Sub frmError_HandleCreated(sender As System.Object, e As System.EventArgs) Handles MyBase.HandleCreated
+    Private Sub ErrorDialog_HandleCreated(sender As System.Object, e As System.EventArgs) Handles MyBase.HandleCreated
         ' Collapses once the handle exists, reducing the height by txtDetails.Height + 12 before
         ' the form is first shown.
         ToggleDetails(False)
@@ -37,7 +37,7 @@ Public Class ErrorDialog
     ''' <summary>
     ''' Executed while the form loads. Populates the text areas.
     ''' </summary>
-    Private Sub frmError_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ErrorDialog_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' The fields are filled by ShowError before ShowDialog, so they are set when Load runs.
         lblMessage.Text = _dialogMessage
 
