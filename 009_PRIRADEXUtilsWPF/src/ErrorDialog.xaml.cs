@@ -98,7 +98,7 @@ namespace PRIRADEX.Utils.WPF
         private static void CreateErrorDialog (Exception ex, string errorId, bool isUnexpected, string windowTitle) {
             // The message, details and id come straight from ex and errorId, so a null ex throws
             // here before any dialog appears.
-            var messageBox = new ErrorDialog() {
+            var dialog = new ErrorDialog() {
                 ErrorMessage = ex.Message,
                 ErrorDetails = GenerateDetails(ex, errorId),
                 ErrorId = errorId,
@@ -108,9 +108,9 @@ namespace PRIRADEX.Utils.WPF
 
             // IsUnexpectedError has no CLR wrapper, so it is set through SetValue; the XAML
             // DataTrigger on it shows the closing notice only when true.
-            messageBox.SetValue(IsUnexpectedErrorProperty, isUnexpected);
+            dialog.SetValue(IsUnexpectedErrorProperty, isUnexpected);
 
-            messageBox.ShowDialog();
+            dialog.ShowDialog();
 
             // Environment.Exit runs only after ShowDialog returns, so the user can read and copy
             // the details first; exit code 1067 ends the process without the normal application
@@ -151,8 +151,8 @@ namespace PRIRADEX.Utils.WPF
             details.AppendLine();
 
             details.AppendLine(Properties.Resources.ErrorDialogDefaultExceptiontrace);
-            string innerException = GetInnerExceptionTrace(ex);
-            details.AppendLine(!String.IsNullOrWhiteSpace(innerException) ? innerException : "--");
+            string innerExceptionTrace = GetInnerExceptionTrace(ex);
+            details.AppendLine(!String.IsNullOrWhiteSpace(innerExceptionTrace) ? innerExceptionTrace : "--");
             details.AppendLine();
 
             details.AppendLine(Properties.Resources.ErrorDialogTimeUtc);
