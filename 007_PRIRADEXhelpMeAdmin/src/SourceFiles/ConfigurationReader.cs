@@ -1137,23 +1137,23 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 				return null;
 			}
 
-			var xmlElement = connectionNode["url"];
+			var urlNode = connectionNode["url"];
 			string url = null;
-			if (xmlElement != null)
+			if (urlNode != null)
 			{
-				url = xmlElement.InnerText;
+				url = urlNode.InnerText;
 			}
 
-			var element = connectionNode["domain"];
+			var domainNode = connectionNode["domain"];
 			string domain = null;
-			if (element != null)
+			if (domainNode != null)
 			{
-				domain = element.InnerText;
+				domain = domainNode.InnerText;
 			}
 
 			ushort? port = null;
-			var el = connectionNode["port"];
-			if (el != null && ushort.TryParse(el.InnerText, out var portAsUshort))
+			var portNode = connectionNode["port"];
+			if (portNode != null && ushort.TryParse(portNode.InnerText, out var portAsUshort))
 			{
 				port = portAsUshort;
 			}
@@ -1164,24 +1164,24 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			string password = null;
 			if (authenticationType == SmtpAuthenticationType.Provided)
 			{
-				var e = connectionNode["userName"];
-				if (e != null)
+				var userNameNode = connectionNode["userName"];
+				if (userNameNode != null)
 				{
-					username = e.InnerText;
+					username = userNameNode.InnerText;
 				}
 
-				var xmlElement1 = connectionNode["password"];
-				if (xmlElement1 != null)
+				var passwordNode = connectionNode["password"];
+				if (passwordNode != null)
 				{
-					password = xmlElement1.InnerText;
+					password = passwordNode.InnerText;
 				}
 			}
 
 			bool useSecureAuthentication = true;
-			var node = connectionNode["useSecureAuthentication"];
-			if (node != null)
+			var useSecureAuthenticationNode = connectionNode["useSecureAuthentication"];
+			if (useSecureAuthenticationNode != null)
 			{
-				bool.TryParse(node.InnerText, out useSecureAuthentication);
+				bool.TryParse(useSecureAuthenticationNode.InnerText, out useSecureAuthentication);
 			}
 
 			return new SmtpConnectionSetting
@@ -1457,14 +1457,14 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			var mode = proxyNode.Attributes?["mode"]?.Value.ToEnumOrDefault(ProxyMode.UseDefault) ?? ProxyMode.UseDefault;
 
 			string address = null;
-			var xmlElement = proxyNode["address"];
-			if (xmlElement != null)
+			var addressNode = proxyNode["address"];
+			if (addressNode != null)
 			{
-				address = xmlElement.InnerText;
+				address = addressNode.InnerText;
 			}
 
-			var node = proxyNode["credentials"];
-			if (node == null)
+			var credentialsNode = proxyNode["credentials"];
+			if (credentialsNode == null)
 			{
 				return new ProxySetting
 				{
@@ -1474,17 +1474,17 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 			}
 
 			string userName = null;
-			var xmlElement1 = node["userName"];
-			if (xmlElement1 != null)
+			var userNameNode = credentialsNode["userName"];
+			if (userNameNode != null)
 			{
-				userName = xmlElement1.InnerText;
+				userName = userNameNode.InnerText;
 			}
 
 			string password = null;
-			var xmlElement2 = node["password"];
-			if (xmlElement2 != null)
+			var passwordNode = credentialsNode["password"];
+			if (passwordNode != null)
 			{
-				password = xmlElement2.InnerText;
+				password = passwordNode.InnerText;
 			}
 
 			return new ProxySetting
