@@ -590,11 +590,11 @@ namespace PRIRADEX.helpMe.Admin.Windows
                     {
                         // FromFileTime counts 100-nanosecond intervals and returns local time. The
                         // millisecond part is removed next.
-                        var date1 = DateTime.FromFileTime(dateValue);
-                        if (date1.Millisecond > 0)
-                            date1 = date1.AddMilliseconds(-date1.Millisecond);
+                        var fileTimeDate = DateTime.FromFileTime(dateValue);
+                        if (fileTimeDate.Millisecond > 0)
+                            fileTimeDate = fileTimeDate.AddMilliseconds(-fileTimeDate.Millisecond);
 
-                        returnValue = date1.ToString(CultureInfo.InvariantCulture);
+                        returnValue = fileTimeDate.ToString(CultureInfo.InvariantCulture);
                     }
                     break;
 
