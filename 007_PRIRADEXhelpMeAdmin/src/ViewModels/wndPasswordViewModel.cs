@@ -110,10 +110,10 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         #endregion properties
 
         #region constructors/disposer
-        public wndPasswordViewModel(string intoText, bool needsConfirmation)
+        public wndPasswordViewModel(string introText, bool needsConfirmation)
         {
             _needsConfirmation = needsConfirmation;
-            _introText = intoText;
+            _introText = introText;
         }
         #endregion constructors/disposer
 
