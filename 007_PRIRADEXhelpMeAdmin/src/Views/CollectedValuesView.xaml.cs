@@ -215,13 +215,13 @@ namespace PRIRADEX.helpMe.Admin.Views
             return true;
         }
 
-        private static void ResetAdorner(Interfaces.IAdornerControl adonerService)
+        private static void ResetAdorner(Interfaces.IAdornerControl adornerControl)
         {
-            if (adonerService == null)
+            if (adornerControl == null)
                 return;
 
-            adonerService.IsBottomAdornerVisible = false;
-            adonerService.IsTopAdornerVisible = false;
+            adornerControl.IsBottomAdornerVisible = false;
+            adornerControl.IsTopAdornerVisible = false;
         }
 
         /// <summary>

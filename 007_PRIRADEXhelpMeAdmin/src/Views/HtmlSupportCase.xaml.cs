@@ -645,15 +645,15 @@ namespace PRIRADEX.helpMe.Admin.Views
             return secondItem is not null && firstItem is not null && firstItem.Parent == secondItem.Parent;
         }
 
-        private static void ResetAdorner(IAdornerControl adonerService)
+        private static void ResetAdorner(IAdornerControl adornerControl)
         {
-            if (adonerService is null)
+            if (adornerControl is null)
             {
                 return;
             }
 
-            adonerService.IsBottomAdornerVisible = false;
-            adonerService.IsTopAdornerVisible = false;
+            adornerControl.IsBottomAdornerVisible = false;
+            adornerControl.IsTopAdornerVisible = false;
         }
 
         private void ChangeDropDownItemPosition(HtmlDropdownItemViewModel sourceObject, IParentService targetObject)
