@@ -74,9 +74,9 @@ namespace PRIRADEX.helpMe.Admin.Windows
                                });
                 this.DialogResult = true; // when silent or not silent, should be skipped, because there is no obsolete data source anymore
             }
-            catch (DataSourceException gwex)
+            catch (DataSourceException ex)
             {
-                ErrorDialog.ShowError(gwex, "4EC3");
+                ErrorDialog.ShowError(ex, "4EC3");
                 this.DialogResult = false; // when silent or not silent, return to last screen
             }
             catch (Exception ex)
