@@ -167,16 +167,16 @@ public abstract class BaseNotifyAndValidation : BaseNotifyProperty, INotifyDataE
         // enumerates the list a background validation is clearing.
         lock (_lockObject)
         {
-            var tmp = new List<ErrorInfo>();
+            var errors = new List<ErrorInfo>();
 
             if (_propErrors.TryGetValue(propertyName, out var value) && value.Any())
             {
                 foreach (var item in value)
                 {
-                    tmp.Add(item);
+                    errors.Add(item);
                 }
             }
-            return tmp;
+            return errors;
         }
     }
 
