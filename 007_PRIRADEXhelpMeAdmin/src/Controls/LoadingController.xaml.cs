@@ -95,14 +95,14 @@ namespace PRIRADEX.helpMe.Admin.Controls
         private void HlShowProblems_Click(object sender, RoutedEventArgs e)
         {
             // ErrorList must hold at least one entry, because First throws on an empty list.
-            var n = ErrorList.First();
+            var firstError = ErrorList.First();
 
             // A single error with an exception opens the ErrorDialog as an expected error, so the
             // application keeps running. All other cases open the list window.
-            if (ErrorList.Count == 1 && n.Exception != null)
+            if (ErrorList.Count == 1 && firstError.Exception != null)
             {
                 // case: ein einzelner Fehler, mit Exception: im ErrorDialog darstellen
-                ErrorDialog.ShowError(n.Exception, n.ErrorId, false);
+                ErrorDialog.ShowError(firstError.Exception, firstError.ErrorId, false);
             }
             else
             {
