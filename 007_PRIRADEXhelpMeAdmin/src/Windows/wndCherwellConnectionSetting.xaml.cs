@@ -144,8 +144,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
                 return true;
             }
 
-            var _chk = new CheckForUnsavedChanges();
-            var result = _chk.AskForSaveOrCancel(ViewModel, false);
+            var checkForUnsavedChanges = new CheckForUnsavedChanges();
+            var result = checkForUnsavedChanges.AskForSaveOrCancel(ViewModel, false);
             // A result not handled here throws instead of closing quietly.
             switch (result)
             {

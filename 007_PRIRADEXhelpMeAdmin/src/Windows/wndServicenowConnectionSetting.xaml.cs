@@ -114,8 +114,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
             // after a save would prompt about unsaved changes a second time.
             if (DialogResult.GetValueOrDefault()) return true;
 
-            CheckForUnsavedChanges cfuc = new CheckForUnsavedChanges();
-            switch (cfuc.AskForSaveOrCancel(ViewModel, false))
+            CheckForUnsavedChanges checkForUnsavedChanges = new CheckForUnsavedChanges();
+            switch (checkForUnsavedChanges.AskForSaveOrCancel(ViewModel, false))
             {
                 case Types.SaveBeforExitResults.Save:
                     // A failed save returns false, so the window stays open with the user's input

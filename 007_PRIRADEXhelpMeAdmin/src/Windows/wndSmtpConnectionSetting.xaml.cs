@@ -118,8 +118,8 @@ namespace PRIRADEX.helpMe.Admin.Windows
             // prompt.
             if (DialogResult.GetValueOrDefault()) return true;
 
-            CheckForUnsavedChanges cfuc = new CheckForUnsavedChanges();
-            switch (cfuc.AskForSaveOrCancel(ViewModel, false))
+            CheckForUnsavedChanges checkForUnsavedChanges = new CheckForUnsavedChanges();
+            switch (checkForUnsavedChanges.AskForSaveOrCancel(ViewModel, false))
             {
                 case Types.SaveBeforExitResults.Save:
                     // A failed save returns false, so the window stays open.
