@@ -162,16 +162,16 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
                     {
                         case HtmlElementType.Dropdown:
                         {
-                            var htmlDropDownItem = item as HtmlDropdown;
+                            var htmlItem = item as HtmlDropdown;
                             var dropDownItems = new NotifySpecificPropertyChangedObservableCollection<HtmlDropdownItemViewModel>();
                             // Choice ids only have to be unique within a single dropdown, so each
                             // dropdown gets its own set. It is handed to the view model and filled
                             // below.
                             var usedIdsOfChild = new HashSet<string>();
-                            var id = htmlDropDownItem.Id;
-                            viewModelItem = new HtmlDropdownViewModel(id, htmlDropDownItem.Caption, htmlDropDownItem.DefaultValue,
-                                htmlDropDownItem.Description, htmlDropDownItem.Validators.Contains(Validator.NotEmpty),
-                                htmlDropDownItem.Validators.Contains(Validator.Email), dropDownItems, usedIdsOfChild, parent);
+                            var id = htmlItem.Id;
+                            viewModelItem = new HtmlDropdownViewModel(id, htmlItem.Caption, htmlItem.DefaultValue,
+                                htmlItem.Description, htmlItem.Validators.Contains(Validator.NotEmpty),
+                                htmlItem.Validators.Contains(Validator.Email), dropDownItems, usedIdsOfChild, parent);
                             var viewModelItemCasted = (HtmlDropdownViewModel) viewModelItem;
 
                             var exists = UsedIds.ContainsKey(id);
@@ -197,9 +197,9 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
                             else
                                 UsedIds.Add(id, new List<BaseHtmlItemViewModel> { viewModelItem });
 
-                            foreach(var item2 in htmlDropDownItem.Items)
+                            foreach(var htmlDropdownItem in htmlItem.Items)
                             {
-                                var dropDownItemId = item2.Id;
+                                var dropDownItemId = htmlDropdownItem.Id;
                                 var idWasRenamed = false;
                                 // The first choice with a given id keeps it, and later duplicates
                                 // get a generated id. For example, choices with ids a, a, a end up
@@ -215,22 +215,22 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
                                 }
                                 // The profile is looked up by its stored id, and the choice is
                                 // marked as renamed when its id was replaced just above.
-                                var dropDownItem = new HtmlDropdownItemViewModel(dropDownItemId, item2.Caption, item2.Description, item2.Information, new NotifySpecificPropertyChangedObservableCollection<BaseHtmlItemViewModel>(), distributionProfilesViewModel.GetDistributionProfileFromId(item2.DistributionProfile), idWasRenamed)
+                                var dropDownItem = new HtmlDropdownItemViewModel(dropDownItemId, htmlDropdownItem.Caption, htmlDropdownItem.Description, htmlDropdownItem.Information, new NotifySpecificPropertyChangedObservableCollection<BaseHtmlItemViewModel>(), distributionProfilesViewModel.GetDistributionProfileFromId(htmlDropdownItem.DistributionProfile), idWasRenamed)
                                 {
                                     Parent = viewModelItemCasted
                                 };
                                 // Nested fields are converted recursively with the choice as their
                                 // parent. They register in the same global UsedIds, so ids must be
                                 // unique across all nesting levels, not just within one list.
-                                dropDownItem.Fields = ConvertToViewModel(item2.Fields, distributionProfilesViewModel, dropDownItem);
+                                dropDownItem.Fields = ConvertToViewModel(htmlDropdownItem.Fields, distributionProfilesViewModel, dropDownItem);
                                 var hasChildren = false;
-                                foreach (var item3 in dropDownItem.Fields)
+                                foreach (var field in dropDownItem.Fields)
                                 {
-                                    item3.Parent = dropDownItem;
+                                    field.Parent = dropDownItem;
                                     // A renamed or already expanded child marks the choice as
                                     // expanded. This bubbles the expansion up the tree, so renamed
                                     // fields deep in the tree are visible when it first opens.
-                                    if(item3.IsAutomaticlyRenamed || item3.IsExpandedInTreeView)
+                                    if(field.IsAutomaticlyRenamed || field.IsExpandedInTreeView)
                                         hasChildren = true;
                                 }
 
@@ -240,13 +240,13 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
                             }
 
                             var hasChildrenAndIsRenamed = false;
-                            foreach (var item2 in viewModelItemCasted.Items)
+                            foreach (var dropDownItem in viewModelItemCasted.Items)
                             {
                                 // The parent was already set in the initializer. It is assigned
                                 // again here through the base view model reference.
-                                item2.Parent = viewModelItem;
+                                dropDownItem.Parent = viewModelItem;
 
-                                if (item2.IsAutomaticlyRenamed || item2.IsExpandedInTreeView)
+                                if (dropDownItem.IsAutomaticlyRenamed || dropDownItem.IsExpandedInTreeView)
                                     hasChildrenAndIsRenamed = true;
                             }
 
@@ -351,11 +351,11 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
                                 throw new ArgumentException("3126");
 
                             var dropDownItems = new NotifySpecificPropertyChangedObservableCollection<HtmlDropdownItem>();
-                            foreach (var item2 in viewModelItem.Items)
+                            foreach (var dropDownItem in viewModelItem.Items)
                             {
-                                var dropDownItem = ConvertToModel(item2.Fields);
+                                var fields = ConvertToModel(dropDownItem.Fields);
                                 // A choice without a profile is stored with a null profile id.
-                                dropDownItems.Add(new HtmlDropdownItem(item2.Id, item2.Caption, dropDownItem, item2.DistributionProfile?.Id, item2.Description, item2.Information));
+                                dropDownItems.Add(new HtmlDropdownItem(dropDownItem.Id, dropDownItem.Caption, fields, dropDownItem.DistributionProfile?.Id, dropDownItem.Description, dropDownItem.Information));
                             }
 
                             // Only enabled validators are added, so a field with neither validator
