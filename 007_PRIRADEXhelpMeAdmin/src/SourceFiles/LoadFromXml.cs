@@ -331,9 +331,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             // falls back to None.
             var delivery = this.GetDeliveryFromXml(xmlDoc);
             var hotKeyGenerateEmail = this.GetHotKeyFromXml(xmlDoc, "generateSupportMessage");
-            var supportCaseWindow = this.GetWindowSettingFromXml(xmlDoc, "SupportCase", 645, 900);
-            var servicePortalWindow = this.GetWindowSettingFromXml(xmlDoc, "ServicePortal", 645, 900);
-            var integratedBrowserWindow = this.GetWindowSettingFromXml(xmlDoc, "ServicePortalIntegratedBrowser", 600, 800);
+            var supportCaseWindow = this.GetWindowSettingFromXml(xmlDoc, "SupportCase", DefaultValues.WINDOW_SETTING_HEIGHT_SUPPORT_CASE, DefaultValues.WINDOW_SETTING_WIDTH_SUPPORT_CASE);
+            var servicePortalWindow = this.GetWindowSettingFromXml(xmlDoc, "ServicePortal", DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL, DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL);
+            var integratedBrowserWindow = this.GetWindowSettingFromXml(xmlDoc, "ServicePortalIntegratedBrowser", DefaultValues.WINDOW_SETTING_HEIGHT_SERVICE_PORTAL_INTEGRATED, DefaultValues.WINDOW_SETTING_WIDTH_SERVICE_PORTAL_INTEGRATED);
             // Must run after the connections, because delivery checks look up
             // ConnectionSettingsViewModel.UsedNames, and before the form fields, which check
             // DistributionProfilesViewModel.UsedIds.
