@@ -1157,9 +1157,9 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             // elements.
             var customerMapping = new CherwellCustomerMapping
             {
-                FieldValue = "{%Local.UserName%}",
-                FieldName = "DomainSamAccountName",
-                TemplateName = "CustomerInternal"
+                FieldValue = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_VALUE,
+                FieldName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_FIELD_NAME,
+                TemplateName = DefaultValues.STANDARD_CHERWELL_CUSTOMER_MAPPING_TEMPLATE_NAME
             };
 
             if (node == null)
@@ -1204,7 +1204,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
             XmlElement templateNameNode = node["templateName"];
             // Without a templateName the template "Incident" is used.
-            incident.TemplateName = templateNameNode != null ? templateNameNode.InnerText : "Incident";
+            incident.TemplateName = templateNameNode != null ? templateNameNode.InnerText : DefaultValues.STANDARD_CHERWELL_INCIDENT_TEMPLATE_NAME;
 
             return incident;
         }
