@@ -183,7 +183,7 @@ namespace PRIRADEX.helpMe.Admin
             try
             {
                 var fileFinder = new FileFinder();
-                var path = _getConfigurationPath.AskForForConfigurationFilePath(fileFinder, baseDirectory);
+                var path = _getConfigurationPath.AskForConfigurationFilePath(fileFinder, baseDirectory);
                 if (path == null)
                 {
                     return false;

@@ -67,7 +67,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
             return System.IO.Path.GetExtension(path) == ".xml";
         }
 
-        public string AskForForConfigurationFilePath(IFileFindable fileFinder, string baseDirectory)
+        public string AskForConfigurationFilePath(IFileFindable fileFinder, string baseDirectory)
         {
             var dialog = new System.Windows.Forms.OpenFileDialog
             {
@@ -82,10 +82,10 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
 
             // The dialog result is handled in a separate overload so it can be called without
             // showing a dialog.
-            return AskForForConfigurationFilePath(selectedPath, dialogResult, fileFinder);
+            return AskForConfigurationFilePath(selectedPath, dialogResult, fileFinder);
         }
 
-        public string AskForForConfigurationFilePath(string selectedPath, DialogResult dialogResult, IFileFindable fileFinder)
+        public string AskForConfigurationFilePath(string selectedPath, DialogResult dialogResult, IFileFindable fileFinder)
         {
 
             // Cancel and Abort return null without a message; any other result goes on to path
