@@ -27,7 +27,7 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
                 // folder holds at most one more than before.
                 if (files.Length >= 10)
                 {
-                    var oldestFile = DateTime.Now;
+                    var oldestCreationTime = DateTime.Now;
                     string oldestFilePath = null;
                     foreach (var currentFile in files)
                     {
@@ -35,11 +35,11 @@ namespace PRIRADEX.helpMe.Admin.SourceFiles
                         if (oldestFilePath == null)
                         {
                             oldestFilePath = currentFile;
-                            oldestFile = date;
+                            oldestCreationTime = date;
                         }
-                        else if (!(date > oldestFile))
+                        else if (!(date > oldestCreationTime))
                         {
-                            oldestFile = date;
+                            oldestCreationTime = date;
                             oldestFilePath = currentFile;
                         }
                     }
