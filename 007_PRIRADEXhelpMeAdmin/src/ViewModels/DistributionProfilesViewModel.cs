@@ -62,7 +62,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         /// Matches by reference, so only profiles holding this exact connection object are
         /// returned.
         /// </summary>
-        public List<DistributionProfileViewModel> GettAllProfilesWithReferenceToConnectionSetting(BaseConnectionSetting setting)
+        public List<DistributionProfileViewModel> GetAllProfilesWithReferenceToConnectionSetting(BaseConnectionSetting setting)
         {
             List<DistributionProfileViewModel> profiles = new List<DistributionProfileViewModel>();
 

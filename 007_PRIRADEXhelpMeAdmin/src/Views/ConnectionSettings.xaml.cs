@@ -80,7 +80,7 @@ namespace PRIRADEX.helpMe.Admin.Views
 
         // Both reference checks run before anything is removed, so a connection in use keeps its
         // entry in the list and its name in UsedNames.
-        var profiles = DistributionProfilesViewModel.GettAllProfilesWithReferenceToConnectionSetting(toDelete);
+        var profiles = DistributionProfilesViewModel.GetAllProfilesWithReferenceToConnectionSetting(toDelete);
 
         var isReferencedInGeneralTab = DistributionGeneralViewModel.IsConnectionSettingInUse(toDelete);
 
