@@ -11,7 +11,7 @@ namespace PRIRADEX.helpMe.Admin.Models
     {
         private string _id;
         private Delivery _delivery;
-        private string _emailSbubjectTemplate;
+        private string _emailSubjectTemplate;
         private string _emailContentTemplatePath;
         private bool _sendCopyToSender;
 
@@ -29,8 +29,8 @@ namespace PRIRADEX.helpMe.Admin.Models
 
         public string EmailSubjectTemplate
         {
-            get => _emailSbubjectTemplate;
-            set => NotifyIf(_emailSbubjectTemplate != value, () => { _emailSbubjectTemplate = value; });
+            get => _emailSubjectTemplate;
+            set => NotifyIf(_emailSubjectTemplate != value, () => { _emailSubjectTemplate = value; });
         }
 
         public string EmailContentTemplatePath

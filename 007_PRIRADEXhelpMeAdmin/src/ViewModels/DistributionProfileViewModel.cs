@@ -19,7 +19,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         private DeliveryTypes _deliveryType;
         private BaseConnectionSetting _deliveryConnection;
 
-        private string _emailSbubjectTemplate;
+        private string _emailSubjectTemplate;
         private string _emailContentTemplatePath;
         private bool _sendCopyToSender;
 
@@ -73,13 +73,13 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         {
             get
             {
-                return _emailSbubjectTemplate;
+                return _emailSubjectTemplate;
             }
             set
             {
-                NotifyIf(_emailSbubjectTemplate != value, () =>
+                NotifyIf(_emailSubjectTemplate != value, () =>
                 {
-                    _emailSbubjectTemplate = value;
+                    _emailSubjectTemplate = value;
                 },
                 "EmailSubjectTemplate");
             }
@@ -140,7 +140,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         public DistributionProfileViewModel(string id,
                                             DeliveryTypes deliveryType,
                                             BaseConnectionSetting deliveryConnection,
-                                            string emailSbubjectTemplate,
+                                            string emailSubjectTemplate,
                                             string emailContentTemplatePath,
                                             bool sendCopyToSender,
                                             NotifyPropertyChangedObservableCollection<EmailRecipient> emailRecipients)
@@ -150,7 +150,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
             _deliveryType = deliveryType;
             _deliveryConnection = deliveryConnection;
 
-            _emailSbubjectTemplate = emailSbubjectTemplate;
+            _emailSubjectTemplate = emailSubjectTemplate;
             _emailContentTemplatePath = emailContentTemplatePath;
             _emailRecipients = emailRecipients;
             _sendCopyToSender = sendCopyToSender;

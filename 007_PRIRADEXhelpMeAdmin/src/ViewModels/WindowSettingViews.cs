@@ -13,7 +13,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         private SizingMode _sizingMode;
         private string _width;
-        private string _heigth;
+        private string _height;
         private bool _canMaximize;
         private bool _canResize;
         private bool _isMaximized;
@@ -52,12 +52,12 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
 
         public string Height
         {
-            get { return _heigth; }
+            get { return _height; }
             set
             {
-                NotifyIf(_heigth != value, () =>
+                NotifyIf(_height != value, () =>
                 {
-                    _heigth = value;
+                    _height = value;
                     Validate(nameof(Height));
                 }, nameof(Height));
             }
@@ -114,7 +114,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels
         {
             _canMaximize = integratedBrowserWindowSetting.CanMaximize;
             _canResize = integratedBrowserWindowSetting.CanResize;
-            _heigth = integratedBrowserWindowSetting.Height.ToString();
+            _height = integratedBrowserWindowSetting.Height.ToString();
             _isMaximized = integratedBrowserWindowSetting.IsMaximized;
             _sizingMode = integratedBrowserWindowSetting.SizingMode;
             _width = integratedBrowserWindowSetting.Width.ToString();
