@@ -323,11 +323,11 @@ namespace PRIRADEX.helpMe.Admin.Controls
             // The target caret index is taken before Text is replaced, because assigning Text
             // moves the caret back to the start. Example: caret at 5 and "{%Local.Name%}" (14
             // chars) gives a caret at 19, right after the inserted placeholder.
-            var carretPos = txtInput.CaretIndex + attr.Length;
+            var caretPos = txtInput.CaretIndex + attr.Length;
             // TextBox.Text binds two-way by default, and the trigger is PropertyChanged, so this
             // assignment also updates the control's Text property at once.
             txtInput.Text = txtInput.Text.Insert(txtInput.CaretIndex, attr);
-            txtInput.CaretIndex = carretPos;
+            txtInput.CaretIndex = caretPos;
         }
         #endregion <<<<<<<<<<<<<<<<<<<< Private methods >>>>>>>>>>>>>>>>>>>>
         #region <<<<<<<<<<<<<<<<<<<< Events >>>>>>>>>>>>>>>>>>>>

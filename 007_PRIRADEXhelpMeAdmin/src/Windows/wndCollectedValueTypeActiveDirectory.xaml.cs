@@ -464,11 +464,11 @@ namespace PRIRADEX.helpMe.Admin.Windows
         /// Finds ad items with the selected attribut
         /// </summary>
         /// <param name="source"></param>
-        /// <param name="selectedAttribut"></param>
+        /// <param name="selectedAttribute"></param>
         /// <param name="attributeType"></param>
         private Dictionary<string, string> FindAdEntriesBySelectedAttribute(
             ActiveDirectorySource source,
-            string selectedAttribut,
+            string selectedAttribute,
             AttributeType attributeType,
             string domainName)
         {
@@ -496,7 +496,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
 
             //with asterisk means => has value and has not value
             //there is no issue with no value, as LDAP handles it
-            builder.AppendFormat("({0}=*)", selectedAttribut);
+            builder.AppendFormat("({0}=*)", selectedAttribute);
             builder.Append(")");
 
             // Searches the whole domain partition under defaultNamingContext and stops after 100
@@ -512,12 +512,12 @@ namespace PRIRADEX.helpMe.Admin.Windows
 
             if (response != null)
                 foreach (SearchResultEntry entry in response.Entries)
-                    if (entry.Attributes.Contains(selectedAttribut) &&
+                    if (entry.Attributes.Contains(selectedAttribute) &&
                         entry.Attributes.Contains("name"))
                     {
                         // Entries without the attribute or a name are skipped. Only the first
                         // value of a multi-valued attribute is previewed.
-                        var values = entry.Attributes[selectedAttribut].GetValues(typeof(byte[]));
+                        var values = entry.Attributes[selectedAttribute].GetValues(typeof(byte[]));
                         var name = (string)entry.Attributes["name"].GetValues(typeof(string))[0];
                         var byteValue = (byte[])values[0];
 
@@ -533,7 +533,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                         var stringValue = string.Empty;
                         if (attributeType != AttributeType.OctetString)
                             stringValue = encoding.GetString(byteValue);
-                        var parsedValue = ParseValue(attributeType, stringValue, byteValue, selectedAttribut);
+                        var parsedValue = ParseValue(attributeType, stringValue, byteValue, selectedAttribute);
                         // Add throws on a duplicate name, which also aborts the preview. The
                         // sorted dictionary orders rows by name.
                         returnValue.Add(name, parsedValue);
@@ -555,7 +555,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
             AttributeType attributeType,
             string stringValue,
             byte[] byteValue,
-            string selectedAttribut)
+            string selectedAttribute)
         {
             // Types not handled below return the decoded text unchanged.
             var returnValue = stringValue;
@@ -586,7 +586,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
                     if (dateValue == ACTIVE_DIRECTORY_DATE_NEVER_VALUE)
                         returnValue = Properties.Resources.DefaultNever;
                     //assuming everything different than 0 is "used", and no micro seconds are used...
-                    else if (stringValue != "0" && LARGE_INTEGER_AS_DATETIME_ATTRIBUTES.Contains(selectedAttribut))
+                    else if (stringValue != "0" && LARGE_INTEGER_AS_DATETIME_ATTRIBUTES.Contains(selectedAttribute))
                     {
                         // FromFileTime counts 100-nanosecond intervals and returns local time. The
                         // millisecond part is removed next.

@@ -149,7 +149,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
 
 		public HtmlDropdownItemViewModel(string id, string caption, string description, string information,
 			NotifySpecificPropertyChangedObservableCollection<BaseHtmlItemViewModel> fields,
-			DistributionProfileViewModel distributionProfil, bool isAutomaticlyRenamed)
+			DistributionProfileViewModel distributionProfile, bool isAutomaticlyRenamed)
         {
             _id = id;
             _caption = caption;
@@ -159,7 +159,7 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
             // change raises Fields twice.
             Fields = fields;
             _isAutomaticlyRenamed = isAutomaticlyRenamed;
-            _distributionProfile = distributionProfil;
+            _distributionProfile = distributionProfile;
 			Fields.CollectionChanged += FieldsOnCollectionChanged;
         }
 
