@@ -453,17 +453,17 @@ namespace PRIRADEX.helpMe.Admin
                 throw new System.IO.FileNotFoundException(string.Empty, configFile);
             }
 
-            string configTarget;
+            string configText;
             using (var fs = new System.IO.StreamReader(configFile, Encoding.UTF8))
             {
-                configTarget = fs.ReadToEnd();
+                configText = fs.ReadToEnd();
             }
             // The text is parsed with whitespace kept and then copied into an XmlDocument, so the
             // existing layout of the file survives the rewrite.
-            var xDocuments = XDocument.Parse(configTarget, LoadOptions.PreserveWhitespace);
+            var xDocument = XDocument.Parse(configText, LoadOptions.PreserveWhitespace);
 
             var xmlDocument = new XmlDocument();
-            using (var xmlReader = xDocuments.CreateReader())
+            using (var xmlReader = xDocument.CreateReader())
             {
                 xmlDocument.Load(xmlReader);
             }
