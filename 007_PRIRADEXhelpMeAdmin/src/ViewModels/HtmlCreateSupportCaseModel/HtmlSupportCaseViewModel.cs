@@ -360,36 +360,36 @@ namespace PRIRADEX.helpMe.Admin.ViewModels.HtmlCreateSupportCaseModel
 
                             // Only enabled validators are added, so a field with neither validator
                             // is stored with an empty set.
-                            var valid = new HashSet<Validator>();
+                            var validators = new HashSet<Validator>();
                             if (viewModelItem.NotEmptyValidator)
-                                valid.Add(Validator.NotEmpty);
+                                validators.Add(Validator.NotEmpty);
                             if (viewModelItem.EmailValidator)
-                                valid.Add(Validator.Email);
-                            model = new HtmlDropdown(viewModelItem.Id, viewModelItem.Caption, viewModelItem.DefaultValue, viewModelItem.Description, valid, dropDownItems);
+                                validators.Add(Validator.Email);
+                            model = new HtmlDropdown(viewModelItem.Id, viewModelItem.Caption, viewModelItem.DefaultValue, viewModelItem.Description, validators, dropDownItems);
                             break;
                         }
                         case HtmlElementType.Textarea:
                         {
                             var viewModelItemTextArea = (HtmlTextareaViewModel) item;
-                            var valid = new HashSet<Validator>();
+                            var validators = new HashSet<Validator>();
                             if (viewModelItemTextArea.NotEmptyValidator)
-                                valid.Add(Validator.NotEmpty);
+                                validators.Add(Validator.NotEmpty);
                             if (viewModelItemTextArea.EmailValidator)
-                                valid.Add(Validator.Email);
+                                validators.Add(Validator.Email);
                             model = new HtmlTextarea(viewModelItemTextArea.Id, viewModelItemTextArea.Caption,
-                                viewModelItemTextArea.DefaultValue, viewModelItemTextArea.Description, valid, viewModelItemTextArea.Rows, viewModelItemTextArea.AutoGrow);
+                                viewModelItemTextArea.DefaultValue, viewModelItemTextArea.Description, validators, viewModelItemTextArea.Rows, viewModelItemTextArea.AutoGrow);
                             break;
                         }
                         case HtmlElementType.Textbox:
                         {
                             var viewModelItemTextBox = (HtmlTextboxViewModel) item;
-                            var valid = new HashSet<Validator>();
+                            var validators = new HashSet<Validator>();
                             if (viewModelItemTextBox.NotEmptyValidator)
-                                valid.Add(Validator.NotEmpty);
+                                validators.Add(Validator.NotEmpty);
                             if (viewModelItemTextBox.EmailValidator)
-                                valid.Add(Validator.Email);
+                                validators.Add(Validator.Email);
                             model = new HtmlTextbox(viewModelItemTextBox.Id, viewModelItemTextBox.Caption,
-                                viewModelItemTextBox.DefaultValue, viewModelItemTextBox.Description, valid);
+                                viewModelItemTextBox.DefaultValue, viewModelItemTextBox.Description, validators);
 
                             break;
                         }
