@@ -216,10 +216,10 @@ public partial class SkinEditorPage
 
 		// Moves the dragged tab to the position of the tab it was dropped on. With [A,B,C],
 		// dropping C onto A gives [C,A,B].
-		if (tabItemSource.DataContext is not UserControlViewModelBase targetUserControlViewModel || tabItemTarget.DataContext is not UserControlViewModelBase sourceUserControlViewModel) return;
+		if (tabItemSource.DataContext is not UserControlViewModelBase sourceUserControlViewModel || tabItemTarget.DataContext is not UserControlViewModelBase targetUserControlViewModel) return;
 
-		var fromIndex = ViewModel.Tabs.IndexOf(targetUserControlViewModel);
-		var toIndex = ViewModel.Tabs.IndexOf(sourceUserControlViewModel);
+		var fromIndex = ViewModel.Tabs.IndexOf(sourceUserControlViewModel);
+		var toIndex = ViewModel.Tabs.IndexOf(targetUserControlViewModel);
 
 		ViewModel.Tabs.Move(fromIndex, toIndex);
 	}
