@@ -811,9 +811,9 @@ public partial class SkinEditor
         {
             // The flag is true when the field still holds DEFAULT_VALUE or has a validation error.
             // The value is parsed and applied to every selected item only when it is false.
-            var isXValid = multipleItemsPropertiesViewModel.X.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
-                           multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.X));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.X)) && !isXValid)
+            var isXInvalid = multipleItemsPropertiesViewModel.X.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
+                             multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.X));
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.X)) && !isXInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -823,9 +823,9 @@ public partial class SkinEditor
                 AddMoveCommand();
             }
 
-            var isYValid = multipleItemsPropertiesViewModel.Y.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
-                           multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.Y));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Y)) && !isYValid)
+            var isYInvalid = multipleItemsPropertiesViewModel.Y.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
+                             multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.Y));
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Y)) && !isYInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -835,10 +835,10 @@ public partial class SkinEditor
                 AddMoveCommand();
             }
 
-            var isHeightValid =
+            var isHeightInvalid =
                 multipleItemsPropertiesViewModel.Height.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.Height));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Height)) && !isHeightValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Height)) && !isHeightInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -848,10 +848,10 @@ public partial class SkinEditor
                 AddResizeCommand();
             }
 
-            var isWidthValid =
+            var isWidthInvalid =
                 multipleItemsPropertiesViewModel.Width.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.Width));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Width)) && !isWidthValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.Width)) && !isWidthInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -861,12 +861,12 @@ public partial class SkinEditor
                 AddResizeCommand();
             }
 
-            var isVerticalMoveValid =
+            var isVerticalMoveInvalid =
                 multipleItemsPropertiesViewModel.VerticalMove.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.VerticalMove));
             // Stretch values are assigned without a command of their own; the AddStretchCommand
             // call after these blocks records whichever of the four actually changed.
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.VerticalMove)) && !isVerticalMoveValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.VerticalMove)) && !isVerticalMoveInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -874,10 +874,10 @@ public partial class SkinEditor
                 }
             }
 
-            var isVerticalResizeValid =
+            var isVerticalResizeInvalid =
                 multipleItemsPropertiesViewModel.VerticalResize.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.VerticalResize));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.VerticalResize)) && !isVerticalResizeValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.VerticalResize)) && !isVerticalResizeInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -885,10 +885,10 @@ public partial class SkinEditor
                 }
             }
 
-            var isHorizontalMoveValid =
+            var isHorizontalMoveInvalid =
                 multipleItemsPropertiesViewModel.HorizontalMove.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.HorizontalMove));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.HorizontalMove)) && !isHorizontalMoveValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.HorizontalMove)) && !isHorizontalMoveInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
@@ -896,10 +896,10 @@ public partial class SkinEditor
                 }
             }
 
-            var isHorizontalResizeValid =
+            var isHorizontalResizeInvalid =
                 multipleItemsPropertiesViewModel.HorizontalResize.Equals(MultipleItemsPropertiesViewModel.DEFAULT_VALUE) ||
                 multipleItemsPropertiesViewModel.HasPropertyErrors(nameof(multipleItemsPropertiesViewModel.HorizontalResize));
-            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.HorizontalResize)) && !isHorizontalResizeValid)
+            if (e.PropertyName!.Equals(nameof(multipleItemsPropertiesViewModel.HorizontalResize)) && !isHorizontalResizeInvalid)
             {
                 foreach (var selectedItem in ViewModel.SelectedItems)
                 {
