@@ -766,8 +766,8 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
         {
             // Icons load before strings and styles. Silent templates later look up their tray icon
             // by key in Icons.
-            IEnumerable<XElement> imageElements = this._xmlDoc.Elements("root").Elements("staticResources").Elements("icons").Elements("icon");
-            foreach (XElement iconElement in imageElements)
+            IEnumerable<XElement> iconElements = this._xmlDoc.Elements("root").Elements("staticResources").Elements("icons").Elements("icon");
+            foreach (XElement iconElement in iconElements)
             {
                 // Icons without an id attribute make the cast yield null, and Length throws. Empty
                 // ids are skipped.
@@ -1245,9 +1245,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
             Boolean showOverflowTooltip = true;
 
             XAttribute attribute = GetAttribute(labelStyle, "id", required: true, checkNullOrEmptyValue: true);
-            // Despite its name, this variable holds the label style's own id, which is passed as
-            // the style id.
-            String fontId = attribute.Value;
+            String id = attribute.Value;
 
             attribute = GetAttribute(labelStyle, "font", required: true, checkNullOrEmptyValue: true);
             // The font must already be loaded in FontStyles. An unknown font id throws.
@@ -1275,7 +1273,7 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
                 ThrowMissingOrInvalidAttributeValueException(labelStyle.ToString(), "showOverflowTooltip");
             }
 
-            return new CustomTypes.SkinLabelStyle(fontId, fontStyle, textAlignment, showLineBreaks, showOverflowTooltip);
+            return new CustomTypes.SkinLabelStyle(id, fontStyle, textAlignment, showLineBreaks, showOverflowTooltip);
         }
 
         /// <summary>
