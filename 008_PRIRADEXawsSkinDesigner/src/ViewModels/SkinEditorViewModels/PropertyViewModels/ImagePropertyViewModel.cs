@@ -339,13 +339,11 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
             {
                 // The larger side is kept and the smaller one is derived from the image's own
                 // ratio. The derived side therefore shrinks rather than grows.
-                var width = SkinElementImageViewModel.Width * SkinElementImageViewModel.Image.HeightRatio;
-                SkinElementImageViewModel.Height = width;
+                SkinElementImageViewModel.Height = SkinElementImageViewModel.Width * SkinElementImageViewModel.Image.HeightRatio;
             }
             else
             {
-                var height = SkinElementImageViewModel.Height * SkinElementImageViewModel.Image.WidthRatio;
-                SkinElementImageViewModel.Width = height;
+                SkinElementImageViewModel.Width = SkinElementImageViewModel.Height * SkinElementImageViewModel.Image.WidthRatio;
             }
 
             IsProportionalResizeEnabled = true;
