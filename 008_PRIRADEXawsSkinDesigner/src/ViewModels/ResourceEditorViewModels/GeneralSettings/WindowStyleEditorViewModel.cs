@@ -65,8 +65,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
                     return;
                 }
 
-                int.TryParse(value, out var height);
-                WindowSize.PercentualDisplayWidth = height;
+                int.TryParse(value, out var width);
+                WindowSize.PercentualDisplayWidth = width;
             });
         }
 
@@ -258,14 +258,14 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
         /// </summary>
         public void ScaleSkinElementsVertical(int delta)
         {
-            foreach (var keyValuePair in GetRelatedSkinTemplateViewModels().Keys)
+            foreach (var skinTemplate in GetRelatedSkinTemplateViewModels().Keys)
             {
-                if (keyValuePair.TemplateType != _remarkTemplateType)
+                if (skinTemplate.TemplateType != _remarkTemplateType)
                 {
                     continue;
                 }
 
-                foreach (var skinElement in _skinTemplateViewModels[keyValuePair].Items)
+                foreach (var skinElement in _skinTemplateViewModels[skinTemplate].Items)
                 {
                     ScaleVertical(skinElement, delta);
                 }
@@ -274,14 +274,14 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.GeneralS
 
         public void ScaleSkinElementsHorizontal(int delta)
         {
-            foreach (var keyValuePair in GetRelatedSkinTemplateViewModels().Keys)
+            foreach (var skinTemplate in GetRelatedSkinTemplateViewModels().Keys)
             {
-                if (keyValuePair.TemplateType != _remarkTemplateType)
+                if (skinTemplate.TemplateType != _remarkTemplateType)
                 {
                     continue;
                 }
 
-                foreach (var skinElement in _skinTemplateViewModels[keyValuePair].Items)
+                foreach (var skinElement in _skinTemplateViewModels[skinTemplate].Items)
                 {
                     ScaleHorizontal(skinElement, delta);
                 }
