@@ -36,7 +36,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
             // element.
             var firstSelectedElement = SkinElementViewModels.First();
 
-            bool allSameSize = true;
+            bool allSameHeight = true;
             bool allSameWidth = true;
             bool allSameXPosition = true;
             bool allSameYPosition = true;
@@ -51,7 +51,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
             foreach (var skinElement in SkinElementViewModels)
             {       
                 if (skinElement.Height != firstSelectedElement.Height)
-                    allSameSize = false;
+                    allSameHeight = false;
 
                 if (skinElement.Width != firstSelectedElement.Width)
                     allSameWidth = false;
@@ -76,7 +76,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
             }
 
 
-            Height = allSameSize ? firstSelectedElement.Height.ToString() : DEFAULT_VALUE;
+            Height = allSameHeight ? firstSelectedElement.Height.ToString() : DEFAULT_VALUE;
             Width = allSameWidth ? firstSelectedElement.Width.ToString() : DEFAULT_VALUE;
             X = allSameXPosition ? System.Math.Round(firstSelectedElement.X).ToString() : DEFAULT_VALUE;
             Y = allSameYPosition ? System.Math.Round(firstSelectedElement.Y).ToString() : DEFAULT_VALUE;
@@ -139,31 +139,31 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.PropertyView
                 case nameof(VerticalMove):
                     // The percentage fields do not depend on any element's own position, so each
                     // one is checked once rather than per element.
-                    var verticalMoveValue = VerticalMove.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(VerticalMove);
-                    if (verticalMoveValue != null)
+                    var verticalMoveError = VerticalMove.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(VerticalMove);
+                    if (verticalMoveError != null)
                     {
-                        errorMessages.Add(verticalMoveValue);
+                        errorMessages.Add(verticalMoveError);
                     }
                     break;
                 case nameof(VerticalResize):
-                    var verticalResizeValue = VerticalResize.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(VerticalResize);                 
-                    if (verticalResizeValue != null)
+                    var verticalResizeError = VerticalResize.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(VerticalResize);                 
+                    if (verticalResizeError != null)
                     {
-                        errorMessages.Add(verticalResizeValue);
+                        errorMessages.Add(verticalResizeError);
                     }
                     break;
                 case nameof(HorizontalMove):
-                    var horizontalMoveValue = HorizontalMove.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(HorizontalMove);
-                    if (horizontalMoveValue != null)
+                    var horizontalMoveError = HorizontalMove.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(HorizontalMove);
+                    if (horizontalMoveError != null)
                     {
-                        errorMessages.Add(horizontalMoveValue);
+                        errorMessages.Add(horizontalMoveError);
                     }
                     break;
                 case nameof(HorizontalResize):
-                    var horizontalResizeValue = HorizontalResize.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(HorizontalResize);
-                    if (horizontalResizeValue != null)
+                    var horizontalResizeError = HorizontalResize.Equals(DEFAULT_VALUE) ? null : IsPercentValueValid(HorizontalResize);
+                    if (horizontalResizeError != null)
                     {
-                        errorMessages.Add(horizontalResizeValue);
+                        errorMessages.Add(horizontalResizeError);
                     }
                     break;
             }
