@@ -95,13 +95,13 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             // not in the list.
             Font = FontStyles.First(k => k.Id.Equals(skinButtonStyle.FontStyle.Id));
 
-            var dataViewModel = new ColorPickerViewModel(ButtonStyle.BackgroundColor);
-            dataViewModel.PropertyChanged += (sender, args) =>
+            var backgroundColorPickerViewModel = new ColorPickerViewModel(ButtonStyle.BackgroundColor);
+            backgroundColorPickerViewModel.PropertyChanged += (sender, args) =>
             {
                 // Copies every picker change into the style, whether the colour is valid or not.
-                ButtonStyle.BackgroundColor = dataViewModel.Color;
+                ButtonStyle.BackgroundColor = backgroundColorPickerViewModel.Color;
             };
-            BackgroundColorPickerViewModel = dataViewModel;
+            BackgroundColorPickerViewModel = backgroundColorPickerViewModel;
         }
 
         #endregion Constructor

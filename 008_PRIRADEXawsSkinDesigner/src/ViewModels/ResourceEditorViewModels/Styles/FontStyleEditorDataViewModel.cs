@@ -109,14 +109,14 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             IsItalic = fontStyle.IsItalic;
             IsUnderlined = fontStyle.IsUnderlined;
 
-            var dataViewModel = new ColorPickerViewModel(FontStyle.Color);
-            dataViewModel.PropertyChanged += (sender, args) =>
+            var colorPickerViewModel = new ColorPickerViewModel(FontStyle.Color);
+            colorPickerViewModel.PropertyChanged += (sender, args) =>
             {
                 // Picker changes go into the style before validation runs in the handler added by
                 // the ColorPickerViewModel setter.
-                FontStyle.Color = dataViewModel.Color;
+                FontStyle.Color = colorPickerViewModel.Color;
             };
-            ColorPickerViewModel = dataViewModel;
+            ColorPickerViewModel = colorPickerViewModel;
         }
 
         #endregion Constructor
