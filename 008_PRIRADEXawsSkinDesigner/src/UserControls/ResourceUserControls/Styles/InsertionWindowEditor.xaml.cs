@@ -51,13 +51,13 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
             // The new style takes its window size and background image from the first existing
             // style, so at least one style must exist; First() throws on an empty collection.
-            SkinInsertionStyle skinInsertionStyleClone = insertionWindowEditorViewModel.SkinInsertionStyles.First();
+            SkinInsertionStyle templateSource = insertionWindowEditorViewModel.SkinInsertionStyles.First();
             // All other settings are fixed defaults: white for both colours, bottom-right
             // alignment, RollIn animation and Fill stretch.
             SkinInsertionStyle skinInsertionStyle = new SkinInsertionStyle(newId,
-                                                                           skinInsertionStyleClone.WindowSize,
+                                                                           templateSource.WindowSize,
                                                                            SkinInsertionStyle.InsertionAlignment.BottomRight,
-                                                                           skinInsertionStyleClone.BackgroundImage,
+                                                                           templateSource.BackgroundImage,
                                                                            System.Windows.Media.Color.FromRgb(255,
                                                                                                               255,
                                                                                                               255),
