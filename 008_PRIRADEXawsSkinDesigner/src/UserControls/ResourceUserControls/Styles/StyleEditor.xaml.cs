@@ -116,9 +116,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
         protected void OpenUsage(object sender, RoutedEventArgs e)
         {
             var element = e.OriginalSource;
-            if (element is EditorDataViewModelBase imageDataViewModel)
+            if (element is EditorDataViewModelBase dataViewModel)
             {
-                ViewModel.SkinEditorPageViewModel.OpenResourceUsage(imageDataViewModel);
+                ViewModel.SkinEditorPageViewModel.OpenResourceUsage(dataViewModel);
                 return;
             }
 
