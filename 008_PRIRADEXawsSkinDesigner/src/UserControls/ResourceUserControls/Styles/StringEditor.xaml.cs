@@ -70,8 +70,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                     labelViewModel.LocalizedString.Id.Equals(idToFind))
                     return true;
 
-                if (skinElementViewModel is SkinElementTextboxViewModel editableViewModel &&
-                    editableViewModel.LocalizedString.Id.Equals(idToFind))
+                if (skinElementViewModel is SkinElementTextboxViewModel textboxViewModel &&
+                    textboxViewModel.LocalizedString.Id.Equals(idToFind))
                     return true;
             }
 
@@ -109,7 +109,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
         {
             // With the list emptied, the selection still holds a removed entry, which takes no
             // language.
-            if (!(ViewModel is StringEditorViewModel languageEditorViewModel) || !ViewModel.DataViewModels.Any())
+            if (!(ViewModel is StringEditorViewModel stringEditorViewModel) || !ViewModel.DataViewModels.Any())
                 return;
 
             var addLanguageWindow = new AddStringLanguage {Owner = Window.GetWindow(this)};
@@ -117,9 +117,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             // Only an explicit false cancels; a null dialog result continues.
             if (addLanguageWindow.ShowDialog() == false) return;
 
-            var dialogResult = addLanguageWindow.SelectedLanguage;
-            var newLanItem = new LanguageItem(dialogResult, string.Empty);
-            newLanItem.PropertyChanged += LanguageItemOnPropertyChanged;
+            var selectedLanguage = addLanguageWindow.SelectedLanguage;
+            var newLanguageItem = new LanguageItem(selectedLanguage, string.Empty);
+            newLanguageItem.PropertyChanged += LanguageItemOnPropertyChanged;
 
             // Check if the currently selected item does not have a translation for the current language
             var localizedStringViewModel = (StringEditorDataViewModel) ViewModel.SelectedDataViewModel;
@@ -127,19 +127,19 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 // A language may appear only once per entry. On a repeat, the existing translation
                 // is selected instead of adding a second one.
-                if (!item.LanguageId.Equals(newLanItem.LanguageId)) continue;
+                if (!item.LanguageId.Equals(newLanguageItem.LanguageId)) continue;
                 LocalizedMessageBox.ShowInfoBox(Properties.Resources.ErrorBoxKeyDuplicateError);
                 localizedStringViewModel.SelectedLanguage = item;
                 return;
             }
 
             // Add the new language item for the selected static string
-            var matchingStaticString = languageEditorViewModel.StaticStrings.First(localizedString =>
+            var matchingStaticString = stringEditorViewModel.StaticStrings.First(localizedString =>
                 localizedString.Id.Equals(localizedStringViewModel.LocalizedStringId));
-            matchingStaticString.Add(newLanItem);
+            matchingStaticString.Add(newLanguageItem);
 
             // Select the new item in the UI
-            localizedStringViewModel.SelectedLanguage = newLanItem;
+            localizedStringViewModel.SelectedLanguage = newLanguageItem;
             // Adding to the collection raises no property change on a LanguageItem, so the flag is
             // set here.
             ViewModel.HasChanges = true;
@@ -181,7 +181,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
         private void AddDeleteText_OnRemoveId(object sender, RoutedEventArgs e)
         {
-            if (!(ViewModel is StringEditorViewModel languageEditorViewModel))
+            if (!(ViewModel is StringEditorViewModel stringEditorViewModel))
                 return;
 
             var stringEditorDataViewModels = new List<EditorDataViewModelBase>();
@@ -214,10 +214,10 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
             foreach (StringEditorDataViewModel stringEditorDataViewModel in stringEditorDataViewModels)
             {
-                languageEditorViewModel.StaticStrings.Remove(stringEditorDataViewModel.LocalizedString);
-                languageEditorViewModel.DataViewModels.Remove(stringEditorDataViewModel);
+                stringEditorViewModel.StaticStrings.Remove(stringEditorDataViewModel.LocalizedString);
+                stringEditorViewModel.DataViewModels.Remove(stringEditorDataViewModel);
                 // After each removal, the first remaining entry becomes the selection.
-                languageEditorViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
+                stringEditorViewModel.SelectedDataViewModel = ViewModel.DataViewModels.FirstOrDefault();
             }
 
             ViewModel.Validate();
@@ -225,7 +225,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
 
         private void AddDeleteText_OnCopyId(object sender, RoutedEventArgs e)
         {
-            if (!(ViewModel is StringEditorViewModel languageEditorViewModel))
+            if (!(ViewModel is StringEditorViewModel stringEditorViewModel))
                 return;
 
             // Only selected entries without validation errors are copied. The full selection is
@@ -255,19 +255,19 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 }
 
                 // Copy items
-                var newLanItemCollection = new ObservableCollection<LanguageItem>();
+                var newLanguageItems = new ObservableCollection<LanguageItem>();
                 foreach (var item in localizedStringCopy.Items)
                 {
-                    newLanItemCollection.Add((LanguageItem) item.Clone());
-                    newLanItemCollection.Last().PropertyChanged += (o, args) => { ViewModel.HasChanges = true; };
+                    newLanguageItems.Add((LanguageItem) item.Clone());
+                    newLanguageItems.Last().PropertyChanged += (o, args) => { ViewModel.HasChanges = true; };
                 }
 
-                localizedStringCopy.Items = newLanItemCollection;
+                localizedStringCopy.Items = newLanguageItems;
 
                 // Add copy to lists
-                languageEditorViewModel.StaticStrings.Add(localizedStringCopy);
-                languageEditorViewModel.AddStringEditorDataViewModel(new StringEditorDataViewModel(localizedStringCopy,
-                    true, languageEditorViewModel.StaticStrings));
+                stringEditorViewModel.StaticStrings.Add(localizedStringCopy);
+                stringEditorViewModel.AddStringEditorDataViewModel(new StringEditorDataViewModel(localizedStringCopy,
+                    true, stringEditorViewModel.StaticStrings));
             }
         }
 

@@ -64,8 +64,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 foreach (var skinElementViewModel in skinEditorViewModel.Value.Items)
                 {
-                    if (skinElementViewModel is SkinElementTextboxViewModel editableViewModel &&
-                        editableViewModel.Style.Id.Equals(dataViewModel.TextBoxStyle.Id))
+                    if (skinElementViewModel is SkinElementTextboxViewModel textboxViewModel &&
+                        textboxViewModel.Style.Id.Equals(dataViewModel.TextBoxStyle.Id))
                         return true;
                 }
             }
