@@ -76,9 +76,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 foreach (SkinElementViewModel skinElementViewModel in skinTemplateViewModel.Value.Items)
                 {
                     // Label
-                    if (skinElementViewModel is SkinElementLabelViewModel skinElementLabelStyleViewModel)
+                    if (skinElementViewModel is SkinElementLabelViewModel skinElementLabelViewModel)
                     {
-                        if (skinElementLabelStyleViewModel.Style.Id.Equals(dataViewModel.LabelStyle.Id))
+                        if (skinElementLabelViewModel.Style.Id.Equals(dataViewModel.LabelStyle.Id))
                         {
                             return true;
                         }
