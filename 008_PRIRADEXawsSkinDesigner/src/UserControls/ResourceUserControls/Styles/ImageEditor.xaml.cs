@@ -150,25 +150,25 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                 return;
             }
 
-            var itemsWithoutErrors = new List<EditorDataViewModelBase>();
+            var unusedItems = new List<EditorDataViewModelBase>();
             // Only images no skin element uses are removed. Images in use stay even when selected.
             foreach (ImageEditorDataViewModel item in lvw.SelectedItems)
             {
                 if (!IsImageInUse(item.ImageId))
                 {
-                    itemsWithoutErrors.Add(item);
+                    unusedItems.Add(item);
                 }
             }
 
             // Captured before removal, so the counts compared in the message box match what the
             // user selected.
             var selectedViewModels = lvw.SelectedItems.Cast<EditorDataViewModelBase>().ToList();
-            if (ShowEditorDeleteMessageBox(selectedViewModels, itemsWithoutErrors))
+            if (ShowEditorDeleteMessageBox(selectedViewModels, unusedItems))
             {
                 return;
             }
 
-            foreach (ImageEditorDataViewModel item in itemsWithoutErrors)
+            foreach (ImageEditorDataViewModel item in unusedItems)
             {
                 editor.Images.Remove(item.ImageViewModel);
                 editor.DataViewModels.Remove(item);
@@ -240,15 +240,14 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 return;
             }
-            var fileName = FileDialogHandler.OpenFileDialog(FileDialogHandler.FileDialogFilter.Image);
-            if (string.IsNullOrEmpty(fileName))
+            var sourcePath = FileDialogHandler.OpenFileDialog(FileDialogHandler.FileDialogFilter.Image);
+            if (string.IsNullOrEmpty(sourcePath))
             {
                 return;
             }
 
             var viewModel = dataViewModel.ImageViewModel;
 
-            var sourcePath = fileName;
             var targetPath = viewModel.ImagePath;
             // Choosing the image's own file leaves it as it is; copying a file onto itself throws.
             if (!string.Equals(Path.GetFullPath(sourcePath), Path.GetFullPath(targetPath), StringComparison.OrdinalIgnoreCase))
