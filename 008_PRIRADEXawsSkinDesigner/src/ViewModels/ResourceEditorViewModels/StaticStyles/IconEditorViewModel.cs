@@ -14,7 +14,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticSt
     {
         #region Fields
 
-        private ICommand _resetZoom;
+        private ICommand _resetZoomCommand;
 
         /// <summary>
         /// This is the shared icon list owned by SkinIconsEditorViewModel. It is not copied.
@@ -31,7 +31,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.StaticSt
         #region Commands
 
         public ICommand ResetZoomCommand =>
-            _resetZoom ??= new CommandHandler(ResetZoom);
+            _resetZoomCommand ??= new CommandHandler(ResetZoom);
 
         #endregion
 

@@ -16,8 +16,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
         private ICommand _toggleCheckerBoardCommand;
         public ICommand ToggleCheckerBoardCommand => _toggleCheckerBoardCommand ?? (_toggleCheckerBoardCommand = new CommandHandler(ToggleCheckerBoard));
 
-        private ICommand _resetZoom;
-        public ICommand ResetZoomCommand => _resetZoom ?? (_resetZoom = new CommandHandler(ResetZoom));
+        private ICommand _resetZoomCommand;
+        public ICommand ResetZoomCommand => _resetZoomCommand ?? (_resetZoomCommand = new CommandHandler(ResetZoom));
 
         public ObservableCollection<ImageViewModel> Images { get; }
 
