@@ -41,7 +41,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 		private RemarkTemplateType _remarkTemplateType;
 		private bool _isAnyItemSelected;
 		private bool _hasUndoCommands;
-		private string _backGroundImagePath;
+		private string _backgroundImagePath;
 		private bool _hasRedoCommands;
 		private bool _showDesignBackground = true;
 		private double _zoom = 1.0;
@@ -123,8 +123,8 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 		}
 		public string BackgroundImagePath
 		{
-			get => _backGroundImagePath;
-			set => FirePropertyChangedIfChanged(value != _backGroundImagePath, () => _backGroundImagePath = value);
+			get => _backgroundImagePath;
+			set => FirePropertyChangedIfChanged(value != _backgroundImagePath, () => _backgroundImagePath = value);
 		}
 		public bool HasRedoCommands
 		{
