@@ -961,19 +961,19 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 				skinTemplateViewModelPair.Key.ContentType == RemarkContentType.Default &&
 				skinTemplateViewModelPair.Key.TemplateType ==
 				RemarkTemplateType.Fullscreen);
-			SkinEditorViewModel templateViewModel = skinTemplateViewModelPair.Value;
+			SkinEditorViewModel defaultFullscreenViewModel = skinTemplateViewModelPair.Value;
 
 			skinTemplateViewModelPair = SkinTemplateViewModels.First(skinTemplateViewModelPair =>
 				skinTemplateViewModelPair.Key.DesignType == skinTemplate.DesignType &&
 				skinTemplateViewModelPair.Key.ContentType == RemarkContentType.Default &&
 				skinTemplateViewModelPair.Key.TemplateType ==
 				RemarkTemplateType.Insertion);
-			var defaultViewModel = skinTemplateViewModelPair.Value;
+			var defaultInsertionViewModel = skinTemplateViewModelPair.Value;
 
 			// ToList materialises the clones before the target is cleared. The copy still works
 			// when the target is the source view model itself, as happens for the Default content
 			// type.
-			List<SkinElementViewModel> clonedFullscreenElements = templateViewModel.Items
+			List<SkinElementViewModel> clonedFullscreenElements = defaultFullscreenViewModel.Items
 				.Select(item => item.Clone() as SkinElementViewModel).ToList();
 			fullscreenViewModel.Items.Clear();
 			foreach (SkinElementViewModel clone in clonedFullscreenElements)
@@ -981,7 +981,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 				fullscreenViewModel.Items.Add(clone);
 			}
 
-			List<SkinElementViewModel> clonedInsertionElements = defaultViewModel.Items
+			List<SkinElementViewModel> clonedInsertionElements = defaultInsertionViewModel.Items
 				.Select(item => item.Clone() as SkinElementViewModel).ToList();
 			insertionViewModel.Items.Clear();
 			foreach (SkinElementViewModel clone in clonedInsertionElements)
