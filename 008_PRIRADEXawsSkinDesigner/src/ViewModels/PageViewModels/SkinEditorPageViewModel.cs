@@ -1501,7 +1501,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 							skinRemarkDesign.FullscreenTemplate.Elements.Clear();
 							foreach (SkinElementViewModel skinElement in skinEditorViewModel.Items)
 							{
-								skinRemarkDesign.FullscreenTemplate.Elements.Add(AddSkinElement(skinElement));
+								skinRemarkDesign.FullscreenTemplate.Elements.Add(CreateSkinElement(skinElement));
 							}
 						}
 					}
@@ -1514,7 +1514,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 							skinRemarkDesign.InsertionTemplate.Elements.Clear();
 							foreach (SkinElementViewModel skinElement in skinEditorViewModel.Items)
 							{
-								skinRemarkDesign.InsertionTemplate.Elements.Add(AddSkinElement(skinElement));
+								skinRemarkDesign.InsertionTemplate.Elements.Add(CreateSkinElement(skinElement));
 							}
 						}
 					}
@@ -1761,7 +1761,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 		/// becomes 2 and 3.5 becomes 4. Any element type without a case throws
 		/// ArgumentOutOfRangeException.
 		/// </summary>
-		private SkinElement AddSkinElement(SkinElementViewModel skinElementViewModel)
+		private SkinElement CreateSkinElement(SkinElementViewModel skinElementViewModel)
 		{
 			switch (skinElementViewModel)
 			{
