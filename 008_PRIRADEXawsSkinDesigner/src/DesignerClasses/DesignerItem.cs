@@ -248,7 +248,7 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 					// IsHitTestVisible is false so mouse input reaches the DesignerItem rather
 					// than the inner Label. LightGray marks labels, while text boxes use
 					// LightSlateGray, so the two kinds can be told apart.
-					var htmlFormattedControl = new Label
+					var labelControl = new Label
 					{
 							Padding                                         = new Thickness(2, 0, 0, 0),
 							Background                                      = ShowDesignBackground ? new SolidColorBrush(Colors.LightGray) { Opacity = DESIGNER_ITEM_OPACITY } : Brushes.Transparent,
@@ -257,9 +257,9 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 					};
 					// Throws ArgumentOutOfRangeException for an alignment outside the nine known
 					// values.
-					SetLabelElementAlignment(htmlFormattedControl, label);
+					SetLabelElementAlignment(labelControl, label);
 
-					Content                                                 = htmlFormattedControl;
+					Content                                                 = labelControl;
 					break;
 				}
 				case SkinElementTextboxViewModel textBox:
@@ -283,15 +283,15 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 
 						// Same layout as the label branch, but with a darker grey so text boxes
 						// stand out from labels.
-						var htmlFormattedControl = new Label
+						var labelControl = new Label
 						{
 								Padding                                         = new Thickness(2, 0, 0, 0),
 								Background                                      = ShowDesignBackground ? new SolidColorBrush(Colors.LightSlateGray) { Opacity = DESIGNER_ITEM_OPACITY } : Brushes.Transparent,
 								IsHitTestVisible                                = false,
 								Content                                         = textBlock
 						};
-						SetTextBoxElementAlignment(htmlFormattedControl, textBox);
-						Content                                                 = htmlFormattedControl;
+						SetTextBoxElementAlignment(labelControl, textBox);
+						Content                                                 = labelControl;
 					}
 
 					break;
