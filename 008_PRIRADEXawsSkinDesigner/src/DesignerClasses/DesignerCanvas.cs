@@ -29,11 +29,11 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
         #region Fields
 
         private const int DEFAULT_HELP_LINE_TOLERANCE = 2;
-        public static readonly RoutedEvent ItemDroppedProperty =
+        public static readonly RoutedEvent ItemDroppedEvent =
             EventManager.RegisterRoutedEvent("ItemDropped", RoutingStrategy.Bubble, typeof(RoutedEventHandler), typeof(DesignerCanvas));
-        public static readonly RoutedEvent ResizeCompletedProperty =
+        public static readonly RoutedEvent ResizeCompletedEvent =
             EventManager.RegisterRoutedEvent("ResizeCompleted", RoutingStrategy.Bubble, typeof(RoutedEventHandler), typeof(DesignerCanvas));
-        public static readonly RoutedEvent ItemsDeselectedProperty =
+        public static readonly RoutedEvent ItemsDeselectedEvent =
          EventManager.RegisterRoutedEvent("ItemsDeselected", RoutingStrategy.Bubble, typeof(RoutedEventHandler), typeof(DesignerCanvas));
         /// <summary>
         /// Builds a new collection on every read, filtered on IsSelected. Adding to or removing
@@ -49,18 +49,18 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 
         public event RoutedEventHandler ItemDropped
         {
-            add { AddHandler(ItemDroppedProperty, value); }
-            remove { RemoveHandler(ItemDroppedProperty, value); }
+            add { AddHandler(ItemDroppedEvent, value); }
+            remove { RemoveHandler(ItemDroppedEvent, value); }
         }
         public event RoutedEventHandler ResizeCompleted
         {
-            add { AddHandler(ResizeCompletedProperty, value); }
-            remove { RemoveHandler(ResizeCompletedProperty, value); }
+            add { AddHandler(ResizeCompletedEvent, value); }
+            remove { RemoveHandler(ResizeCompletedEvent, value); }
         }
         public event RoutedEventHandler ItemsDeselected
         {
-            add { AddHandler(ItemsDeselectedProperty, value); }
-            remove { RemoveHandler(ItemsDeselectedProperty, value); }
+            add { AddHandler(ItemsDeselectedEvent, value); }
+            remove { RemoveHandler(ItemsDeselectedEvent, value); }
         }
 
         #endregion
@@ -101,10 +101,10 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
             set { SetValue(ShowDesignBackgroundProperty, value); }
         }
 
-        public void RaiseDragCompletedEvent()
+        public void RaiseResizeCompletedEvent()
         {
-            if (ResizeCompletedProperty != null)
-                RaiseEvent(new RoutedEventArgs(ResizeCompletedProperty));
+            if (ResizeCompletedEvent != null)
+                RaiseEvent(new RoutedEventArgs(ResizeCompletedEvent));
         }
 
         #endregion
@@ -833,7 +833,7 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
         {
             RemoveHelpLines();
 
-            RaiseEvent(new RoutedEventArgs(ItemDroppedProperty));
+            RaiseEvent(new RoutedEventArgs(ItemDroppedEvent));
         }
 
         protected override void OnMouseDown(MouseButtonEventArgs e)
@@ -844,8 +844,8 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
             {
                 return;
             }
-            if (ItemsDeselectedProperty != null)
-                RaiseEvent(new RoutedEventArgs(ItemsDeselectedProperty));
+            if (ItemsDeselectedEvent != null)
+                RaiseEvent(new RoutedEventArgs(ItemsDeselectedEvent));
 
             // Records where rubber-band selection starts. A move with the button held needs this
             // point, and releasing the button clears it on the next move.

@@ -46,7 +46,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
             set => SetValue(ViewModelProperty, value);
         }
 
-        public static readonly RoutedEvent AddIdProperty =
+        public static readonly RoutedEvent AddIdEvent =
             EventManager.RegisterRoutedEvent("AddId", 
                 RoutingStrategy.Bubble, 
                 typeof(RoutedEventHandler), 
@@ -54,14 +54,14 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         public event RoutedEventHandler AddId
         {
-            add => AddHandler(AddIdProperty, value);
-            remove => RemoveHandler(AddIdProperty, value);
+            add => AddHandler(AddIdEvent, value);
+            remove => RemoveHandler(AddIdEvent, value);
         }
 
         /// <summary>
         /// The add shortcut raises AddId, then clears the input ready for the next id.
         /// </summary>
-        private void RaiseAddIdPropertyEvent()
+        private void RaiseAddIdEvent()
         {
             // While the view model reports errors, AddId is not raised and the text stays as
             // typed.
@@ -69,11 +69,11 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
             {
                 return;
             }
-            if (AddIdProperty != null)
+            if (AddIdEvent != null)
             {
                 // Routed handlers run synchronously here, so they can still read Text before the
                 // clear below.
-                RaiseEvent(new RoutedEventArgs(AddIdProperty));
+                RaiseEvent(new RoutedEventArgs(AddIdEvent));
             }
             ViewModel.Text = string.Empty;
         }
@@ -82,7 +82,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
         /// CopyId and RemoveId bubble like AddId. A container can therefore handle all three once
         /// for many boxes.
         /// </summary>
-        public static readonly RoutedEvent CopyIdProperty =
+        public static readonly RoutedEvent CopyIdEvent =
             EventManager.RegisterRoutedEvent("CopyId", 
                 RoutingStrategy.Bubble, 
                 typeof(RoutedEventHandler), 
@@ -90,11 +90,11 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         public event RoutedEventHandler CopyId
         {
-            add => AddHandler(CopyIdProperty, value);
-            remove => RemoveHandler(CopyIdProperty, value);
+            add => AddHandler(CopyIdEvent, value);
+            remove => RemoveHandler(CopyIdEvent, value);
         }
 
-        public static readonly RoutedEvent RemoveIdProperty =
+        public static readonly RoutedEvent RemoveIdEvent =
             EventManager.RegisterRoutedEvent("RemoveId", 
                 RoutingStrategy.Bubble, 
                 typeof(RoutedEventHandler), 
@@ -102,8 +102,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         public event RoutedEventHandler RemoveId
         {
-            add => AddHandler(RemoveIdProperty, value);
-            remove => RemoveHandler(RemoveIdProperty, value);
+            add => AddHandler(RemoveIdEvent, value);
+            remove => RemoveHandler(RemoveIdEvent, value);
         }
 
         public static readonly DependencyProperty TextProperty =
@@ -144,7 +144,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         private void btnAddId_OnClick(object sender, RoutedEventArgs e)
         {
-            RaiseAddIdPropertyEvent();
+            RaiseAddIdEvent();
         }
 
         private void txt_KeyUp(object sender, KeyEventArgs e)
@@ -152,22 +152,22 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
             // Only Return triggers an add. Other keys just edit the text.
             if (e.Key != Key.Return) { return; }
 
-            RaiseAddIdPropertyEvent();
+            RaiseAddIdEvent();
         }
 
         private void btnRemove_OnClick(object sender, RoutedEventArgs e)
         {
-            if (RemoveIdProperty != null)
+            if (RemoveIdEvent != null)
             {
-                RaiseEvent(new RoutedEventArgs(RemoveIdProperty));
+                RaiseEvent(new RoutedEventArgs(RemoveIdEvent));
             }
         }
 
         private void btnCopy_OnClick(object sender, RoutedEventArgs e)
         {
-            if (RemoveIdProperty != null)
+            if (RemoveIdEvent != null)
             {
-                RaiseEvent(new RoutedEventArgs(CopyIdProperty));
+                RaiseEvent(new RoutedEventArgs(CopyIdEvent));
             }
         }
     }

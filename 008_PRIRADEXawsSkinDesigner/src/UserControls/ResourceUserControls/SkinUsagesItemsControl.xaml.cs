@@ -9,7 +9,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
     /// </summary>
     public partial class SkinUsagesItemsControl : ItemsControl
     {
-        private static readonly RoutedEvent HyperLinkClickProperty =
+        private static readonly RoutedEvent HyperLinkClickEvent =
             EventManager.RegisterRoutedEvent("HyperLinkClick",
                 RoutingStrategy.Bubble,
                 typeof(RoutedEventHandler),
@@ -17,8 +17,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
 
         public event RoutedEventHandler HyperLinkClick
         {
-            add => AddHandler(HyperLinkClickProperty, value);
-            remove => RemoveHandler(HyperLinkClickProperty, value);
+            add => AddHandler(HyperLinkClickEvent, value);
+            remove => RemoveHandler(HyperLinkClickEvent, value);
         }
 
         public SkinUsagesItemsControl()
@@ -32,9 +32,9 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls
         private void hyperLink_Click(object sender, RoutedEventArgs e)
         {
             var hyperlink = (Hyperlink)sender;
-            if (HyperLinkClickProperty != null)
+            if (HyperLinkClickEvent != null)
             {
-                RaiseEvent(new RoutedEventArgs(HyperLinkClickProperty, hyperlink.DataContext));
+                RaiseEvent(new RoutedEventArgs(HyperLinkClickEvent, hyperlink.DataContext));
             }
         }
     }
