@@ -28,13 +28,13 @@ namespace PRIRADEX.aws.SkinDesigner.Converters
                 dynamic enumvalue = values[0];
 
                 // Get the localization attribute of the enum
-                var description = EnumExtensions.GetAttribute<EnumExtensions.LocalizeAsAttribute>(enumvalue);
-                var resid = description?.ResourceId;
+                var localizeAsAttribute = EnumExtensions.GetAttribute<EnumExtensions.LocalizeAsAttribute>(enumvalue);
+                var resourceId = localizeAsAttribute?.ResourceId;
 
-                if (resid != null)
+                if (resourceId != null)
                 {
                     // Returns null when the resource id is not found in the resources.
-                    return Resources.ResourceManager.GetString(resid);
+                    return Resources.ResourceManager.GetString(resourceId);
                 }
                 else
                 {

@@ -45,8 +45,8 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                 return;
             }
 
-            var textBlockExtender = (CalloutProviderTextBlock)d;
-            textBlockExtender.FormatText();
+            var textBlock = (CalloutProviderTextBlock)d;
+            textBlock.FormatText();
         }
 
         public void FormatText()
@@ -58,7 +58,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
             }
 
             var hyperlinks = new Collection<Hyperlink>();
-            var splitThem = new Collection<string>();
+            var linkTagTexts = new Collection<string>();
 
             // Each link tag found is removed from the text and its position replaced by a
             // hyperlink.
@@ -74,7 +74,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
                 Group urlGroup = href.Groups[href.Groups.Count - 1];
                 Group textGroup = text.Groups[text.Groups.Count - 1];
 
-                splitThem.Add(linkTag.Value);
+                linkTagTexts.Add(linkTag.Value);
 
                 // new Uri throws on a relative or malformed href.
                 var hyperlink = new Hyperlink { NavigateUri = new Uri(urlGroup.ToString()) };
@@ -94,7 +94,7 @@ namespace PRIRADEX.aws.SkinDesigner.CustomClasses
 
             // Splitting on the tags yields one more segment than links; for one link, "a<link
             // ...>b" gives "a" and "b" with the link between them.
-            var segments = CalloutProviderViewModel.CalloutText.Split(splitThem.ToArray(), StringSplitOptions.None);
+            var segments = CalloutProviderViewModel.CalloutText.Split(linkTagTexts.ToArray(), StringSplitOptions.None);
 
             for (int i = 0, maximum = segments.Length; i < maximum; i++)
             {
