@@ -69,9 +69,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                     continue;
                 }
 
-                var style = styleCopy;
-                editorViewModel.ButtonStyles.Add(style);
-                editorViewModel.AddButtonStyleEditorDataViewModel(new ButtonStyleEditorDataViewModel(style, editorViewModel.ButtonStyles, editorViewModel.FontStyles, editorViewModel.Images));
+                editorViewModel.ButtonStyles.Add(styleCopy);
+                editorViewModel.AddButtonStyleEditorDataViewModel(new ButtonStyleEditorDataViewModel(styleCopy, editorViewModel.ButtonStyles, editorViewModel.FontStyles, editorViewModel.Images));
             }
         }
 

@@ -69,9 +69,8 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
                     continue;
                 }
 
-                var style = styleCopy;
-                editorViewModel.FontStyles.Add(style);
-                editorViewModel.AddFontStyleEditorDataViewModel(new FontStyleEditorDataViewModel(style, editorViewModel.FontStyles));
+                editorViewModel.FontStyles.Add(styleCopy);
+                editorViewModel.AddFontStyleEditorDataViewModel(new FontStyleEditorDataViewModel(styleCopy, editorViewModel.FontStyles));
             }
         }
 
