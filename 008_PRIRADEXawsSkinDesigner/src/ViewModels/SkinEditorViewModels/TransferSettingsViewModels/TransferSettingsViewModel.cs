@@ -196,36 +196,31 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels.TransferSett
                                 case SkinElementImageViewModel newImageViewModel when viewModel is SkinElementImageViewModel oldImageViewModel:
                                     if (newImageViewModel.Image != oldImageViewModel.Image)
                                     {
-                                        var imageItem = new ImageItem(oldImageViewModel, oldImageViewModel.Image, newImageViewModel.Image);
-                                        imageItems.Add(imageItem);
+                                        imageItems.Add(new ImageItem(oldImageViewModel, oldImageViewModel.Image, newImageViewModel.Image));
                                     }
                                     break;
                                 case SkinElementLabelViewModel newLabelViewModel when viewModel is SkinElementLabelViewModel oldLabelViewModel:
                                     if (newLabelViewModel.Style != oldLabelViewModel.Style)
                                     {
-                                        var labelStyleItem = new LabelStyleItem(oldLabelViewModel, oldLabelViewModel.Style, newLabelViewModel.Style);
-                                        labelStyleItems.Add(labelStyleItem);
+                                        labelStyleItems.Add(new LabelStyleItem(oldLabelViewModel, oldLabelViewModel.Style, newLabelViewModel.Style));
                                     }
                                     if (newLabelViewModel.LocalizedString != oldLabelViewModel.LocalizedString
                                         || newLabelViewModel.TextType != oldLabelViewModel.TextType)
                                     {
-                                        var textChangedItem = new TextItem(oldLabelViewModel, oldLabelViewModel.LocalizedString,
-                                            oldLabelViewModel.TextType, newLabelViewModel.LocalizedString, newLabelViewModel.TextType);
-                                        textItems.Add(textChangedItem);
+                                        textItems.Add(new TextItem(oldLabelViewModel, oldLabelViewModel.LocalizedString,
+                                            oldLabelViewModel.TextType, newLabelViewModel.LocalizedString, newLabelViewModel.TextType));
                                     }
                                     break;
                                 case SkinElementTextboxViewModel newTextboxViewModel when viewModel is SkinElementTextboxViewModel oldTextboxViewModel:
                                     if (newTextboxViewModel.Style != oldTextboxViewModel.Style)
                                     {
-                                        var textBoxStyleItem = new TextBoxStyleItem(oldTextboxViewModel, oldTextboxViewModel.Style, newTextboxViewModel.Style);
-                                        textBoxStyleItems.Add(textBoxStyleItem);
+                                        textBoxStyleItems.Add(new TextBoxStyleItem(oldTextboxViewModel, oldTextboxViewModel.Style, newTextboxViewModel.Style));
                                     }
                                     if (newTextboxViewModel.LocalizedString != oldTextboxViewModel.LocalizedString
                                         || newTextboxViewModel.TextType != oldTextboxViewModel.TextType)
                                     {
-                                        var textChangedItem = new TextItem(oldTextboxViewModel, oldTextboxViewModel.LocalizedString,
-                                            oldTextboxViewModel.TextType, newTextboxViewModel.LocalizedString, newTextboxViewModel.TextType);
-                                        textItems.Add(textChangedItem);
+                                        textItems.Add(new TextItem(oldTextboxViewModel, oldTextboxViewModel.LocalizedString,
+                                            oldTextboxViewModel.TextType, newTextboxViewModel.LocalizedString, newTextboxViewModel.TextType));
                                     }
                                     break;
                             }
