@@ -505,8 +505,7 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 				return;
 			}
 
-			var image = GenerateImage(viewModel.Image);
-			designerItem.Content = image;
+			designerItem.Content = GenerateImage(viewModel.Image);
 		}
 
 		/// <summary>
@@ -531,8 +530,7 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
 				{
 					// Unlike PathPropertyChanged, there is no null check here. The image view
 					// model must already have an Image.
-					var image = GenerateImage(imageViewModel.Image);
-					designerItem.Content = image;
+					designerItem.Content = GenerateImage(imageViewModel.Image);
 					// Z order is images 1, labels 2 and text boxes 3, so text always draws above
 					// images.
 					Panel.SetZIndex(designerItem, 1);
