@@ -256,9 +256,7 @@ public partial class SkinEditor
         if (imageToChange.NewImageViewModel == imageToChange.OldImageViewModel)
             return;
 
-        List<ImageItem> images = new() { imageToChange };
-
-        ViewModel.UndoRedoObject.AddImageChangeCommand(images);
+        ViewModel.UndoRedoObject.AddImageChangeCommand(new List<ImageItem> { imageToChange });
         ViewModel.SetUnsavedChanges();
         AddUndoRedoObjects();
     }

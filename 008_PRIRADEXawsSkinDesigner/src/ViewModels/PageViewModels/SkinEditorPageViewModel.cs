@@ -1045,8 +1045,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 		{
 			if (MainWindowViewModel.HasUnsavedData)
 			{
-				var msg = new LocalizedMessageBoxSaveBeforeExit();
-				switch (msg.Result)
+				switch (new LocalizedMessageBoxSaveBeforeExit().Result)
 				{
 					case LocalizedMessageBoxSaveBeforeExit.SaveBeforeExitResult.Save:
 						// Save may end in the SaveAs dialog or a validation message. Loading
