@@ -85,7 +85,6 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             FontStyles = fontStyles;
             Images = images;
             ButtonStyles = buttonStyles;
-            Images = images;
             ButtonStyle = skinButtonStyle;
             Id = skinButtonStyle.Id;
             // A style with no image falls back to the "None" entry, which must exist in images or

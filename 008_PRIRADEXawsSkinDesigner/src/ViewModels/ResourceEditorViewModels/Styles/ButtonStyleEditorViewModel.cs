@@ -35,7 +35,6 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             FontStyles = fontStyles;
             Images = images;
             ButtonStyles = buttonStyles;
-            Images = images;
             foreach (var buttonStyle in buttonStyles)
             {
                 AddButtonStyleEditorDataViewModel(new ButtonStyleEditorDataViewModel(buttonStyle, buttonStyles, fontStyles, images));
