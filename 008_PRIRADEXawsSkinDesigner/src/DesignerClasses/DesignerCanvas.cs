@@ -598,7 +598,7 @@ namespace PRIRADEX.aws.SkinDesigner.DesignerClasses
         public (double deltaHorizontal, double deltaVertical) CalculateSnapDeltasAndDisplayHelpLines(
             double deltaHorizontal,
             double deltaVertical,
-            int helpLineTolerance = 2)
+            int helpLineTolerance = DEFAULT_HELP_LINE_TOLERANCE)
         {
             RemoveHelpLines();
 
