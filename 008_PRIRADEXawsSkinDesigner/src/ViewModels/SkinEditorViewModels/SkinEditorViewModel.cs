@@ -178,7 +178,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.SkinEditorViewModels
 			// other than Fullscreen takes the inset style.
 			RemarkTemplateType = skinTemplate.TemplateType;
 			SkinTemplate = skinTemplate;
-			SkinStyle = RemarkTemplateType == RemarkTemplateType.Fullscreen ? (SkinWindowStyleBase)skinRemarkDesign.FullscreenTemplate.WindowStyle : skinRemarkDesign.InsertionTemplate.InsertionStyle;
+			SkinStyle = RemarkTemplateType == RemarkTemplateType.Fullscreen ? skinRemarkDesign.FullscreenTemplate.WindowStyle : skinRemarkDesign.InsertionTemplate.InsertionStyle;
 			// Created last, after all state is assigned, since it receives this instance.
 			UndoRedoObject = new UndoRedo.UndoRedo(this);
 		}
