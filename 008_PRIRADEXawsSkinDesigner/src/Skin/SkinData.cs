@@ -596,7 +596,6 @@ namespace PRIRADEX.aws.SkinDesigner.Skin
         /// </summary>
         private void CheckSignature()
         {
-            Signature signatureObj = new Signature();
             if (!Signature.VerifyFile(this.SkinFilePath))
             {
                 throw new Exceptions.SkinDataException("DE31", "Invalid skin file signature");
