@@ -372,10 +372,10 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.PageViewModels
 			}
 
 			// Turns a relative result into an absolute path before saving.
-			string fileName = System.IO.Path.GetFullPath(path);
+			string fullPath = System.IO.Path.GetFullPath(path);
 
 			SaveToSkinData();
-			SkinData.SaveAs(fileName);
+			SkinData.SaveAs(fullPath);
 
 			ResetUnsavedChangesMarks();
 
