@@ -93,7 +93,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
         /// </summary>
         protected override void lvw_OnSelectionChanged(object sender, System.Windows.Controls.SelectionChangedEventArgs e)
         {
-            if (!(ViewModel is StringEditorViewModel mainViewModel))
+            if (!(ViewModel is StringEditorViewModel stringEditorViewModel))
                 return;
             var lb = (System.Windows.Controls.ListView)sender;
             // Scroll the active item into view.
@@ -101,7 +101,7 @@ namespace PRIRADEX.aws.SkinDesigner.UserControls.ResourceUserControls.Styles
             {
                 lb.ScrollIntoView(ViewModel.SelectedDataViewModel);
                 if (ViewModel.SelectedDataViewModel is StringEditorDataViewModel dataViewModel)
-                    mainViewModel.AddDeleteTextBoxViewModel.IsDeleteEnabled = dataViewModel.IsEditable;
+                    stringEditorViewModel.AddDeleteTextBoxViewModel.IsDeleteEnabled = dataViewModel.IsEditable;
             }
         }
 
