@@ -531,7 +531,7 @@ Public Class frmPublish
 					' check for external recipient Note
 					Dim askForExternalRecipientsNotification = _remarkGroups.Any(
 						Function(group)
-							With DirectCast(group, RemarkGroup).Remarks
+							With group.Remarks
 								Dim validRemarksPerEndpoint = .ValidForPublicationPerEndpoint(group.Endpoints)
 								Return validRemarksPerEndpoint.Any(
 									Function(remarksToPublishPerEndpoint As KeyValuePair(Of Guid, List(Of Remark)))

@@ -126,7 +126,7 @@ Partial Friend Class frmRemark
             Dim applications = New List(Of Application)
             If (tbcSettingsTabs.IsTabVisible(tabApplications)) Then
                 targetRemark.ShowOnlyOncePerApplication = cbxShowOnlyOncePerApplication.Checked
-                targetRemark.KillType = DirectCast(tkbKillType.SelectedValue, KillType)
+                targetRemark.KillType = tkbKillType.SelectedValue
 
                 ' Every entity that is not an Application is cast to ApplicationGroup, so any
                 ' other type here throws InvalidCastException.
@@ -458,7 +458,7 @@ Partial Friend Class frmRemark
             End If
 
             ' AppPool context type
-            If (_remark.KillType <> DirectCast(tkbKillType.SelectedValue, KillType)) Then
+            If (_remark.KillType <> tkbKillType.SelectedValue) Then
                 Return True
             End If
 

@@ -68,12 +68,12 @@ Partial Friend Class frmRemark
             ' never lowers the minimum. For example, limits 80, null and 120 give 80. If every
             ' group is null, the result is Int32.MaxValue. The default of 50 applies only when the
             ' list is empty.
-            maxReasonLength = RemarkGroups.List.Min(Function(remarkGroup) CInt(If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue)))
+            maxReasonLength = RemarkGroups.List.Min(Function(remarkGroup) If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue))
          End If
 
          Dim maxMobileReasonLength As Integer = 50
          If MobileRemarkGroups.List.Any Then
-            maxMobileReasonLength = MobileRemarkGroups.List.Min(Function(remarkGroup) CInt(If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue)))
+            maxMobileReasonLength = MobileRemarkGroups.List.Min(Function(remarkGroup) If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue))
          End If
 
          ' Takes the smaller of the desktop and mobile limits, so the reason fits both. For
