@@ -77,7 +77,7 @@ Partial Public Class frmMain
         Dim previousSelection As TreeNode = tvwNavigation.SelectedNode
 
         ' OrderBy is stable, so children with equal Text keep their previous relative order.
-        Dim sortedChildNodes As TreeNode() = node.Nodes.Cast(Of TreeNode).OrderBy(Function(n) n.Text).Select(Function(n) DirectCast(n, TreeNode)).ToArray()
+        Dim sortedChildNodes As TreeNode() = node.Nodes.Cast(Of TreeNode).OrderBy(Function(n) n.Text).ToArray()
 
         ' Clearing the collection takes a selected child out of the tree and can drop the
         ' selection, which is restored below.
