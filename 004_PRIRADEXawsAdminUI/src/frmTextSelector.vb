@@ -693,22 +693,22 @@ Public Class frmTextSelector
                 selectedNode = warningsNode
             End If
 
-            For Each waning As Warning In remark.Warnings.Values
+            For Each warning As Warning In remark.Warnings.Values
                 Dim name As String = String.Empty
                 ' Date warnings are labelled with the date. Otherwise the offset value is
                 ' formatted as minutes before.
-                If waning.Time.Type = WarningTime.TimeType.Date Then
-                    name = DirectCast(waning.Time, WarningTimeDate).Value.GetDateAndTimeString(True, "d")
+                If warning.Time.Type = WarningTime.TimeType.Date Then
+                    name = DirectCast(warning.Time, WarningTimeDate).Value.GetDateAndTimeString(True, "d")
                 Else
-                    name = String.Format(My.Resources.frmRemark_EditRemarkRow_MinutesBefore, DirectCast(waning.Time, WarningTimeOffset).Value)
+                    name = String.Format(My.Resources.frmRemark_EditRemarkRow_MinutesBefore, DirectCast(warning.Time, WarningTimeOffset).Value)
                 End If
 
                 Dim warningNode As New TreeNode()
-                warningNode.Tag = waning.Message
+                warningNode.Tag = warning.Message
                 warningNode.ImageKey = ImageKeyEarlyWarning
                 warningNode.SelectedImageKey = warningNode.ImageKey
                 warningNode.Text = name
-                warningNode.Name = waning.ID.ToString()
+                warningNode.Name = warning.ID.ToString()
                 warningsNode.Nodes.Add(warningNode)
             Next
 
