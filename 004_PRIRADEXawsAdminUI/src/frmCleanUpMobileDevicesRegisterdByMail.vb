@@ -972,13 +972,13 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
     Private Sub tmiEditDirectoryServiceSettings_Click(sender As Object, e As EventArgs) Handles tmiEditDirectoryServiceSettings.Click
         ' Edit is enabled only while a row is selected, so SelectedRows(0) exists.
         Dim settings = DirectCast(dgvDirectoryServicesSelection.SelectedRows(0).Tag, MobileDeviceCleanupDirectoryServiceSettings)
-        Dim dirctoryServiceCredentials As New frmCleanUpMobileDevicesRegisteredByMailDirectoryServiceSettings(settings)
-        If dirctoryServiceCredentials.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        Dim directoryServiceSettingsDialog As New frmCleanUpMobileDevicesRegisteredByMailDirectoryServiceSettings(settings)
+        If directoryServiceSettingsDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' Updates the dictionary, saves all settings, then refreshes the row. Refreshing the
             ' row also re-checks it.
-            UpdateDirectoryServiceSetting(dirctoryServiceCredentials.Settings)
+            UpdateDirectoryServiceSetting(directoryServiceSettingsDialog.Settings)
             SaveDirectoryServiceSetting()
-            EditDirectoryServiceRow(dgvDirectoryServicesSelection.SelectedRows(0), dirctoryServiceCredentials.Settings)
+            EditDirectoryServiceRow(dgvDirectoryServicesSelection.SelectedRows(0), directoryServiceSettingsDialog.Settings)
         End If
     End Sub
 
