@@ -351,12 +351,12 @@ Public Class frmSettings
     End Sub
 
     Private Sub LoadDirectoryServices()
-        For Each dsps As IDirectoryServiceSource In _settings.DirectoryServices.Values
+        For Each directoryService As IDirectoryServiceSource In _settings.DirectoryServices.Values
             ' Rows get the Clone result rather than the stored source. Editing and
             ' SetDefaultDirectoryService change the row's object, and CheckForModifications
             ' compares it with the stored one through IsEqual. That comparison only finds
             ' changes while the two are separate objects, up to StoreSettings.
-            dgvDirectoryServices.Rows.Add(CreateDirectoryServiceRow(dsps.Clone))
+            dgvDirectoryServices.Rows.Add(CreateDirectoryServiceRow(directoryService.Clone))
         Next
 
         dgvDirectoryServices.RestoreGridSort()
