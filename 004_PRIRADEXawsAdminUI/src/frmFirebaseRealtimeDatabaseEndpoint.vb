@@ -99,9 +99,9 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
         If String.IsNullOrEmpty(targetUrl) Then
             tbcContentTabs.SelectedTab = tabGeneral
 
-            Dim errorMessage1 As String = String.Format(My.Resources.Common_RequiredField, lblDatabaseUrl.Text.TrimEnd(":"c))
-            errProvider.SetError(lblDatabaseUrl, errorMessage1)
-            _cp.Show(Me, My.Resources.Common_IncompleteInput, errorMessage1, False)
+            Dim errorMessage As String = String.Format(My.Resources.Common_RequiredField, lblDatabaseUrl.Text.TrimEnd(":"c))
+            errProvider.SetError(lblDatabaseUrl, errorMessage)
+            _cp.Show(Me, My.Resources.Common_IncompleteInput, errorMessage, False)
             Return False
         ElseIf String.IsNullOrEmpty(txtProjectId.Text.Trim) Then
             tbcContentTabs.SelectedTab = tabGeneral
