@@ -132,8 +132,8 @@ Partial Friend Class frmRemark
       tkbKillType.SelectedValue = KillType.None
 
       ' Add an appropriate tooltip to the different limit usage pictureboxes, if they are disabeld
-      Dim pbxLimitUsageTooptip As New ToolTip
-      pbxLimitUsageTooptip.SetToolTip(pbxLimitUsage, My.Resources.frmRemark_LimitUsageDisabledByProcessTermination)
+      Dim limitUsageToolTip As New ToolTip
+      limitUsageToolTip.SetToolTip(pbxLimitUsage, My.Resources.frmRemark_LimitUsageDisabledByProcessTermination)
 
       ' Setup restrictions datagridviews
       lblNetworkIgnoreGlobalRestrictions.Visible = False
