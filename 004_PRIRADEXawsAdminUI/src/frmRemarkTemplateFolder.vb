@@ -169,15 +169,15 @@ Public Class frmRemarkTemplateFolder
         If e.CloseReason <> CloseReason.ApplicationExitCall Then
             If Me.DialogResult = DialogResult.Cancel Then
                 ' Starts as OK so that a cancel with no modifications closes without asking.
-                Dim intResult As DialogResult = DialogResult.OK
+                Dim unsavedChangesResult As DialogResult = DialogResult.OK
 
                 If Me.CheckForModifications Then
                     Using dlg As New frmUnsavedChanges
-                        intResult = dlg.ShowDialog
+                        unsavedChangesResult = dlg.ShowDialog
                     End Using
                 End If
 
-                If intResult = Windows.Forms.DialogResult.OK Then
+                If unsavedChangesResult = Windows.Forms.DialogResult.OK Then
                     Me.DialogResult = DialogResult.Cancel
                 Else
                     ' Any answer other than OK in the unsaved-changes dialog keeps this form open.
