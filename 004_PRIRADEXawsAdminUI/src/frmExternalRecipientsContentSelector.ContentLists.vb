@@ -76,8 +76,8 @@ Partial Public Class frmExternalRecipientsContentSelector
         Else
             ' Offset warnings lie that many minutes before StartTime. Example: StartTime 10:00
             ' with an offset of 30 gives 09:30.
-            Dim date0 As Date = _selectedRemark.StartTime.Subtract(New TimeSpan(0, CType(warning.Time, WarningTimeOffset).Value, 0))
-            row.Cells(clmTimeValue.Index).Value = date0
+            Dim warningDate As Date = _selectedRemark.StartTime.Subtract(New TimeSpan(0, CType(warning.Time, WarningTimeOffset).Value, 0))
+            row.Cells(clmTimeValue.Index).Value = warningDate
             row.Cells(clmTime.Index).Value = String.Format(My.Resources.frmRemark_EditRemarkRow_MinutesBefore, CType(warning.Time, WarningTimeOffset).Value)
         End If
 
@@ -143,8 +143,8 @@ Partial Public Class frmExternalRecipientsContentSelector
         Else
             ' Offset status updates lie that many minutes after StartTime. Example: StartTime
             ' 10:00 with an offset of 45 gives 10:45.
-            Dim date0 As Date = _selectedRemark.StartTime.AddMinutes(CType(statusUpdate.Time, StatusUpdateTimeOffset).Value)
-            row.Cells(clmTimeValue.Index).Value = date0
+            Dim statusUpdateDate As Date = _selectedRemark.StartTime.AddMinutes(CType(statusUpdate.Time, StatusUpdateTimeOffset).Value)
+            row.Cells(clmTimeValue.Index).Value = statusUpdateDate
             row.Cells(clmTime.Index).Value = String.Format(My.Resources.frmRemark_EditRemarkRow_MinutesAfter, CType(statusUpdate.Time, StatusUpdateTimeOffset).Value)
         End If
 
