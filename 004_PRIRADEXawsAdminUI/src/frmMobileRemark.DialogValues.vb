@@ -208,7 +208,7 @@ Partial Friend Class frmMobileRemark
                                     Return Integer.MaxValue
                                 End If
                             End Function),
-                       50) ' No remark groups were found
+                       Core.Constants.DEFAULT_MAXIMUM_REMARK_REASON_LENGTH) ' No remark groups were found
 
             Dim maxAllowedCharsMobileRemarkGroup =
                     If(MobileRemarkGroups.List.Any(),
@@ -220,7 +220,7 @@ Partial Friend Class frmMobileRemark
                                     Return Integer.MaxValue
                                 End If
                             End Function),
-                       50)
+                       Core.Constants.DEFAULT_MAXIMUM_REMARK_REASON_LENGTH)
 
             ' With no group assigned, the reason box takes the smaller of the two minimums, so
             ' the text fits every group's limit. Example: remark groups limited to 80 and

@@ -62,7 +62,7 @@ Partial Friend Class frmRemark
       ' Get the maximum number of characters that are allowed, for the reason of the remark
       ' If there are existing remark groups, take the maximum value from the list
       If Me._remark.RemarkGroup Is Nothing Then
-         Dim maxReasonLength As Integer = 50
+         Dim maxReasonLength As Integer = Core.Constants.DEFAULT_MAXIMUM_REMARK_REASON_LENGTH
          If RemarkGroups.List.Any Then
             ' A group whose RemarkReasonMaximumLength is null counts as Int32.MaxValue, so it
             ' never lowers the minimum. For example, limits 80, null and 120 give 80. If every
@@ -71,7 +71,7 @@ Partial Friend Class frmRemark
             maxReasonLength = RemarkGroups.List.Min(Function(remarkGroup) If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue))
          End If
 
-         Dim maxMobileReasonLength As Integer = 50
+         Dim maxMobileReasonLength As Integer = Core.Constants.DEFAULT_MAXIMUM_REMARK_REASON_LENGTH
          If MobileRemarkGroups.List.Any Then
             maxMobileReasonLength = MobileRemarkGroups.List.Min(Function(remarkGroup) If(remarkGroup.Value.RemarkReasonMaximumLength, Int32.MaxValue))
          End If
