@@ -636,10 +636,10 @@ Public Class frmMobileDeviceSubscriptions
         Dim isForced = e.ClickedItem Is Me.tmiAddLocked
 
         ' Select list of categories to add to the current device
-        Dim UserDialog As New frmCategoryBrowser(Me._remarkGroup)
+        Dim categoryBrowser As New frmCategoryBrowser(Me._remarkGroup)
 
         ' verify the user confirmed the selection
-        If (UserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
+        If (categoryBrowser.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
 
             ' Clear selected categories so that new ones can be pre-selected for edition
             Me.dgvSubscribedCategories.ClearSelection()
@@ -650,16 +650,16 @@ Public Class frmMobileDeviceSubscriptions
             Dim subscribedCategories As New SubscriptionByDeviceCollection
 
             ' loop through selected categories and insert into the list
-            For Each usr In UserDialog.SelectedCategories
+            For Each selectedCategory In categoryBrowser.SelectedCategories
                 ' A category already listed with the same lock state is left out and not sent
                 ' again.
-                If Not Me.dgvSubscribedCategories.ContainsRowIdentifier(usr.Id) Then
+                If Not Me.dgvSubscribedCategories.ContainsRowIdentifier(selectedCategory.Id) Then
                     ' New entries are built from the cached hierarchy of this remark group, using
                     ' the default caption and description.
-                    Dim category = TemporarySettings.Instance.CategorizationHierarchyCache(Me._remarkGroup.ID).FindCategory(usr.Id)
+                    Dim category = TemporarySettings.Instance.CategorizationHierarchyCache(Me._remarkGroup.ID).FindCategory(selectedCategory.Id)
                     subscribedCategories.Add(New SubscriptionByDevice(isForced, New SubscribedCategory(category.Id, category.Caption.Default, category.Description.Default, category.Path)))
                 Else
-                    Dim currentCategory = CType(Me.dgvSubscribedCategories.GetRow(usr.Id).Tag, SubscriptionByDevice)
+                    Dim currentCategory = CType(Me.dgvSubscribedCategories.GetRow(selectedCategory.Id).Tag, SubscriptionByDevice)
 
                     ' If category is currently forced and we are adding an unforced one or vice-versa, ask what
                     ' action the user want to apply: replace the forced status with the new one or keep it as is
@@ -667,7 +667,7 @@ Public Class frmMobileDeviceSubscriptions
                         If Not replaceEntryForm.SameActionForAll Then
                             ' Cancel aborts the whole add. Nothing is sent, not even the
                             ' categories collected before it.
-                            If replaceEntryForm.ShowDialog(usr.Caption, isForced, SourceType.MobileDevice) <> Windows.Forms.DialogResult.OK Then
+                            If replaceEntryForm.ShowDialog(selectedCategory.Caption, isForced, SourceType.MobileDevice) <> Windows.Forms.DialogResult.OK Then
                                 ' Abort the import if the user clicked "cancel"
                                 Return
                             End If
