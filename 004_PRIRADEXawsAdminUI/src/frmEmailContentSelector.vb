@@ -482,13 +482,13 @@ Public Class frmEmailContentSelector
         ' Ensure that at least one remark has a fragment selected
         Dim isFragmentSelected As Boolean = False
 
-        For Each selectedRemark As ListViewItem In lvwRemarks.Items
-            If selectedRemark.Checked Then
+        For Each remarkItem As ListViewItem In lvwRemarks.Items
+            If remarkItem.Checked Then
                 ' Set flag
                 isFragmentSelected = True
 
                 ' Get current remark
-                Dim remark As Remark = selectedRemark.Tag
+                Dim remark As Remark = remarkItem.Tag
 
                 ' Get selected remark fragment
                 Dim export As SelectedRemarkFragmentExport = _selectedRemarkExportContentPerRemark(remark.Id)
@@ -497,7 +497,7 @@ Public Class frmEmailContentSelector
                 If String.IsNullOrWhiteSpace(export.SelectedText) Then
                     Dim errMsg As String = My.Resources.frmEmailContentSelector_IsValidUserInput_NoContentDefined
                     _cp.Show(Me, My.Resources.Common_IncompleteInput, errMsg, False)
-                    selectedRemark.Selected = True
+                    remarkItem.Selected = True
                     Return False
                 End If
 
@@ -506,7 +506,7 @@ Public Class frmEmailContentSelector
                         ' Ensure that a warning is selected if warning export is chosen
                         If _selectedRemarkExportContentPerRemark(remark.Id).ContentId = Guid.Empty Then
                             Dim errMsg As String = My.Resources.frmEmailContentSelector_IsValidUserInput_NoWarningSelected
-                            selectedRemark.Selected = True
+                            remarkItem.Selected = True
                             errProvider.SetError(rdbWarning, errMsg)
                             _cp.Show(Me, My.Resources.Common_IncompleteInput, errMsg, False)
                             Return False
@@ -516,7 +516,7 @@ Public Class frmEmailContentSelector
                         ' Ensure that a statusUpdate is selected if statusUpdate export is chosen
                         If _selectedRemarkExportContentPerRemark(remark.Id).ContentId = Guid.Empty Then
                             Dim errMsg As String = My.Resources.frmEmailContentSelector_IsValidUserInput_NoStatusUpdateSelected
-                            selectedRemark.Selected = True
+                            remarkItem.Selected = True
                             errProvider.SetError(rdbStatusUpdate, errMsg)
                             _cp.Show(Me, My.Resources.Common_IncompleteInput, errMsg, False)
                             Return False
@@ -529,7 +529,7 @@ Public Class frmEmailContentSelector
                 ' Ensure a recipient is selected
                 If Not atLeastOneRecipientSelected Then
                     Dim errMsg As String = My.Resources.frmEmailContentSelector_IsValidUserInput_NoRecipientDefined
-                    selectedRemark.Selected = True
+                    remarkItem.Selected = True
                     _cp.Show(Me, My.Resources.Common_IncompleteInput, errMsg, False)
                     Return False
                 End If
