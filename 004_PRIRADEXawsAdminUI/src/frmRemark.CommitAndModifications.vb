@@ -159,8 +159,8 @@ Partial Friend Class frmRemark
             ' Directory service object restrictions
             Dim directoryServiceObjectRestrictions = New List(Of Restriction(Of Global.PRIRADEX.aws.Admin.Core.DirectoryService.Entity))
             If (tbcSettingsTabs.IsTabVisible(tabDirectoryServiceObjects)) Then
-                For Each dsptie In _directoryServiceObjectRestrictions.Values
-                    directoryServiceObjectRestrictions.Add(dsptie)
+                For Each objectRestriction In _directoryServiceObjectRestrictions.Values
+                    directoryServiceObjectRestrictions.Add(objectRestriction)
                 Next
             End If
             targetRemark.DirectoryServiceObjectRestrictions.AddOrUpdate(directoryServiceObjectRestrictions)
@@ -168,8 +168,8 @@ Partial Friend Class frmRemark
             ' Directory service attribute restrictions
             Dim directoryServiceAttributeRestrictions = New List(Of Restriction(Of AttributePoolEntity))
             If (tbcSettingsTabs.IsTabVisible(tabDirectoryServiceAttributes)) Then
-                For Each rrpe In _directoryServiceAttributeRestrictions.Values
-                    directoryServiceAttributeRestrictions.Add(rrpe)
+                For Each attributeRestriction In _directoryServiceAttributeRestrictions.Values
+                    directoryServiceAttributeRestrictions.Add(attributeRestriction)
                 Next
             End If
             targetRemark.DirectoryServiceAttributeRestrictions.AddOrUpdate(directoryServiceAttributeRestrictions)
@@ -177,8 +177,8 @@ Partial Friend Class frmRemark
             ' Registry pool context
             Dim registryRestrictions = New List(Of Restriction(Of RegistryPoolEntity))
             If (tbcSettingsTabs.IsTabVisible(tabRegistry)) Then
-                For Each rrpe In _registryRestrictions.Values
-                    registryRestrictions.Add(rrpe)
+                For Each registryRestriction In _registryRestrictions.Values
+                    registryRestrictions.Add(registryRestriction)
                 Next
             End If
             targetRemark.RegistryRestrictions.AddOrUpdate(registryRestrictions)
@@ -188,8 +188,8 @@ Partial Friend Class frmRemark
             ' Email and Teams recipients share the external recipients tab, so hiding it
             ' clears both lists.
             If (tbcSettingsTabs.IsTabVisible(tabExternalRecipients)) Then
-                For Each persPoolEntity In _emailRecipients.Values
-                    emailRecipients.Add(persPoolEntity)
+                For Each emailEntity In _emailRecipients.Values
+                    emailRecipients.Add(emailEntity)
                 Next
             End If
             targetRemark.EmailRecipients.AddOrUpdate(emailRecipients)
