@@ -42,8 +42,8 @@ Partial Friend Class frmMobileRemark
             ' A hidden tab adds nothing, so the target's status updates are replaced by an
             ' empty list. The categories and registration options below follow the same rule.
             If tbcSettingsTabs.IsTabVisible(tabStatusUpdates) Then
-                For Each userRow As DataGridViewRow In dgvStatusUpdates.Rows
-                    statusUpdates.Add(DirectCast(userRow.Tag, MobileStatusUpdate))
+                For Each statusUpdateRow As DataGridViewRow In dgvStatusUpdates.Rows
+                    statusUpdates.Add(DirectCast(statusUpdateRow.Tag, MobileStatusUpdate))
                 Next
             End If
             targetRemark.StatusUpdates.AddOrUpdate(statusUpdates)
