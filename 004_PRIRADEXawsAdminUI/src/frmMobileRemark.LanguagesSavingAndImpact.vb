@@ -276,8 +276,7 @@ Partial Friend Class frmMobileRemark
 					End If
 					If Not _remark.RemarkGroup.Remarks.ContainsKey(_remark.Id) Then _remark.RemarkGroup.Remarks.Add(_remark)
 				Else
-					Dim tmp = _remark.Copy()
-					_remark = tmp
+					_remark = _remark.Copy()
 				End If
 			ElseIf Not String.Equals(databaseObject.LastUpdate, _initialRemark.LastUpdate) Then
 				' Another user saved since this form was loaded. The UI values go into a clone
@@ -300,8 +299,7 @@ Partial Friend Class frmMobileRemark
 					' Saving as new continues with a copy of _remark instead of overwriting
 					' the remark the other user changed.
 					If answer.SaveMode.Value = frmRemarkComparer.SaveOption.SaveAsNewRemark Then
-						Dim tmp = _remark.Copy()
-						_remark = tmp
+						_remark = _remark.Copy()
 					Else
 						' On merge, the chosen database values are shown in the UI and the
 						' database object becomes the new base. The save then stops so the
