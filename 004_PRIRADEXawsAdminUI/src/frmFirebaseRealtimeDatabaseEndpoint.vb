@@ -84,7 +84,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                     Throw New NotImplementedException("F1B3")
             End Select
         Else
-            numExpiredRemarkPublicationOffset.Value = 0D
+            numExpiredRemarkPublicationOffset.Value = Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET
             InitializeEncryptionOption(EncryptionOption.EncryptWithSharedKey)
         End If
 
@@ -191,7 +191,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
                 OrElse Not String.IsNullOrEmpty(txtAppId.Text.Trim) _
                 OrElse Not String.IsNullOrEmpty(txtServiceAccountMail.Text.Trim) _
                 OrElse Not String.IsNullOrEmpty(txtServiceAccountPrivateKey.Text.Trim) _
-                OrElse Not CInt(numExpiredRemarkPublicationOffset.Value) = 0 _
+                OrElse Not CInt(numExpiredRemarkPublicationOffset.Value) = Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET _
                 OrElse GetSelectedEncryptionOption() <> EncryptionOption.EncryptWithSharedKey _
                 OrElse Not String.IsNullOrEmpty(txtPrePublishScript.Text.Trim) OrElse Not String.IsNullOrEmpty(txtPostPublishScript.Text.Trim)
         Else

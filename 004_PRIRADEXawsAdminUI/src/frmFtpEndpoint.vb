@@ -120,7 +120,7 @@ Public Class frmFtpEndpoint
             End Select
         Else
             Me.ofsOutputFormat.SelectedValue = OutputFormatType.Default
-            Me.numExpiredRemarkPublicationOffset.Value = 0
+            Me.numExpiredRemarkPublicationOffset.Value = Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET
             Me.InitializeEncryptionOption(EncryptionOption.None)
         End If
 
@@ -284,7 +284,7 @@ Public Class frmFtpEndpoint
                 Return True
             End If
 
-            If (Convert.ToInt32(Me.numExpiredRemarkPublicationOffset.Value) <> 0) Then
+            If (Convert.ToInt32(Me.numExpiredRemarkPublicationOffset.Value) <> Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET) Then
                 Return True
             End If
 

@@ -116,7 +116,7 @@ Public Class frmWebDavEndpoint
             ofsOutputFormat.SelectedValue = OutputFormatType.[Default]
             ' These defaults, with an empty target and anonymous login, are what
             ' CheckForModifications treats as unchanged for a new endpoint.
-            numExpiredRemarkPublicationOffset.Value = 0
+            numExpiredRemarkPublicationOffset.Value = Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET
 
             InitializeEncryptionOption(EncryptionOption.None)
         End If
@@ -254,7 +254,7 @@ Public Class frmWebDavEndpoint
             If rdbEncryptionEncrypt.Checked Then Return True
             If Not String.IsNullOrEmpty(txtPrePublishScript.Text.Trim) Then Return True
             If Not String.IsNullOrEmpty(txtPostPublishScript.Text.Trim) Then Return True
-            If Convert.ToInt32(numExpiredRemarkPublicationOffset.Value) <> 0 Then Return True
+            If Convert.ToInt32(numExpiredRemarkPublicationOffset.Value) <> Core.Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET Then Return True
             If cbxPublishRemarkTags.Checked Then Return True
 
         Else
