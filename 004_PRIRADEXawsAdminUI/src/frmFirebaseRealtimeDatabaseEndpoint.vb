@@ -287,9 +287,9 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
             Dim sfd As New SaveFileDialog
             sfd.AddExtension = True
             sfd.CheckPathExists = True
-            sfd.DefaultExt = ".iacfrds"
-            sfd.Filter = String.Format(My.Resources.Common_ClientFirebaseRealtimeDatabaseSettingsFileFilter, ".iacfrds")
-            sfd.FileName = "settings.iacfrds"
+            sfd.DefaultExt = Core.Constants.ClientFirebaseRealtimeDatabaseSettingsFileExtension
+            sfd.Filter = String.Format(My.Resources.Common_ClientFirebaseRealtimeDatabaseSettingsFileFilter, Core.Constants.ClientFirebaseRealtimeDatabaseSettingsFileExtension)
+            sfd.FileName = "settings" & Core.Constants.ClientFirebaseRealtimeDatabaseSettingsFileExtension
 
             ' Return, if no valid path was selected by the user.
             If sfd.ShowDialog(Me) = DialogResult.OK Then
