@@ -608,14 +608,12 @@ Public Class frmMongoDbAtlasEndpoint
     Private Function CreateExportClientSettingsFileDialog() As SaveFileDialog
         ' The extension is inserted into the filter text and the default file name, for example
         ' "settings.iacmdb".
-        Const clientSettingsFileExtension = ".iacmdb"
-
         Return New SaveFileDialog With {
             .AddExtension = True,
             .CheckPathExists = True,
-            .DefaultExt = clientSettingsFileExtension,
-            .Filter = String.Format(My.Resources.Common_ClientMongoDbAtlasSettingsFileFilter, clientSettingsFileExtension),
-            .FileName = "settings" & clientSettingsFileExtension
+            .DefaultExt = Core.Constants.ClientMongoDbAtlasSettingsFileExtension,
+            .Filter = String.Format(My.Resources.Common_ClientMongoDbAtlasSettingsFileFilter, Core.Constants.ClientMongoDbAtlasSettingsFileExtension),
+            .FileName = "settings" & Core.Constants.ClientMongoDbAtlasSettingsFileExtension
         }
     End Function
 
