@@ -617,9 +617,9 @@ Friend Class AttributeList
                  referencingRemarkGroups.Count > 0 OrElse
                  referencingRemarkTemplates.Count > 0 Then
 
-                Dim refrencUsageEditor = New frmPoolEntryReferenceEditor(attribute, referencingRemarks, referencingArchivedRemarks, referencingRemovedRemarks, referencingRemarkGroups, referencingRemarkTemplates, referencingAttributeGroups)
+                Dim referenceEditor = New frmPoolEntryReferenceEditor(attribute, referencingRemarks, referencingArchivedRemarks, referencingRemovedRemarks, referencingRemarkGroups, referencingRemarkTemplates, referencingAttributeGroups)
                 'if the user cancels, do not delete that entry
-                If refrencUsageEditor.ShowDialog(Me) <> DialogResult.OK Then
+                If referenceEditor.ShowDialog(Me) <> DialogResult.OK Then
                     Continue For
                 End If
             End If
@@ -664,9 +664,9 @@ Friend Class AttributeList
 
                 ' Nothing is passed for attribute groups because a group's references to other
                 ' groups are not collected here.
-                Dim refrencUsageEditor = New frmPoolEntryReferenceEditor(attributeGroup, referencingRemarks, referencingArchivedRemarks, referencingRemovedRemarks, referencingRemarkGroups, referencingRemarkTemplates, Nothing)
+                Dim referenceEditor = New frmPoolEntryReferenceEditor(attributeGroup, referencingRemarks, referencingArchivedRemarks, referencingRemovedRemarks, referencingRemarkGroups, referencingRemarkTemplates, Nothing)
                 'if the user cancels, do not delete that entry
-                If refrencUsageEditor.ShowDialog(Me) <> DialogResult.OK Then
+                If referenceEditor.ShowDialog(Me) <> DialogResult.OK Then
                     Continue For
                 End If
             End If

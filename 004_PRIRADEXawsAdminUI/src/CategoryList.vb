@@ -678,8 +678,8 @@ Partial Friend Class CategoryList
         Dim currentRow As DataGridViewRow = dgvContent.SelectedRows(0)
 
         If TypeOf currentRow.Tag Is Category Then
-            Dim categorie As Category = DirectCast(currentRow.Tag, Category)
-            Dim frm As New frmCategorySubscriptions(Me._remarkGroup, categorie)
+            Dim category As Category = DirectCast(currentRow.Tag, Category)
+            Dim frm As New frmCategorySubscriptions(Me._remarkGroup, category)
             frm.ShowDialog(Me)
         End If
     End Sub

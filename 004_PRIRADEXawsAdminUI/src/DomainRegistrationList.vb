@@ -419,7 +419,7 @@ Friend Class DomainRegistrationList
         Dim asyncMethod As New Action(AddressOf LoadDomainRegistrations)
         ' A delegate BeginInvoke runs LoadDomainRegistrations on a thread-pool thread. This
         ' asynchronous delegate pattern works on .NET Framework only.
-        asyncMethod.BeginInvoke(AddressOf LoadDomainRegistrationsyAsyncCallback, Nothing)
+        asyncMethod.BeginInvoke(AddressOf LoadDomainRegistrationsAsyncCallback, Nothing)
 
     End Sub
 
@@ -432,7 +432,7 @@ Friend Class DomainRegistrationList
 
     End Sub
 
-    Private Sub LoadDomainRegistrationsyAsyncCallback(ByVal ar As IAsyncResult)
+    Private Sub LoadDomainRegistrationsAsyncCallback(ByVal ar As IAsyncResult)
 
         Try
             ' EndInvoke rethrows any exception raised by RefreshDomainRegistrations on the worker,

@@ -602,16 +602,16 @@ Friend Class EmailAddressList
                 Dim entity = _emailAddresses(row.Cells(clmID.Name).Value)
 
                 ' Check is in groups
-                Dim emailGroupRefereces = entity.GetReferencingEmailAddressGroups()
+                Dim emailGroupReferences = entity.GetReferencingEmailAddressGroups()
 
                 ' Chech hat is referenced in Rem what is referenced in RemTpl
-                Dim remarksReferences = entity.GetReferencingRemarks(emailGroupRefereces)
-                Dim archivedRemarksReferences = entity.GetReferencingArchivedRemarks(emailGroupRefereces)
-                Dim removedRemarksReferences = entity.GetReferencingRemovedRemarks(emailGroupRefereces)
-                Dim remarkTemplateReferences = entity.GetReferencingRemarkTemplates(emailGroupRefereces)
+                Dim remarksReferences = entity.GetReferencingRemarks(emailGroupReferences)
+                Dim archivedRemarksReferences = entity.GetReferencingArchivedRemarks(emailGroupReferences)
+                Dim removedRemarksReferences = entity.GetReferencingRemovedRemarks(emailGroupReferences)
+                Dim remarkTemplateReferences = entity.GetReferencingRemarkTemplates(emailGroupReferences)
 
-                If remarksReferences.Count > 0 OrElse archivedRemarksReferences.Count > 0 OrElse removedRemarksReferences.Count > 0 OrElse emailGroupRefereces.Count > 0 OrElse remarkTemplateReferences.Count > 0 Then
-                    Dim editor As New frmPoolEntryReferenceEditor(entity, remarksReferences, archivedRemarksReferences, removedRemarksReferences, remarkTemplateReferences, emailGroupRefereces)
+                If remarksReferences.Count > 0 OrElse archivedRemarksReferences.Count > 0 OrElse removedRemarksReferences.Count > 0 OrElse emailGroupReferences.Count > 0 OrElse remarkTemplateReferences.Count > 0 Then
+                    Dim editor As New frmPoolEntryReferenceEditor(entity, remarksReferences, archivedRemarksReferences, removedRemarksReferences, remarkTemplateReferences, emailGroupReferences)
                     If editor.ShowDialog(Me) <> DialogResult.OK Then Continue For
                 End If
 

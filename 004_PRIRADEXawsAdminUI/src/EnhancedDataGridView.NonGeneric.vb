@@ -207,22 +207,22 @@ Public Class EnhancedDataGridView
 
         ' The free width is measured only after the first pass, so it reflects the columns as
         ' restored. Sizes are then applied against it.
-        Dim availibleWidth As Integer = GetAvailableWitdhWithoutFixedColumns()
+        Dim availableWidth As Integer = GetAvailableWidthWithoutFixedColumns()
 
         For Each columnSetting In columnSettings
             If Me.Columns.Contains(columnSetting.Name) Then
                 Dim column As DataGridViewColumn = Me.Columns.Item(columnSetting.Name)
-                columnSetting.RestoreColumnSize(column, availibleWidth)
+                columnSetting.RestoreColumnSize(column, availableWidth)
             End If
         Next
     End Sub
 
     Public Sub TransferColumnSettings(ByRef settingsList As List(Of ColumnSettings))
         settingsList.Clear()
-        Dim availibleWidth As Integer = GetAvailableWitdhWithoutFixedColumns()
+        Dim availableWidth As Integer = GetAvailableWidthWithoutFixedColumns()
 
         For Each column As DataGridViewColumn In Me.Columns
-            settingsList.Add(ColumnSettings.CreateByColumn(column, availibleWidth))
+            settingsList.Add(ColumnSettings.CreateByColumn(column, availableWidth))
         Next
     End Sub
 
@@ -311,7 +311,7 @@ Public Class EnhancedDataGridView
     ''' Fixed columns are the visible ones that cannot be resized. For example, a width of 800
     ''' with fixed columns of 100 and 50 gives 650. The result can be zero or negative.
     ''' </summary>
-    Private Function GetAvailableWitdhWithoutFixedColumns() As Integer
+    Private Function GetAvailableWidthWithoutFixedColumns() As Integer
         Dim availableWidth As Integer = Me.Width
         For Each column As DataGridViewColumn In Me.Columns
             If column.Visible AndAlso column.Resizable = DataGridViewTriState.False Then

@@ -310,7 +310,7 @@ Public MustInherit Class EnhancedDataGridView(Of T)
                 settings.RestoreColumnSettings(column)
             End If
         Next
-        Dim availableWidth As Integer = GetAvailableWitdhWithoutFixedColumns()
+        Dim availableWidth As Integer = GetAvailableWidthWithoutFixedColumns()
         For Each settings As ColumnSettings In columnSettings
             If Columns.Contains(settings.Name) Then
                 Dim column As DataGridViewColumn = Columns(settings.Name)
@@ -322,7 +322,7 @@ Public MustInherit Class EnhancedDataGridView(Of T)
     Public Sub TransferColumnSettings(ByRef settingsList As List(Of ColumnSettings))
         ' The list is emptied first and then holds one entry per column, hidden columns included.
         settingsList.Clear()
-        Dim availableWidth As Integer = GetAvailableWitdhWithoutFixedColumns()
+        Dim availableWidth As Integer = GetAvailableWidthWithoutFixedColumns()
         For Each column As DataGridViewColumn In Columns
             settingsList.Add(ColumnSettings.CreateByColumn(column, availableWidth))
         Next
@@ -356,7 +356,7 @@ Public MustInherit Class EnhancedDataGridView(Of T)
     ''' Control width minus visible non-resizable columns. For example, Width 800 with fixed columns
     ''' of 50 and 100 gives 650.
     ''' </summary>
-    Private Function GetAvailableWitdhWithoutFixedColumns() As Integer
+    Private Function GetAvailableWidthWithoutFixedColumns() As Integer
         Dim result As Integer = Width
         For Each column As DataGridViewColumn In Columns
             If column.Visible AndAlso column.Resizable = DataGridViewTriState.False Then

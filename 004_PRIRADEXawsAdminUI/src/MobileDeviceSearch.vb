@@ -249,8 +249,8 @@ Public Class MobileDeviceSearch
             End If
         Catch ex As Exception
             If Me.IsHandleCreated Then
-                Dim asyncConains As Action(Of Exception) = AddressOf LoadCodeRegistrationsAsyncCompleted
-                Me.Invoke(asyncConains, ex)
+                Dim asyncCompleted As Action(Of Exception) = AddressOf LoadCodeRegistrationsAsyncCompleted
+                Me.Invoke(asyncCompleted, ex)
             End If
         End Try
     End Sub
@@ -380,8 +380,8 @@ Public Class MobileDeviceSearch
         Catch ex As Exception
             Logger.Instance.Log(ex, "1F9E")
             If Me.IsHandleCreated Then
-                Dim asyncConains As Action(Of MobileDeviceSearchResult, Exception) = AddressOf LoadDevicesAsyncCompleted
-                Me.Invoke(asyncConains, Nothing, ex)
+                Dim asyncCompleted As Action(Of MobileDeviceSearchResult, Exception) = AddressOf LoadDevicesAsyncCompleted
+                Me.Invoke(asyncCompleted, Nothing, ex)
             End If
         End Try
     End Sub

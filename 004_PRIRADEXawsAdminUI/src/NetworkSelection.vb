@@ -89,7 +89,7 @@ Public Class NetworkSelection
     End Sub
 #End Region
 
-#Region "Sub Procedueres"
+#Region "Sub Procedures"
 
     Public Sub FillNetworkList(ByVal addresses As AddressCollection, ByVal addressGroups As AddressGroupCollection)
 

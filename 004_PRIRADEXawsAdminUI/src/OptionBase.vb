@@ -15,7 +15,7 @@ Public MustInherit Class OptionBase
     Private _title As String
     Private _enabled As Boolean
     Private _visible As Boolean
-    Private _showInContexMenu As Boolean = False
+    Private _showInContextMenu As Boolean = False
     Private _delegate As [Delegate]
 
     Public Property ID As Integer
@@ -68,10 +68,10 @@ Public MustInherit Class OptionBase
 
     Public Property ShowInContextMenu As Boolean
         Get
-            Return _showInContexMenu
+            Return _showInContextMenu
         End Get
         Set(value As Boolean)
-            _showInContexMenu = value
+            _showInContextMenu = value
         End Set
     End Property
 
@@ -90,7 +90,7 @@ Public MustInherit Class OptionBase
         Me._delegate = codeBehind
         Me._enabled = True
         Me._visible = True
-        Me._showInContexMenu = False
+        Me._showInContextMenu = False
         Me._container = sender
         ' The sender's ItemChanged event keeps a reference to this option for as long as the
         ' handler stays attached.

@@ -596,9 +596,9 @@ Partial Friend Class StaticRemarkList
         ' "Sales" and application "Mail" give "Sales, Mail".
         Dim groups = From group In remark.ApplicationGroups Select group.Value.Name
         Dim applications = From application In remark.Applications Select application.Value.Name
-        Dim appliationsTemp = groups.Concat(applications)
+        Dim groupAndApplicationNames = groups.Concat(applications)
 
-        Dim relations = String.Join(", ", appliationsTemp)
+        Dim relations = String.Join(", ", groupAndApplicationNames)
         row.Cells(clmApplications.Index).Value = If(String.IsNullOrEmpty(relations), String.Empty, relations)
 
         ' New and edited rows follow the current filter text, without running FilterGrid again.
