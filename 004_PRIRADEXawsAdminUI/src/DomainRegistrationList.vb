@@ -82,16 +82,16 @@ Friend Class DomainRegistrationList
 
     End Sub
 
-    Private Sub IChangeableOptions_CheckItem(ByVal option_Renamed As OptionBase, ByVal item As Object) Implements IChangeableOptions.CheckItem
+    Private Sub IChangeableOptions_CheckItem(ByVal [option] As OptionBase, ByVal item As Object) Implements IChangeableOptions.CheckItem
 
-        Select Case option_Renamed.ID
+        Select Case [option].ID
 
             Case OptionKeys.Details
 
                 If Me.dgvDomainRegistrationList.SelectedRows.Count = 1 Then
-                    option_Renamed.Enabled = True
+                    [option].Enabled = True
                 Else
-                    option_Renamed.Enabled = False
+                    [option].Enabled = False
                 End If
 
             Case OptionKeys.Verify
@@ -100,27 +100,27 @@ Friend Class DomainRegistrationList
                     Dim domainRegistrationId As Guid = DirectCast(dgvDomainRegistrationList.SelectedRows(0).Cells(clmID.Name).Value, Guid)
                     ' Verify is enabled only for a single selected registration in Pending status,
                     ' and only in admin mode.
-                    option_Renamed.Enabled = ApplicationSettings.IsAdminModeEnabled AndAlso Me._remarkGroup.DomainRegistrations(domainRegistrationId).Status = DomainRegistration.RegistrationStatus.Pending
+                    [option].Enabled = ApplicationSettings.IsAdminModeEnabled AndAlso Me._remarkGroup.DomainRegistrations(domainRegistrationId).Status = DomainRegistration.RegistrationStatus.Pending
                 Else
-                    option_Renamed.Enabled = False
+                    [option].Enabled = False
                 End If
 
             Case OptionKeys.Delete
 
                 ' Delete is the only item option that allows more than one selected row.
-                option_Renamed.Enabled = dgvDomainRegistrationList.SelectedRows.Count > 0 AndAlso ApplicationSettings.IsAdminModeEnabled
+                [option].Enabled = dgvDomainRegistrationList.SelectedRows.Count > 0 AndAlso ApplicationSettings.IsAdminModeEnabled
 
             Case OptionKeys.CopyId
 
                 If Me.dgvDomainRegistrationList.SelectedRows.Count = 1 Then
-                    option_Renamed.Enabled = True
+                    [option].Enabled = True
                 Else
-                    option_Renamed.Enabled = False
+                    [option].Enabled = False
                 End If
 
             ' Any option ID not listed here ends up disabled.
             Case Else
-                option_Renamed.Enabled = False
+                [option].Enabled = False
 
         End Select
 

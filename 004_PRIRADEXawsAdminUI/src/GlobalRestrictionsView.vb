@@ -70,9 +70,9 @@ Class GlobalRestrictionsView
     ''' <summary>
     ''' Only Boolean items change the option's Enabled state; any other item is ignored.
     ''' </summary>
-    Private Sub CheckItem(ByVal option_base As OptionBase, ByVal item As Object) Implements IChangeableOptions.CheckItem
+    Private Sub CheckItem(ByVal [option] As OptionBase, ByVal item As Object) Implements IChangeableOptions.CheckItem
         If TypeOf item Is Boolean Then
-            option_base.Enabled = CBool(item)
+            [option].Enabled = CBool(item)
         End If
     End Sub
     Private Sub ShowHelp()
