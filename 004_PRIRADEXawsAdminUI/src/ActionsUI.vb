@@ -122,7 +122,7 @@ Public Class ActionLink
 		End If
 	End Sub
 
-	Private Sub LinkLabel2_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkCaption.LinkClicked
+	Private Sub lnkCaption_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkCaption.LinkClicked
 		' Listeners are notified before the option's own code runs.
 		RaiseEvent LinkClicked()
 		If _optionBehind IsNot Nothing Then

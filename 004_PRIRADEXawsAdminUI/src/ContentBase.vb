@@ -27,7 +27,7 @@ Class ContentBase
     Private _loadingMessage As String
     Private _optionsManager As New OptionsManager
     Private _shortcutManager As New ShortcutManager
-    Private _containerContainer As IContentContainer
+    Private _contentContainer As IContentContainer
     Private _showReadOnlyInfo As Boolean = False
     Private _hasInitializedOnce As Boolean = False 'De-activates the designer
 
@@ -107,10 +107,10 @@ Class ContentBase
 
     Friend Property ContentContainer As IContentContainer Implements IContent.ContentContainer
         Get
-            Return _containerContainer
+            Return _contentContainer
         End Get
         Set(Value As IContentContainer)
-            _containerContainer = Value
+            _contentContainer = Value
         End Set
     End Property
 

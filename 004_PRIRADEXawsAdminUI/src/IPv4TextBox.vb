@@ -234,22 +234,22 @@ Public Class IPv4TextBox
             ' fully selected or empty.
             If txtOctetFocused.IsFullySelectedOrEmpty Then
                 If textToPaste.Length <= txtOctetFocused.MaxLength Then
-                    Dim selectedTextLenth As Int32 = 0
+                    Dim otherFullySelectedFieldsCount As Int32 = 0
                     ' Fields are told apart by Name, here and in the navigation handlers, so the
                     ' four names must stay distinct.
                     If txtOctetFocused.Name <> txtOctett0.Name Then
-                        If txtOctett0.IsFullySelected Then selectedTextLenth += 1
+                        If txtOctett0.IsFullySelected Then otherFullySelectedFieldsCount += 1
                     End If
                     If txtOctetFocused.Name <> txtOctett1.Name Then
-                        If txtOctett1.IsFullySelected Then selectedTextLenth += 1
+                        If txtOctett1.IsFullySelected Then otherFullySelectedFieldsCount += 1
                     End If
                     If txtOctetFocused.Name <> txtOctett2.Name Then
-                        If txtOctett2.IsFullySelected Then selectedTextLenth += 1
+                        If txtOctett2.IsFullySelected Then otherFullySelectedFieldsCount += 1
                     End If
                     If txtOctetFocused.Name <> txtOctett3.Name Then
-                        If txtOctett3.IsFullySelected Then selectedTextLenth += 1
+                        If txtOctett3.IsFullySelected Then otherFullySelectedFieldsCount += 1
                     End If
-                    If selectedTextLenth <= 0 Then
+                    If otherFullySelectedFieldsCount <= 0 Then
                         ' Room left = MaxLength - length + selected length, e.g. field "12" with a
                         ' caret and no selection leaves 3 - 2 + 0 = 1 character.
                         If (txtOctetFocused.MaxLength - txtOctetFocused.Text.Length + txtOctetFocused.SelectionLength) >= textToPaste.Length Then

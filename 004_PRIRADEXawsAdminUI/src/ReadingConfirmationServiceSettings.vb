@@ -34,11 +34,11 @@ Public Class ReadingConfirmationServiceSettings
 
     Property WebServiceUrl As Uri
         Get
-            Dim urs As String = txtReadingConfirmationServiceUrl.Text.Trim
-            If String.IsNullOrEmpty(urs) Then Return Nothing
+            Dim url As String = txtReadingConfirmationServiceUrl.Text.Trim
+            If String.IsNullOrEmpty(url) Then Return Nothing
             ' Malformed or relative text throws UriFormatException here, and IsValidUserInput
             ' catches it.
-            Return New Uri(urs)
+            Return New Uri(url)
         End Get
         Set(ByVal value As Uri)
             txtReadingConfirmationServiceUrl.Text = If(value Is Nothing, String.Empty, value.ToString)

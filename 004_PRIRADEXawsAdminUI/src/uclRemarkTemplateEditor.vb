@@ -318,17 +318,17 @@ Public Class uclRemarkTemplateEditor
     ''' never matches the template UpdateTemplateChanges creates.
     ''' </summary>
     Private Function GetCurrentTemplate() As Core.RemarkTemplate
-        Dim tmp As Core.RemarkTemplate
+        Dim snapshot As Core.RemarkTemplate
 
         If _template Is Nothing Then
-            tmp = Core.RemarkTemplate.CreateTemplate(Guid.NewGuid, txtKey.Text.Trim)
+            snapshot = Core.RemarkTemplate.CreateTemplate(Guid.NewGuid, txtKey.Text.Trim)
         Else
-            tmp = _template.Copy()
+            snapshot = _template.Copy()
         End If
 
-        UpdateTemplateChanges(tmp)
+        UpdateTemplateChanges(snapshot)
 
-        Return tmp
+        Return snapshot
     End Function
 
 #End Region
