@@ -36,7 +36,7 @@ Public Class ListViewItemComparer
 		Else
 			' This is a culture-sensitive, case-sensitive text comparison, so "10" sorts before
 			' "9".
-			ret = String.Compare(CStr(DirectCast(x, ListViewItem).SubItems(Column).Text), CStr(DirectCast(y, ListViewItem).SubItems(Column).Text)) * If(SortOrder = SortOrder.Ascending, 1, -1)
+			ret = String.Compare(DirectCast(x, ListViewItem).SubItems(Column).Text, DirectCast(y, ListViewItem).SubItems(Column).Text) * If(SortOrder = SortOrder.Ascending, 1, -1)
 		End If
 		Return ret
 	End Function

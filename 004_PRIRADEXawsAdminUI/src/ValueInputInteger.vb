@@ -10,7 +10,7 @@ Public Class ValueInputInteger
     ''' ----------------------------------------------------------------------------------------------------
     Public Property Value As Integer Implements IValueInput(Of Integer).Value
         Get
-            If Me.DesignMode Then Return CType(0, Integer)
+            If Me.DesignMode Then Return 0
             ' CType rounds a fractional Decimal to the nearest whole number, ties to even: 2.5
             ' gives 2, 3.5 gives 4.
             Return CType(nudValue.Value, Integer)

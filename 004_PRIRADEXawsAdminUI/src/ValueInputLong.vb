@@ -27,7 +27,7 @@ Public Class ValueInputLong
 
         ' Limits match the Long range, so the getter's conversion cannot overflow; the default 0
         ' to 100 range would clamp input.
-        nudValue.Minimum = CType(-9223372036854775808D, Decimal)
+        nudValue.Minimum = -9223372036854775808D
         nudValue.Maximum = CType(9223372036854775807, Decimal)
 
     End Sub

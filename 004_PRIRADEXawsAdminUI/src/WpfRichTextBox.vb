@@ -179,7 +179,7 @@ Public Class WpfRichTextBox
         Dim link = GetHyperlinksInSelection.FirstOrDefault()
         If Not link Is Nothing AndAlso Not link.NavigateUri Is Nothing Then
             ' Copies the absolute form of the address, not the link text.
-            Clipboard.SetText(CType(link.NavigateUri, Uri).AbsoluteUri)
+            Clipboard.SetText(link.NavigateUri.AbsoluteUri)
         End If
     End Sub
 
