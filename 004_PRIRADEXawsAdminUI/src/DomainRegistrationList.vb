@@ -574,9 +574,9 @@ Friend Class DomainRegistrationList
 
         Dim domainRegistration As DomainRegistration = Me._remarkGroup.DomainRegistrations(domainRegistrationId)
 
-        ' In admin mode, a registration with Status 0 opens verification. Every other case opens
+        ' In admin mode, a pending registration opens verification. Every other case opens
         ' the details.
-        If ApplicationSettings.IsAdminModeEnabled AndAlso domainRegistration.Status = 0 Then
+        If ApplicationSettings.IsAdminModeEnabled AndAlso domainRegistration.Status = DomainRegistration.RegistrationStatus.Pending Then
             VerifyDomainRegistration()
         Else
             ViewDomainRegistrationDetails()

@@ -133,8 +133,7 @@ Public Class EnhancedDataGridView
             End If
 
             If direction.HasValue Then
-                ' ListSortDirection.Ascending has the value 0.
-                If ((CType(direction, ListSortDirection?)) = 0) = True Then
+                If (direction = ListSortDirection.Ascending) = True Then
                     dataGridViewColumn.HeaderCell.SortGlyphDirection = SortOrder.Ascending
                 Else
                     dataGridViewColumn.HeaderCell.SortGlyphDirection = SortOrder.Descending

@@ -25,8 +25,8 @@ Public Class ValueInputDecimal
 
         ' Widens the box from its default 0 to 100 range to the full Decimal range, so no typed or
         ' assigned decimal is clamped or rejected.
-        nudValue.Minimum = -79228162514264337593543950335D
-        nudValue.Maximum = 79228162514264337593543950335D
+        nudValue.Minimum = Decimal.MinValue
+        nudValue.Maximum = Decimal.MaxValue
 
     End Sub
 

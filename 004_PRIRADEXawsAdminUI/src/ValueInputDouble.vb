@@ -28,8 +28,8 @@ Public Class ValueInputDouble
 
         ' The full Decimal range replaces the default 0 to 100, so every Double that converts to
         ' Decimal is accepted.
-        nudValue.Minimum = -79228162514264337593543950335D
-        nudValue.Maximum = 79228162514264337593543950335D
+        nudValue.Minimum = Decimal.MinValue
+        nudValue.Maximum = Decimal.MaxValue
 
     End Sub
 

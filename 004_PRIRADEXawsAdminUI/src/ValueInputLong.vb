@@ -27,8 +27,8 @@ Public Class ValueInputLong
 
         ' Limits match the Long range, so the getter's conversion cannot overflow; the default 0
         ' to 100 range would clamp input.
-        nudValue.Minimum = -9223372036854775808D
-        nudValue.Maximum = CType(9223372036854775807, Decimal)
+        nudValue.Minimum = CType(Long.MinValue, Decimal)
+        nudValue.Maximum = CType(Long.MaxValue, Decimal)
 
     End Sub
 
