@@ -64,8 +64,7 @@ Public Class AsyncRefreshButton
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
         If Focused Then
-            Dim rect As Rectangle = ClientRectangle
-            ControlPaint.DrawFocusRectangle(e.Graphics, rect)
+            ControlPaint.DrawFocusRectangle(e.Graphics, ClientRectangle)
         End If
     End Sub
     Protected Overrides Sub OnGotFocus(e As EventArgs)

@@ -29,8 +29,7 @@ Public Class ModuleInitializer
                 Using gzipStream = New IO.Compression.GZipStream(assemblyResource, IO.Compression.CompressionMode.Decompress)
                     gzipStream.CopyTo(memoryStream)
                 End Using
-                Dim assembly = Reflection.Assembly.Load(memoryStream.ToArray())
-                Return assembly
+                Return Reflection.Assembly.Load(memoryStream.ToArray())
             End Using
         Catch ex As Exception
         End Try
