@@ -1867,7 +1867,7 @@ Public Class CommandLineInterface
         ' hours, so no message is archived within 26 hours of its end, whatever threshold is
         ' given. Example: a threshold of now gives now minus 26 h, while a threshold three days
         ' back is used as given.
-        Dim hardLimit As Date = Date.Now.AddMinutes(-1560)
+        Dim hardLimit As Date = Date.Now.AddMinutes(-Core.Constants.REMARK_PUBLISHING_OFFSET_IN_MINUTES)
 
         If Not thresholdTime.HasValue Then
             Return hardLimit
