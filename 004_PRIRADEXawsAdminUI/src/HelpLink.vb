@@ -21,7 +21,7 @@ Public Class HelpLink
     ''' <summary>
     ''' Matches the field's zero initial value, so the designer writes Target only when it differs.
     ''' </summary>
-    <DefaultValue(CType(0, Help.HelpLinkType))> _
+    <DefaultValue(Help.HelpLinkType.Undefined)> _
     <Category("HelpLink")> _
     <Browsable(True)> _
     Public Property Target() As Help.HelpLinkType
