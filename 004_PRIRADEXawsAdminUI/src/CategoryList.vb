@@ -308,8 +308,8 @@ Partial Friend Class CategoryList
         If ApplicationSettings.IsAdminModeEnabled AndAlso dgvContent.SelectedRows.Count > 0 Then
             ' The confirmation shows the selection count and the name of the first selected
             ' row.
-            Dim pf As New frmEntryConfirmation(dgvContent.SelectedRows.Count, dgvContent.SelectedRows(0).Cells(clmName.Index).Value.ToString(), Nothing)
-            If pf.ShowDialog() = DialogResult.OK Then
+            Dim confirmation As New frmEntryConfirmation(dgvContent.SelectedRows.Count, dgvContent.SelectedRows(0).Cells(clmName.Index).Value.ToString(), Nothing)
+            If confirmation.ShowDialog() = DialogResult.OK Then
                 Dim entities As New List(Of CategorizationEntity)
                 For Each selectedRow As DataGridViewRow In dgvContent.SelectedRows
                     Dim entity As CategorizationEntity = DirectCast(selectedRow.Tag, CategorizationEntity)

@@ -344,13 +344,13 @@ Public Class DirectoryServiceObjectSelection
         BlockUI(My.Resources.Common_BlockReason_QueryAffectedObjects)
 
         'query affected objects in a background thread
-        Dim searchAfordDel As New DirectorySearch.FindByAttributeDelegate(AddressOf _directorySearch.FindByAttribute)
+        Dim findByAttribute As New DirectorySearch.FindByAttributeDelegate(AddressOf _directorySearch.FindByAttribute)
         ' Without a filter, the value is passed as Nothing with comparison Any. The value and
         ' comparison type stored by an earlier FillList are kept but not used.
         If Me._ignoreFilter Then
-            searchAfordDel.BeginInvoke(Me._entryPoint, Me._attribute, Nothing, Me._attributeObjectType, AttributeComparisonType.Any, AddressOf SearchCallback, Nothing)
+            findByAttribute.BeginInvoke(Me._entryPoint, Me._attribute, Nothing, Me._attributeObjectType, AttributeComparisonType.Any, AddressOf SearchCallback, Nothing)
         Else
-            searchAfordDel.BeginInvoke(Me._entryPoint, Me._attribute, Me._attributeValue, Me._attributeObjectType, Me._comparisonType, AddressOf SearchCallback, Nothing)
+            findByAttribute.BeginInvoke(Me._entryPoint, Me._attribute, Me._attributeValue, Me._attributeObjectType, Me._comparisonType, AddressOf SearchCallback, Nothing)
         End If
     End Sub
 
