@@ -126,9 +126,9 @@ Friend Module ExtensionMethods
     ''' </summary>
     ''' <returns>A <see cref="System.ComponentModel.ListSortDirection"/> value.</returns>
     <Extension>
-    Public Function ToListSortDirection(ByVal sortOder As SortOrder) As ListSortDirection
+    Public Function ToListSortDirection(ByVal sortOrder As SortOrder) As ListSortDirection
         ' SortOrder.None has no ListSortDirection counterpart and throws.
-        Select Case sortOder
+        Select Case sortOrder
             Case SortOrder.Ascending
                 Return ListSortDirection.Ascending
             Case SortOrder.Descending
