@@ -121,34 +121,34 @@ Friend Class IpList
     ''' admin mode and at least one selected row. Copy ID needs exactly one row but works without
     ''' admin mode. Keys not listed here are disabled.
     ''' </summary>
-    Private Sub CheckItem(option_ As OptionBase, item As Object) Implements IChangeableOptions.CheckItem
-        Select Case option_.ID
+    Private Sub CheckItem([option] As OptionBase, item As Object) Implements IChangeableOptions.CheckItem
+        Select Case [option].ID
             Case OptionKeys.AddressCreate,
                  OptionKeys.AddressGroupCreate
-                option_.Enabled = ApplicationSettings.IsAdminModeEnabled
+                [option].Enabled = ApplicationSettings.IsAdminModeEnabled
             Case OptionKeys.AddressEdit,
                  OptionKeys.AddressGroupEdit
                 If dgvAddressList.SelectedRows.Count = 1 Then
-                    option_.Enabled = ApplicationSettings.IsAdminModeEnabled
+                    [option].Enabled = ApplicationSettings.IsAdminModeEnabled
                 Else
-                    option_.Enabled = False
+                    [option].Enabled = False
                 End If
             Case OptionKeys.AddressDelete,
                  OptionKeys.AddressGroupDelete
                 If dgvAddressList.SelectedRows.Count > 0 Then
-                    option_.Enabled = ApplicationSettings.IsAdminModeEnabled
+                    [option].Enabled = ApplicationSettings.IsAdminModeEnabled
                 Else
-                    option_.Enabled = False
+                    [option].Enabled = False
                 End If
             Case OptionKeys.AddressCopyId,
                  OptionKeys.AddressGroupCopyId
                 If dgvAddressList.SelectedRows.Count = 1 Then
-                    option_.Enabled = True
+                    [option].Enabled = True
                 Else
-                    option_.Enabled = False
+                    [option].Enabled = False
                 End If
             Case Else
-                option_.Enabled = False
+                [option].Enabled = False
         End Select
     End Sub
 
