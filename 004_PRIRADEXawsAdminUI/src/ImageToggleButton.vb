@@ -190,7 +190,7 @@ Public Class ImageToggleButton
     End If
   End Sub
 
-  Private Sub PbxImage_Paint(sneder As Object, pe As System.Windows.Forms.PaintEventArgs) Handles pbxImage.Paint
+  Private Sub PbxImage_Paint(sender As Object, pe As System.Windows.Forms.PaintEventArgs) Handles pbxImage.Paint
     If Me.Focused Then
       Dim rect As Rectangle = Me.pbxImage.ClientRectangle
       ' Inset by one pixel on each side: a 100x50 client area gives a rectangle at (1,1) sized
