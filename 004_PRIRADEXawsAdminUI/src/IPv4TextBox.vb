@@ -393,7 +393,7 @@ Public Class IPv4TextBox
         End If
     End Sub
 
-    Public Shared Function CompareIPAdresses(firstAddress As IPAddress, secondAddress As IPAddress) As ComparisonResult
+    Public Shared Function CompareIPAddresses(firstAddress As IPAddress, secondAddress As IPAddress) As ComparisonResult
         ' Nothing for either argument throws ArgumentException.
         If firstAddress Is Nothing OrElse secondAddress Is Nothing Then
             Throw New ArgumentException("Comparison Error (B19B)")

@@ -125,7 +125,7 @@ Friend Class frmAddress
 
             ' The lower end must be strictly below the upper end. Equal ends get their own
             ' message, and a reversed range reuses the invalid-range message.
-            Select Case IPv4TextBox.CompareIPAdresses(ipv4RangeLowerAddress.IpAddress, ipv4RangeUpperAddress.IpAddress)
+            Select Case IPv4TextBox.CompareIPAddresses(ipv4RangeLowerAddress.IpAddress, ipv4RangeUpperAddress.IpAddress)
                 Case IPv4TextBox.ComparisonResult.Equal
                     ipv4RangeLowerAddress.Select()
                     Dim errMsg As String = My.Resources.frmIp_IsValidUserInput_ErrorStartAddressEqualsEndAddress
