@@ -145,7 +145,7 @@ Friend Module ExtensionMethods
     ''' <param name="includeTime">Indicates whether the time should be included on known dates.</param>
     ''' <returns>The formatted date and time combination string.</returns>
     <Extension>
-    Public Function ToLiteralDataTime(ByVal value As Date, Optional ByVal includeTime As Boolean = True, Optional ByVal dateFormat As String = "d") As String
+    Public Function ToLiteralDateTime(ByVal value As Date, Optional ByVal includeTime As Boolean = True, Optional ByVal dateFormat As String = "d") As String
         'Certain date times have a literal representation which is added if appropriate. Otherwise returns date and optionally time, both formatted according to Windows' culture settings.
         If value.Date = Date.Today Then
             ' The date part is compared with the local date, so value must already be local
@@ -995,9 +995,9 @@ Friend Module ExtensionMethods
             ElseIf TypeOf attribute.Value Is AttributeComparisonValueBoolean Then
                 value = CType(attribute.Value, AttributeComparisonValueBoolean).ToString
             ElseIf TypeOf attribute.Value Is AttributeComparisonValueDateTime Then
-                ' Stored dates are converted to local time first, because ToLiteralDataTime
+                ' Stored dates are converted to local time first, because ToLiteralDateTime
                 ' compares against the local date for today, yesterday and tomorrow.
-                value = CType(attribute.Value, AttributeComparisonValueDateTime).Value.ToLocalTime.ToLiteralDataTime
+                value = CType(attribute.Value, AttributeComparisonValueDateTime).Value.ToLocalTime.ToLiteralDateTime
             ElseIf TypeOf attribute.Value Is AttributeComparisonValueInteger Then
                 value = CType(attribute.Value, AttributeComparisonValueInteger).Value.ToString
             ElseIf TypeOf attribute.Value Is AttributeComparisonValueLong Then
@@ -1015,7 +1015,7 @@ Friend Module ExtensionMethods
                         ' Date.FromFileTime throws ArgumentOutOfRangeException for negative or
                         ' too large values. In that case the raw number stays as the value.
                         Try
-                            value = Date.FromFileTime(currentAttributeValue.Value).ToLiteralDataTime
+                            value = Date.FromFileTime(currentAttributeValue.Value).ToLiteralDateTime
                         Catch ex As Exception
                         End Try
                     End If

@@ -637,7 +637,7 @@ Public Class MobileDeviceSearch
         If e.ColumnIndex = clmRegistrationDate.Index AndAlso TypeOf e.Value Is Date Then
             ' Only the registration date gets the short date format, and last activity keeps the
             ' grid default.
-            e.Value = DirectCast(e.Value, Date).ToLiteralDataTime(True, "d")
+            e.Value = DirectCast(e.Value, Date).ToLiteralDateTime(True, "d")
         End If
     End Sub
 

@@ -154,13 +154,13 @@ Friend Class MobileRemarkGroupView
             lblRemarkGroupLicence.Text = Licence.GetLicence(Licence.ProductType.MobileClients).LicenceType
             lblPublicClientAccessLocation.Text = _remarkGroup.PublicClientAccessLocation.ToString()
             lblCreationDate.Text = If(_remarkGroup.CreationDate.HasValue, _
-                                      _remarkGroup.CreationDate.Value.ToLiteralDataTime(True, "d"), _
+                                      _remarkGroup.CreationDate.Value.ToLiteralDateTime(True, "d"), _
                                       My.Resources.Common_NotAvailable)
             lblModificationDate.Text = If(_remarkGroup.ModificationDate.HasValue, _
-                                          _remarkGroup.ModificationDate.Value.ToLiteralDataTime(True, "d"), _
+                                          _remarkGroup.ModificationDate.Value.ToLiteralDateTime(True, "d"), _
                                           My.Resources.Common_NotAvailable)
             lblPublishingDate.Text = If(_remarkGroup.LastPublishingDate.HasValue, _
-                                        _remarkGroup.LastPublishingDate.Value.ToLiteralDataTime(True, "d"), _
+                                        _remarkGroup.LastPublishingDate.Value.ToLiteralDateTime(True, "d"), _
                                         My.Resources.Common_NotAvailable)
             ' Only Nothing or an empty string count as missing; a whitespace-only description is
             ' shown as it is.
@@ -199,7 +199,7 @@ Friend Class MobileRemarkGroupView
 
         Dim publishingDate As Date? = endpoint.PublishingDate
         row.Cells(clmPulicationLocationLastPublicationTime.Index).Value = If(publishingDate.HasValue, _
-                                                                             publishingDate.Value.ToLiteralDataTime(True, "d"), _
+                                                                             publishingDate.Value.ToLiteralDateTime(True, "d"), _
                                                                              My.Resources.Common_NotAvailable)
         row.Cells(clmPublicationLocationLastPublishedBy.Index).Value = If(Not String.IsNullOrWhiteSpace(endpoint.PublishedBy), _
                                                                         endpoint.PublishedBy, My.Resources.Common_NotAvailable)

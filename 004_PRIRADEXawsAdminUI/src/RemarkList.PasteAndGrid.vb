@@ -376,7 +376,7 @@ Partial Friend Class RemarkList
     row.Cells(clmTimeSpecificationValue.Index).Value = imageData.SortIndex
 
     row.Cells(clmReason.Index).Value = remark.Reason.Default
-    row.Cells(clmMessage.Index).Value = VariableResolver.Resolve(TextConverter.XmlToPlainText(remark.Message.Default, True), remark, AddressOf ExtensionMethods.ToLiteralDataTime, True)
+    row.Cells(clmMessage.Index).Value = VariableResolver.Resolve(TextConverter.XmlToPlainText(remark.Message.Default, True), remark, AddressOf ExtensionMethods.ToLiteralDateTime, True)
     ' ValueType is set to Date so the cell is handled as a date rather than text.
     row.Cells(clmStartTime.Index).ValueType = GetType(Date)
     row.Cells(clmStartTime.Index).Value = remark.StartTime

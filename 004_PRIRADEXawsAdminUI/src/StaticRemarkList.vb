@@ -756,7 +756,7 @@ Partial Friend Class StaticRemarkList
         End If
 
         If TypeOf e.Value Is DateTime Then
-            e.Value = CType(e.Value, DateTime).ToLiteralDataTime(True, "d")
+            e.Value = CType(e.Value, DateTime).ToLiteralDateTime(True, "d")
         End If
     End Sub
 

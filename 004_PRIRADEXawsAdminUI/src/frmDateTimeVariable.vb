@@ -755,10 +755,10 @@ Public Class frmDateTimeVariable
 
                 If rdbPreviewValueSource.Checked Then
                     ' Use current value
-                    lblPreview.Text = uiVariable.Resolve(GetCurrentSourceValue, AddressOf ExtensionMethods.ToLiteralDataTime)
+                    lblPreview.Text = uiVariable.Resolve(GetCurrentSourceValue, AddressOf ExtensionMethods.ToLiteralDateTime)
                 Else
                     ' Use value from date time picker
-                    lblPreview.Text = uiVariable.Resolve(dtpPreviewTime.Value, AddressOf ExtensionMethods.ToLiteralDataTime)
+                    lblPreview.Text = uiVariable.Resolve(dtpPreviewTime.Value, AddressOf ExtensionMethods.ToLiteralDateTime)
                 End If
 
                 lblPreviewInformation.Visible = False

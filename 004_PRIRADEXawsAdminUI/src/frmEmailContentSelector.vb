@@ -851,7 +851,7 @@ Public Class frmEmailContentSelector
             If TypeOf recipient Is EmailAddress Then
                 ' Check if selected object contains recipient
                 If selectedFragment.Value.Recipients.ContainsKey(recipient.ID) Then
-                    lastSendDate = selectedFragment.Value.Recipients(recipient.ID).LastSendDate.ToLiteralDataTime
+                    lastSendDate = selectedFragment.Value.Recipients(recipient.ID).LastSendDate.ToLiteralDateTime
                 End If
             ElseIf TypeOf recipient Is EmailAddressGroup Then
                 ' Check if recipients have already been logged for given fragment
@@ -872,7 +872,7 @@ Public Class frmEmailContentSelector
                 Dim sb As New System.Text.StringBuilder
                 sb.Append(String.Format("[{0}/{1}]", exportCount, groupRecipient.Addresses.Count))
                 If exportCount = groupRecipient.Addresses.Count Then
-                    sb.Append(String.Format(" {0}", latestExportedDate.ToLiteralDataTime))
+                    sb.Append(String.Format(" {0}", latestExportedDate.ToLiteralDateTime))
                 End If
                 lastSendDate = sb.ToString
             End If
@@ -1193,7 +1193,7 @@ Public Class frmEmailContentSelector
         item.SubItems.Add(New ListViewItem.ListViewSubItem(item, If(selectedText IsNot Nothing, selectedText, String.Empty)))
 
         ' Add remark row modificationDate
-        Dim modificationDateItem As New ListViewItem.ListViewSubItem(item, remark.ModificationDate.ToLiteralDataTime)
+        Dim modificationDateItem As New ListViewItem.ListViewSubItem(item, remark.ModificationDate.ToLiteralDateTime)
         modificationDateItem.Tag = remark.ModificationDate
         item.SubItems.Add(modificationDateItem)
 

@@ -258,11 +258,11 @@ Partial Public Class frmExternalRecipientsContentSelector
         If selectedFragment IsNot Nothing AndAlso selectedFragment.Recipients IsNot Nothing Then
             Dim sent = members.Where(Function(id) selectedFragment.Recipients.ContainsKey(id)).Select(Function(id) selectedFragment.Recipients(id).LastSendDate).ToList
             If Not isGroup Then
-                If sent.Any Then lastSendDate = sent.First.ToLiteralDataTime
+                If sent.Any Then lastSendDate = sent.First.ToLiteralDateTime
             Else
                 lastSendDate = String.Format("[{0}/{1}]", sent.Count, members.Count)
                 If sent.Count = members.Count AndAlso sent.Any Then
-                    lastSendDate &= String.Format(" {0}", sent.Max.ToLiteralDataTime)
+                    lastSendDate &= String.Format(" {0}", sent.Max.ToLiteralDateTime)
                 End If
             End If
         ElseIf isGroup Then

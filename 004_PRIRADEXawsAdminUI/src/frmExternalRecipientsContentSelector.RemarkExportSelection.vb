@@ -135,7 +135,7 @@ Partial Public Class frmExternalRecipientsContentSelector
         item.SubItems.Add(New ListViewItem.ListViewSubItem(item, GetExternalRecipients(recipients.Values)))
         item.SubItems.Add(New ListViewItem.ListViewSubItem(item, If(selectedText IsNot Nothing, selectedText, String.Empty)))
 
-        Dim lvsiModificationDate As New ListViewItem.ListViewSubItem(item, remark.ModificationDate.ToLiteralDataTime(True, "d"))
+        Dim lvsiModificationDate As New ListViewItem.ListViewSubItem(item, remark.ModificationDate.ToLiteralDateTime(True, "d"))
         ' The raw date is kept in the Tag next to the formatted display text.
         lvsiModificationDate.Tag = remark.ModificationDate
 

@@ -87,8 +87,8 @@ Public Class frmMobileDeviceSubscriptions
         Me.lblAppVersion.Text = If(String.IsNullOrWhiteSpace(_mobileDevice.MobileClientVersion), My.Resources.Common_NotAvailable, _mobileDevice.MobileClientVersion)
         Me.lblDeviceDescription.Text = If(String.IsNullOrWhiteSpace(_mobileDevice.Description), My.Resources.Common_NotAvailable, _mobileDevice.Description)
         ' Left empty when no activity is recorded. Otherwise shown as local time.
-        Me.lblLastActivity.Text = If(_mobileDevice.LastActivity.HasValue, _mobileDevice.LastActivity.Value.ToLocalTime.ToLiteralDataTime(True, "d"), Nothing)
-        Me.lblRegistrationdate.Text = _mobileDevice.RegistrationDate.ToLocalTime.ToLiteralDataTime(True, "d")
+        Me.lblLastActivity.Text = If(_mobileDevice.LastActivity.HasValue, _mobileDevice.LastActivity.Value.ToLocalTime.ToLiteralDateTime(True, "d"), Nothing)
+        Me.lblRegistrationdate.Text = _mobileDevice.RegistrationDate.ToLocalTime.ToLiteralDateTime(True, "d")
         Me.lblRegistrationMethod.Text = registrationCode
         Me.lblRegistrationMethodCaption.Text = registrationMethod
 

@@ -385,9 +385,9 @@ Partial Friend Class frmMobileRemark
                 ' Only the two message fragments receive a variable. For any other fragment
                 ' the dialog's result is discarded.
                 Case TextFragment.RemarkMessage
-                    rtbMessage.AddVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbMessage.AddVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
                 Case TextFragment.ResolveMessageMessage
-                    rtbResolveMessage.AddVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbResolveMessage.AddVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
             End Select
         End If
     End Sub
@@ -420,9 +420,9 @@ Partial Friend Class frmMobileRemark
             'Update variable in appropriate text field
             Select Case textFragment
                 Case TextFragment.RemarkMessage
-                    rtbMessage.EditVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbMessage.EditVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
                 Case TextFragment.ResolveMessageMessage
-                    rtbResolveMessage.EditVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbResolveMessage.EditVariable(dateTimeVariableDialog.Variable, VariableResolver.Resolve(dateTimeVariableDialog.Variable, True, dateTimeVariableDialog.Variable.ToString, remark.StartTime, remark.EndTime, remark.CurrentEndTime, refDateTimeForStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
             End Select
         End If
     End Sub
@@ -594,7 +594,7 @@ Partial Friend Class frmMobileRemark
         row.Cells(clmStatusUpdateCreationDateValue.Index).Value = statusUpdate.CreationDate
         row.Cells(clmStatusUpdateCreationDate.Index).Value = statusUpdate.CreationDate.GetDateAndTimeString(True, "d")
         'WAUI-139: Display variables instead of their raw content
-        row.Cells(clmStatusUpdateMessage.Index).Value = VariableResolver.Resolve(TextConverter.XmlToPlainText(statusUpdate.Message.GetLocalization(culture), True), dtpStartTime.Value, dtpEndTime.Value, GetRemarkCurrentEndTime, statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDataTime)
+        row.Cells(clmStatusUpdateMessage.Index).Value = VariableResolver.Resolve(TextConverter.XmlToPlainText(statusUpdate.Message.GetLocalization(culture), True), dtpStartTime.Value, dtpEndTime.Value, GetRemarkCurrentEndTime, statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDateTime)
         Return row
     End Function
 

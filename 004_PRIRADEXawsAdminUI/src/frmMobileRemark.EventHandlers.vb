@@ -311,7 +311,7 @@ Partial Friend Class frmMobileRemark
                 tempRemark.EndTime,
                 tempRemark.CurrentEndTime,
                 tempRemark.StartTime,
-                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDataTime))
+                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDateTime))
         Next
 
         ' replace old variable text with new resolved text
@@ -460,7 +460,7 @@ Partial Friend Class frmMobileRemark
                 tempRemark.EndTime,
                 tempRemark.CurrentEndTime,
                 tempRemark.CurrentEndTime,
-                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDataTime))
+                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDateTime))
         Next
 
         ' replace old variable text with new resolved text

@@ -152,7 +152,7 @@ Public Class frmMobileRemarkStatusUpdate
         For Each result As VariableParseResult In variableParseResults
             ' Each variable is resolved against the remark's times and the update's creation date
             ' before the editor replaces the text.
-            result.ResolvedVariable = VariableResolver.Resolve(result.Variable, result.IsValid, result.ParsedText, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDataTime)
+            result.ResolvedVariable = VariableResolver.Resolve(result.Variable, result.IsValid, result.ParsedText, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDateTime)
         Next
 
         rtbMessage.ReplaceVariables(textElement, affectedText, variableParseResults)
@@ -299,7 +299,7 @@ Public Class frmMobileRemarkStatusUpdate
             ' parsed text.
             rtbMessage.AddVariable(
                 dlg.Variable,
-                VariableResolver.Resolve(dlg.Variable, True, dlg.Variable.ToString(), _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDataTime)
+                VariableResolver.Resolve(dlg.Variable, True, dlg.Variable.ToString(), _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDateTime)
             )
         End If
     End Sub
@@ -316,7 +316,7 @@ Public Class frmMobileRemarkStatusUpdate
         If (dlg.ShowDialog(Me) = DialogResult.OK) Then
             rtbMessage.EditVariable(
                 dlg.Variable,
-                VariableResolver.Resolve(dlg.Variable, True, dlg.Variable.ToString(), _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDataTime)
+                VariableResolver.Resolve(dlg.Variable, True, dlg.Variable.ToString(), _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, _statusUpdate.CreationDate, AddressOf ExtensionMethods.ToLiteralDateTime)
             )
         End If
     End Sub

@@ -218,12 +218,12 @@ Public Class frmPastedRemarksEditor
     Private Sub dgvRemarks_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvRemarks.CellFormatting
         If e.ColumnIndex = Me.clmStartTime.Index Then
             If TypeOf e.Value Is Date Then
-                e.Value = DirectCast(e.Value, Date).ToLiteralDataTime(True, "d")
+                e.Value = DirectCast(e.Value, Date).ToLiteralDateTime(True, "d")
             End If
         ElseIf e.ColumnIndex = Me.clmEndTime.Index Then
             If TypeOf e.Value Is Date Then
                 Dim sb = New Text.StringBuilder()
-                sb.Append(DirectCast(e.Value, Date).ToLiteralDataTime(True, "d"))
+                sb.Append(DirectCast(e.Value, Date).ToLiteralDateTime(True, "d"))
 
                 Dim tagItem = Me.dgvRemarks.Rows(e.RowIndex).Tag
                 If TypeOf tagItem Is Remark Then

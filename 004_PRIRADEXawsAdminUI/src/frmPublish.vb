@@ -263,11 +263,11 @@ Public Class frmPublish
 		remarkItem.ToolTipText = If(remark.Enabled, Nothing, My.Resources.frmPublish_DisabledRemark)
 
 		' Start time
-		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.StartTime.ToLiteralDataTime(True, "d")))
+		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.StartTime.ToLiteralDateTime(True, "d")))
 
 		' End time
 		Dim endTime As New StringBuilder
-		endTime.Append(remark.CurrentEndTime.ToLiteralDataTime(True, "d"))
+		endTime.Append(remark.CurrentEndTime.ToLiteralDateTime(True, "d"))
 
 		' The indicator compares against EndTime, while the column shows CurrentEndTime.
 		If remark.ResolveMessage IsNot Nothing AndAlso
@@ -285,7 +285,7 @@ Public Class frmPublish
 		End If
 
 		' Modification date and status
-		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.Status.GetStatusText & " (" & remark.ModificationDate.ToLiteralDataTime(True, "d") & ")"))
+		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.Status.GetStatusText & " (" & remark.ModificationDate.ToLiteralDateTime(True, "d") & ")"))
 
 		Return remarkItem
 	End Function
@@ -299,10 +299,10 @@ Public Class frmPublish
 		remarkItem.ToolTipText = If(remark.Enabled, Nothing, My.Resources.frmPublish_DisabledRemark)
 
 		' Start time
-		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.StartTime.ToLiteralDataTime(True, "d")))
+		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.StartTime.ToLiteralDateTime(True, "d")))
 
 		' End time
-		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.CurrentEndTime.ToLiteralDataTime(True, "d")))
+		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.CurrentEndTime.ToLiteralDateTime(True, "d")))
 
 		' User
 		If Not String.IsNullOrEmpty(remark.ModifiedBy) Then
@@ -312,7 +312,7 @@ Public Class frmPublish
 		End If
 
 		' Modification date and status
-		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.Status.GetStatusText & " (" & remark.ModificationDate.ToLiteralDataTime(True, "d") & ")"))
+		remarkItem.SubItems.Add(New ListViewItem.ListViewSubItem(remarkItem, remark.Status.GetStatusText & " (" & remark.ModificationDate.ToLiteralDateTime(True, "d") & ")"))
 
 		Return remarkItem
 	End Function
@@ -335,7 +335,7 @@ Public Class frmPublish
 		item.SubItems.Add(endpoint.ExpiredRemarkPublicationOffset.ToString)
 
 		' Publishing date
-		item.SubItems.Add(If(Not endpoint.PendingPublication AndAlso endpoint.PublishingDate.HasValue, endpoint.PublishingDate.Value.ToLiteralDataTime(True, "d"), String.Empty))
+		item.SubItems.Add(If(Not endpoint.PendingPublication AndAlso endpoint.PublishingDate.HasValue, endpoint.PublishingDate.Value.ToLiteralDateTime(True, "d"), String.Empty))
 
 		' The published column reads No while a publication is still pending.
 		item.SubItems.Add(If(endpoint.PendingPublication, My.Resources.Common_No, My.Resources.Common_Yes))

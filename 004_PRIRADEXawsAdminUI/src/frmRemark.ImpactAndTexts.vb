@@ -209,9 +209,9 @@ Partial Friend Class frmRemark
         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Select Case fragment
                 ' The preview value is resolved from the edited times, not from the saved remark.
-                Case TextFragment.RemarkMessage : rtbMessage.AddVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDataTime))
+                Case TextFragment.RemarkMessage : rtbMessage.AddVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDateTime))
                 Case TextFragment.ResolveMessageMessage
-                    rtbResolveMessage.AddVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbResolveMessage.AddVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDateTime))
             End Select
         End If
     End Sub
@@ -243,9 +243,9 @@ Partial Friend Class frmRemark
 
         If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Select Case fragment
-                Case TextFragment.RemarkMessage : rtbMessage.EditVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDataTime))
+                Case TextFragment.RemarkMessage : rtbMessage.EditVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDateTime))
                 Case TextFragment.ResolveMessageMessage
-                    rtbResolveMessage.EditVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDataTime))
+                    rtbResolveMessage.EditVariable(frm.Variable, VariableResolver.Resolve(frm.Variable, True, frm.Variable.ToString, currentRemark.StartTime, currentRemark.EndTime, currentRemark.CurrentEndTime, defaultDate, AddressOf ExtensionMethods.ToLiteralDateTime))
             End Select
         End If
     End Sub

@@ -467,7 +467,7 @@ Partial Friend Class frmRemark
             parseResult.ResolvedVariable = VariableResolver.Resolve(parseResult.Variable, parseResult.IsValid, parseResult.ParsedText,
                 tempRemark.StartTime, tempRemark.EndTime, tempRemark.CurrentEndTime,
                 If(isResolveMessage, tempRemark.CurrentEndTime, tempRemark.StartTime),
-                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDataTime))
+                New Func(Of Date, Boolean, String, String)(AddressOf ToLiteralDateTime))
         Next
         editor.ReplaceVariables(textElement, affectedText, variableParseResults)
     End Sub

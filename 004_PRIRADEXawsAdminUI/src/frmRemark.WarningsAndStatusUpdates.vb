@@ -172,7 +172,7 @@ Partial Class frmRemark
                                                                             dtpEndTime.Value,
                                                                             GetRemarkCurrentEndTime(),
                                                                             date_,
-                                                                            AddressOf ToLiteralDataTime)
+                                                                            AddressOf ToLiteralDateTime)
 
         Return row
 
@@ -465,7 +465,7 @@ Partial Class frmRemark
                                                                             dtpEndTime.Value,
                                                                             GetRemarkCurrentEndTime(),
                                                                             date_,
-                                                                            AddressOf ToLiteralDataTime)
+                                                                            AddressOf ToLiteralDateTime)
 
         Return row
 

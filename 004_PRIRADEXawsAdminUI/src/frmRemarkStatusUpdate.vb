@@ -204,7 +204,7 @@ Public Class frmRemarkStatusUpdate
         For Each result In variableParseResults
             ' Each parsed placeholder is resolved against the remark times and the start time
             ' chosen here before the editor replaces its text.
-            result.ResolvedVariable = VariableResolver.Resolve(result.Variable, result.IsValid, result.ParsedText, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDataTime)
+            result.ResolvedVariable = VariableResolver.Resolve(result.Variable, result.IsValid, result.ParsedText, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDateTime)
         Next
 
         rtbMessage.ReplaceVariables(textElement, affectedText, variableParseResults)
@@ -425,7 +425,7 @@ Public Class frmRemarkStatusUpdate
     Private Sub AddVariable()
         Dim formDateTimeVariable As New frmDateTimeVariable(RemarkGroupType.Default, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime)
         If (formDateTimeVariable.ShowDialog(Me) = DialogResult.OK) Then
-            rtbMessage.AddVariable(formDateTimeVariable.Variable, VariableResolver.Resolve(formDateTimeVariable.Variable, True, formDateTimeVariable.Variable.ToString, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+            rtbMessage.AddVariable(formDateTimeVariable.Variable, VariableResolver.Resolve(formDateTimeVariable.Variable, True, formDateTimeVariable.Variable.ToString, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
         End If
     End Sub
 
@@ -440,7 +440,7 @@ Public Class frmRemarkStatusUpdate
     Private Sub EditDateTimeVariable(variable As DateTimeVariable, isValid As Boolean)
         Dim formDateTimeVariable As New frmDateTimeVariable(RemarkGroupType.Default, variable, isValid, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime)
         If (formDateTimeVariable.ShowDialog(Me) = DialogResult.OK) Then
-            rtbMessage.EditVariable(formDateTimeVariable.Variable, VariableResolver.Resolve(formDateTimeVariable.Variable, True, formDateTimeVariable.Variable.ToString, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDataTime))
+            rtbMessage.EditVariable(formDateTimeVariable.Variable, VariableResolver.Resolve(formDateTimeVariable.Variable, True, formDateTimeVariable.Variable.ToString, _remark.StartTime, _remark.EndTime, _remark.CurrentEndTime, GetCurrentStartTime, AddressOf ExtensionMethods.ToLiteralDateTime))
         End If
     End Sub
 

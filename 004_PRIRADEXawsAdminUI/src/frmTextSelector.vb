@@ -1017,9 +1017,9 @@ Public Class frmTextSelector
         ' Variables are resolved against the object behind the selected source row, so this
         ' assumes a source row is selected while the language grid is filled.
         If TypeOf dgvTextSources.SelectedRows(0).Tag Is Remark Then
-            Return VariableResolver.Resolve(localization, DirectCast(dgvTextSources.SelectedRows(0).Tag, Remark), AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
+            Return VariableResolver.Resolve(localization, DirectCast(dgvTextSources.SelectedRows(0).Tag, Remark), AddressOf ExtensionMethods.ToLiteralDateTime, isMessage)
         ElseIf TypeOf dgvTextSources.SelectedRows(0).Tag Is MobileRemark Then
-            Return VariableResolver.Resolve(localization, DirectCast(dgvTextSources.SelectedRows(0).Tag, MobileRemark), AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
+            Return VariableResolver.Resolve(localization, DirectCast(dgvTextSources.SelectedRows(0).Tag, MobileRemark), AddressOf ExtensionMethods.ToLiteralDateTime, isMessage)
         ElseIf TypeOf dgvTextSources.SelectedRows(0).Tag Is RemarkTemplate Then
             Dim parentNode As TreeNode = tvwFragments.SelectedNode.Parent
             While parentNode.Parent IsNot Nothing
@@ -1029,9 +1029,9 @@ Public Class frmTextSelector
             ' For templates, the top-level node's caption decides whether the mobile or the desktop
             ' part of the template supplies the variable values.
             If parentNode.Text = My.Resources.frmApplyText_MobileRemark Then
-                Return VariableResolver.Resolve(localization, remarkTemplate.MobileRemark, AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
+                Return VariableResolver.Resolve(localization, remarkTemplate.MobileRemark, AddressOf ExtensionMethods.ToLiteralDateTime, isMessage)
             Else
-                Return VariableResolver.Resolve(localization, remarkTemplate.Remark, AddressOf ExtensionMethods.ToLiteralDataTime, isMessage)
+                Return VariableResolver.Resolve(localization, remarkTemplate.Remark, AddressOf ExtensionMethods.ToLiteralDateTime, isMessage)
             End If
         End If
 
