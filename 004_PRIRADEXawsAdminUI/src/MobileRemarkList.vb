@@ -147,10 +147,10 @@ Partial Friend Class MobileRemarkList
                                       Optional requiresConfirmationIfActiveRemarkWithSameOriginExists As Boolean = False)
         Dim startTime As DateTime = DateTime.Now
         If selectedTemplate Is Nothing Then
-            Dim template As New frmRemarkTemplateToRemark(RemarkTemplateTargetType.Mobile)
-            If template.ShowDialog(ParentForm) <> DialogResult.OK Then Return
-            startTime = template.StartTime
-            selectedTemplate = template.Template
+            Dim templateDialog As New frmRemarkTemplateToRemark(RemarkTemplateTargetType.Mobile)
+            If templateDialog.ShowDialog(ParentForm) <> DialogResult.OK Then Return
+            startTime = templateDialog.StartTime
+            selectedTemplate = templateDialog.Template
         Else
             If selectedTemplate.MobileRemark Is Nothing AndAlso
                New frmRemarkTemplateTargetTypeMismatch(RemarkTemplateTargetType.Default, RemarkTemplateTargetType.Mobile).ShowDialog(ParentForm) <> DialogResult.OK Then Return

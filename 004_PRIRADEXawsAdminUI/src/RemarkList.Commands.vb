@@ -22,18 +22,18 @@ Partial Friend Class RemarkList
       Dim startTime As DateTime = DateTime.Now
       'create remark template based remark
       If selectedTemplate Is Nothing Then
-        Dim template As New frmRemarkTemplateToRemark(RemarkTemplateTargetType.Default)
-        template.ShowDialog(ParentForm)
-        If template.DialogResult <> DialogResult.OK Then Exit Sub
-        startTime = template.StartTime
-        selectedTemplate = template.Template
+        Dim templateDialog As New frmRemarkTemplateToRemark(RemarkTemplateTargetType.Default)
+        templateDialog.ShowDialog(ParentForm)
+        If templateDialog.DialogResult <> DialogResult.OK Then Exit Sub
+        startTime = templateDialog.StartTime
+        selectedTemplate = templateDialog.Template
       Else
         ' A template without a Remark carries only a MobileRemark; the user must confirm the
         ' type mismatch before it is converted below.
         If selectedTemplate.Remark Is Nothing Then
-          Dim empty As New frmRemarkTemplateTargetTypeMismatch(RemarkTemplateTargetType.Mobile, RemarkTemplateTargetType.Default)
-          empty.ShowDialog(ParentForm)
-          If empty.DialogResult <> DialogResult.OK Then Exit Sub
+          Dim mismatchDialog As New frmRemarkTemplateTargetTypeMismatch(RemarkTemplateTargetType.Mobile, RemarkTemplateTargetType.Default)
+          mismatchDialog.ShowDialog(ParentForm)
+          If mismatchDialog.DialogResult <> DialogResult.OK Then Exit Sub
         End If
         If selectedStartTime.HasValue Then
           startTime = selectedStartTime.Value
