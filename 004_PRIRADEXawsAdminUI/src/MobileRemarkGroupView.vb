@@ -301,13 +301,13 @@ Friend Class MobileRemarkGroupView
     ''' </summary>
     Private Sub PublishRemarks(Optional ByVal isRetry As Boolean = False)
         Try
-            Dim prerequisitChecker As New frmPrerequisiteChecker(_remarkGroup)
-            prerequisitChecker.ShowDialog(ParentForm)
+            Dim prerequisiteChecker As New frmPrerequisiteChecker(_remarkGroup)
+            prerequisiteChecker.ShowDialog(ParentForm)
             ' Returning here still runs the Finally block, so the view is refreshed even when
             ' there is no check result.
-            If prerequisitChecker.PrerequisiteCheckResult Is Nothing Then Return
+            If prerequisiteChecker.PrerequisiteCheckResult Is Nothing Then Return
 
-            If prerequisitChecker.PrerequisiteCheckResult.IsEmpty Then
+            If prerequisiteChecker.PrerequisiteCheckResult.IsEmpty Then
 
                 Dim publisher As New frmPublish(_remarkGroup) With _
                                                {.ShowReloadedMessage = isRetry}
@@ -319,8 +319,8 @@ Friend Class MobileRemarkGroupView
                     BeginInvoke(New Action(Of Boolean)(AddressOf PublishRemarks), True)
                 End If
             Else
-                Dim prerequisitCheckResult As New frmPrerequisiteCheckResultView(prerequisitChecker.PrerequisiteCheckResult)
-                prerequisitCheckResult.ShowDialog(ParentForm)
+                Dim failedPrerequisiteChecks As New frmPrerequisiteCheckResultView(prerequisiteChecker.PrerequisiteCheckResult)
+                failedPrerequisiteChecks.ShowDialog(ParentForm)
             End If
 
         Finally
