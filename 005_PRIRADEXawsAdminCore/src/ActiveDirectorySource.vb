@@ -1241,7 +1241,7 @@ Public Class ActiveDirectorySource
                                                   From {RemarkProperty.DirectoryServiceObjectRestrictions}))
 
             'Our sources, applications and remarkgroups may have restrictions that refer to
-            'our source. Bug 3568 requires a restriction to be removed if it is no longer part of a source so the removement of a source
+            'our source. A restriction has to be removed if it is no longer part of a source so the removement of a source
             'should lead to the removement of all these references.
             RemarkGroups.List.ProcessRemovedRemarks(
                 Function(r) r.DirectoryServiceObjectRestrictions.Values _
