@@ -76,9 +76,7 @@ Friend Class DomainRegistrationJsonParser
 
     Friend Shared Function ParseVerifiedDomainRegistrationId(jsonString As String) As Guid
         Dim root As JObject = JObject.Parse(jsonString)
-        Dim verifiedDomainRegistrationId As Guid = New Guid(root.GetValue(Of String)("Id", Nothing))
-
-        Return verifiedDomainRegistrationId
+        Return New Guid(root.GetValue(Of String)("Id", Nothing))
     End Function
 
     Private Shared Function ParseDomainRegistration(domainRegistrationToken As JObject, status As DomainRegistration.RegistrationStatus) As DomainRegistration

@@ -114,8 +114,7 @@ Public Class Helper
                 End If
                 ' Example: "..\data" with the application in a folder App resolves to data next to
                 ' App.
-                Dim fullPath As String = Path.GetFullPath(tmpPath)
-                Return fullPath
+                Return Path.GetFullPath(tmpPath)
             Finally
                 Directory.SetCurrentDirectory(tmpCurrentDirectory)
             End Try

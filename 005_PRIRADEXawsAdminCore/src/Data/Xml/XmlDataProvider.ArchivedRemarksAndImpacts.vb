@@ -297,15 +297,11 @@ Namespace Data.Xml
         End Function
 
         Private Function CreateImpactRemarkGroup(remarkGroupId As System.Guid) As XElement
-            Dim result = <remarkGroup id=<%= remarkGroupId %>></remarkGroup>
-
-            Return result
+            Return <remarkGroup id=<%= remarkGroupId %>></remarkGroup>
         End Function
 
         Private Function CreateImpactMobileRemarkGroup(remarkGroupId As System.Guid) As XElement
-            Dim result = <mobileRemarkGroup id=<%= remarkGroupId %>></mobileRemarkGroup>
-
-            Return result
+            Return <mobileRemarkGroup id=<%= remarkGroupId %>></mobileRemarkGroup>
         End Function
 
         Private Function CreateRemark(remark As Remark) As XElement
