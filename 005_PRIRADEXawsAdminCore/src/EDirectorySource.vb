@@ -195,13 +195,13 @@ Public Class EDirectorySource
        End Function
 
        Friend Shared Function UserDefault() As IDirectoryServiceSource
-           Dim ueds As New EDirectorySource() With {
+           Dim created As New EDirectorySource() With {
                ._id = Guid.NewGuid().ToString(),
                ._useSSL = False,
                ._ignoreCertificateErrors = False
                }
-           ueds.MarkAsLoaded()
-           Return ueds
+           created.MarkAsLoaded()
+           Return created
        End Function
 
        Public Function Clone() As IDirectoryServiceSource Implements IDirectoryServiceSource.Clone
@@ -366,23 +366,23 @@ Public Class EDirectorySource
                        If TypeOf (attributeValue) Is AttributeComparisonValueString Then
                            searchTerm = DirectoryService.Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBinary Then
-                           Dim bavv As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
+                           Dim binaryValue As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
                            Dim sb As New System.Text.StringBuilder()
                            sb.Append("\")
-                           sb.Append(bavv.ToOctetString())
+                           sb.Append(binaryValue.ToOctetString())
                            sb.Replace(" ", "\")
                            searchTerm = sb.ToString()
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBoolean Then
                            searchTerm = CType(attributeValue, AttributeComparisonValueBoolean).ToString()
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueDateTime Then
-                           Dim bavv As AttributeComparisonValueDateTime = CType(attributeValue, AttributeComparisonValueDateTime)
-                           searchTerm = bavv.Value.ToString("yyyyMMddHHmmss.f'Z'")
+                           Dim dateTimeValue As AttributeComparisonValueDateTime = CType(attributeValue, AttributeComparisonValueDateTime)
+                           searchTerm = dateTimeValue.Value.ToString("yyyyMMddHHmmss.f'Z'")
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueInteger Then
-                           Dim bavv As AttributeComparisonValueInteger = CType(attributeValue, AttributeComparisonValueInteger)
-                           searchTerm = bavv.Value.ToString()
+                           Dim integerValue As AttributeComparisonValueInteger = CType(attributeValue, AttributeComparisonValueInteger)
+                           searchTerm = integerValue.Value.ToString()
                        ElseIf TypeOf (attributeValue) Is AttributeComparisonValueLong Then
-                           Dim bavv As AttributeComparisonValueLong = CType(attributeValue, AttributeComparisonValueLong)
-                           searchTerm = bavv.Value.ToString()
+                           Dim longValue As AttributeComparisonValueLong = CType(attributeValue, AttributeComparisonValueLong)
+                           searchTerm = longValue.Value.ToString()
                        End If
                        Select Case comparisonType
                            Case AttributeComparisonType.Exact
@@ -485,23 +485,23 @@ Public Class EDirectorySource
                If TypeOf (attributeValue) Is AttributeComparisonValueString Then
                    searchTerm = DirectoryService.Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBinary Then
-                   Dim bavv As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
+                   Dim binaryValue As AttributeComparisonValueBinary = CType(attributeValue, AttributeComparisonValueBinary)
                    Dim sb As New System.Text.StringBuilder()
                    sb.Append("\")
-                   sb.Append(bavv.ToOctetString())
+                   sb.Append(binaryValue.ToOctetString())
                    sb.Replace(" ", "\")
                    searchTerm = sb.ToString()
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueBoolean Then
                    searchTerm = CType(attributeValue, AttributeComparisonValueBoolean).ToString()
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueDateTime Then
-                   Dim bavv As AttributeComparisonValueDateTime = CType(attributeValue, AttributeComparisonValueDateTime)
-                   searchTerm = bavv.Value.ToString("yyyyMMddHHmmss.f'Z'")
+                   Dim dateTimeValue As AttributeComparisonValueDateTime = CType(attributeValue, AttributeComparisonValueDateTime)
+                   searchTerm = dateTimeValue.Value.ToString("yyyyMMddHHmmss.f'Z'")
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueInteger Then
-                   Dim bavv As AttributeComparisonValueInteger = CType(attributeValue, AttributeComparisonValueInteger)
-                   searchTerm = bavv.Value.ToString()
+                   Dim integerValue As AttributeComparisonValueInteger = CType(attributeValue, AttributeComparisonValueInteger)
+                   searchTerm = integerValue.Value.ToString()
                ElseIf TypeOf (attributeValue) Is AttributeComparisonValueLong Then
-                   Dim bavv As AttributeComparisonValueLong = CType(attributeValue, AttributeComparisonValueLong)
-                   searchTerm = bavv.Value.ToString()
+                   Dim longValue As AttributeComparisonValueLong = CType(attributeValue, AttributeComparisonValueLong)
+                   searchTerm = longValue.Value.ToString()
                End If
                filter.AppendFormat("({0}={1})", attribute.Name, searchTerm)
                filter.Append(")")
