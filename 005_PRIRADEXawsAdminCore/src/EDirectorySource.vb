@@ -216,7 +216,7 @@ Public Class EDirectorySource
            Return New DirectoryService.EntryPoint(Me)
        End Function
 
-       Private Function GetEntryPoint2() As DirectoryService.EntryPoint Implements IDirectoryServiceSource.GetEntryPoint
+       Private Function IDirectoryServiceSource_GetEntryPoint() As DirectoryService.EntryPoint Implements IDirectoryServiceSource.GetEntryPoint
            Return GetEntryPoint()
        End Function
 
@@ -818,7 +818,7 @@ Public Class EDirectorySource
            Return True
        End Function
 
-       Private Function IsEqual2(other As IDirectoryServiceSource) As Boolean Implements IDirectoryServiceSource.IsEqual
+       Private Function IDirectoryServiceSource_IsEqual(other As IDirectoryServiceSource) As Boolean Implements IDirectoryServiceSource.IsEqual
            Return IsEqual(other)
        End Function
 
@@ -834,7 +834,7 @@ Public Class EDirectorySource
            SubmitDirectoryServiceInformationToClients = eo.SubmitDirectoryServiceInformationToClients
        End Sub
 
-       Private Sub UpdateValues2(other As IDirectoryServiceSource) Implements IDirectoryServiceSource.UpdateValues
+       Private Sub IDirectoryServiceSource_UpdateValues(other As IDirectoryServiceSource) Implements IDirectoryServiceSource.UpdateValues
            UpdateValues(other)
        End Sub
 
@@ -845,7 +845,7 @@ Public Class EDirectorySource
            Me.MarkAsLoaded()
        End Sub
 
-       Private Sub Add2(provider As IDataProvider) Implements IStorableItem.Add
+       Private Sub IStorableItem_Add(provider As IDataProvider) Implements IStorableItem.Add
            Add(provider)
        End Sub
 
@@ -857,7 +857,7 @@ Public Class EDirectorySource
            Me.MarkAsLoaded()
        End Sub
 
-       Private Sub Edit2(provider As IDataProvider) Implements IStorableItem.Edit
+       Private Sub IStorableItem_Edit(provider As IDataProvider) Implements IStorableItem.Edit
            Edit(provider)
        End Sub
 
@@ -866,7 +866,7 @@ Public Class EDirectorySource
            Me.MarkAsDeleted()
        End Sub
 
-       Private Sub Remove2(provider As IDataProvider) Implements IStorableItem.Remove
+       Private Sub IStorableItem_Remove(provider As IDataProvider) Implements IStorableItem.Remove
            Remove(provider)
        End Sub
 
