@@ -519,7 +519,7 @@ Public Class ActiveDirectorySource
                                                                                          AttributeComparisonValueLong)
 
                             If ovalueAsInt.IsDateTime Then
-                                'bug 3509: this conversion is no longer possible in .Net 4
+                                'This conversion is no longer possible in .Net 4
 
                                 ' Compare against a small range: the selected date --> the selected date + 1 second
 
@@ -555,10 +555,10 @@ Public Class ActiveDirectorySource
                     Case AttributeComparisonType.LessThan
                         filter.AppendFormat("({0}<={1})", attribute.Name, search)
                     Case AttributeComparisonType.Before
-                        'bug 3509: this conversion is no longer possible in .Net 4
+                        'This conversion is no longer possible in .Net 4
                         filter.AppendFormat("({0}<={1})", attribute.Name, search)
                     Case AttributeComparisonType.After
-                        'bug 3509: this conversion is no longer possible in .Net 4
+                        'This conversion is no longer possible in .Net 4
                         filter.AppendFormat("({0}>={1})", attribute.Name, search)
                     Case Else
                         Throw New NotImplementedException(comparisonType.ToString)
@@ -676,7 +676,7 @@ Public Class ActiveDirectorySource
                                                                              AttributeComparisonValueLong)
 
                 If ovalueAsInt.IsDateTime Then
-                    'bug 3509: this conversion is no longer possible in .Net 4
+                    'This conversion is no longer possible in .Net 4
 
                     ' Compare against a small range: the selected date --> the selected date + 1 second
 
