@@ -515,10 +515,10 @@ Public Class ActiveDirectorySource
 
                         'Handle automatic conversion of a 'Large Integer / Interval' into DateTime
                         If TypeOf attributeValue Is AttributeComparisonValueLong Then
-                            Dim ovalueAsInt As AttributeComparisonValueLong = DirectCast(attributeValue,
+                            Dim longValue As AttributeComparisonValueLong = DirectCast(attributeValue,
                                                                                          AttributeComparisonValueLong)
 
-                            If ovalueAsInt.IsDateTime Then
+                            If longValue.IsDateTime Then
                                 'This conversion is no longer possible in .Net 4
 
                                 ' Compare against a small range: the selected date --> the selected date + 1 second
@@ -532,7 +532,7 @@ Public Class ActiveDirectorySource
                                 'succeed in a single test against the back-end ('less than or equal to ..' or 'greater than or equal to') 
                                 '    -- Mostly when the value of the ldap attribute is not 0.
 
-                                Dim [date] As DateTime = DateTime.FromFileTime(ovalueAsInt.Value)
+                                Dim [date] As DateTime = DateTime.FromFileTime(longValue.Value)
                                 Dim date_plus_1_sec As DateTime = [date].AddSeconds(1)
 
                                 filter.AppendFormat("(& ({0}>={1})({0}<={2}))", attribute.Name, search,
@@ -672,10 +672,10 @@ Public Class ActiveDirectorySource
             End If
             'Handle automatic conversion of a 'Large Integer / Interval' into DateTime
             If TypeOf attributeValue Is AttributeComparisonValueLong Then
-                Dim ovalueAsInt As AttributeComparisonValueLong = DirectCast(attributeValue,
+                Dim longValue As AttributeComparisonValueLong = DirectCast(attributeValue,
                                                                              AttributeComparisonValueLong)
 
-                If ovalueAsInt.IsDateTime Then
+                If longValue.IsDateTime Then
                     'This conversion is no longer possible in .Net 4
 
                     ' Compare against a small range: the selected date --> the selected date + 1 second
@@ -689,7 +689,7 @@ Public Class ActiveDirectorySource
                     'succeed in a single test against the back-end ('less than or equal to ..' or 'greater than or equal to') 
                     '    -- Mostly when the value of the ldap attribute is not 0.
 
-                    Dim [date] As DateTime = DateTime.FromFileTime(ovalueAsInt.Value)
+                    Dim [date] As DateTime = DateTime.FromFileTime(longValue.Value)
                     Dim date_plus_1_sec As DateTime = [date].AddSeconds(1)
 
                     filter.AppendFormat("(& ({0}>={1})({0}<={2}))", attribute.Name, search,
@@ -1404,17 +1404,17 @@ Public Class ActiveDirectorySource
                 cls.Add(clss)
             Next
 
-            Dim did As ObjectIdentifier = ObjectIdentifier.Parse(values.TryGetAttributeByName(Statics.DistinguishedName.Name))
+            Dim identifier As ObjectIdentifier = ObjectIdentifier.Parse(values.TryGetAttributeByName(Statics.DistinguishedName.Name))
             Dim name As String = values.TryGetAttributeByName(Statics.Name.Name)
 
             If cls.Contains("group") Then
-                Return DirectoryService.Group.Create(source, name, did, values)
+                Return DirectoryService.Group.Create(source, name, identifier, values)
             ElseIf cls.Contains("computer") Then
-                Return DirectoryService.Computer.Create(source, name, did, values)
+                Return DirectoryService.Computer.Create(source, name, identifier, values)
             ElseIf cls.Contains("user") Then
-                Return DirectoryService.User.Create(source, name, did, values)
+                Return DirectoryService.User.Create(source, name, identifier, values)
             ElseIf cls.Contains("organizationalUnit") Then
-                Return DirectoryService.OrganisationalUnit.Create(source, name, did, values)
+                Return DirectoryService.OrganisationalUnit.Create(source, name, identifier, values)
             End If
         End If
 
