@@ -188,31 +188,31 @@ Namespace Export.Remark.HTML
 			Dim xslTransform As XslCompiledTransform = SetupXslTransform(culture, resourcesPath)
 
 			'content of the remark
-			Dim content2 As New NamedDictionary(Of String, Object)(Nothing)
-			content2.Add("reason", TextConverter.ReplaceFormatTagsInHtml(htmlReason))
+			Dim content As New NamedDictionary(Of String, Object)(Nothing)
+			content.Add("reason", TextConverter.ReplaceFormatTagsInHtml(htmlReason))
 			' Order matters: the message XML becomes HTML first, then variables are resolved, then
 			' format tags are replaced. For a plain remark the content date stays at its default,
 			' DateTime.MinValue.
-			content2.Add("message", TextConverter.ReplaceFormatTagsInHtml(VariableResolver.Resolve(htmlMessage, remark.StartTime, remark.EndTime, remark.CurrentEndTime, remarkContentDate, Nothing)))
-			content2.Add("contenttype", contentTypeName.ToLowerInvariant)
+			content.Add("message", TextConverter.ReplaceFormatTagsInHtml(VariableResolver.Resolve(htmlMessage, remark.StartTime, remark.EndTime, remark.CurrentEndTime, remarkContentDate, Nothing)))
+			content.Add("contenttype", contentTypeName.ToLowerInvariant)
 
 			' Only UTC-specified remarks are converted into the recipient zone and suffixed with
 			' the short zone name. Other remarks show the stored time with no zone.
 			If remark.TimeSpecification = TimeSpecification.UTC Then
 				If remark.ShowStartTime Then
-					content2.Add("start", TimeZoneInfo.ConvertTimeFromUtc(remark.StartTime.ToUniversalTime, timezone).GetDateAndTimeString & " " & timezoneName)
+					content.Add("start", TimeZoneInfo.ConvertTimeFromUtc(remark.StartTime.ToUniversalTime, timezone).GetDateAndTimeString & " " & timezoneName)
 				End If
 				If remark.ShowEndTime Then
 					' The shown end is CurrentEndTime, so an extended remark shows its current
 					' end.
-					content2.Add("end", TimeZoneInfo.ConvertTimeFromUtc(remark.CurrentEndTime.ToUniversalTime, timezone).GetDateAndTimeString & " " & timezoneName)
+					content.Add("end", TimeZoneInfo.ConvertTimeFromUtc(remark.CurrentEndTime.ToUniversalTime, timezone).GetDateAndTimeString & " " & timezoneName)
 				End If
 			Else
 				If remark.ShowStartTime Then
-					content2.Add("start", remark.StartTime.GetDateAndTimeString)
+					content.Add("start", remark.StartTime.GetDateAndTimeString)
 				End If
 				If remark.ShowEndTime Then
-					content2.Add("end", remark.CurrentEndTime.GetDateAndTimeString)
+					content.Add("end", remark.CurrentEndTime.GetDateAndTimeString)
 				End If
 			End If
 
@@ -237,14 +237,14 @@ Namespace Export.Remark.HTML
 					applications.Append(app.Name)
 				Next
 
-				content2.Add("applications", applications.ToString)
+				content.Add("applications", applications.ToString)
 			End If
 
 			'presence of the element indicates that it should be added to the xslt
 
 			'transform
 			Dim xslParams As New NamedDictionary(Of String, Object)(Nothing)
-			xslParams.Add("remark", content2)
+			xslParams.Add("remark", content)
 			xslParams.Add("appVersion", My.Application.Info.Version.ToString)
 			xslParams.Add("registeredName", PRIRADEX.aws.Admin.Core.Security.Licence.GetLicence(PRIRADEX.aws.Admin.Core.Security.Licence.ProductType.DesktopClients).Licencee)
 			' Starts as the remark type plus a content suffix, e.g. Static with a warning gives
