@@ -227,23 +227,23 @@ Namespace Data.Xml
 
                 ' The group is removed from both the impacts list and the remarkGroups list.
                 ' Either entry may be absent without error.
-                Dim remarkGroupNode As XElement = (
+                Dim impactRemarkGroupNode As XElement = (
                     From l As XElement In Me._xmlDoc.Elements("root").Elements("impacts").Elements("remarkGroup")
                     Where l.@id = remarkGroup.ID.ToString()
                 ).FirstOrDefault()
 
-                If remarkGroupNode IsNot Nothing Then
-                    remarkGroupNode.Remove()
+                If impactRemarkGroupNode IsNot Nothing Then
+                    impactRemarkGroupNode.Remove()
                 End If
 
                 Dim remarkGroupNodeList = From l In Me._xmlDoc.Elements("root").Elements("remarkGroups").Elements("remarkGroup")
                                           Where l.@id = remarkGroup.ID.ToString()
                                           Select l
 
-                Dim remarkGroupNode2 As XElement = remarkGroupNodeList.FirstOrDefault()
+                Dim remarkGroupNode As XElement = remarkGroupNodeList.FirstOrDefault()
 
-                If remarkGroupNode2 IsNot Nothing Then
-                    remarkGroupNode2.Remove()
+                If remarkGroupNode IsNot Nothing Then
+                    remarkGroupNode.Remove()
                 End If
 
                 Me.SaveXmlFile()
