@@ -226,10 +226,8 @@ Namespace Data.Xml
                 warningRootNode = New XElement("warnings")
                 For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.WarningImpacts
                     warningNode = <warning id=<%= kvp.Key %>></warning>
-                    ' Same element as warningNode, not a child. The impact is added directly under
-                    ' the warning.
-                    Dim impactNode = warningNode
-                    impactNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
+                    ' The impact is added directly under the warning.
+                    warningNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
                     warningRootNode.Add(warningNode)
                 Next
                 result.Add(warningRootNode)
@@ -239,8 +237,7 @@ Namespace Data.Xml
                 statusUpdateRootNode = New XElement("statusUpdates")
                 For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.StatusUpdateImpacts
                     statusUpdateNode = <statusUpdate id=<%= kvp.Key %>></statusUpdate>
-                    Dim impactNode = statusUpdateNode
-                    impactNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
+                    statusUpdateNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
                     statusUpdateRootNode.Add(statusUpdateNode)
                 Next
                 result.Add(statusUpdateRootNode)
@@ -280,8 +277,7 @@ Namespace Data.Xml
                 statusUpdateRootNode = New XElement("statusUpdates")
                 For Each kvp As KeyValuePair(Of System.Guid, Impact) In remarkImpact.StatusUpdateImpacts
                     statusUpdateNode = <statusUpdate id=<%= kvp.Key %>></statusUpdate>
-                    Dim impactNode = statusUpdateNode
-                    impactNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
+                    statusUpdateNode.Add(XmlRemarkDataProcessor.CreateImpact(kvp.Value))
                     statusUpdateRootNode.Add(statusUpdateNode)
                 Next
                 result.Add(statusUpdateRootNode)

@@ -125,17 +125,14 @@ Namespace Data.Xml
                 remarkGroupNode.Elements("globalRestrictions").First().Remove()
 
                 Dim globalRestrictions As XElement = New XElement("globalRestrictions")
-                ' This name and restrictionsNode below refer to the same globalRestrictions
-                ' element. The modificationDate and restrictions children both end up directly
-                ' under it.
-                Dim restrictionsModifiedNode As XElement = globalRestrictions
-                restrictionsModifiedNode.Add(
+                ' The modificationDate and restrictions children both end up directly under
+                ' globalRestrictions.
+                globalRestrictions.Add(
                     New XElement("modificationDate",
                                  remarkGroup.GlobalRestrictionsModificationDate.ToString("s")
                     )
                 )
                 globalRestrictions.Add(New XElement("restrictions"))
-                Dim restrictionsNode As XElement = globalRestrictions
                 ' The element is attached before it is filled, so the restriction nodes added
                 ' below land in the document.
                 remarkGroupNode.Add(globalRestrictions)
@@ -143,7 +140,7 @@ Namespace Data.Xml
                 ' Each restriction type gets a child node only when its list is non-empty. An
                 ' empty list leaves no trace under restrictions.
                 If remarkGroup.GlobalNetworkRestrictions.Count > 0 Then
-                    restrictionsNode.Elements("restrictions").First().Add(
+                    globalRestrictions.Elements("restrictions").First().Add(
                         XmlRemarkDataProcessor.CreateNetworkRestrictionsNode(remarkGroup.GlobalNetworkRestrictions)
                     )
                 End If
@@ -152,7 +149,7 @@ Namespace Data.Xml
                 ' object and attribute nodes are then added, even if one of the lists is empty.
                 If remarkGroup.GlobalDirectoryServiceObjectRestrictions.Count > 0 OrElse remarkGroup.GlobalDirectoryServiceAttributeRestrictions.Count > 0 Then
 
-                    Dim dsNode As XElement = restrictionsNode.Elements("restrictions").First()
+                    Dim dsNode As XElement = globalRestrictions.Elements("restrictions").First()
                     Dim directoryServiceParentNode As XElement = New XElement("directoryService")
                     dsNode.Add(directoryServiceParentNode)
 
@@ -166,7 +163,7 @@ Namespace Data.Xml
                 End If
 
                 If remarkGroup.GlobalRegistryRestrictions.Count > 0 Then
-                    restrictionsNode.Elements("restrictions").First().Add(
+                    globalRestrictions.Elements("restrictions").First().Add(
                         XmlRemarkDataProcessor.CreateRegistryRestrictionsNode(remarkGroup.GlobalRegistryRestrictions)
                     )
                 End If
