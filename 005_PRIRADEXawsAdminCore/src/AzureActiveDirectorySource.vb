@@ -444,7 +444,7 @@ Public Class AzureActiveDirectorySource
                 If isFirstRequest Then
                     request.AddQueryParameter("$count", "true")
                     request.AddQueryParameter("$select", selectParameterString)
-                    request.AddQueryParameter("$top", 101.ToString()) ' one more for proper detection of size limit
+                    request.AddQueryParameter("$top", DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT.ToString()) ' one more for proper detection of size limit
                     If Not String.IsNullOrEmpty(attributeFilter) Then
                         request.AddQueryParameter("$filter", attributeFilter.ToString())
                     End If
@@ -484,7 +484,7 @@ Public Class AzureActiveDirectorySource
                 ' when at least 101 matches have been gathered. Entries without a value for the
                 ' attribute are not counted in result.Count, so that total can pass 101
                 ' between checks.
-                If entryCount < 101 OrElse result.Count >= 101 Then
+                If entryCount < DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT OrElse result.Count >= DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT Then
                     Return result
                 End If
                 Dim nextLinkValue = contentObject.Item("@odata.nextLink")
@@ -575,7 +575,7 @@ Public Class AzureActiveDirectorySource
                     request.AddQueryParameter("$count", "true")
                     request.AddQueryParameter("$select", selectParameterString)
                     ' Ensures that the requested attribute is delivered. If incorrect values occurred, the "breakup" criteria was wrong
-                    request.AddQueryParameter("$top", 101.ToString())
+                    request.AddQueryParameter("$top", DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT.ToString())
                     If Not String.IsNullOrEmpty(attributeFilter) Then
                         request.AddQueryParameter("$filter", attributeFilter.ToString())
                     End If
@@ -607,7 +607,7 @@ Public Class AzureActiveDirectorySource
                     End If
                 Next
 
-                If entryCount < 101 OrElse entryCount = 101 Then
+                If entryCount < DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT OrElse entryCount = DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT Then
                     Return result
                 End If
                 Dim nextLinkValue = contentObject.Item("@odata.nextLink")
