@@ -297,7 +297,7 @@ Public Module ExtensionMethods
         End If
         ' Only Environment.NewLine is replaced; a lone line feed stays as is. Text that
         ' already holds the marker comes back as a line break after UnescapeLineBreaks.
-        Return input.Replace(Environment.NewLine, "❴⏎❵")
+        Return input.Replace(Environment.NewLine, Constants.LineBreakIndicator)
     End Function
 
     ''' <summary>
@@ -308,7 +308,7 @@ Public Module ExtensionMethods
         If String.IsNullOrEmpty(input) Then
             Return input
         End If
-        Return input.Replace("❴⏎❵", Environment.NewLine)
+        Return input.Replace(Constants.LineBreakIndicator, Environment.NewLine)
     End Function
 
     ''' <summary>

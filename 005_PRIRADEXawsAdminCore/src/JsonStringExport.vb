@@ -421,7 +421,7 @@ Public Class JsonStringExport
 			Dim nodeElem As XElement = TryCast(node, XElement)
 
 			If nodeElem.Name = "LineBreak" Then
-				sb.Append("⏎"c)
+				sb.Append(Constants.LineBreakIndicatorShort)
 			ElseIf nodeElem.Name = "Hyperlink" Then
 				Dim navigateUri As String
 
