@@ -153,7 +153,7 @@ Public Class DateTimeVariable
 			Case DateTimeFragment.Month
 				Select Case manipulationType
 					Case DateTimeFragmentManipulationType.DynamicValue : Return MonthManipulationMinimumDynamicValue
-					Case DateTimeFragmentManipulationType.FixValue : Return 1
+					Case DateTimeFragmentManipulationType.FixValue : Return MonthManipulationMinimumFixValue
 				End Select
 			Case DateTimeFragment.Day
 				Select Case manipulationType
@@ -189,7 +189,7 @@ Public Class DateTimeVariable
 				End Select
 			Case DateTimeFragment.Month
 				Select Case manipulationType
-					Case DateTimeFragmentManipulationType.DynamicValue : Return 12
+					Case DateTimeFragmentManipulationType.DynamicValue : Return MonthManipulationMaximumDynamicValue
 					Case DateTimeFragmentManipulationType.FixValue : Return MonthManipulationMaximumFixValue
 				End Select
 			Case DateTimeFragment.Day
