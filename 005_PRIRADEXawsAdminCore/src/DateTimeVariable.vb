@@ -204,7 +204,7 @@ Public Class DateTimeVariable
 				End Select
 			Case DateTimeFragment.Minute
 				Select Case manipulationType
-					Case DateTimeFragmentManipulationType.DynamicValue : Return MinuteManipulationMaximumFixValue
+					Case DateTimeFragmentManipulationType.DynamicValue : Return MinuteManipulationMaximumDynamicValue
 					Case DateTimeFragmentManipulationType.FixValue : Return MinuteManipulationMaximumFixValue
 				End Select
 		End Select
