@@ -161,7 +161,7 @@ Namespace Data.Xml
                         Where attributeElement.@id IsNot Nothing
                         Let attributeType = If(attributeElement.<type>.Any(), DirectCast([Enum].Parse(GetType(Attribute.AttributeType), attributeElement.<type>.Value), Attribute.AttributeType), Attribute.AttributeType.String)
                         Let comparisonType = DirectCast([Enum].Parse(GetType(AttributeComparisonType), attributeElement.<value>.@comparisonType), AttributeComparisonType)
-                        Let source = If(attributeElement.@source Is Nothing, Nothing, CType(DirectoryServiceSources.List(attributeElement.@source), IDirectoryServiceSource))
+                        Let source = If(attributeElement.@source Is Nothing, Nothing, DirectoryServiceSources.List(attributeElement.@source))
                         Select New Attribute(New Guid(attributeElement.@id),
                                              source,
                                              attributeElement.<name>.Value,
