@@ -1007,7 +1007,7 @@ Public Class ActiveDirectorySource
     ''' </summary>
     Public Function GetAttributeNames() _
         As Dictionary(Of DirectoryService.ObjectType, List(Of AttributeDefinition)) Implements IDirectoryServiceSource.GetAttributeNames
-        Dim _list As New SortedDictionary(Of String, AttributeDefinition)
+        Dim definitions As New SortedDictionary(Of String, AttributeDefinition)
 
         Dim connection As LdapConnection = Me.GetConnection()
         Dim request As New SearchRequest
@@ -1044,14 +1044,14 @@ Public Class ActiveDirectorySource
                                             StringSplitOptions.
                                             RemoveEmptyEntries)
                                 mName = synonym.Trim("'"c)
-                                If Not _list.ContainsKey(mName) Then
-                                    _list.Add(mName,
+                                If Not definitions.ContainsKey(mName) Then
+                                    definitions.Add(mName,
                                               AttributeDefinition.FromLdapAttribute(mName, mSyntax))
                                 End If
                             Next
                         Else
-                            If Not _list.ContainsKey(mName) Then
-                                _list.Add(mName, AttributeDefinition.FromLdapAttribute(mName, mSyntax))
+                            If Not definitions.ContainsKey(mName) Then
+                                definitions.Add(mName, AttributeDefinition.FromLdapAttribute(mName, mSyntax))
                             End If
                         End If
                     End If
@@ -1059,7 +1059,7 @@ Public Class ActiveDirectorySource
             End If
         Next
 
-        Dim adl As List(Of AttributeDefinition) = _list.Values.ToList
+        Dim adl As List(Of AttributeDefinition) = definitions.Values.ToList
         Return New Dictionary(Of DirectoryService.ObjectType, List(Of AttributeDefinition)) _
                From {{DirectoryService.ObjectType.User, adl},
                            {DirectoryService.ObjectType.Computer, adl}}

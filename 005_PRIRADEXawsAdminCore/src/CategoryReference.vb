@@ -101,9 +101,9 @@ Public Class CategoryReference
 	''' Caption, path and remark group are ignored. Two references with the same ID are equal.
 	''' </summary>
 	Public Overrides Function Equals(obj As Object) As Boolean
-		Dim _reference As CategoryReference = TryCast(obj, CategoryReference)
-		If _reference Is Nothing OrElse _
-				Not Me.ID.Equals(_reference.ID) Then
+		Dim other As CategoryReference = TryCast(obj, CategoryReference)
+		If other Is Nothing OrElse _
+				Not Me.ID.Equals(other.ID) Then
 			Return False
 		End If
 		Return True
@@ -150,19 +150,19 @@ Public Class CategoryReferenceCollection
 	''' different count fails at once.
 	''' </summary>
 	Public Overrides Function Equals(obj As Object) As Boolean
-		Dim _collection As CategoryReferenceCollection = TryCast(obj, CategoryReferenceCollection)
-		If _collection Is Nothing OrElse _
-				Me.Count <> _collection.Count Then
+		Dim otherCollection As CategoryReferenceCollection = TryCast(obj, CategoryReferenceCollection)
+		If otherCollection Is Nothing OrElse _
+				Me.Count <> otherCollection.Count Then
 			Return False
 		End If
 
 		For Each kv As KeyValuePair(Of Guid, CategoryReference) In Me
-			If _collection.ContainsKey(kv.Key) = False Then
+			If otherCollection.ContainsKey(kv.Key) = False Then
 				Return False
 			End If
 
-			Dim _refObject As CategoryReference = _collection.Item(kv.Key)
-			If Object.Equals(kv.Value, _refObject) = False Then
+			Dim otherReference As CategoryReference = otherCollection.Item(kv.Key)
+			If Object.Equals(kv.Value, otherReference) = False Then
 				Return False
 			End If
 		Next kv
