@@ -206,8 +206,8 @@ Public Class AzureActiveDirectorySource
     End Function
 
     Private Sub CertificatesChanged(sender As IPersistenceStatus)
-        Dim Certificates As CertificateCollection = CType(sender, CertificateCollection)
-        If Certificates.AddedItems.Any OrElse Certificates.RemovedItems.Any OrElse Certificates.ModifiedItems.Any Then
+        Dim changedCertificates As CertificateCollection = CType(sender, CertificateCollection)
+        If changedCertificates.AddedItems.Any OrElse changedCertificates.RemovedItems.Any OrElse changedCertificates.ModifiedItems.Any Then
             MarkAsModified()
         End If
     End Sub
