@@ -376,8 +376,8 @@ Public Class AttributeGroups
       ModifiedGroup.Edit(_provider)
     Next
     ' Add all new items
-    For Each ModifiedGroup As AttributeGroup In Me.AddedItems
-      ModifiedGroup.Add(_provider)
+    For Each AddedGroup As AttributeGroup In Me.AddedItems
+      AddedGroup.Add(_provider)
     Next
     MarkAsStored()
   End Sub
