@@ -70,7 +70,7 @@ Public Class CategoryGroup
 		_categories = New CategoryCollection(Me)
 
 		AddHandler _groups.Modified, AddressOf GroupChanged
-		AddHandler _categories.Modified, AddressOf GroupChanged
+		AddHandler _categories.Modified, AddressOf CategoryChanged
 
 		Me.MarkAsLoaded()
 	End Sub
