@@ -382,7 +382,7 @@ Namespace Data.Xml
                                         DirectCast([Enum].Parse(GetType(Endpoints.FileEndpoint.FilePublishMethod),
                                                      fileEndpoint.@exportMethod), Endpoints.FileEndpoint.FilePublishMethod),
                                         Endpoints.FileEndpoint.FilePublishMethod.DeleteCreate),
-                        If(Not String.IsNullOrEmpty(fileEndpoint.@exportTimeout), Integer.Parse(fileEndpoint.@exportTimeout), 5),
+                        If(Not String.IsNullOrEmpty(fileEndpoint.@exportTimeout), Integer.Parse(fileEndpoint.@exportTimeout), Endpoints.FileEndpoint.DEFAULT_PUBLISH_TIMEOUT_IN_SECONDS),
                         RetrieveOutputFormat(fileEndpoint.Elements(XName.Get("outputFormat", "")).First),
                         Integer.Parse(fileEndpoint.Elements(XName.Get("expiredRemarkPublicationOffset", "")).Value),
                         fileEndpoint.Elements(XName.Get("publishedBy", "")).First.Value.Trim(),
