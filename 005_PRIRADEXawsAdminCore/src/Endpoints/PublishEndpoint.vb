@@ -150,7 +150,7 @@ Namespace Endpoints
             _pendingPublication = True
             _publishRemarkTags = False
             _clientSession = 0
-            _expiredRemarkPublicationOffset = 0
+            _expiredRemarkPublicationOffset = Constants.DEFAULT_EXPIRED_REMARK_PUBLICATION_OFFSET
         End Sub
 
         ''' <summary>
