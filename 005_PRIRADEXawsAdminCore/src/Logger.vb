@@ -159,14 +159,14 @@ Public Class Logger
     ''' </summary>
     Private Sub LogToFile(logEntryString As String, logSource As LogSource)
         If _logDirectoryPath IsNot Nothing Then
-            Dim file As String
+            Dim fileNamePrefix As String
             Select Case (logSource)
                 Case LogSource.CommandLineInterface
-                    file = "cli-"
+                    fileNamePrefix = "cli-"
                 Case Else
-                    file = logSource.ToString().ToLowerInvariant()
+                    fileNamePrefix = logSource.ToString().ToLowerInvariant()
             End Select
-            LogToFile(logEntryString, Path.Combine(_logDirectoryPath, $"{file}{_logFileName}"))
+            LogToFile(logEntryString, Path.Combine(_logDirectoryPath, $"{fileNamePrefix}{_logFileName}"))
         End If
     End Sub
 
