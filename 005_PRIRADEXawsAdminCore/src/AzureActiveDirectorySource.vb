@@ -446,7 +446,7 @@ Public Class AzureActiveDirectorySource
                     request.AddQueryParameter("$select", selectParameterString)
                     request.AddQueryParameter("$top", DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT.ToString()) ' one more for proper detection of size limit
                     If Not String.IsNullOrEmpty(attributeFilter) Then
-                        request.AddQueryParameter("$filter", attributeFilter.ToString())
+                        request.AddQueryParameter("$filter", attributeFilter)
                     End If
                 End If
 
@@ -577,7 +577,7 @@ Public Class AzureActiveDirectorySource
                     ' Ensures that the requested attribute is delivered. If incorrect values occurred, the "breakup" criteria was wrong
                     request.AddQueryParameter("$top", DirectoryService.Helper.ATTRIBUTE_SEARCH_SIZE_LIMIT.ToString())
                     If Not String.IsNullOrEmpty(attributeFilter) Then
-                        request.AddQueryParameter("$filter", attributeFilter.ToString())
+                        request.AddQueryParameter("$filter", attributeFilter)
                     End If
                 End If
 
