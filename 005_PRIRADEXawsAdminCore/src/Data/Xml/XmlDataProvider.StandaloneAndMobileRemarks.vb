@@ -292,9 +292,9 @@ Namespace Data.Xml
 
                     ' Impact entries are matched against their id attribute. An id that is not a
                     ' GUID throws a FormatException.
-                    Dim q2 As IEnumerable(Of XElement) = From x As XElement In r.<mobileRemarkImpact> _
+                    Dim remarkImpactNodes As IEnumerable(Of XElement) = From x As XElement In r.<mobileRemarkImpact> _
                                                          Where New Guid(x.@id) = remarkId
-                    Dim remarkImpactNode As XElement = q2.FirstOrDefault()
+                    Dim remarkImpactNode As XElement = remarkImpactNodes.FirstOrDefault()
                     Return RetrieveRemarkImpact(remarkImpactNode)
                 Else
                     ' A group with no impacts entry yields Nothing rather than an exception.
