@@ -28,21 +28,21 @@ Public Class RemarkTemplates
     End Get
   End Property
 
-  Private Shared _remarkTempaltes As RemarkTemplates
+  Private Shared _remarkTemplates As RemarkTemplates
   Public Shared ReadOnly Property List As RemarkTemplates
     Get
       ' The lock makes concurrent first callers create and load a single instance. Refresh runs
       ' inside it, so no caller gets an instance whose root is still Nothing.
       SyncLock SyncObject
-        If _remarkTempaltes Is Nothing Then
+        If _remarkTemplates Is Nothing Then
           ' The shared instance always uses the Xml provider, whatever other provider types
           ' exist.
-          _remarkTempaltes = New RemarkTemplates(Data.Provider.ProviderType.Xml)
-          _remarkTempaltes.Refresh()
+          _remarkTemplates = New RemarkTemplates(Data.Provider.ProviderType.Xml)
+          _remarkTemplates.Refresh()
         End If
       End SyncLock
 
-      Return _remarkTempaltes
+      Return _remarkTemplates
     End Get
   End Property
 
