@@ -278,7 +278,7 @@ Public Class StatusUpdate
 
 
     Public Shared Function ConvertAndKeepTimeDelta(statusUpdate As MobileStatusUpdate, sourceRemark As MobileRemark, remark As Remark, availableCultures As List(Of Globalization.CultureInfo)) As StatusUpdate
-        Dim w_message As MultilingualString = MultilingualString.CleanUpLocalizations(statusUpdate.Message, availableCultures)
+        Dim newMessage As MultilingualString = MultilingualString.CleanUpLocalizations(statusUpdate.Message, availableCultures)
 
         ' we need to transfer the same delta to the new remark date
         ' this becomes important when using templates, the delta is preserved
@@ -292,7 +292,7 @@ Public Class StatusUpdate
         Return New StatusUpdate(Guid.NewGuid(),
                                 timeOfStatusUpdate,
                                 remark.PresentationType,
-                                w_message)
+                                newMessage)
     End Function
 
 
@@ -330,9 +330,9 @@ Public Class StatusUpdate
     Public Function CopyAndKeepTimeDelta(sourceRemarkStartTime As DateTime, destinationRemarkStartTime As DateTime, availableCultures As List(Of Globalization.CultureInfo)) As StatusUpdate
         ' Without a culture list the message is cloned instead of going through
         ' CleanUpLocalizations.
-        Dim w_message As MultilingualString = If(availableCultures IsNot Nothing, MultilingualString.CleanUpLocalizations(_message, availableCultures), CType(_message.Clone(), MultilingualString))
+        Dim newMessage As MultilingualString = If(availableCultures IsNot Nothing, MultilingualString.CleanUpLocalizations(_message, availableCultures), CType(_message.Clone(), MultilingualString))
 
-        Dim w_time As StatusUpdateTime = _time
+        Dim newTime As StatusUpdateTime = _time
         ' If either start time is the default Date, the time is kept as it is.
         If sourceRemarkStartTime <> Nothing AndAlso destinationRemarkStartTime <> Nothing Then
             ' Only date-type times are shifted, and other time types keep their value.
@@ -343,10 +343,10 @@ Public Class StatusUpdate
                 ' Unlike ConvertAndKeepTimeDelta, the full delta is kept, including seconds.
                 ' Example: an update at 10:10 with source start 10:00 and destination start 15:30
                 ' gives 15:40. An update before the start keeps its negative offset.
-                w_time = New StatusUpdateTimeDate(destinationRemarkStartTime.Add(delta))
+                newTime = New StatusUpdateTimeDate(destinationRemarkStartTime.Add(delta))
             End If
         End If
-        Return New StatusUpdate(Guid.NewGuid(), w_time, _presentationType, w_message)
+        Return New StatusUpdate(Guid.NewGuid(), newTime, _presentationType, newMessage)
     End Function
 
 
