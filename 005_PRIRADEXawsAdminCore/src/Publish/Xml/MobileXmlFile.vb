@@ -142,7 +142,7 @@ Namespace Publish.Xml
                 ' Remarks must be set before the first Save of a new document. The count URL is
                 ' written only if at least one remark asks for a confirmation, and the element is
                 ' always present, possibly empty.
-                Dim addCoutServiceUrlElement = Me.Remarks.Exists(Function(r) r.RequiredConfirmation <> 0)
+                Dim addCountServiceUrlElement = Me.Remarks.Exists(Function(r) r.RequiredConfirmation <> 0)
                 '*************** <root> *******************
                 _xmlDoc = New XDocument()
                 _xmlDoc.AddFirst(<root version=<%= GetVersion() %>>
@@ -153,7 +153,7 @@ Namespace Publish.Xml
                                      </licence>
                                      <settings>
                                          <lastUpdate><%= DateTime.Now.ToString(TIMESTAMP_FORMAT) %></lastUpdate>
-                                         <countServiceUrl><%= If(addCoutServiceUrlElement AndAlso CountServiceUrl IsNot Nothing, CountServiceUrl.ToString, String.Empty) %></countServiceUrl>
+                                         <countServiceUrl><%= If(addCountServiceUrlElement AndAlso CountServiceUrl IsNot Nothing, CountServiceUrl.ToString, String.Empty) %></countServiceUrl>
                                          <lineBreakIndicator><%= "❴⏎❵" %></lineBreakIndicator>
                                      </settings>
                                      <remarks/>
@@ -173,11 +173,11 @@ Namespace Publish.Xml
                 ' group.
                 mySignature = XmlSecurity.EncryptXml(_xmlDoc, If(_remarkGroupId.HasValue, _remarkGroupId.Value.ToString, Nothing), False)
             End If
-            Dim sigedMngString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, mySignature)
+            Dim signedXmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, mySignature)
             ' Without a writer the document is still built and signed into _xmlDoc, so a later
             ' Save only re-stamps it.
             If sw IsNot Nothing Then
-                sw.Write(sigedMngString)
+                sw.Write(signedXmlString)
                 sw.Flush()
             End If
         End Sub
