@@ -1890,11 +1890,11 @@ Public Class Remark
 
                 ' Picks the latest warning whose time has already passed. With start 10:00,
                 ' warnings at 09:00 and 09:30 and the clock at 09:40, this picks 09:30.
-                Dim lastsWarning As KeyValuePair(Of Guid, DateTime) = warningTimes.OrderByDescending(Function(keyValuePair) keyValuePair.Value).
+                Dim lastWarning As KeyValuePair(Of Guid, DateTime) = warningTimes.OrderByDescending(Function(keyValuePair) keyValuePair.Value).
                         FirstOrDefault(Function(keyValuePair) DateTime.Now >= keyValuePair.Value)
 
-                If Warnings.ContainsKey(lastsWarning.Key) Then
-                    Return lastsWarning.Value
+                If Warnings.ContainsKey(lastWarning.Key) Then
+                    Return lastWarning.Value
                 End If
             End If
         ElseIf DateTime.Now >= StartTime AndAlso StatusUpdates.Any Then
