@@ -365,10 +365,10 @@ Public Class XmlTransformationHelper
 	End Function
 
 	Public Function UpdateFtpEncryptionMode(ByVal useSslString As String) As String
-		Dim sslString As Boolean = False
+		Dim useSsl As Boolean = False
 		' Boolean.TryParse ignores case and surrounding spaces. Anything else gives None, and
 		' Implicit is never returned.
-		If Not Boolean.TryParse(useSslString, sslString) OrElse Not sslString Then
+		If Not Boolean.TryParse(useSslString, useSsl) OrElse Not useSsl Then
 			Return FtpEncryptionMode.None.ToString()
 		End If
 		Return FtpEncryptionMode.Explicit.ToString()
