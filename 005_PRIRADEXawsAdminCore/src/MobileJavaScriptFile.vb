@@ -51,9 +51,9 @@ Public Class MobileJavaScriptFile
     Public Overrides Sub Save(ByVal sw As StreamWriter)
 
         'Create default xml file
-        Dim dxf As New Xml.MobileXmlFile(Me.Licence, Nothing, Me.Remarks)
-        ' Built without encryption because the transform reads dxf.Document directly.
-        dxf.Save(Nothing, EncryptionOption.None, Me.Endpoint.PublishRemarkTags, Nothing)
+        Dim xmlFile As New Xml.MobileXmlFile(Me.Licence, Nothing, Me.Remarks)
+        ' Built without encryption because the transform reads xmlFile.Document directly.
+        xmlFile.Save(Nothing, EncryptionOption.None, Me.Endpoint.PublishRemarkTags, Nothing)
 
         'Load xml to javascript transformation stylesheet
         Dim xsltDoc As New XmlDocument()
@@ -69,7 +69,7 @@ Public Class MobileJavaScriptFile
         xslTransform.Load(xsltDoc)
 
         'Transform the xml to a javascript file
-        xslTransform.Transform(dxf.Document.CreateNavigator(), args, sw)
+        xslTransform.Transform(xmlFile.Document.CreateNavigator(), args, sw)
         ' The writer is flushed but not closed; the caller owns it.
         sw.Flush()
 
