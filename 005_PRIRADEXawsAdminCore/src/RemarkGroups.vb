@@ -149,14 +149,14 @@ Public Class RemarkGroups
     Public Function GetRemarkGroupsReferencingTo(ByVal remarkTemplateFolder As RemarkTemplateFolder) As List(Of RemarkGroup)
         ' Keyed by group ID so a group found in this folder and again in a subfolder is
         ' returned once.
-        Dim retGuid As New Dictionary(Of Guid, RemarkGroup)
+        Dim groupsById As New Dictionary(Of Guid, RemarkGroup)
 
         For Each group As RemarkGroup In Me.Values
             If group.DefaultTemplate IsNot Nothing Then
                 ' Only templates directly in this folder are checked here; subfolders are
                 ' handled below.
                 If remarkTemplateFolder.Templates.ContainsKey(group.DefaultTemplate.ID) Then
-                    retGuid.Add(group.ID, group)
+                    groupsById.Add(group.ID, group)
                 End If
             End If
         Next
@@ -165,13 +165,13 @@ Public Class RemarkGroups
         ' counts.
         For Each folder As KeyValuePair(Of Guid, RemarkTemplateFolder) In remarkTemplateFolder.TemplateFolders
             For Each group As RemarkGroup In Me.GetRemarkGroupsReferencingTo(folder.Value)
-                If Not retGuid.ContainsKey(group.ID) Then
-                    retGuid.Add(group.ID, group)
+                If Not groupsById.ContainsKey(group.ID) Then
+                    groupsById.Add(group.ID, group)
                 End If
             Next
         Next
 
-        Return retGuid.Values.ToList
+        Return groupsById.Values.ToList
     End Function
 
     Public Function GetRemarksReferencingTo(ByVal attributeRestriction As AttributePoolEntity) As List(Of Remark)
