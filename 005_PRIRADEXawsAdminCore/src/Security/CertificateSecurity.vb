@@ -66,15 +66,15 @@ Namespace Security
 				' to enable chain building
 				Dim ski As Byte() = signingCertificate.Extensions("2.5.29.14").RawData
 				' need 2.5.29.14 without critical part, remove first two bytes.
-				Dim skiWithoutCrict As ArraySegment(Of Byte) = New ArraySegment(Of Byte)(ski, 2, ski.Length - 2)
+				Dim skiWithoutHeader As ArraySegment(Of Byte) = New ArraySegment(Of Byte)(ski, 2, ski.Length - 2)
 				' The lengths 22 and 20 below hold only for a 20-byte key identifier. That is 22
 				' bytes of raw SKI data minus the 2-byte octet string header.
-				Dim ai As Byte() = New Byte(skiWithoutCrict.Count + 3) {}
+				Dim ai As Byte() = New Byte(skiWithoutHeader.Count + 3) {}
 				ai(0) = &H30 ' SEQUENCE
 				ai(1) = 22 ' (1 element|length (1+1+20))
 				ai(2) = &H80 ' [0]
 				ai(3) = 20 ' length (20)
-				skiWithoutCrict.ToArray().CopyTo(ai, 4)
+				skiWithoutHeader.ToArray().CopyTo(ai, 4)
 				req.CertificateExtensions.Add(New X509Extension("2.5.29.35", ai, False))
 
 				req.CertificateExtensions.Add(New X509EnhancedKeyUsageExtension(New OidCollection() From {
