@@ -216,7 +216,7 @@ Public Class RemarkTemplate
         ' Keeps id, key, parent folder and last update, and deep-clones both remarks. It goes
         ' through the loading constructor, so the clone starts loaded and does not carry the
         ' original's pending changes.
-        Return New RemarkTemplate(_parentFolderId, _id, _key, _name, _notice, If(_remark Is Nothing, Nothing, CType(_remark.Clone(), Remark)), If(_mobileRemark Is Nothing, Nothing, CType(_mobileRemark.Clone(), MobileRemark)), LastUpdate)
+        Return New RemarkTemplate(_parentFolderId, _id, _key, _name, _notice, If(_remark Is Nothing, Nothing, _remark.Clone()), If(_mobileRemark Is Nothing, Nothing, _mobileRemark.Clone()), LastUpdate)
     End Function
 
     Public Shared Function GenerateKey() As String
