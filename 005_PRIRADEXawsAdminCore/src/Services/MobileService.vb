@@ -216,8 +216,7 @@ Namespace Services
       Dim contentObject = JsonConvert.DeserializeObject(Of JObject)(response.Content)
       ' PermissionToken must be a Guid string, or the Guid constructor throws after the group was
       ' already registered.
-      Dim permissionToken = New Guid(contentObject.GetValue(Of String)("PermissionToken"))
-      Return permissionToken
+      Return New Guid(contentObject.GetValue(Of String)("PermissionToken"))
     End Function
 
     Public Sub UnregisterRemarkGroup(ByVal permissionToken As Guid, ByVal remarkGroupId As Guid)
@@ -276,8 +275,7 @@ Namespace Services
       Dim response = _client.Execute(request)
       CheckResponse(response, "0FAC")
 
-      Dim domains = DomainRegistrationJsonParser.ParseDomainRegistrations(response.Content)
-      Return domains
+      Return DomainRegistrationJsonParser.ParseDomainRegistrations(response.Content)
     End Function
 
     Public Sub RegisterDomain(ByVal permissionToken As Guid, ByVal remarkGroupId As Guid, ByVal domainName As String, ByVal region As String, ByVal verificationUser As String, ByVal language As String)
@@ -323,8 +321,7 @@ Namespace Services
       CheckResponse(response, "D941")
 
       ' Extract verified domain registration id
-      Dim verifiedDomainRegistrationId = DomainRegistrationJsonParser.ParseVerifiedDomainRegistrationId(response.Content)
-      Return verifiedDomainRegistrationId
+      Return DomainRegistrationJsonParser.ParseVerifiedDomainRegistrationId(response.Content)
     End Function
 
     ''' <summary>
@@ -916,8 +913,7 @@ Namespace Services
       CheckResponse(response, "92E8")
 
       ' Extract generated code
-      Dim generatedCode = CodeRegistrationJsonParser.ParseGeneratedCode(response.Content, label, notice, validTo)
-      Return generatedCode
+      Return CodeRegistrationJsonParser.ParseGeneratedCode(response.Content, label, notice, validTo)
     End Function
 
     Public Sub ModifyCode(ByVal permissionToken As Guid, ByVal remarkGroupId As Guid, ByVal codeRegistrationId As Guid, ByVal label As String, ByVal notice As String, ByVal validTo As DateTime?)
@@ -961,8 +957,7 @@ Namespace Services
       Dim response = _client.Execute(request)
       CheckResponse(response, "D5C1")
 
-      Dim codes = CodeRegistrationJsonParser.ParseCodeRegistrations(response.Content)
-      Return codes
+      Return CodeRegistrationJsonParser.ParseCodeRegistrations(response.Content)
     End Function
 
 #End Region
