@@ -32,89 +32,73 @@ Public Class XmlRemarkDataProcessor
     Friend Shared Function CreateRemarkNode(remark As Remark) As XElement
         ' lastUpdate is stamped at the moment the node is built, not taken from the remark, so
         ' each call gets a new value.
-        Dim remarkNode As XElement = <remark id=<%= remark.Id %> type=<%= remark.Type.ToString() %> lastUpdate=<%= GenerateLastUpdateTimestamp() %>/>
-        Return remarkNode
+        Return <remark id=<%= remark.Id %> type=<%= remark.Type.ToString() %> lastUpdate=<%= GenerateLastUpdateTimestamp() %>/>
     End Function
 
     Friend Shared Function CreateMobileRemarkNode(remark As MobileRemark) As XElement
-        Dim remarkNode As XElement = <mobileRemark id=<%= remark.Id %> type=<%= remark.Type.ToString() %> lastUpdate=<%= GenerateLastUpdateTimestamp() %>/>
-        Return remarkNode
+        Return <mobileRemark id=<%= remark.Id %> type=<%= remark.Type.ToString() %> lastUpdate=<%= GenerateLastUpdateTimestamp() %>/>
     End Function
 
     Friend Shared Function CreateCreationDateNode(remark As RemarkBase) As XElement
         ' A missing creation date is written as an empty element, not left out.
-        Dim creationDateNode As XElement = <creationDate><%= If(remark.CreationDate?.ToString("s"), String.Empty) %></creationDate>
-        Return creationDateNode
+        Return <creationDate><%= If(remark.CreationDate?.ToString("s"), String.Empty) %></creationDate>
     End Function
 
     Friend Shared Function CreateModificationDateNode(remark As RemarkBase) As XElement
-        Dim modificationDateNode As XElement = <modificationDate><%= remark.ModificationDate.ToString("s") %></modificationDate>
-        Return modificationDateNode
+        Return <modificationDate><%= remark.ModificationDate.ToString("s") %></modificationDate>
     End Function
 
     Friend Shared Function CreateCreatedByNode(remark As RemarkBase) As XElement
-        Dim createdByNode As XElement = <createdBy><%= remark.CreatedBy %></createdBy>
-        Return createdByNode
+        Return <createdBy><%= remark.CreatedBy %></createdBy>
     End Function
 
     Friend Shared Function CreateModifiedByNode(remark As RemarkBase) As XElement
-        Dim modifiedByNode As XElement = <modifiedBy><%= remark.ModifiedBy %></modifiedBy>
-        Return modifiedByNode
+        Return <modifiedBy><%= remark.ModifiedBy %></modifiedBy>
     End Function
 
     ''' <summary>
     ''' A missing publication date is written as an empty element, not left out.
     ''' </summary>
     Friend Shared Function CreateLastPublicationDateNode(lastPublicationDate As DateTime?) As XElement
-        Dim lastPublicationDateNode As XElement = <lastPublicationDate><%= If(lastPublicationDate?.ToString("s"), String.Empty) %></lastPublicationDate>
-        Return lastPublicationDateNode
+        Return <lastPublicationDate><%= If(lastPublicationDate?.ToString("s"), String.Empty) %></lastPublicationDate>
     End Function
 
     Friend Shared Function CreateStatusNode(remark As RemarkBase) As XElement
-        Dim statusNode As XElement = <status><%= remark.Status.ToString() %></status>
-        Return statusNode
+        Return <status><%= remark.Status.ToString() %></status>
     End Function
 
     Friend Shared Function CreateEnabledNode(isEnabled As Boolean) As XElement
-        Dim enabledNode As XElement = <enabled><%= isEnabled.ToString() %></enabled>
-        Return enabledNode
+        Return <enabled><%= isEnabled.ToString() %></enabled>
     End Function
 
     Friend Shared Function CreatePresentationTypeNode(remark As Remark) As XElement
-        Dim presentationTypeNode As XElement = <presentationType><%= remark.PresentationType.ToString() %></presentationType>
-        Return presentationTypeNode
+        Return <presentationType><%= remark.PresentationType.ToString() %></presentationType>
     End Function
 
     Friend Shared Function CreateAutoCloseNode(remark As Remark) As XElement
-        Dim autoCloseNode As XElement = <autoClose><%= remark.AutoClose.ToString() %></autoClose>
-        Return autoCloseNode
+        Return <autoClose><%= remark.AutoClose.ToString() %></autoClose>
     End Function
 
     Friend Shared Function CreateConfirmationNode(requiredConfirmation As ConfirmationType) As XElement
         ' Each flag is written as its own Boolean attribute ("True" or "False") instead of the
         ' combined enum value. GetConfirmationType rebuilds the flags from them.
-        Dim confirmationNode As XElement = <confirmation affected=<%= requiredConfirmation.HasFlag(ConfirmationType.Affected) %> displayed=<%= requiredConfirmation.HasFlag(ConfirmationType.Displayed) %> read=<%= requiredConfirmation.HasFlag(ConfirmationType.Read) %>/>
-        Return confirmationNode
+        Return <confirmation affected=<%= requiredConfirmation.HasFlag(ConfirmationType.Affected) %> displayed=<%= requiredConfirmation.HasFlag(ConfirmationType.Displayed) %> read=<%= requiredConfirmation.HasFlag(ConfirmationType.Read) %>/>
     End Function
 
     Friend Shared Function CreateStartTimeNode(showStartTime As Boolean, startTime As DateTime, timeSpecification As TimeSpecification) As XElement
-        Dim startTimeNode As XElement = <startTime visible=<%= showStartTime.ToString() %>><%= GetTimeString(startTime, timeSpecification) %></startTime>
-        Return startTimeNode
+        Return <startTime visible=<%= showStartTime.ToString() %>><%= GetTimeString(startTime, timeSpecification) %></startTime>
     End Function
 
     Friend Shared Function CreateEndTimeNode(showEndTime As Boolean, endTime As DateTime, timeSpecification As TimeSpecification) As XElement
-        Dim endTimeNode As XElement = <endTime visible=<%= showEndTime.ToString() %>><%= GetTimeString(endTime, timeSpecification) %></endTime>
-        Return endTimeNode
+        Return <endTime visible=<%= showEndTime.ToString() %>><%= GetTimeString(endTime, timeSpecification) %></endTime>
     End Function
 
     Friend Shared Function CreateTimeSpecificationNode(timeSpecification As TimeSpecification) As XElement
-        Dim timeSpecificationNode As XElement = <timeSpecification><%= timeSpecification %></timeSpecification>
-        Return timeSpecificationNode
+        Return <timeSpecification><%= timeSpecification %></timeSpecification>
     End Function
 
     Friend Shared Function CreateIgnoreGlobalRestrictionsNode(remark As Remark) As XElement
-        Dim ignoreGlobalRestrictionsNode As XElement = <ignoreGlobalRestrictions><%= remark.IgnoreGlobalRestrictions.ToString() %></ignoreGlobalRestrictions>
-        Return ignoreGlobalRestrictionsNode
+        Return <ignoreGlobalRestrictions><%= remark.IgnoreGlobalRestrictions.ToString() %></ignoreGlobalRestrictions>
     End Function
 
     Friend Shared Function CreateReasonNode(remark As RemarkBase, Optional writeAsText As Boolean = False) As XElement
@@ -136,8 +120,7 @@ Public Class XmlRemarkDataProcessor
             ' A Nothing duration returns no element at all. LINQ to XML ignores Nothing content,
             ' so adding the result to a parent leaves the element out. A permanent duration is
             ' written as "Infinity", anything else as its number.
-            Dim insertionDurationNode As XElement = <insertionDuration><%= If(remark.InsertionDuration.Value.IsPermanently, "Infinity", remark.InsertionDuration.Value.Value.ToString()) %></insertionDuration>
-            Return insertionDurationNode
+            Return <insertionDuration><%= If(remark.InsertionDuration.Value.IsPermanently, "Infinity", remark.InsertionDuration.Value.Value.ToString()) %></insertionDuration>
         End If
     End Function
 
@@ -145,80 +128,66 @@ Public Class XmlRemarkDataProcessor
         If remark.FullscreenCountdown Is Nothing Then
             Return Nothing
         Else
-            Dim fullscreenCountdownNode As XElement = <fullscreenCountdown><%= remark.FullscreenCountdown.ToString() %></fullscreenCountdown>
-            Return fullscreenCountdownNode
+            Return <fullscreenCountdown><%= remark.FullscreenCountdown.ToString() %></fullscreenCountdown>
         End If
     End Function
 
     Friend Shared Function CreateFullscreenCountdownNode(remark As StandaloneRemark) As XElement
         ' Unlike the Remark overload, a missing countdown is still written, as "Infinity", so the
         ' element is always present.
-        Dim fullscreenCountdownNode As XElement = <fullscreenCountdown><%= If(remark.FullscreenCountdown?.ToString(), "Infinity") %></fullscreenCountdown>
-        Return fullscreenCountdownNode
+        Return <fullscreenCountdown><%= If(remark.FullscreenCountdown?.ToString(), "Infinity") %></fullscreenCountdown>
     End Function
 
     Friend Shared Function CreateRemovalDateNode(remark As RemarkBase) As XElement
         ' RemovalDate must have a value, because .Value throws on an empty Nullable.
-        Dim removalDateNode As XElement = <removalDate><%= remark.RemovalDate.Value.ToString("s") %></removalDate>
-        Return removalDateNode
+        Return <removalDate><%= remark.RemovalDate.Value.ToString("s") %></removalDate>
     End Function
 
     Friend Shared Function CreateRemovedByNode(remark As RemarkBase) As XElement
-        Dim removedByNode As XElement = <removedBy><%= remark.RemovedBy %></removedBy>
-        Return removedByNode
+        Return <removedBy><%= remark.RemovedBy %></removedBy>
     End Function
 
     Friend Shared Function CreateArchivalDateNode(remark As RemarkBase) As XElement
         ' ArchivalDate must have a value, because .Value throws on an empty Nullable.
-        Dim archivalDateNode As XElement = <archivalDate><%= remark.ArchivalDate.Value.ToString("s") %></archivalDate>
-        Return archivalDateNode
+        Return <archivalDate><%= remark.ArchivalDate.Value.ToString("s") %></archivalDate>
     End Function
 
     Friend Shared Function CreateArchivedByNode(remark As RemarkBase) As XElement
-        Dim archivedByNode As XElement = <archivedBy><%= remark.ArchivedBy %></archivedBy>
-        Return archivedByNode
+        Return <archivedBy><%= remark.ArchivedBy %></archivedBy>
     End Function
 
     Friend Shared Function CreateNoticeNode(remark As RemarkBase) As XElement
         ' Line breaks are escaped so the note survives as a single text value.
-        Dim noticeNode As XElement = <notice><%= remark.Notice.EscapeLineBreaks() %></notice>
-        Return noticeNode
+        Return <notice><%= remark.Notice.EscapeLineBreaks() %></notice>
     End Function
 
     Friend Shared Function CreateIncludeInWebOutputNode(includeInWebOutput As Boolean) As XElement
-        Dim includeInWebOutputNode As XElement = <includeInWebOutput><%= includeInWebOutput.ToString() %></includeInWebOutput>
-        Return includeInWebOutputNode
+        Return <includeInWebOutput><%= includeInWebOutput.ToString() %></includeInWebOutput>
     End Function
 
     Friend Shared Function CreateExternalIdNode(externalId As String) As XElement
-        Dim externalIdNode As XElement = <externalId><%= externalId %></externalId>
-        Return externalIdNode
+        Return <externalId><%= externalId %></externalId>
     End Function
 
     Friend Shared Function CreateOriginNode(origin As String) As XElement
-        Dim originNode As XElement = <origin><%= origin %></origin>
-        Return originNode
+        Return <origin><%= origin %></origin>
     End Function
 
     Friend Shared Function CreateContentTypeNode(contentType As RemarkContentType) As XElement
-        Dim contentTypeNode As XElement = <contentType><%= contentType.ToString() %></contentType>
-        Return contentTypeNode
+        Return <contentType><%= contentType.ToString() %></contentType>
     End Function
 
     Friend Shared Function CreateTemplateNameNode(remarkTemplate As RemarkTemplate) As XElement
-        Dim nameNode As XElement = <name><%= remarkTemplate.Name %></name>
-        Return nameNode
+        Return <name><%= remarkTemplate.Name %></name>
     End Function
 
     Friend Shared Function CreateTemplateNoticeNode(remarkTemplate As RemarkTemplate) As XElement
-        Dim noticeNode As XElement = <notice><%= remarkTemplate.Notice %></notice>
-        Return noticeNode
+        Return <notice><%= remarkTemplate.Notice %></notice>
     End Function
 
     Friend Shared Function CreateTimeoutNode(remark As StandaloneRemark) As XElement
         ' "0" stands for no timeout.
-        Dim timeoutNode As XElement = <timeout><%= If(remark.HasTimeout, remark.Timeout.Value.ToString(), "0") %></timeout>
-        Return timeoutNode
+        Return <timeout><%= If(remark.HasTimeout, remark.Timeout.Value.ToString(), "0") %></timeout>
     End Function
 
     ''' <summary>
@@ -584,8 +553,7 @@ Public Class XmlRemarkDataProcessor
     End Sub
 
     Friend Shared Function CreateApplicationGroupReference(ByVal group As ApplicationGroup) As XElement
-        Dim node As XElement = <group reference=<%= group.ID.ToString() %>/>
-        Return node
+        Return <group reference=<%= group.ID.ToString() %>/>
     End Function
 
     Friend Shared Function GetApplicationReference(id As Guid) As Application
@@ -599,8 +567,7 @@ Public Class XmlRemarkDataProcessor
     End Sub
 
     Friend Shared Function CreateApplicationReference(ByVal application As Application) As XElement
-        Dim node As XElement = <application reference=<%= application.ID.ToString() %>/>
-        Return node
+        Return <application reference=<%= application.ID.ToString() %>/>
     End Function
 
 #End Region 'Applications
@@ -1327,8 +1294,7 @@ Public Class XmlRemarkDataProcessor
     End Function
 
     Friend Shared Function CreateImpact(impact As Impact) As XElement
-        Dim impactNode As XElement = <impact affected=<%= impact.AffectedCount.ToString() %> displayed=<%= impact.DisplayedCount.ToString() %> read=<%= impact.ReadCount.ToString() %>/>
-        Return impactNode
+        Return <impact affected=<%= impact.AffectedCount.ToString() %> displayed=<%= impact.DisplayedCount.ToString() %> read=<%= impact.ReadCount.ToString() %>/>
     End Function
 
 #End Region 'Impact
@@ -1378,8 +1344,7 @@ Public Class XmlRemarkDataProcessor
     End Function
 
     Friend Shared Function CreateTagNode(tag As Tag) As XElement
-        Dim tagNode As XElement = <tag><%= tag.Content %></tag>
-        Return tagNode
+        Return <tag><%= tag.Content %></tag>
     End Function
 
 #End Region 'Tags
