@@ -95,7 +95,7 @@ Public Class TextConverter
             If element.Name = "LineBreak" Then
                 ' This marker must match the one GetXmlString turns back into LineBreak, so
                 ' editable text round-trips.
-                sb.Append("❴⏎❵")
+                sb.Append(Constants.LineBreakIndicator)
                 Return
             End If
 
@@ -136,7 +136,7 @@ Public Class TextConverter
         ' Escaping comes first, so characters such as < and & in the text become entities. Only
         ' the markup added below stays unescaped.
         text = System.Security.SecurityElement.Escape(text)
-        Dim xmlText As String = text.Replace("❴⏎❵", "<LineBreak />")
+        Dim xmlText As String = text.Replace(Constants.LineBreakIndicator, "<LineBreak />")
         Dim sb As New StringBuilder()
         ' Quotes have already been escaped to &quot;, so both forms are accepted around the URL.
         ' The "." does not match a line feed, so a link cannot span lines.

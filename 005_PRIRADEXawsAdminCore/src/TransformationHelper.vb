@@ -53,7 +53,7 @@ Public Class TransformationHelper
     Public Function ConvertToHtmlString(input As String) As String
         Dim stringBuilder As New StringBuilder(input)
         ' This must be the same token that GetLineBreakIndicator hands to the stylesheet.
-        stringBuilder.Replace("❴⏎❵", "<br />")
+        stringBuilder.Replace(Constants.LineBreakIndicator, "<br />")
         Return Me.ConvertUrisToHtmlAnchors(stringBuilder.ToString())
     End Function
 
@@ -62,7 +62,7 @@ Public Class TransformationHelper
     End Function
 
     Public Function GetLineBreakIndicator() As String
-        Return "❴⏎❵"
+        Return Constants.LineBreakIndicator
     End Function
 
     ''' <summary>Gets the expired message display offset that is specified during remark transformation on publishing.</summary>

@@ -25,7 +25,7 @@ Public Class XmlTransformationHelper
 	Public Function FixLineBreaks(ByVal stringValue As String) As String
 		' VB strings have no escape sequences, so "\n" is the two characters backslash and n,
 		' not a newline. A Nothing input throws.
-		Return stringValue.Replace("\n", "❴⏎❵")
+		Return stringValue.Replace("\n", Constants.LineBreakIndicator)
 	End Function
 
 	''' <summary>

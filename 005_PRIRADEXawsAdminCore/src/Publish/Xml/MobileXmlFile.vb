@@ -154,7 +154,7 @@ Namespace Publish.Xml
                                      <settings>
                                          <lastUpdate><%= DateTime.Now.ToString(TIMESTAMP_FORMAT) %></lastUpdate>
                                          <countServiceUrl><%= If(addCountServiceUrlElement AndAlso CountServiceUrl IsNot Nothing, CountServiceUrl.ToString, String.Empty) %></countServiceUrl>
-                                         <lineBreakIndicator><%= "❴⏎❵" %></lineBreakIndicator>
+                                         <lineBreakIndicator><%= Constants.LineBreakIndicator %></lineBreakIndicator>
                                      </settings>
                                      <remarks/>
                                  </root>)
