@@ -29,7 +29,7 @@ Namespace Publish.Xml
                 Me._endpoint.DataApiUrl,
                 Me._endpoint.DataSource,
                 Me._endpoint.DatabaseName,
-                "Data",
+                MongoDbAtlasEndpoint.COLLECTION_NAME,
                 Me._endpoint.AdminApiKey) With {.Proxy = ProxySettings.GetCurrentProxy()}
         End Sub
 
