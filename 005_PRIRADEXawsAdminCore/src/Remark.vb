@@ -751,9 +751,9 @@ Public Class Remark
         ByVal killType As KillType,
         ByVal applicationGroups As List(Of ApplicationGroup),
         ByVal applications As List(Of Application),
-        ByVal networkRestictions As List(Of Restriction(Of NetworkPoolEntity)),
-        ByVal directoryServiceObjectRestictions As List(Of Restriction(Of DirectoryService.Entity)),
-        ByVal directoryServiceAttributeRestictions As List(Of Restriction(Of AttributePoolEntity)),
+        ByVal networkRestrictions As List(Of Restriction(Of NetworkPoolEntity)),
+        ByVal directoryServiceObjectRestrictions As List(Of Restriction(Of DirectoryService.Entity)),
+        ByVal directoryServiceAttributeRestrictions As List(Of Restriction(Of AttributePoolEntity)),
         ByVal registryRestrictions As List(Of Restriction(Of RegistryPoolEntity)),
         ByVal emailRecipients As List(Of EmailPoolEntity),
         ByVal microsoftTeamsRecipients As List(Of MicrosoftTeamsPoolEntity),
@@ -829,19 +829,19 @@ Public Class Remark
         AddHandler _applications.Modified, AddressOf ApplicationsChanged
 
         _networkRestrictions = New RestrictionCollection(Of NetworkPoolEntity)
-        For Each networkRestriction As Restriction(Of NetworkPoolEntity) In networkRestictions
+        For Each networkRestriction As Restriction(Of NetworkPoolEntity) In networkRestrictions
             _networkRestrictions.Add(networkRestriction, ObjectSource.Loaded)
         Next
         AddHandler _networkRestrictions.Modified, AddressOf NetworkChanged
 
         _directoryServiceObjectRestrictions = New RestrictionCollection(Of DirectoryService.Entity)
-        For Each directoryServiceObjectRestriction As Restriction(Of DirectoryService.Entity) In directoryServiceObjectRestictions
+        For Each directoryServiceObjectRestriction As Restriction(Of DirectoryService.Entity) In directoryServiceObjectRestrictions
             _directoryServiceObjectRestrictions.Add(directoryServiceObjectRestriction, ObjectSource.Loaded)
         Next
         AddHandler _directoryServiceObjectRestrictions.Modified, AddressOf DirectoryServiceObjectChanged
 
         _directoryServiceAttributeRestrictions = New RestrictionCollection(Of AttributePoolEntity)
-        For Each directoryServiceAttributeRestriction As Restriction(Of AttributePoolEntity) In directoryServiceAttributeRestictions
+        For Each directoryServiceAttributeRestriction As Restriction(Of AttributePoolEntity) In directoryServiceAttributeRestrictions
             _directoryServiceAttributeRestrictions.Add(directoryServiceAttributeRestriction, ObjectSource.Loaded)
         Next
         AddHandler _directoryServiceAttributeRestrictions.Modified, AddressOf DirectoryServiceAttributeChanged
