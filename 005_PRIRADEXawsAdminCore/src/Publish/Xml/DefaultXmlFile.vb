@@ -151,11 +151,11 @@ Namespace Publish.Xml
                 _countServiceUrl = Nothing
             End If
         End Sub
-        Public Sub New(ByVal licence As Security.Licence, ByVal lastRestartTimestamp As Integer, ByVal syncIntervall As Integer, ByVal [shutdown] As Boolean, ByVal remarkGroup As RemarkGroup, ByVal remarks As List(Of Remark))
+        Public Sub New(ByVal licence As Security.Licence, ByVal lastRestartTimestamp As Integer, ByVal syncInterval As Integer, ByVal [shutdown] As Boolean, ByVal remarkGroup As RemarkGroup, ByVal remarks As List(Of Remark))
             Me.New(licence, remarkGroup)
 
             _lastRestartTimestamp = lastRestartTimestamp
-            _syncInterval = syncIntervall
+            _syncInterval = syncInterval
             _shutdown = [shutdown]
             Me.Remarks = remarks
         End Sub
