@@ -1,2 +1,0 @@
-Namespace Security
-End Namespace
