@@ -411,20 +411,20 @@ Namespace Publish.Xml
 
             End If
 
-            Dim byteData As Byte() = Nothing
+            Dim iv As Byte() = Nothing
             Dim xmlString As String
 
             If encryptionOption = EncryptionOption.Obfuscate Then
 
-                byteData = XmlSecurity.EncryptXml(_xmlDoc, CStr(Nothing), False)
+                iv = XmlSecurity.EncryptXml(_xmlDoc, CStr(Nothing), False)
 
-                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData)
+                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, iv)
 
             ElseIf encryptionOption = EncryptionOption.Encrypt Then
 
                 Dim aesKey As Byte() = Encryption.GenerateAesKey
 
-                byteData = XmlSecurity.EncryptXml(_xmlDoc, aesKey, True)
+                iv = XmlSecurity.EncryptXml(_xmlDoc, aesKey, True)
 
                 ' First throws when no certificate pair is active. The Encrypt option therefore
                 ' needs a remark group with an active pair.
@@ -435,31 +435,31 @@ Namespace Publish.Xml
                 ' holder of the matching private key can recover the payload key.
                 Dim encryptedKey As Byte() = clientCertificate.Value.ClientCertificate.RSAEncrypt(aesKey)
 
-                ' The key and certificate attributes are added after byteData was produced, so
+                ' The key and certificate attributes are added after iv was produced, so
                 ' they are not part of the encrypted bytes. The certificate id tells the reader
                 ' which pair to use.
                 _xmlDoc.Root.SetAttributeValue("key", Convert.ToBase64String(encryptedKey))
                 _xmlDoc.Root.SetAttributeValue("certificate", clientCertificate.Value.ID)
 
-                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData, clientCertificate.Value)
+                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, iv, clientCertificate.Value)
 
             ElseIf encryptionOption = EncryptionOption.EncryptWithSharedKey Then
                 'Create random key for layer-one encryption
                 Dim aesKey As Byte() = Encryption.GenerateAesKey()
                 'Layer-one encryption
-                byteData = XmlSecurity.EncryptXml(_xmlDoc, aesKey, True)
+                iv = XmlSecurity.EncryptXml(_xmlDoc, aesKey, True)
                 'Layer-two encryption
                 Dim sharedKey As Byte() = Convert.FromBase64String(customKey.Value)
                 ' customKey must hold Base64 text. Convert.FromBase64String throws a
                 ' FormatException otherwise.
-                Dim encryptedKey As Byte() = Encryption.Encrypt(aesKey, sharedKey, byteData)
+                Dim encryptedKey As Byte() = Encryption.Encrypt(aesKey, sharedKey, iv)
                 _xmlDoc.Root.SetAttributeValue("key", Convert.ToBase64String(encryptedKey))
                 'Sign but don't encrypt the whole XML
-                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData)
+                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, iv)
             Else
 
                 'Generate signed, but not encrypted XML string
-                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, byteData)
+                xmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, iv)
 
             End If
 

@@ -165,15 +165,15 @@ Namespace Publish.Xml
                 Next
             End If
 
-            Dim mySignature As Byte() = Nothing
+            Dim iv As Byte() = Nothing
             'Sign the XML that's about to be encoded
             If encryptionOption <> EncryptionOption.None Then
-                ' The signature comes from the encryption step. Without encryption, Nothing is
+                ' The iv comes from the encryption step. Without encryption, Nothing is
                 ' passed on, and Nothing is also passed as the key name when there is no remark
                 ' group.
-                mySignature = XmlSecurity.EncryptXml(_xmlDoc, If(_remarkGroupId.HasValue, _remarkGroupId.Value.ToString, Nothing), False)
+                iv = XmlSecurity.EncryptXml(_xmlDoc, If(_remarkGroupId.HasValue, _remarkGroupId.Value.ToString, Nothing), False)
             End If
-            Dim signedXmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, mySignature)
+            Dim signedXmlString = XmlSecurity.GenerateSignedXmlString(_xmlDoc, iv)
             ' Without a writer the document is still built and signed into _xmlDoc, so a later
             ' Save only re-stamps it.
             If sw IsNot Nothing Then

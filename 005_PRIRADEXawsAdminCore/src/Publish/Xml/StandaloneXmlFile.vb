@@ -83,14 +83,14 @@ Friend Class StandaloneXmlFile
             Dim remarks = doc.<root>.<remarks>.First()
             remarks.Add(CreateRemark(_standaloneRemark))
 
-            Dim bytes As Byte() = Nothing
+            Dim iv As Byte() = Nothing
             ' Every option other than None takes the same path, because the option value itself is
             ' not passed on.
             If encryptionOption <> EncryptionOption.None Then
-                bytes = XmlSecurity.EncryptXml(doc, CStr(Nothing), False)
+                iv = XmlSecurity.EncryptXml(doc, CStr(Nothing), False)
             End If
 
-            Dim xmlString = XmlSecurity.GenerateSignedXmlString(doc, bytes)
+            Dim xmlString = XmlSecurity.GenerateSignedXmlString(doc, iv)
 
             sw.Write(xmlString)
             ' The caller copies the underlying stream while this writer is still open, so buffered
