@@ -188,7 +188,7 @@ Public MustInherit Class RemarkGroupBase
     Protected Sub New(id As Guid)
         _id = id
         _endpoints = New EndpointCollection()
-        AddEnpointChangeEventListener()
+        AddEndpointChangeEventListener()
         ' The group stays new until the subclass stores it.
         MarkAsNew()
     End Sub
@@ -210,7 +210,7 @@ Public MustInherit Class RemarkGroupBase
         _includeNewRemarksInWebOutput = includeNewRemarksInWebOutput
         _remarkReasonMaximumLength = remarkReasonMaximumLength
         _lastUpdate = lastUpdate
-        AddEnpointChangeEventListener()
+        AddEndpointChangeEventListener()
         MarkAsLoaded()
     End Sub
 
@@ -257,10 +257,10 @@ Public MustInherit Class RemarkGroupBase
         ' edits are reported again.
         RemoveEndpointChangeEventListener()
         _endpoints.AddOrUpdate(remarkGroupData.Endpoints.Select(Function(e) e.Value).ToList())
-        AddEnpointChangeEventListener()
+        AddEndpointChangeEventListener()
     End Sub
 
-    Private Sub AddEnpointChangeEventListener()
+    Private Sub AddEndpointChangeEventListener()
         AddHandler _endpoints.Modified, AddressOf EndpointsChanged
     End Sub
 
