@@ -289,7 +289,7 @@ Public Class Address : Inherits NetworkPoolEntity : Implements ICloneable
 
          ' mark remark groups as dirty
          RemarkGroups.List.ProcessItems(Function(r) r.GlobalNetworkRestrictions.ContainsKey(Me.ID), _
-            Sub(g) g.InvalidateGlobalRestirctions())
+            Sub(g) g.InvalidateGlobalRestrictions())
 
          ' mark referencing address groups as dirty
          AddressGroups.List.ProcessItems(Function(g) g.Addresses.ContainsKey(ID), _

@@ -328,7 +328,7 @@ Public Class AddressGroup
                 Sub(r) r.MarkAsReferenceModified(New RemarkPropertyCollection From {RemarkProperty.NetworkRestrictions}))
             RemarkGroups.List.ProcessItems( _
                 Function(g) g.GlobalNetworkRestrictions.ContainsKey(ID), _
-                Sub(g) g.InvalidateGlobalRestirctions())
+                Sub(g) g.InvalidateGlobalRestrictions())
         End If
     End Sub
 

@@ -357,7 +357,7 @@ Public Class Attribute
 				Sub(r) r.MarkAsReferenceModified(New RemarkPropertyCollection From {RemarkProperty.DirectoryServiceAttributeRestrictions}))
 			RemarkGroups.List.ProcessRemovedRemarks(Function(r) r.DirectoryServiceAttributeRestrictions.ContainsKey(ID),
 				Sub(r) r.MarkAsReferenceModified(New RemarkPropertyCollection From {RemarkProperty.DirectoryServiceAttributeRestrictions}))
-			RemarkGroups.List.ProcessItems(Function(g) g.GlobalDirectoryServiceAttributeRestrictions.ContainsKey(ID), Sub(g) g.InvalidateGlobalRestirctions())
+			RemarkGroups.List.ProcessItems(Function(g) g.GlobalDirectoryServiceAttributeRestrictions.ContainsKey(ID), Sub(g) g.InvalidateGlobalRestrictions())
 			' Groups containing this attribute pass the flag on to their own referencing
 			' objects.
 			AttributeGroups.List.ProcessItems(Function(g) g.Attributes.ContainsKey(ID), Sub(g) g.MarkReferencingObjects(markAsDirty))

@@ -242,7 +242,7 @@ Public Class AttributeGroup
                                               Sub(r) r.MarkAsReferenceModified(
                                                   New RemarkPropertyCollection From {RemarkProperty.DirectoryServiceAttributeRestrictions}))
       RemarkGroups.List.ProcessItems(Function(g) g.GlobalDirectoryServiceAttributeRestrictions.ContainsKey(ID),
-                                     Sub(g) g.InvalidateGlobalRestirctions())
+                                     Sub(g) g.InvalidateGlobalRestrictions())
     End If
   End Sub
 

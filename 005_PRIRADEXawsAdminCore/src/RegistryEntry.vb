@@ -376,7 +376,7 @@ Public Class RegistryEntry
             RemarkGroups.List.ProcessItems(Function(g)
                                                Return g.GlobalRegistryRestrictions.ContainsKey(Me.ID)
                                            End Function, Sub(g)
-                                                             g.InvalidateGlobalRestirctions()
+                                                             g.InvalidateGlobalRestrictions()
                                                          End Sub)
             RegistryGroups.List.ProcessItems(Function(g)
                                                  Return g.RegistryEntries.ContainsKey(Me.ID)

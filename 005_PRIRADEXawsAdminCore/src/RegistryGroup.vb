@@ -281,7 +281,7 @@ Public Class RegistryGroup
       ' --- Published - RemarkGroups anpassen
       RemarkGroups.List.ProcessItems(Function(g) g.GlobalRegistryRestrictions.ContainsKey(ID),
           Sub(g)
-            g.InvalidateGlobalRestirctions()
+            g.InvalidateGlobalRestrictions()
           End Sub)
     End If
   End Sub

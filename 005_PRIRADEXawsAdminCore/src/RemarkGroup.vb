@@ -293,7 +293,7 @@ Public Class RemarkGroup
     End Sub
 
     Private Sub GlobalRestrictionChanged(ByVal sender As IPersistenceStatus)
-        InvalidateGlobalRestirctions()
+        InvalidateGlobalRestrictions()
     End Sub
 
     Private Sub CertificatesChanged(ByVal sender As IPersistenceStatus)
@@ -339,7 +339,7 @@ Public Class RemarkGroup
         RaiseEvent PublicationRequired(Me)
     End Sub
 
-    Public Sub InvalidateGlobalRestirctions()
+    Public Sub InvalidateGlobalRestrictions()
         ' The local current time marks when the global restrictions last changed.
         _globalRestrictionsModificationDate = DateTime.Now
 
