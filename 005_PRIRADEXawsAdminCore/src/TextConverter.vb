@@ -388,7 +388,7 @@ Public Class TextConverter
     End Function
 
     Private Shared Function IsFormatBreakingChar(charAtPos As Char) As Boolean
-        Return charAtPos = ChrW(9166)
+        Return charAtPos = Constants.LineBreakIndicatorShort
     End Function
 
     Private Shared Function GetHtmlTagPositions(input As String) As Boolean()
