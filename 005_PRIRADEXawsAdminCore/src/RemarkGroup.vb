@@ -316,7 +316,7 @@ Public Class RemarkGroup
         _autoSilentMode = False
         _printViewEnabled = False
 
-        _remarkReasonMaximumLength = 50
+        _remarkReasonMaximumLength = Constants.DEFAULT_MAXIMUM_REMARK_REASON_LENGTH
 
         MyBase.MarkAsNew()
     End Sub
