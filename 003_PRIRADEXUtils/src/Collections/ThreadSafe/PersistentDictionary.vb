@@ -157,7 +157,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     End Property
 #End Region
 
-#Region " Special items that returns the different items based on the status in the _statDict "
+#Region " Special items that returns the different items based on the status in the _statusDict "
     ''' <summary>
     ''' Returns a list of all items that have been removed since the collection were created.
     ''' </summary>
@@ -342,7 +342,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     End Function
 #End Region
 
-#Region " New overload in order to manage the _statDict dictionary "
+#Region " New overload in order to manage the _statusDict dictionary "
     Public Overloads Sub Add(ByVal key As TKey, ByVal value As TValue)
         Me.Add(key, value, ObjectSource.[New]) 'Default is that the Objectsource is New
     End Sub
