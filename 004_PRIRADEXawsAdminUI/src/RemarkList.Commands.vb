@@ -493,11 +493,11 @@ Partial Friend Class RemarkList
       Dim dlg As New SaveFileDialog
       dlg.AddExtension = True
       dlg.CheckPathExists = True
-      dlg.DefaultExt = ".iaatemplate"
-      dlg.Filter = String.Format(My.Resources.Common_RemarkXmlTemplateFilter, ".iaatemplate")
+      dlg.DefaultExt = Core.Constants.RemarkXmlTemplateFileExtension
+      dlg.Filter = String.Format(My.Resources.Common_RemarkXmlTemplateFilter, Core.Constants.RemarkXmlTemplateFileExtension)
       ' Invalid file-name characters become separators, so a reason such as "A/B:C" yields the
       ' name part "A-B-C".
-      dlg.FileName = My.Resources.Common_RemarkXmlTemplateDefaultNamePrefix & String.Join("-", selectedRemark.Reason.Default.Split(IO.Path.GetInvalidFileNameChars)) & ".iaatemplate"
+      dlg.FileName = My.Resources.Common_RemarkXmlTemplateDefaultNamePrefix & String.Join("-", selectedRemark.Reason.Default.Split(IO.Path.GetInvalidFileNameChars)) & Core.Constants.RemarkXmlTemplateFileExtension
 
       If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
         Try
