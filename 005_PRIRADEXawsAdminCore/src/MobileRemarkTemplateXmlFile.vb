@@ -207,7 +207,7 @@ Public Class MobileRemarkTemplateXmlFile
         ' Existence is checked before the extension, so a missing file always reports D6C3.
         If Not templateFile.Exists Then Throw New ArgumentException("The specified message template file does not exist. (D6C3)")
         ' The extension check ignores case, so ".IAATEMPLATE" is accepted.
-        If Not String.Equals(templateFile.Extension, ".iaatemplate", StringComparison.InvariantCultureIgnoreCase) Then Throw New ArgumentException("The specified message template has an invalid file extension. (F1FD)")
+        If Not String.Equals(templateFile.Extension, Constants.RemarkXmlTemplateFileExtension, StringComparison.InvariantCultureIgnoreCase) Then Throw New ArgumentException("The specified message template has an invalid file extension. (F1FD)")
 
         Dim RemarkNode As XElement
         Try

@@ -233,7 +233,7 @@ Public Class RemarkTemplateXmlFile
         Dim templateFile As New FileInfo(xmlTemplatePath)
         If Not templateFile.Exists Then Throw New ArgumentException("The specified message template file does not exist. (46BE)")
         ' The comparison ignores case, so ".IAATEMPLATE" is accepted.
-        If Not String.Equals(templateFile.Extension, ".iaatemplate", StringComparison.InvariantCultureIgnoreCase) Then Throw New ArgumentException("The specified message template has an invalid file extension. (E8AC)")
+        If Not String.Equals(templateFile.Extension, Constants.RemarkXmlTemplateFileExtension, StringComparison.InvariantCultureIgnoreCase) Then Throw New ArgumentException("The specified message template has an invalid file extension. (E8AC)")
 
         Dim remarkNode As XElement
         Try
