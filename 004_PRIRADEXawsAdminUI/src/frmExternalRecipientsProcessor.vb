@@ -56,7 +56,7 @@ Public Class frmExternalRecipientsProcessor
     ''' <summary>
     ''' The lock is Shared, so completion checks are serialized across all instances of this form.
     ''' </summary>
-    Private Shared processCompletitionLockObject As New Object
+    Private Shared processCompletionLockObject As New Object
     Private _exportedExternalFragmentsDataPerRemarkGroup As Dictionary(Of Guid, ExportedExternalFragmentsRemarkGroup)
 #End Region
 
@@ -218,7 +218,7 @@ Public Class frmExternalRecipientsProcessor
     ''' </summary>
     ''' <param name="completedWithErrors">Defines whether a processing error occured.</param>
     Private Sub OnEmailRecipientsProcessingCompletedChanged(completedWithErrors As Boolean)
-        SyncLock processCompletitionLockObject
+        SyncLock processCompletionLockObject
             _emailRecipientsProcessingCompleted = True
         End SyncLock
         OnProcessingCompleted(completedWithErrors)
@@ -229,14 +229,14 @@ Public Class frmExternalRecipientsProcessor
     ''' </summary>
     ''' <param name="completedWithErrors">Defines whether a processing error occured.</param>
     Private Sub OnMicrosoftTeamsRecipientsProcessingCompletedChanged(completedWithErrors As Boolean)
-        SyncLock processCompletitionLockObject
+        SyncLock processCompletionLockObject
             _microsoftTeamsRecipientsProcessingCompleted = True
         End SyncLock
         OnProcessingCompleted(completedWithErrors)
     End Sub
 
     Private Sub OnProcessingCompleted(completedWithErrors As Boolean)
-        SyncLock processCompletitionLockObject
+        SyncLock processCompletionLockObject
             ' The results are stored and the UI is finalized only after both the email and the
             ' Teams sides have reported completion. The first report returns here.
             ' Errors are sticky: once set, a later successful completion does not clear the flag.
@@ -248,7 +248,7 @@ Public Class frmExternalRecipientsProcessor
         ' This runs on the thread that reported completion last. The UI update after it marshals
         ' itself.
         UpdateExportedExternalFragmentsInDataSource()
-        UpdateUIAfterProcessingCompletition()
+        UpdateUIAfterProcessingCompletion()
     End Sub
 
     Private Sub UpdateExportedExternalFragmentsInDataSource()
@@ -297,8 +297,8 @@ Public Class frmExternalRecipientsProcessor
     ''' <summary>
     ''' Updates the UI after all processes are completed
     ''' </summary>
-    Private Sub UpdateUIAfterProcessingCompletition()
-        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf UpdateUIAfterProcessingCompletition)) : Return
+    Private Sub UpdateUIAfterProcessingCompletion()
+        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf UpdateUIAfterProcessingCompletion)) : Return
 
         btnClose.Visible = True
         If Not _processingErrorsExisting Then

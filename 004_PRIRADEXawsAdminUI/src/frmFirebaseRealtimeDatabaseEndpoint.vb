@@ -263,7 +263,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
         End If
     End Sub
 
-    Private Sub ImportSerivceAccountData()
+    Private Sub ImportServiceAccountData()
         If oftServiceAccountJsonFileSelector.ShowDialog(Me) = DialogResult.OK Then
             Dim serviceAccount As FirebaseServiceAccount = FirebaseServiceAccount.Import(oftServiceAccountJsonFileSelector.FileName)
             txtServiceAccountMail.Text = serviceAccount.Email
@@ -369,7 +369,7 @@ Public Class frmFirebaseRealtimeDatabaseEndpoint
     End Sub
 
     Private Sub btnImportServiceAccountData_Click(sender As Object, e As EventArgs) Handles btnImportServiceAccountData.Click
-        ImportSerivceAccountData()
+        ImportServiceAccountData()
     End Sub
 
     Private Sub btnExportClientConnectionSettings_Click(sender As Object, e As EventArgs) Handles btnExportClientConnectionSettings.Click

@@ -151,9 +151,9 @@ Partial Friend Class frmMobileRemark
 		_loadingForm = Nothing
 	End Sub
 
-	Private Function CheckIdenticalCliRemarkExistance() As DialogResult?
+	Private Function CheckIdenticalCliRemarkExistence() As DialogResult?
 		If InvokeRequired
-			Return CType(Invoke(New Func(Of DialogResult?)(AddressOf CheckIdenticalCliRemarkExistance)), DialogResult?)
+			Return CType(Invoke(New Func(Of DialogResult?)(AddressOf CheckIdenticalCliRemarkExistence)), DialogResult?)
 		End If
 
 		Dim checkCliId As Boolean = _editOptions.HasFlag(RemarkEditOptions.RequiresConfirmationIfActiveRemarkWithSameExternalIdExists) _
@@ -235,7 +235,7 @@ Partial Friend Class frmMobileRemark
 			Return Nothing
 		End If
 
-		Dim cliIdCheckResult = CheckIdenticalCliRemarkExistance()
+		Dim cliIdCheckResult = CheckIdenticalCliRemarkExistence()
 		If cliIdCheckResult.HasValue Then Return cliIdCheckResult.Value
 
 		' When CheckRemarkModifications returns False, the save stops with Ignore, but the

@@ -38,15 +38,15 @@ Public Class frmPrerequisiteChecker
 
 #Region " Prerequisites Check "
 
-  Private Sub CheckPublicationPrereqisitesAsync()
+  Private Sub CheckPublicationPrerequisitesAsync()
     Dim checkDelegate As New Func(Of PublicationPrerequisiteChecker.PrerequisiteCheckResult)(
-      AddressOf CheckPublicationPrereqisites)
+      AddressOf CheckPublicationPrerequisites)
     checkDelegate.BeginInvoke(
-        AddressOf CheckPublicationPrereqisitesAsyncCallback,
+        AddressOf CheckPublicationPrerequisitesAsyncCallback,
         Nothing)
   End Sub
 
-  Private Function CheckPublicationPrereqisites() As PublicationPrerequisiteChecker.PrerequisiteCheckResult
+  Private Function CheckPublicationPrerequisites() As PublicationPrerequisiteChecker.PrerequisiteCheckResult
     ' Cancellation is only checked before and after the check. A running check is not interrupted.
     If _cancelPending Then Return Nothing
 
@@ -64,7 +64,7 @@ Public Class frmPrerequisiteChecker
   ''' <summary>
   ''' Runs on a thread pool thread, so the UI is only touched through Invoke.
   ''' </summary>
-  Private Sub CheckPublicationPrereqisitesAsyncCallback(ar As IAsyncResult)
+  Private Sub CheckPublicationPrerequisitesAsyncCallback(ar As IAsyncResult)
     Try
       ' EndInvoke rethrows any exception from the check here, so the Catch below reports it.
       Dim result =
@@ -78,7 +78,7 @@ Public Class frmPrerequisiteChecker
         Thread.Sleep(200)
         Invoke(
             New Action(Of PublicationPrerequisiteChecker.PrerequisiteCheckResult, Exception)(
-                AddressOf CheckPublicationPrereqisitesCompleted), {result, Nothing})
+                AddressOf CheckPublicationPrerequisitesCompleted), {result, Nothing})
       End If
     Catch ex As Exception
       Logger.Instance.Log(ex, "D5F6")
@@ -86,12 +86,12 @@ Public Class frmPrerequisiteChecker
       If IsHandleCreated Then
         Invoke(
             New Action(Of PublicationPrerequisiteChecker.PrerequisiteCheckResult, Exception)(
-                AddressOf CheckPublicationPrereqisitesCompleted), {Nothing, ex})
+                AddressOf CheckPublicationPrerequisitesCompleted), {Nothing, ex})
       End If
     End Try
   End Sub
 
-  Private Sub CheckPublicationPrereqisitesCompleted(checkResult As PublicationPrerequisiteChecker.PrerequisiteCheckResult, ex As Exception)
+  Private Sub CheckPublicationPrerequisitesCompleted(checkResult As PublicationPrerequisiteChecker.PrerequisiteCheckResult, ex As Exception)
     Me.PrerequisiteCheckResult = checkResult
 
     If ex IsNot Nothing Then
@@ -108,7 +108,7 @@ Public Class frmPrerequisiteChecker
 #Region " Form and User Interaction "
 
   Private Sub frmPrerequisiteChecker_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-    CheckPublicationPrereqisitesAsync()
+    CheckPublicationPrerequisitesAsync()
   End Sub
 
   ''' <summary>

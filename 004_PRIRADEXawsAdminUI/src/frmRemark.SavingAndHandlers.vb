@@ -124,7 +124,7 @@ Partial Friend Class frmRemark
     Private Function SaveRemark(hasPublishRequested As Boolean, Optional skipModificationCheck As Boolean = False) As DialogResult?
         If Not IsValidUserInput() Then Return Nothing
 
-        Dim cliIdCheckResult = CheckIdenticalCliRemarkExistance()
+        Dim cliIdCheckResult = CheckIdenticalCliRemarkExistence()
         If cliIdCheckResult.HasValue Then Return cliIdCheckResult.Value
 
         ' Nothing changed: the save stops with Ignore, but the publish request is passed on.
@@ -213,8 +213,8 @@ Partial Friend Class frmRemark
     ''' remark with the same external id or origin is saved; No ends the save with Cancel.
     ''' </summary>
     ''' <returns>Nothing to go on with the save, else the dialog result.</returns>
-    Private Function CheckIdenticalCliRemarkExistance() As DialogResult?
-        If InvokeRequired Then Return CType(Invoke(New Func(Of DialogResult?)(AddressOf CheckIdenticalCliRemarkExistance)), DialogResult?)
+    Private Function CheckIdenticalCliRemarkExistence() As DialogResult?
+        If InvokeRequired Then Return CType(Invoke(New Func(Of DialogResult?)(AddressOf CheckIdenticalCliRemarkExistence)), DialogResult?)
 
         Dim checkCliId As Boolean = _editOptions.HasFlag(RemarkEditOptions.RequiresConfirmationIfActiveRemarkWithSameExternalIdExists) AndAlso Not String.IsNullOrWhiteSpace(txtExternalId.Text.Trim())
         Dim checkOrigin As Boolean = _editOptions.HasFlag(RemarkEditOptions.RequiresConfirmationIfActiveRemarkWithSameOriginExists) AndAlso Not String.IsNullOrWhiteSpace(_remark.Origin)
