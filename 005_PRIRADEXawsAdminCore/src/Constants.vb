@@ -75,7 +75,7 @@ Public Class Constants
     Public Const LineBreakIndicator As String = "❴⏎❵"
     Public Const LineBreakIndicatorShort As Char = "⏎"c
 
-    Public Const MAX_TIME_DIFFERENCE_ACCROSS_ALL_TIME_ZONES_IN_MINUTES As Integer = 1440
+    Public Const MAX_TIME_DIFFERENCE_ACROSS_ALL_TIME_ZONES_IN_MINUTES As Integer = 1440
 
     ''' <summary>
     ''' 1440 + 120 = 1560 minutes, the full time zone spread plus 120 minutes.

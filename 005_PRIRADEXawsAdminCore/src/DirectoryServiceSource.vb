@@ -316,7 +316,7 @@ Public Class DirectoryServiceSource
         Return RemarkTemplates.List.GetRemarkTemplateRemarksReferencingTo(Me)
     End Function
 
-    Public Function GetReferencingAttibutes() As List(Of Attribute)
+    Public Function GetReferencingAttributes() As List(Of Attribute)
         Return Attributes.List.GetAttributesReferencingTo(Me)
     End Function
 
