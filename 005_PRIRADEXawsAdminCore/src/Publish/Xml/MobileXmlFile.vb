@@ -335,21 +335,15 @@ Namespace Publish.Xml
         Private Function CreateCategory(category As CategoryReference) As XElement
             ' Category IDs are written Base64Url-encoded. Domains and codes are encrypted with
             ' SensitiveDataSecurity, the same as the customer ID.
-            Dim result = <category id=<%= Base64Url.Encode(category.ID) %>/>
-
-            Return result
+            Return <category id=<%= Base64Url.Encode(category.ID) %>/>
         End Function
 
         Private Function CreateDomain(domain As DomainRegistration) As XElement
-            Dim result = <domain name=<%= SensitiveDataSecurity.Encrypt(domain.DomainName, False, Base64Type.Standard) %>/>
-
-            Return result
+            Return <domain name=<%= SensitiveDataSecurity.Encrypt(domain.DomainName, False, Base64Type.Standard) %>/>
         End Function
 
         Private Function CreateCode(code As CodeRegistration) As XElement
-            Dim result = <code value=<%= SensitiveDataSecurity.Encrypt(code.Code, False, Base64Type.Standard) %>/>
-
-            Return result
+            Return <code value=<%= SensitiveDataSecurity.Encrypt(code.Code, False, Base64Type.Standard) %>/>
         End Function
 
         Private Function GetDateTimeString(timeSpecification As TimeSpecification, time As DateTime) As String
