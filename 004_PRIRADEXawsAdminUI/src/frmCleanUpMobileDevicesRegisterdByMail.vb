@@ -560,7 +560,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
             'complete operation
             If Me.IsHandleCreated Then
                 Dim completeDelegate As New Action(Of MobileDeviceSearchResult, Exception)(AddressOf LoadMobileDeviceRegistrationsAsyncCompleted)
-                completeDelegate.BeginInvoke(loadingResult.SearchResult, Nothing, Nothing, Nothing)
+                Me.BeginInvoke(completeDelegate, loadingResult.SearchResult, Nothing)
             End If
         Catch ex As Exception
             Logger.Instance.Log(ex, "84E2")
@@ -569,7 +569,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
             'complete operation
             If Me.IsHandleCreated Then
                 Dim completeDelegate As New Action(Of MobileDeviceSearchResult, Exception)(AddressOf LoadMobileDeviceRegistrationsAsyncCompleted)
-                completeDelegate.BeginInvoke(Nothing, ex, Nothing, Nothing)
+                Me.BeginInvoke(completeDelegate, Nothing, ex)
             End If
         End Try
 
