@@ -540,11 +540,12 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                         _verifyingRegistrationIds.TryAdd(registration.Key, True)
                         registrationList.Add(registration.Value)
                         ' Registrations are verified in batches of 15 on pool threads. ToList
-                        ' passes a copy because the list is cleared right after.
+                        ' passes a copy because the list is cleared right after; a second copy
+                        ' is the state, so that a failed batch is still reported per registration.
                         If registrationList.Count = 15 Then
                             UpdateVerifyingRegistrations(True)
                             Dim verifyRegistrationsDelegate As New Func(Of List(Of MobileDevice), List(Of DirectoryServiceRegistrationValidationResult))(AddressOf VerifyRegistrations)
-                            verifyRegistrationsDelegate.BeginInvoke(registrationList.ToList(), AddressOf VerifyRegistrationsAsyncCallback, Nothing)
+                            verifyRegistrationsDelegate.BeginInvoke(registrationList.ToList(), AddressOf VerifyRegistrationsAsyncCallback, registrationList.ToList())
                             registrationList.Clear()
                         End If
                     End If
@@ -552,7 +553,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                 If registrationList.Any Then
                     UpdateVerifyingRegistrations(True)
                     Dim verifyRegistrationsDelegate As New Func(Of List(Of MobileDevice), List(Of DirectoryServiceRegistrationValidationResult))(AddressOf VerifyRegistrations)
-                    verifyRegistrationsDelegate.BeginInvoke(registrationList.ToList(), AddressOf VerifyRegistrationsAsyncCallback, Nothing)
+                    verifyRegistrationsDelegate.BeginInvoke(registrationList.ToList(), AddressOf VerifyRegistrationsAsyncCallback, registrationList.ToList())
                     registrationList.Clear()
                 End If
             End If
@@ -664,7 +665,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
             Logger.Instance.Log(ex, "7CF7")
             If Me.IsHandleCreated Then
                 Dim completeDelegate As New Action(Of List(Of DirectoryServiceRegistrationValidationResult), Exception)(AddressOf VerifyRegistrationsAsyncCompleted)
-                Me.BeginInvoke(completeDelegate, Nothing, ex)
+                Me.BeginInvoke(completeDelegate, DirectCast(ar.AsyncState, List(Of MobileDevice)).Select(Function(registration) New DirectoryServiceRegistrationValidationResult() With {.RegistrationId = registration.Id}).ToList(), ex)
             End If
         End Try
     End Sub
@@ -732,7 +733,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                 registration.Description,
                 registration.LastActivity,
                 registration.LastActivity?.ToLocalTime.ToString("g"),
-                item.UserValidationResult = UserValidationResult.Disabled OrElse item.UserValidationResult = UserValidationResult.NotFound,
+                ex Is Nothing AndAlso (item.UserValidationResult = UserValidationResult.Disabled OrElse item.UserValidationResult = UserValidationResult.NotFound),
                 status,
                 _statusImages(status),
                 message))
