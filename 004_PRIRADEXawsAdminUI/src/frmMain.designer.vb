@@ -157,7 +157,7 @@ Partial Class frmMain
         Me.tvwNavigation.AllowDrop = True
         Me.tvwNavigation.BorderStyle = System.Windows.Forms.BorderStyle.None
         resources.ApplyResources(Me.tvwNavigation, "tvwNavigation")
-        Me.tvwNavigation.DragHighlightColor = System.Drawing.Color.FromArgb(CType(CType(211, Byte), Integer), INFORMATION_PANEL_DEFAULT_HEIGHT, CType(CType(255, Byte), Integer))
+        Me.tvwNavigation.DragHighlightColor = System.Drawing.Color.FromArgb(CType(CType(211, Byte), Integer), CType(CType(229, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.tvwNavigation.FullRowSelect = True
         Me.tvwNavigation.HideSelection = False
         Me.tvwNavigation.ImageList = Me.TreeNodeImageList
