@@ -268,7 +268,8 @@ Partial Friend Class RemarkList
                                       create.RequiresConfirmationIfActiveRemarkWithSameOriginExists)
             Case CommandLineActionParameterType.DisableRemarks
                 SelectRemarks(DirectCast(actionParameter, DisableRemarksActionParameter).RemarkIds)
-                If dgvRemarks.SelectedRows.Count > 0 Then ToggleRemarkStatus()
+                ' The command line has disabled and stored them already; a toggle would enable them again.
+                If dgvRemarks.SelectedRows.Count > 0 AndAlso GetSelectedItems(Of Remark)().All(Function(r) r.Enabled) Then ToggleRemarkStatus()
             Case CommandLineActionParameterType.ResolveRemarks
                 SelectRemarks({DirectCast(actionParameter, ResolveRemarksActionParameter).RemarkId})
                 If dgvRemarks.SelectedRows.Count = 1 Then ResolveRemark()

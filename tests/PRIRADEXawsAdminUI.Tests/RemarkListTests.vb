@@ -5,7 +5,7 @@ Imports Texts = PRIRADEX.aws.Admin.UI.My.Resources.Resources
 
 ''' <summary>
 ''' The message list of a group on a plain form: remove and restore, delete in the Removed list,
-''' archive, and the command line's Create in FullUI.
+''' archive, and the command line's Create and Disable in FullUI.
 ''' </summary>
 Public Class RemarkListTests
     Inherits ProgramTests
@@ -47,6 +47,13 @@ Public Class RemarkListTests
 
         Assert.Equal("processed True, set for the editor True",
                      session.CommandLineCreate())
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineDisableLeavesTheMessageItDisabledDisabled()
+        Dim session = _program.Start(Of RemarkListSession)()
+
+        Assert.Equal("enabled False, action done", session.CommandLineDisable())
     End Sub
 End Class
 
@@ -140,6 +147,18 @@ Public Class RemarkListSession
         CommandLineInterface.Instance.ActionParameter = create
         ShowList(UI.RemarkList.ListCategory.All)
         Return $"processed {create.Processed}, set for the editor {CommandLineInterface.Instance.ActionParameter Is create}"
+    End Function
+
+    ''' <summary>
+    ''' The command line's Disable has disabled and stored the message before it hands its id on.
+    ''' </summary>
+    Public Function CommandLineDisable() As String
+        Dim id = CreateGroup()
+        _group.Remarks(id).Enabled = False
+        _group.Remarks.Store()
+        CommandLineInterface.Instance.ActionParameter = New DisableRemarksActionParameter(_group.ID, New List(Of Guid) From {id})
+        ShowList(UI.RemarkList.ListCategory.All)
+        Return $"enabled {_group.Remarks(id).Enabled}, action {If(CommandLineInterface.Instance.ActionParameter Is Nothing, "done", "left")}"
     End Function
 
     Private Shared Sub SelectRow(grid As GuidKeyDataGridView, id As Guid)
