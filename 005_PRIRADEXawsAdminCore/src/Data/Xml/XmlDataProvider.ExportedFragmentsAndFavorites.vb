@@ -78,6 +78,8 @@ Namespace Data.Xml
                             XmlRemarkDataProcessor.CreateExportedExternalFragments(remarkFragmentsNode, remarkFragment)
 
                             remarkGroupNode.Add(remarkFragmentsNode)
+                        Else
+                            remarkGroupNode.<remarkFragments>.FirstOrDefault(Function(node As XElement) node.@id = remarkId.ToString)?.Remove()
                         End If
                     Next
 
