@@ -639,7 +639,7 @@ Public Class MobileRemark
                 .Categories.Add(reference.Copy(), ObjectSource.Loaded)
             Next
             For Each reference In RegistrationOptions.Values
-                .RegistrationOptions.Add(reference, ObjectSource.Loaded)
+                .RegistrationOptions.Add(reference.Copy(), ObjectSource.Loaded)
             Next
             ' OfType keeps only Tag values, and each is added as a copy.
             For Each tag In Tags.Values.OfType(Of Tag)

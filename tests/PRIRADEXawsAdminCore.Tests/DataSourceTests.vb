@@ -144,6 +144,18 @@ Public Class DataSourceTests
         Assert.True(copy.ShowOnlyOncePerApplication AndAlso copy.EncryptData)
     End Sub
 
+    <Fact>
+    Public Sub CopiedMobileMessageHasRegistrationOptionsOfItsOwn()
+        ' As the program's start does: without a licence file the mobile product gets a demo licence.
+        LicenceLoader.LoadMobileClientsLicence()
+        Dim message As MobileRemark = MobileRemark.CreateRemark(Guid.NewGuid(), MobileRemarkGroup.CreateRemarkGroup(Guid.NewGuid(), Guid.NewGuid()))
+        Dim domain = RegistrationOptionReference.Create(Guid.NewGuid(), RegistrationOptionType.Domain, "contoso.example", Guid.Empty)
+        message.RegistrationOptions.Add(domain)
+        Dim copy As MobileRemark = message.Copy()
+        copy.RegistrationOptions(domain.ID).Caption = "fabrikam.example"
+        Assert.Equal("contoso.example", domain.Caption)
+    End Sub
+
 End Class
 
 ''' <summary>
