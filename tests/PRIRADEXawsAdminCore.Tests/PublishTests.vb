@@ -68,6 +68,18 @@ Public Class PublishTests
     End Sub
 
     <Fact>
+    Public Sub FtpEndpoint_WithPassiveOff_UploadsOverAnActiveConnection()
+        Using server As New FtpServer(Path.Combine(_program.Folder, "ftp"), passive:=False)
+            Dim program = _program.Start(Of PublishSession)()
+            program.CreateFtpGroup(server.Url & "pub/servicedesk.xml", {"Mail server maintenance"}, usePassive:=False)
+
+            program.Publish()
+
+            Assert.Contains("Mail server maintenance", File.ReadAllText(Path.Combine(server.UploadFolder, "servicedesk.xml")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WebDavEndpoint_UploadsGroupToTheServer()
         Using server As New WebDavServer(Path.Combine(_program.Folder, "webdav"))
             Dim program = _program.Start(Of PublishSession)()
@@ -226,9 +238,10 @@ Public Class PublishSession
         CreateGroup(endpoint, reasons)
     End Sub
 
-    Public Sub CreateFtpGroup(target As String, reasons As String())
+    Public Sub CreateFtpGroup(target As String, reasons As String(), Optional usePassive As Boolean = True)
         Dim endpoint = FtpEndpoint.CreateFtpEndpoint(Guid.NewGuid())
         endpoint.Target = New Uri(target)
+        endpoint.UsePassive = usePassive
         CreateGroup(endpoint, reasons)
     End Sub
 
@@ -357,7 +370,7 @@ Public NotInheritable Class FtpServer
     Public ReadOnly Property Url As String
     Public ReadOnly Property UploadFolder As String
 
-    Public Sub New(root As String)
+    Public Sub New(root As String, Optional passive As Boolean = True)
         Dim port = FreePort()
         UploadFolder = Path.Combine(root, "pub")
         Directory.CreateDirectory(UploadFolder)
@@ -369,7 +382,7 @@ Public NotInheritable Class FtpServer
             "listen=YES", "listen_ipv6=NO", "listen_address=127.0.0.1", "listen_port=" & port, "background=NO",
             "anonymous_enable=YES", "no_anon_password=YES", "local_enable=NO", "write_enable=YES",
             "anon_upload_enable=YES", "anon_mkdir_write_enable=YES", "anon_other_write_enable=YES", "anon_umask=022",
-            "anon_root=" & root, "pasv_enable=YES", "pasv_address=127.0.0.1", "pasv_min_port=" & (port + 1),
+            "anon_root=" & root, "pasv_enable=" & If(passive, "YES", "NO"), "pasv_address=127.0.0.1", "pasv_min_port=" & (port + 1),
             "pasv_max_port=" & (port + 20), "seccomp_sandbox=NO", "secure_chroot_dir=" & empty})
         _process = Process.Start(New ProcessStartInfo("/usr/sbin/vsftpd", config) With {.UseShellExecute = False})
         Url = "ftp://127.0.0.1:" & port & "/"

@@ -245,9 +245,9 @@ Namespace Publish.Xml
                 ' in its passive reply.
                 _client.Config.DataConnectionType = FtpDataConnectionType.PASVEX
             Else
-                ' AutoPassive tries the extended passive command first and falls back to plain
-                ' passive.
-                _client.Config.DataConnectionType = FtpDataConnectionType.AutoPassive
+                ' AutoActive tries the extended active command first and falls back to plain
+                ' active.
+                _client.Config.DataConnectionType = FtpDataConnectionType.AutoActive
             End If
 
             _client.Connect()
