@@ -30,12 +30,13 @@ Public Class MobileRemarks
     ''' unmodified, so loading alone leaves nothing for Store to write.
     ''' </summary>
     Friend Overrides Sub LoadRemarks(ByVal remarkGroup As MobileRemarkGroup)
+        Clear()
         Dim remarks As List(Of MobileRemark) = Provider.GetMobileRemarks(remarkGroup)
         For Each remark As MobileRemark In remarks
             Add(remark.Id, remark, Utils.Collections.ObjectSource.Loaded)
         Next
 
-        MyBase.MarkAsNotModified()
+        MyBase.MarkAsStored()
     End Sub
 
     Public Function ValidForPublication(ByVal offsetInDays As Integer) As List(Of MobileRemark)
