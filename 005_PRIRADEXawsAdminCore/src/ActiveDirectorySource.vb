@@ -1075,7 +1075,7 @@ Public Class ActiveDirectorySource
             request.DistinguishedName = entity.ObjectIdentifier.Value
             request.Filter = String.Format("{0}={1}",
                                            Statics.DistinguishedName.Name,
-                                           entity.ObjectIdentifier.Value)
+                                           entity.ObjectIdentifier.Value.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29").Replace(ChrW(0), "\00"))
         Else
             request.DistinguishedName = Nothing
             request.Filter = String.Format("{0}={1}",
