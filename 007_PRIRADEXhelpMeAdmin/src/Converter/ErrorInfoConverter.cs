@@ -1,6 +1,7 @@
 using PRIRADEX.helpMe.Admin.Properties;
 using PRIRADEX.helpMe.Admin.Types;
 using System;
+using System.Collections.Generic;
 using System.Globalization;
 using System.Text;
 using System.Windows;
@@ -25,13 +26,15 @@ namespace PRIRADEX.helpMe.Admin.Converter {
             // resource exists.
             string message = Resources.ResourceManager.GetString(value.ErrorMessage) ?? value.ErrorMessage;
 
-            if(value.Parameters is not null)
+            if(value.Parameters is not null) {
+                List<object> localizedParameters = new List<object>();
                 foreach (string errorMessageParameter in value.Parameters) {
                     string localizedParameter = Resources.ResourceManager.GetString(errorMessageParameter);
-                    // Each pass formats the result of the previous one, so every parameter fills
-                    // {0} in turn; a message without {0} is left unchanged by its pass.
-                    message = string.Format(message, localizedParameter ?? errorMessageParameter);
+                    localizedParameters.Add(localizedParameter ?? errorMessageParameter);
                 }
+                // One pass fills {0}, {1}, ... with the parameters in their order.
+                message = string.Format(message, localizedParameters.ToArray());
+            }
 
             return message;
         }
