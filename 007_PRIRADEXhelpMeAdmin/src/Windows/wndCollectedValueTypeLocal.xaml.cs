@@ -149,12 +149,7 @@ namespace PRIRADEX.helpMe.Admin.Windows
 
 		private void root_Closing( object sender, System.ComponentModel.CancelEventArgs e )
 		{
-			// The unsaved-changes prompt runs only when the display name is shown. Otherwise the
-			// window closes without asking.
-			if ( ViewModel.ShowDisplayName )
-			{
-				if ( !AskForSaveOrCancel() ) e.Cancel = true;
-			}
+			if ( !AskForSaveOrCancel() ) e.Cancel = true;
 		}
 	}
 }
