@@ -53,6 +53,15 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
         #endregion Constructors
 
         /// <summary>
+        /// Checks the id again, as renaming or removing another entry can make it unique or a
+        /// duplicate.
+        /// </summary>
+        public virtual void ValidateId()
+        {
+            Validate(nameof(Id));
+        }
+
+        /// <summary>
         /// Returns the first failing rule: length, then characters, then uniqueness. It returns
         /// null when the id is valid.
         /// </summary>

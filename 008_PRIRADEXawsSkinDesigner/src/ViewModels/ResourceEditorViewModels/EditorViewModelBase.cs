@@ -81,7 +81,13 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels
         public void Validate()
         {
             // Revalidates through the selection property, so a check runs without the selected
-            // item having to change.
+            // item having to change. Every item's id is checked again first, so an item whose
+            // duplicate was renamed or removed loses its error.
+            foreach (var dataViewModel in DataViewModels)
+            {
+                dataViewModel.ValidateId();
+            }
+
             Validate(nameof(SelectedDataViewModel));
         }
 

@@ -52,6 +52,11 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             ImageFileName       = selectedImage.FileName;
         }
 
+        public override void ValidateId()
+        {
+            Validate(nameof(ImageId));
+        }
+
         private void ResetZoom()
         {
             Zoom = 1;

@@ -66,7 +66,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
                         return;
                     }
 
-                    Validate(nameof(SelectedDataViewModel));
+                    Validate();
                     HasChanges = true;
                 };
             DataViewModels.Add(dataViewModel);
@@ -76,7 +76,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 
         public void ValidateSelectedDataViewModel()
         {
-            Validate(nameof(SelectedDataViewModel));
+            Validate();
         }
 
 
