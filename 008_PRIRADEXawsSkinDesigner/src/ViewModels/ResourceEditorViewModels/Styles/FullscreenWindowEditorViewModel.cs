@@ -337,7 +337,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             dataViewModel.PropertyChanged += (sender, args) =>
             {
                 HasChanges = true;
-                Validate(nameof(SelectedDataViewModel));
+                Validate();
             };
             DataViewModels.Add(dataViewModel);
             SelectedDataViewModel = dataViewModel;

@@ -65,7 +65,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
         {
             dataViewModel.PropertyChanged += (sender, args) =>
             {
-                Validate(nameof(SelectedDataViewModel));
+                Validate();
                 HasChanges = true;
             };
             DataViewModels.Add(dataViewModel);

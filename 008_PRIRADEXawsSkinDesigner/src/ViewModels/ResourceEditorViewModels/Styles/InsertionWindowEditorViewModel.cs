@@ -48,7 +48,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
             dataViewModel.PropertyChanged += (sender, args) =>
             {
                 HasChanges = true;
-                Validate(nameof(SelectedDataViewModel));
+                Validate();
             };
             DataViewModels.Add(dataViewModel);
             SelectedDataViewModel = dataViewModel;

@@ -35,7 +35,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles {
       dataViewModel.PropertyChanged += (sender, args) => {
         // Revalidates the whole tab on any property change of any style, not only the selected
         // one, so the tab error appears or clears as soon as any style's errors change.
-        Validate(nameof(SelectedDataViewModel));
+        Validate();
         HasChanges = true;
       };
       DataViewModels.Add(dataViewModel);

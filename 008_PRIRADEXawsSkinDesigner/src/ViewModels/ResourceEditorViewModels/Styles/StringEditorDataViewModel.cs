@@ -80,6 +80,15 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 
         #region Methods
 
+        public override void ValidateId()
+        {
+            // Like the id setter, rows that are not editable are not checked.
+            if (IsEditable)
+            {
+                Validate(nameof(LocalizedStringId));
+            }
+        }
+
         protected override ErrorInfo GetErrorMessage(string propName)
         {
             ErrorInfo error = null;

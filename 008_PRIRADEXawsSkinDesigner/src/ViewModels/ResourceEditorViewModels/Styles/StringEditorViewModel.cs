@@ -93,7 +93,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
 
                 // The handler is attached after the data view model's constructor has run, so
                 // values set while loading do not count as changes.
-                Validate(nameof(SelectedDataViewModel)); HasChanges = true;
+                Validate(); HasChanges = true;
             };
 
             DataViewModels.Add(dataViewModel);

@@ -155,7 +155,7 @@ namespace PRIRADEX.aws.SkinDesigner.ViewModels.ResourceEditorViewModels.Styles
                 // Any property change of a style, including the selections, revalidates the whole
                 // tab and marks it as changed. Values set in the data view model's constructor
                 // come before this handler is attached.
-                Validate(nameof(SelectedDataViewModel)); HasChanges = true; 
+                Validate(); HasChanges = true; 
             };
 
             DataViewModels.Add(dataViewModel);
