@@ -382,7 +382,8 @@ Partial Friend Class MobileRemarkList
                                       create.RequiresConfirmationIfActiveRemarkWithSameOriginExists)
             Case CommandLineActionParameterType.DisableRemarks
                 SelectRemarks(DirectCast(actionParameter, DisableRemarksActionParameter).RemarkIds)
-                ToggleRemarkStatus()
+                ' The command line has disabled and stored them already; a toggle would enable them again.
+                If SelectedRemarks.All(Function(remark) remark.Enabled) Then ToggleRemarkStatus()
             Case CommandLineActionParameterType.ResolveRemarks
                 SelectRemarks({DirectCast(actionParameter, ResolveRemarksActionParameter).RemarkId})
                 EditRemark(True)

@@ -121,6 +121,9 @@ Public Class MobileRemarkListSession
         Dim ids As New Dictionary(Of String, Guid)
         Dim group = NewGroup("Field staff", ids, "Mail server maintenance", "Network outage")
         Dim mail = ids("Mail server maintenance")
+        ' As the command line's Disable leaves it: disabled and stored before the ids are handed on.
+        group.Remarks(mail).Enabled = False
+        group.Remarks.Store()
         CommandLineInterface.Instance.ActionParameter = New DisableRemarksActionParameter(group.ID, New List(Of Guid) From {mail})
         Dim container As New TestContainer
         Dim list As New MobileRemarkList(group, RemarkList.ListCategory.All)
