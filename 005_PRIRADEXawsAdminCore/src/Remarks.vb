@@ -30,6 +30,7 @@ Public Class Remarks
    ''' <param name="remarkGroup">Remark Group for loading remarks</param>
    ''' <remarks>This implementation assures only one moment of synchronization for Remarks Collection</remarks>
    Friend Overrides Sub LoadRemarks(ByVal remarkGroup As RemarkGroup)
+      MyBase.Clear()
       For Each v In MyBase.Provider.GetRemarks(remarkGroup)
          MyBase.Add(v.Id, v, ObjectSource.Loaded)
       Next
