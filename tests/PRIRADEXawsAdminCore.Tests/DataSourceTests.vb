@@ -156,6 +156,18 @@ Public Class DataSourceTests
         Assert.Equal("contoso.example", domain.Caption)
     End Sub
 
+    <Fact>
+    Public Sub StoredLastLogonConditionReadsBackAsAWholeSecondDate()
+        Dim first = _program.Start(Of DataSourceSession)()
+        first.Open(createIfMissing:=True, restoreIfCorrupt:=False)
+        Dim id As String = first.StoreLastLogonCondition(132000000012345678L)
+        first.Close()
+
+        Dim second = _program.Start(Of DataSourceSession)()
+        second.Open(createIfMissing:=False, restoreIfCorrupt:=False)
+        Assert.Equal("132000000010000000 True", second.ReadLongCondition(id))
+    End Sub
+
 End Class
 
 ''' <summary>
@@ -223,6 +235,28 @@ Public Class DataSourceSession
         AddressGroups.List.Store()
 
         Return {group.ID.ToString(), addressGroup.ID.ToString()}
+    End Function
+
+    ''' <summary>
+    ''' Stores a condition on the directory's last-logon time under a display name of its own, as
+    ''' the attribute dialog saves it; returns its id.
+    ''' </summary>
+    Public Function StoreLastLogonCondition(value As Long) As String
+        Dim condition As Attribute = Attribute.CreateAttribute(Guid.NewGuid())
+        condition.Source = ActiveDirectorySource.GetByDomainName("contoso.example")
+        condition.Name = "Last logon"
+        condition.AttributeName = "lastLogonTimestamp"
+        condition.Type = Attribute.AttributeType.LargeInteger
+        condition.ComparisonType = AttributeComparisonType.Exact
+        condition.Value = New AttributeComparisonValueLong(value, True)
+        Attributes.List.Add(condition)
+        Attributes.List.Store()
+        Return condition.ID.ToString()
+    End Function
+
+    Public Function ReadLongCondition(id As String) As String
+        Dim value = DirectCast(Attributes.List(New Guid(id)).Value, AttributeComparisonValueLong)
+        Return $"{value.Value} {value.IsDateTime}"
     End Function
 
     Public Function ReadBack(ids As String()) As String

@@ -1,4 +1,4 @@
-Imports System.DirectoryServices
+﻿Imports System.DirectoryServices
 Imports System.DirectoryServices.Protocols
 Imports System.Xml.XPath
 Imports System.Security.Cryptography
@@ -204,10 +204,9 @@ Namespace Data.Xml
                         Dim largeValue As Long = Long.Parse(value)
                         Dim isDateTime As Boolean = False
                         ' A missing source attribute (Nothing) is treated the same as an Active
-                        ' Directory source. The lookup uses the stored name element, not
-                        ' attributeName.
+                        ' Directory source. The lookup uses the directory attribute name.
                         If source Is Nothing OrElse source.Type = DirectoryServiceType.ActiveDirectory Then
-                            If ActiveDirectorySource.LARGE_INTEGER_AS_DATETIME_ATTRIBUTES.Contains(attributeElement.<name>.Value) Then
+                            If ActiveDirectorySource.LARGE_INTEGER_AS_DATETIME_ATTRIBUTES.Contains(attributeElement.<attributeName>.Value) Then
                                 isDateTime = True
                                 ' Rounds down to whole seconds, since 10,000,000 ticks of 100 ns
                                 ' make one second. For example, 132000000012345678 becomes
