@@ -65,4 +65,27 @@ Public Class ThreadSafePersistentDictionaryTests
       Assert.Equal({item}, groups.RemovedItems)
    End Sub
 
+   <Fact>
+   Public Sub A_loop_over_the_collection_goes_on_while_another_thread_adds()
+      Dim groups As New ThreadSafeDictionary("Shared")
+      Dim names As New ThreadSafe.NamedDictionary(Of String, Integer)("Names")
+      For i As Integer = 1 To 3
+         groups.Add("k" & i, New TestItem("n" & i))
+         names.Add("k" & i, i)
+      Next
+
+      Dim seen As New List(Of String)
+      For Each pair In groups
+         Task.Run(Sub() groups.Add("new" & pair.Key, New TestItem("n"))).Wait()
+         seen.Add(pair.Key)
+      Next
+      For Each pair In names
+         Task.Run(Sub() names.Add("new" & pair.Key, 0)).Wait()
+         seen.Add(pair.Key)
+      Next
+
+      Assert.Equal({"k1", "k2", "k3", "k1", "k2", "k3"}, seen)
+      Assert.Equal(6, groups.Count)
+   End Sub
+
 End Class

@@ -522,7 +522,7 @@ Namespace Collections.ThreadSafe
     Public Shadows Function GetEnumerator() As Dictionary(Of X, Y).Enumerator
       _readWriteLock.EnterReadLock()
       Try
-        Return MyBase.GetEnumerator()
+        Return New Dictionary(Of X, Y)(Me, Comparer).GetEnumerator()
       Finally
         _readWriteLock.ExitReadLock()
       End Try

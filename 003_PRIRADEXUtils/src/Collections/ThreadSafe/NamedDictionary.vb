@@ -139,9 +139,9 @@ Namespace Collections.ThreadSafe
       Public Overloads Function [GetEnumerator]() As Dictionary(Of TKey, TValue).Enumerator
          _readWriteLock.EnterReadLock()
          Try
-            ' The enumerator is returned after the read lock is released. Hold ReadWriteLock in
-            ' read mode for the whole loop to keep writers out while enumerating.
-            Return MyBase.GetEnumerator
+            ' The enumerator runs over a copy taken under the read lock, so writers on other
+            ' threads cannot change what the loop sees.
+            Return New Dictionary(Of TKey, TValue)(Me, Comparer).GetEnumerator
          Finally
             _readWriteLock.ExitReadLock()
          End Try

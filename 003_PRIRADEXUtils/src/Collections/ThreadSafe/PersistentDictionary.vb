@@ -46,8 +46,9 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
 
 #Region " Lock Properites "
     ''' <summary>
-    ''' Keys, Values and GetEnumerator return views that are enumerated after those members have
-    ''' released the lock, so a caller must hold this lock itself across such enumeration.
+    ''' Keys and Values return views that are enumerated after those members have released the
+    ''' lock, so a caller must hold this lock itself across such enumeration. GetEnumerator
+    ''' enumerates a copy taken under the lock.
     ''' </summary>
     Public ReadOnly Property ReadWriteLock() As ReaderWriterLockSlim
         Get
@@ -326,7 +327,7 @@ Public Class PersistentDictionary(Of TKey, TValue As IPersistenceStatus)
     Public Overloads Function GetEnumerator() As Dictionary(Of TKey, TValue).Enumerator
         _readWriteLock.EnterReadLock()
         Try
-            Return MyBase.GetEnumerator
+            Return New Dictionary(Of TKey, TValue)(Me, Comparer).GetEnumerator
         Finally
             _readWriteLock.ExitReadLock()
         End Try
