@@ -479,8 +479,8 @@ Public Class EDirectorySource
                If Not searchAttributes.ContainsKey(Statics.FullName.Name) Then
                    searchAttributes.Add(Statics.FullName)
                End If
-               If Not searchAttributes.ContainsKey(Statics.UserAccountControl.Name) Then
-                   searchAttributes.Add(Statics.UserAccountControl)
+               If Not searchAttributes.ContainsKey(Statics.LoginDisabled.Name) Then
+                   searchAttributes.Add(Statics.LoginDisabled)
                End If
                If TypeOf (attributeValue) Is AttributeComparisonValueString Then
                    searchTerm = DirectoryService.Helper.EscapeSearchTerm(CType(attributeValue, AttributeComparisonValueString).Value)
@@ -542,9 +542,9 @@ Public Class EDirectorySource
                    If isCancelRequested.Invoke() Then Exit For
 
                    Dim de As DirectoryService.Entity = CreateEntity(Me, rse.DistinguishedName, rse.Attributes, searchAttributes)
-                   Dim uac As String = de.Attributes.TryGetAttributeByName(Statics.UserAccountControl.Name)
-                   If String.IsNullOrWhiteSpace(uac) Then Throw New ArgumentException(String.Format("Attribute '{0}' was not loaded (2BAD)", Statics.UserAccountControl.Name))
-                   Dim disabled As Boolean = Convert.ToBoolean(Convert.ToInt32(uac) And 2)
+                   ' The directory leaves loginDisabled out of an entry whose login was never disabled.
+                   Dim loginDisabled As String = de.Attributes.TryGetAttributeByName(Statics.LoginDisabled.Name)
+                   Dim disabled As Boolean = loginDisabled IsNot Nothing AndAlso Boolean.Parse(loginDisabled)
                    If Not disabled Then
                        rt = UserValidationResult.Valid
                        Exit For
@@ -1098,10 +1098,10 @@ Public Class EDirectorySource
                End Get
            End Property
 
-           Public Shared ReadOnly Property UserAccountControl() As AttributeDefinition
+           Public Shared ReadOnly Property LoginDisabled() As AttributeDefinition
                Get
-                   Static uac As AttributeDefinition = AttributeDefinition.FromLdapAttribute("userAccountControl", "1.2.840.113556.1.4.803")
-                   Return uac
+                   Static ld As AttributeDefinition = AttributeDefinition.FromLdapAttribute("loginDisabled", "1.3.6.1.4.1.1466.115.121.1.7")
+                   Return ld
                End Get
            End Property
        End Class
