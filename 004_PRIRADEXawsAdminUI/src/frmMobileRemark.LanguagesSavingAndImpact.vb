@@ -184,7 +184,9 @@ Partial Friend Class frmMobileRemark
 			My.Resources.Common_ProductName,
 			MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button3)
 
-		' Only a No answer ends the save, which then returns Cancel as the dialog result.
+		' A No answer ends the save, which then returns Cancel as the dialog result. Cancel
+		' ends the save too and keeps the form open (None).
+		If answer = DialogResult.Cancel Then Return DialogResult.None
 		If answer <> DialogResult.Cancel AndAlso answer = DialogResult.No Then Return DialogResult.Cancel
 
 		Return Nothing

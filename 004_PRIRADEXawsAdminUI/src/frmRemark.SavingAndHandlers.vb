@@ -210,7 +210,8 @@ Partial Friend Class frmRemark
 
     ''' <summary>
     ''' With the options the list passes for a command-line create, asks before a second active
-    ''' remark with the same external id or origin is saved; No ends the save with Cancel.
+    ''' remark with the same external id or origin is saved; No ends the save with Cancel, and
+    ''' Cancel ends it with None, which keeps the form open.
     ''' </summary>
     ''' <returns>Nothing to go on with the save, else the dialog result.</returns>
     Private Function CheckIdenticalCliRemarkExistence() As DialogResult?
@@ -234,6 +235,7 @@ Partial Friend Class frmRemark
         Dim answer As DialogResult = MessageBox.Show(Owner, String.Format(My.Resources.frmRemark_OverlappingRemarkWithIdenticalPropertiesExsting, String.Join("', '", options)),
                                                      My.Resources.Common_ProductName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button3)
         If answer = DialogResult.No Then Return DialogResult.Cancel
+        If answer = DialogResult.Cancel Then Return DialogResult.None
         Return Nothing
     End Function
 
