@@ -53,6 +53,10 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
     ''' The last page number requested per domain.
     ''' </summary>
     Private ReadOnly _domainsLoadingPage As New Concurrent.ConcurrentDictionary(Of Guid, Integer)
+    ''' <summary>
+    ''' The pages requested per domain whose result has not come back yet.
+    ''' </summary>
+    Private ReadOnly _domainsPagesInFlight As New Concurrent.ConcurrentDictionary(Of Guid, Integer)
     Private _isCancelRequested As Boolean = False
     Private _loadingForm As frmLoading
     ''' <summary>
@@ -456,6 +460,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
             Dim dummy As DomainRegistration = Nothing
             _domainsToLoad.TryRemove(domain.Id, dummy)
         End If
+        _domainsPagesInFlight.AddOrUpdate(domain.Id, 1, Function(key, count) If(loadNextPage, count + 1, 1))
         _domainsLoadingPage(domain.Id) = pageNumber
         LoadMobileDeviceRegistrationsAsync(domain, pageNumber, isLastDomain)
     End Sub
@@ -498,7 +503,9 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                     hasMorePages = (loadingResult.SearchResult.FilteredDevicesTotalCount.Value >= ((_domainsLoadingPage(loadingResult.Domain.Id) + 1) * ItemsPerPage))
                 End If
 
-                If Not hasMorePages Then
+                ' With two pages of the domain in flight, only the last one to come back moves on
+                ' to the next domain or ends the loading.
+                If Not hasMorePages AndAlso _domainsPagesInFlight.AddOrUpdate(loadingResult.Domain.Id, 0, Function(key, count) count - 1) = 0 Then
                     ' Read before QueryMobileDeviceRegistrations removes the next domain from
                     ' _domainsToLoad, so a count of 1 or less means that domain is the final one.
                     Dim isLastDomain = (_domainsToLoad.Count <= 1)
@@ -512,7 +519,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                             UpdateLoadingRegistrations(False)
                         End If
                     End If
-                Else
+                ElseIf hasMorePages Then
                     ' On the first page of a domain with more than two pages, an extra page is
                     ' requested here, so pages 1 and 2 are both in flight. The shared counter in
                     ' _domainsLoadingPage is already advanced when their callbacks arrive.
@@ -524,6 +531,7 @@ Public Class frmCleanUpMobileDevicesRegisterdByMail
                         End If
                     End If
                     QueryMobileDeviceRegistrations(loadingResult.Domain, True, loadingResult.IsLastDomain)
+                    _domainsPagesInFlight.AddOrUpdate(loadingResult.Domain.Id, 0, Function(key, count) count - 1)
                 End If
 
                 Dim registrationList As New List(Of MobileDevice)
