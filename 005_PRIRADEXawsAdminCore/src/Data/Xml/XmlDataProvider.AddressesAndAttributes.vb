@@ -1,4 +1,4 @@
-﻿Imports System.DirectoryServices
+Imports System.DirectoryServices
 Imports System.DirectoryServices.Protocols
 Imports System.Xml.XPath
 Imports System.Security.Cryptography
